@@ -1,0 +1,3 @@
+Friend Module Constants
+  Public Const ControlPriority As Integer = 10
+End Module

@@ -1,0 +1,5 @@
+Partial Class dllForm
+    Inherits Form
+
+    Private WithEvents theButton As New Button()
+End Class

@@ -1,0 +1,4 @@
+Partial Class hexView4k
+    Inherits System.Windows.Forms.UserControl
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class jFlashOverview
+    Inherits System.Windows.Forms.UserControl
+
+End Class

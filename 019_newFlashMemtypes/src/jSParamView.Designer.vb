@@ -1,0 +1,4 @@
+Partial Class jSParamView
+    Inherits System.Windows.Forms.UserControl
+
+End Class

@@ -1,0 +1,6 @@
+''' <summary>
+''' Controls and layout come from the designer partial. This part adds no behavior.
+''' </summary>
+Public Class memView
+
+End Class

@@ -1,0 +1,4 @@
+Partial Class vblockLister
+    Inherits System.Windows.Forms.UserControl
+
+End Class

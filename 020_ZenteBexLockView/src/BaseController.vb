@@ -1,0 +1,5 @@
+''' <summary>
+''' Empty class with no members, so inheriting it adds nothing.
+''' </summary>
+Public Class BaseController
+End Class

@@ -1,0 +1,25 @@
+Imports ZenteBex.lvupdate.Models.ContextSQL
+
+' Best Practice Class + sub
+Public Class SampleController
+    Public Function SaveSample(ByVal sSample As String) As Integer
+        Dim t As New zTmpAR With {
+            .UserID = "1230",
+            .LatchID = "1231",
+            .LockSN = "1232"
+        }
+
+        ' Errors only show in a message box and are not rethrown, so callers get 0 even when the
+        ' save fails.
+        Try
+            Using ctx As New ContextSql
+                ctx.zTmpARs.Add(t)
+                ctx.SaveChanges()
+            End Using
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
+
+        Return 0
+    End Function
+End Class

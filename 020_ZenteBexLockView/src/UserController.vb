@@ -1,0 +1,2 @@
+Partial Public NotInheritable Class UserController
+End Class

@@ -1,0 +1,59 @@
+Partial Friend Class eLock2_frmLockUser
+	Inherits DorteTia.VB6Library.VB6Form
+#Region "Windows Form Designer generated code "	
+	Public WithEvents Label7 As DorteTia.VB6Library.VB6Label
+	Public WithEvents Label6 As DorteTia.VB6Library.VB6Label
+	Public WithEvents Label5 As DorteTia.VB6Library.VB6Label
+	Public WithEvents Label4 As DorteTia.VB6Library.VB6Label
+	Public WithEvents SSTab1_TabPage1 As System.Windows.Forms.TabPage
+	Public WithEvents cmdLatchConfig As DorteTia.VB6Library.VB6CommandButton
+	Public WithEvents fraSOAlarmShake As DorteTia.VB6Library.VB6FrameNoBorder
+	Public WithEvents chkLockOnShake As DorteTia.VB6Library.VB6CheckBox
+	Public WithEvents chkDrawerAlarm As DorteTia.VB6Library.VB6CheckBox
+	Public WithEvents fraNoLowPwr As DorteTia.VB6Library.VB6FrameNoBorder
+	Public WithEvents chkNoLowBatUnlk As DorteTia.VB6Library.VB6CheckBox
+	Public WithEvents chkTempLock As DorteTia.VB6Library.VB6CheckBox
+	Public WithEvents fraLockVolt As DorteTia.VB6Library.VB6FrameNoBorder
+	Public WithEvents opt6V As DorteTia.VB6Library.VB6OptionButton
+	Public WithEvents opt12V As DorteTia.VB6Library.VB6OptionButton
+	Public WithEvents opt9V As DorteTia.VB6Library.VB6OptionButton
+	Public WithEvents lbl18 As DorteTia.VB6Library.VB6Label
+	Public WithEvents fraCmd As DorteTia.VB6Library.VB6FrameNoBorder
+	Public WithEvents cmdEditLock As DorteTia.VB6Library.VB6CommandButton
+	Public WithEvents cmdDeleteLock As DorteTia.VB6Library.VB6CommandButton
+	Public WithEvents cmdFindSN As DorteTia.VB6Library.VB6CommandButton
+	Public WithEvents cmdMsgLock As DorteTia.VB6Library.VB6CommandButton
+	Public WithEvents cmdNotSync As DorteTia.VB6Library.VB6CommandButton
+	Public WithEvents fraInSync As DorteTia.VB6Library.VB6FrameNoBorder
+	Public WithEvents cmdView As DorteTia.VB6Library.VB6CommandButton
+	Public WithEvents lblSyncYN As DorteTia.VB6Library.VB6Label
+	Public WithEvents lblInSync As DorteTia.VB6Library.VB6Label
+	Public WithEvents fraSnapCmb As DorteTia.VB6Library.VB6FrameNoBorder
+	Public WithEvents txtTiltAlarmTime As DorteTia.VB6Library.VB6TextBox
+	Public WithEvents cmbTilt As DorteTia.VB6Library.VB6ComboBox
+	Public WithEvents cmbVolume As DorteTia.VB6Library.VB6ComboBox
+	Public WithEvents lblTAsecs As DorteTia.VB6Library.VB6Label
+	Public WithEvents lblTiltAlarm As DorteTia.VB6Library.VB6Label
+	Public WithEvents lblAudVol As DorteTia.VB6Library.VB6Label
+	Public WithEvents lblTiltSens As DorteTia.VB6Library.VB6Label
+	Public WithEvents fraLockName As DorteTia.VB6Library.VB6FrameNoBorder
+	Public WithEvents txtLockLocation As DorteTia.VB6Library.VB6TextBox
+	Public WithEvents txtLockSN As DorteTia.VB6Library.VB6TextBox
+	Public WithEvents txtLockName As DorteTia.VB6Library.VB6TextBox
+	Public WithEvents txtLockFRC As DorteTia.VB6Library.VB6TextBox
+	Public WithEvents txtManuf As DorteTia.VB6Library.VB6TextBox
+	Public WithEvents lblLockLoc As DorteTia.VB6Library.VB6Label
+	Public WithEvents lblLockSN As DorteTia.VB6Library.VB6Label
+	Public WithEvents lblLockName As DorteTia.VB6Library.VB6Label
+	Public WithEvents lblLockFRC As DorteTia.VB6Library.VB6Label
+	Public WithEvents lblManuf As DorteTia.VB6Library.VB6Label
+	Public WithEvents fraTimeSpecific As DorteTia.VB6Library.VB6Frame
+	Public WithEvents cmbAMPM As DorteTia.VB6Library.VB6ComboBox
+	Public WithEvents txtRelockWarn As DorteTia.VB6Library.VB6TextBox
+	Public WithEvents txtTSALhrs As DorteTia.VB6Library.VB6TextBox
+	Public WithEvents txtTSALmins As DorteTia.VB6Library.VB6TextBox
+	Public WithEvents lbl10_002 As DorteTia.VB6Library.VB6Label
+	Public WithEvents lbl10_001 As DorteTia.VB6Library.VB6Label
+	Public WithEvents lbl10_000 As DorteTia.VB6Library.VB6Label
+#End Region 
+End Class

@@ -1,0 +1,52 @@
+Partial Class eLock2_frmLockUser
+    Inherits DorteTia.VB6Library.VB6Form
+
+    Public WithEvents lbl10_004 As DorteTia.VB6Library.VB6Label
+    Public WithEvents cmdDoorSwitch As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents fraCombo As DorteTia.VB6Library.VB6FrameNoBorder
+    Public WithEvents cmbBeepVolume As DorteTia.VB6Library.VB6ComboBox
+    Public WithEvents cmbPwrSave As DorteTia.VB6Library.VB6ComboBox
+    Public WithEvents lblBeep As DorteTia.VB6Library.VB6Label
+    Public WithEvents lblPwrSave As DorteTia.VB6Library.VB6Label
+    Public WithEvents cmdBadCred As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdLanTimes As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmbTZ As DorteTia.VB6Library.VB6ComboBox
+    Public WithEvents cmdTemp As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdAlertSetup As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdLockOK As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdLockCancel As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents lstLocks As DorteTia.VB6Library.VB6ListBox
+    Public WithEvents cmdAddLock As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents fraAccessTypeLock As DorteTia.VB6Library.VB6Frame
+    Public WithEvents chkCACLock As DorteTia.VB6Library.VB6CheckBox
+    Public WithEvents optBClock As DorteTia.VB6Library.VB6OptionButton
+    Public WithEvents optPClock As DorteTia.VB6Library.VB6OptionButton
+    Public WithEvents optMSlock As DorteTia.VB6Library.VB6OptionButton
+    Public WithEvents optPBlock As DorteTia.VB6Library.VB6OptionButton
+    Public WithEvents cmdAddVTC As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents lblLockTZ As DorteTia.VB6Library.VB6Label
+    Public WithEvents lblLockMsgTotal As DorteTia.VB6Library.VB6Label
+    Public WithEvents Label16 As DorteTia.VB6Library.VB6Label
+    Public WithEvents SSTab1_TabPage2 As System.Windows.Forms.TabPage
+    Public WithEvents tvAccess As DorteTia.VB6Library.VB6TreeView
+    Public WithEvents tvNoAccess As DorteTia.VB6Library.VB6TreeView
+    Public WithEvents fraARbottom As DorteTia.VB6Library.VB6FrameNoBorder
+    Public WithEvents rtbARCompleted As DorteTia.VB6Library.VB6RichTextBox
+    Public WithEvents cmdARlockFinder As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdARuserFinder As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents optLocksLeft As DorteTia.VB6Library.VB6OptionButton
+    Public WithEvents optUsersLeft As DorteTia.VB6Library.VB6OptionButton
+    Public WithEvents lblGroup1 As DorteTia.VB6Library.VB6Label
+    Public WithEvents Label20 As DorteTia.VB6Library.VB6Label
+    Public WithEvents cmdAdd As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdAddAll As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdRemove As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdRemoveAll As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents tvLeft As DorteTia.VB6Library.VB6TreeView
+    Public WithEvents lblAccessDescr As DorteTia.VB6Library.VB6Label
+    Public WithEvents lblTotalLocks As DorteTia.VB6Library.VB6Label
+    Public WithEvents lblTotalUsers As DorteTia.VB6Library.VB6Label
+    Public WithEvents lbl12 As DorteTia.VB6Library.VB6Label
+    Public WithEvents lbl11 As DorteTia.VB6Library.VB6Label
+    Public WithEvents lblLeft As DorteTia.VB6Library.VB6Label
+End Class

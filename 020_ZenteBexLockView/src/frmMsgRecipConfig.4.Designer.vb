@@ -1,0 +1,56 @@
+Partial Class frmMsgRecipConfig
+    Inherits DorteTia.VB6Library.VB6Form
+
+    Public WithEvents lblDayAfter_006 As DorteTia.VB6Library.VB6Label
+    Public WithEvents Label1_000 As DorteTia.VB6Library.VB6Label
+    Public WithEvents fraAvail_ShapeContainer As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Public WithEvents Line5 As DorteTia.VBPowerPack.VB6LinePP
+    Public WithEvents Line8 As DorteTia.VBPowerPack.VB6LinePP
+    Public WithEvents Line9 As DorteTia.VBPowerPack.VB6LinePP
+    Public WithEvents Line10 As DorteTia.VBPowerPack.VB6LinePP
+    Public WithEvents Line11 As DorteTia.VBPowerPack.VB6LinePP
+    Public WithEvents Line12 As DorteTia.VBPowerPack.VB6LinePP
+    Public WithEvents cmdAvail As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents fraRcvNotifyType As DorteTia.VB6Library.VB6Frame
+    Public WithEvents chkWantEFI As DorteTia.VB6Library.VB6CheckBox
+    Public WithEvents chkWantNetwork As DorteTia.VB6Library.VB6CheckBox
+    Public WithEvents chkWantBattery As DorteTia.VB6Library.VB6CheckBox
+    Public WithEvents chkWantDoor As DorteTia.VB6Library.VB6CheckBox
+    Public WithEvents chkWantTemp As DorteTia.VB6Library.VB6CheckBox
+    Public WithEvents Label1_006 As DorteTia.VB6Library.VB6Label
+    Public WithEvents Label2_000 As DorteTia.VB6Library.VB6Label
+    Public WithEvents Label3_000 As DorteTia.VB6Library.VB6Label
+    Public WithEvents lbl247 As DorteTia.VB6Library.VB6Label
+    Public WithEvents SSTab1_TabPage0_ShapeContainer As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Public WithEvents Line1 As DorteTia.VBPowerPack.VB6LinePP
+    Public WithEvents SSTab1_TabPage1 As System.Windows.Forms.TabPage
+    Public WithEvents fraLockRecipAssign As DorteTia.VB6Library.VB6FrameNoBorder
+    Public WithEvents cmdAddLockRecip As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdAddAll As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdRemoveLockRecip As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents cmdRemoveAll As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents lvAlert As DorteTia.VB6Library.VB6ListView
+    Public WithEvents lvNoAlert As DorteTia.VB6Library.VB6ListView
+    Public WithEvents lvLeft As DorteTia.VB6Library.VB6ListView
+    Public WithEvents lblParenNote As DorteTia.VB6Library.VB6Label
+    Public WithEvents Label6 As DorteTia.VB6Library.VB6Label
+    Public WithEvents lblLHList As DorteTia.VB6Library.VB6Label
+    Public WithEvents lblNoAlert As DorteTia.VB6Library.VB6Label
+    Public WithEvents lblAlert As DorteTia.VB6Library.VB6Label
+    Public WithEvents lvAlert_Control As System.Windows.Forms.ListView
+    Public WithEvents lvNoAlert_Control As System.Windows.Forms.ListView
+    Public WithEvents lvLeft_Control As System.Windows.Forms.ListView
+    Public WithEvents fraLockRecipAssign_ShapeContainer As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Public WithEvents Shape2 As DorteTia.VBPowerPack.VB6ShapePP
+    Public WithEvents Shape1 As DorteTia.VBPowerPack.VB6ShapePP
+    Public WithEvents cmdReturn As DorteTia.VB6Library.VB6CommandButton
+    Public WithEvents optLockRecip_000 As DorteTia.VB6Library.VB6OptionButton
+    Public WithEvents optLockRecip_001 As DorteTia.VB6Library.VB6OptionButton
+    Public WithEvents imgLstRecip_Control As System.Windows.Forms.ImageList
+    Public WithEvents lvAlert_Column1 As System.Windows.Forms.ColumnHeader
+    Public WithEvents lvAlert_Column2 As System.Windows.Forms.ColumnHeader
+    Public WithEvents lvNoAlert_Column1 As System.Windows.Forms.ColumnHeader
+    Public WithEvents lvNoAlert_Column2 As System.Windows.Forms.ColumnHeader
+    Public WithEvents lvLeft_Column1 As System.Windows.Forms.ColumnHeader
+    Public WithEvents lvLeft_Column2 As System.Windows.Forms.ColumnHeader
+End Class

@@ -1,0 +1,11 @@
+namespace IxlaLix.Product
+{
+    public class ProductPart
+    {
+        public enum MemoryChip
+        {
+            Alpha,
+            Beta,
+        }
+    }
+}
