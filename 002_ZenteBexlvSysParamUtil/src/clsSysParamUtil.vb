@@ -364,7 +364,7 @@ Public Class clsSysParamUtil
         Return CInt(GetRegistryValue(Hklm, "SYSTEM\CurrentControlSet\Control\TimeZoneInformation", "Bias", 4, "300"))
     End Function
 
-    Public Shared Function GetTzNameFromRegKey(key As String, subkey) As String
+    Public Shared Function GetTzNameFromRegKey(key As String, subkey As Object) As String
         ' subkey is untyped, so any value CStr accepts can be passed.
         Return GetRegistryValue(Hklm, key & "\" & CStr(subkey), "Display", 1, "")
     End Function

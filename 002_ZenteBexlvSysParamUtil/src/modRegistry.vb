@@ -1,68 +1,72 @@
 ''' <summary>
-''' These declarations use the ANSI (A) entry points, so strings pass through the system code page
-''' and data sizes are counted in bytes.
+''' Registry access in the shape of the advapi32 calls: Integer handles, error codes, and string
+''' data whose size counts its terminator.
 ''' </summary>
 Module modRegistry
 
-    Public Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (
-        ByVal hKey As Integer,
-        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpSubkey As String,
-        ByVal ulOptions As Integer,
-        ByVal samDesired As Integer,
-        ByRef phkResult As Integer) As Integer
+    ' The advapi32 entry points are not there under Mono: these twins keep the same calls, handles,
+    ' error codes and stored string terminator over Microsoft.Win32.Registry.
+    Private ReadOnly OpenKeys As New Dictionary(Of Integer, RegistryKey)
+    Private LastHandle As Integer
 
-    Public Declare Function RegCloseKey Lib "advapi32.dll" (ByVal hKey As Integer) As Integer
+    Private Function RootKey(hKey As Integer) As RegistryKey
+        If hKey = clsSysParamUtil.Hklm Then Return Registry.LocalMachine
+        If hKey = clsSysParamUtil.Hkcu Then Return Registry.CurrentUser
+        Return OpenKeys(hKey)
+    End Function
+
+    Private Function KeepHandle(k As RegistryKey, ByRef handle As Integer) As Integer
+        If k Is Nothing Then Return ErrorKeyNotFound
+        SyncLock OpenKeys
+            LastHandle += 1
+            OpenKeys(LastHandle) = k
+            handle = LastHandle
+        End SyncLock
+        Return ErrorSuccess
+    End Function
+
+    Public Function RegOpenKeyEx(hKey As Integer, lpSubkey As String, ulOptions As Integer, samDesired As Integer, ByRef phkResult As Integer) As Integer
+        Return KeepHandle(RootKey(hKey).OpenSubKey(lpSubkey, (samDesired And KeySetValue) <> 0), phkResult)
+    End Function
+
+    Public Function RegCloseKey(hKey As Integer) As Integer
+        Dim k As RegistryKey = Nothing
+        SyncLock OpenKeys
+            If OpenKeys.TryGetValue(hKey, k) Then OpenKeys.Remove(hKey) : k.Close()
+        End SyncLock
+        Return ErrorSuccess
+    End Function
 
     ''' <summary>
-    ''' The two RegQueryValueEx overloads differ only in lpData: an Integer buffer for DWORD values
-    ''' and a String buffer for text. The compiler picks one from the argument passed.
+    ''' A String lpData reads text values (terminator included, as lpcbData counts it); an Integer
+    ''' one reads DWORD values.
     ''' </summary>
-    Public Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (
-            ByVal hKey As Integer,
-            <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpValueName As String,
-            ByVal lpReserved As Integer,
-            ByRef lpType As Integer,
-            ByRef lpData As Integer,
-            ByRef lpcbData As Integer) As Integer
+    Public Function RegQueryValueEx(hKey As Integer, lpValueName As String, lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As Object, ByRef lpcbData As Integer) As Integer
+        Dim v = OpenKeys(hKey).GetValue(lpValueName)
+        If v Is Nothing Then Return ErrorKeyNotFound
+        If TypeOf lpData Is String Then
+            Dim s = CStr(v) & vbNullChar
+            If s.Length > lpcbData Then Return ErrMoreData
+            lpData = s
+            lpcbData = s.Length
+        Else
+            lpData = CInt(v)
+        End If
+        Return ErrorSuccess
+    End Function
 
-    'this overload reads String type registry entries
-    Public Declare Function RegQueryValueEx Lib "advapi32.dll" Alias "RegQueryValueExA" (
-            ByVal hKey As Integer,
-            <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpValueName As String,
-            ByVal lpReserved As Integer,
-            ByRef lpType As Integer,
-            <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpData As String,
-            ByRef lpcbData As Integer) As Integer
+    Public Function RegCreateKeyEx(hKey As Integer, lpSubkey As String, Reserved As Integer, lpClass As Integer, dwOptions As Integer, samDesired As Integer, lpSecurityAttributes As Integer, ByRef phkResult As Integer, ByRef lpdwDisposition As Integer) As Integer
+        Return KeepHandle(RootKey(hKey).CreateSubKey(lpSubkey), phkResult)
+    End Function
 
-    Public Declare Function RegCreateKeyEx Lib "advapi32.dll" Alias "RegCreateKeyExA" (
-        ByVal hKey As Integer,
-        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpSubkey As String,
-        ByVal Reserved As Integer,
-        ByVal lpClass As Integer,
-        ByVal dwOptions As Integer,
-        ByVal samDesired As Integer,
-        ByVal lpSecurityAttributes As Integer,
-        ByRef phkResult As Integer,
-        ByRef lpdwDisposition As Integer) As Integer
-
-
-    'this overload ist used if constructing a new registry entry that is of DWORD integer type
-    Public Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (
-            ByVal hKey As Integer,
-            <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpValueName As String,
-            ByVal Reserved As Integer,
-            ByVal dwType As Integer,
-            ByRef lpData As Integer,
-            ByVal cbData As Integer) As Integer
-
-    'this overload ist used if constructing a new registry entry that is of String type
-    Public Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (
-            ByVal hKey As Integer,
-            <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpValueName As String,
-            ByVal Reserved As Integer,
-            ByVal dwType As Integer,
-            <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpData As String,
-            ByVal cbData As Integer) As Integer
+    Public Function RegSetValueEx(hKey As Integer, lpValueName As String, Reserved As Integer, dwType As Integer, ByRef lpData As Object, cbData As Integer) As Integer
+        If dwType = RegSz Then
+            OpenKeys(hKey).SetValue(lpValueName, Left(CStr(lpData), cbData).TrimEnd(vbNullChar))
+        Else
+            OpenKeys(hKey).SetValue(lpValueName, CInt(lpData), RegistryValueKind.DWord)
+        End If
+        Return ErrorSuccess
+    End Function
 
     ''' <summary>
     ''' The created handle is only closed here. SetRegistryValue reopens the key with KeyWrite to

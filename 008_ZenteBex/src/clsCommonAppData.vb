@@ -33,6 +33,8 @@ Public Class clsCommonAppData
         Catch ex As Exception
 
             Try
+                ' Folder permissions can't be set everywhere (Mono): the folder is still made.
+                System.IO.Directory.CreateDirectory(ApplicationFolderPath())
                 System.IO.File.AppendAllText("C:\T\CADERR.log", Now & ": " & ex.ToString())
             Catch ex2 As Exception
 

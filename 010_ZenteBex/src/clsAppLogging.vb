@@ -8,6 +8,10 @@ Public Class clsAppLogging
         lvUpdate
         Notifier
         LockServ
+        CRITERR
+        FATAL_ERROR
+        MainApp
+        APPID_NOTIFIER
     End Enum
 
     Public Structure LogType
@@ -30,7 +34,7 @@ Public Class clsAppLogging
         WriteLog(msg, log, company, product)
     End Sub
 
-    Public Shared Sub LogToFile(ByVal msg As String, ByVal where As String)
+    Public Shared Sub LogToFile(ByVal msg As String, Optional ByVal where As String = "")
         If String.IsNullOrWhiteSpace(where) Then where = "TalneVel"
         WriteLog(msg, where)
     End Sub
@@ -44,7 +48,7 @@ Public Class clsAppLogging
         Select Case who
             Case SOURCE_APP.lvUpdate
                 sName = "lvUpdate"
-            Case SOURCE_APP.Notifier
+            Case SOURCE_APP.Notifier, SOURCE_APP.APPID_NOTIFIER
                 sName = "Notifier"
             Case SOURCE_APP.LockServ
                 sName = "LockServ"

@@ -1,4 +1,4 @@
-Imports VBRUN
+Imports DorteTia.VB6Library.VBRUN
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Runtime.InteropServices

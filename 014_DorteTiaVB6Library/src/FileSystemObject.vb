@@ -634,7 +634,7 @@ Public Class VB6TextStream
    Private disposedValue As Boolean = False        ' handles multiple calls
 
    ' IDisposable
-   Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+   Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
       ' Close runs only on the first Dispose, so repeated calls are harmless.
       If Not Me.disposedValue Then
          Me.Close()

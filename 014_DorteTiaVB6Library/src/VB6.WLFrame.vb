@@ -1,6 +1,6 @@
 Imports System.ComponentModel
-Imports MSWLess
-Imports VBRUN
+Imports DorteTia.VB6Library.MSWLess
+Imports DorteTia.VB6Library.VBRUN
 Imports DorteTia.VB6Library.Events
 
 ''' <summary>
@@ -78,7 +78,7 @@ Public Class VB6WLFrame
     '---******************************************************---
 
     Private m_Appearance As AppearanceConstants = AppearanceConstants.wl3D
-    Private m_BorderStyle As BorderStyleConstants = BorderStyleConstants.wlFixedSingle
+    Private m_BorderStyle As MSWLess.BorderStyleConstants = BorderStyleConstants.wlFixedSingle
 
 
     ''' <summary>
@@ -120,13 +120,13 @@ Public Class VB6WLFrame
 
     '--- Implements new BorderStyle property
     <Category("Appearance"),
-     DefaultValue(GetType(BorderStyleConstants), "1"),
+     DefaultValue(GetType(MSWLess.BorderStyleConstants), "1"),
      Localizable(True)>
-    Public Property BorderStyle() As BorderStyleConstants
+    Public Property BorderStyle() As MSWLess.BorderStyleConstants
         Get
             BorderStyle = m_BorderStyle
         End Get
-        Set(ByVal Value As BorderStyleConstants)
+        Set(ByVal Value As MSWLess.BorderStyleConstants)
             ' Only wlFixedSingle and wlNone are accepted. Any other value goes to
             ' VB6Errors.InvalidPropertyValue before the change check.
             If (Value <> BorderStyleConstants.wlFixedSingle) AndAlso (Value <> BorderStyleConstants.wlNone) Then
@@ -190,16 +190,16 @@ Public Class VB6WLFrame
 
 #Region "MousePointer"
 
-    Private m_MousePointer As MousePointerConstants = MousePointerConstants.wlDefault
+    Private m_MousePointer As MSWLess.MousePointerConstants = MousePointerConstants.wlDefault
 
     '--- Implement new WLFrame MousePointer property.
-    <DefaultValue(GetType(MousePointerConstants), "0"),
+    <DefaultValue(GetType(MSWLess.MousePointerConstants), "0"),
     Browsable(False)>
-    Public Property MousePointer() As MousePointerConstants
+    Public Property MousePointer() As MSWLess.MousePointerConstants
         Get
             MousePointer = m_MousePointer
         End Get
-        Set(ByVal Value As MousePointerConstants)
+        Set(ByVal Value As MSWLess.MousePointerConstants)
             ' The cursor depends on both the pointer and the icon, so the new pointer is
             ' combined with the stored icon before the field is updated.
             VB6Utils.SetMouseCursor(Value, m_MouseIcon, MyBase.Cursor)
@@ -249,16 +249,16 @@ Public Class VB6WLFrame
         VB6Utils.StartOLEDragDrop(Me, Nothing)
     End Sub
 
-    Private m_OLEDropMode As OLEDropConstants = OLEDropConstants.vbOLEDropNone
+    Private m_OLEDropMode As VBRUN.OLEDropConstants = OLEDropConstants.vbOLEDropNone
 
     <Localizable(True),
-    DefaultValue(GetType(OLEDropConstants), "0"),
+    DefaultValue(GetType(VBRUN.OLEDropConstants), "0"),
     Category("Behavior")>
-    Public Property OLEDropMode() As OLEDropConstants
+    Public Property OLEDropMode() As VBRUN.OLEDropConstants
         Get
             Return m_OLEDropMode
         End Get
-        Set(ByVal value As OLEDropConstants)
+        Set(ByVal value As VBRUN.OLEDropConstants)
             m_OLEDropMode = value
             ' AllowDrop follows the mode, so any mode other than vbOLEDropNone lets the form
             ' deliver drag events to this control.
@@ -289,7 +289,7 @@ Public Class VB6WLFrame
         ProcessDragDrop(e)
     End Sub
 
-    Private Sub ProcessDragOver(ByVal e As System.Windows.Forms.DragEventArgs, ByVal state As DragOverConstants)
+    Private Sub ProcessDragOver(ByVal e As System.Windows.Forms.DragEventArgs, ByVal state As VBRUN.DragOverConstants)
         VB6Utils.DispatchOLEDragOverEvent(Me, e, state)
     End Sub
 

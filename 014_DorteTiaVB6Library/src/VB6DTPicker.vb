@@ -3,7 +3,7 @@ Imports System.Drawing.Design
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Runtime.InteropServices
-Imports VBRUN
+Imports DorteTia.VB6Library.VBRUN
 Imports DorteTia.VB6Library.Events
 
 

@@ -414,7 +414,7 @@ Public Module VB6FileMethods
     '
     <MethodImpl(MethodImplOptions.NoInlining)>
     Public Sub FileGet6(Of T)(fileNumber%, ByRef value() As T, Optional recordNumber As Long = -1, _
-        Optional arrayIsDynamic = False, Optional stringIsFixedLength As Boolean = False)
+        Optional arrayIsDynamic As Boolean = False, Optional stringIsFixedLength As Boolean = False)
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
@@ -464,7 +464,7 @@ Public Module VB6FileMethods
     '
     <MethodImpl(MethodImplOptions.NoInlining)>
     Public Sub FileGet6(Of T)(fileNumber%, ByRef value(,) As T, Optional recordNumber As Long = -1, _
-        Optional arrayIsDynamic = False, Optional stringIsFixedLength As Boolean = False)
+        Optional arrayIsDynamic As Boolean = False, Optional stringIsFixedLength As Boolean = False)
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
@@ -512,7 +512,7 @@ Public Module VB6FileMethods
     '
     <MethodImpl(MethodImplOptions.NoInlining)>
     Public Sub FileGet6(Of T)(fileNumber%, ByRef value(,,) As T, Optional recordNumber As Long = -1, _
-        Optional arrayIsDynamic = False, Optional stringIsFixedLength As Boolean = False)
+        Optional arrayIsDynamic As Boolean = False, Optional stringIsFixedLength As Boolean = False)
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
@@ -549,7 +549,7 @@ Public Module VB6FileMethods
     '
     <MethodImpl(MethodImplOptions.NoInlining)>
     Public Sub FileGet6(Of T)(fileNumber%, ByRef value(,,,) As T, Optional recordNumber As Long = -1, _
-        Optional arrayIsDynamic = False, Optional stringIsFixedLength As Boolean = False)
+        Optional arrayIsDynamic As Boolean = False, Optional stringIsFixedLength As Boolean = False)
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
@@ -584,7 +584,7 @@ Public Module VB6FileMethods
     '
     <MethodImpl(MethodImplOptions.NoInlining)>
     Public Sub FileGetFS6(fileNumber%, ByRef value() As IVB6FixedString, Optional recordNumber As Long = -1, _
-        Optional arrayIsDynamic = False, Optional fsType As Type = Nothing)
+        Optional arrayIsDynamic As Boolean = False, Optional fsType As Type = Nothing)
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
@@ -841,7 +841,7 @@ Public Module VB6FileMethods
     End Sub
     '
     <MethodImpl(MethodImplOptions.NoInlining)>
-    Public Sub FilePut6(Of T)(fileNumber%, value() As T, Optional recordNumber& = -1, Optional arrayIsDynamic = False, _
+    Public Sub FilePut6(Of T)(fileNumber%, value() As T, Optional recordNumber& = -1, Optional arrayIsDynamic As Boolean = False, _
         Optional stringIsFixedLength As Boolean = False)
         'we have to push the file pointer past the header
         If CBool(arrayIsDynamic) Then FilePutArrayHeader6(fileNumber, value)
@@ -862,7 +862,7 @@ Public Module VB6FileMethods
     End Sub
     '
     <MethodImpl(MethodImplOptions.NoInlining)>
-    Public Sub FilePut6(Of T)(fileNumber%, value(,) As T, Optional recordNumber& = -1, Optional arrayIsDynamic = False, _
+    Public Sub FilePut6(Of T)(fileNumber%, value(,) As T, Optional recordNumber& = -1, Optional arrayIsDynamic As Boolean = False, _
         Optional stringIsFixedLength As Boolean = False)
         'we have to push the file pointer past the header
         If CBool(arrayIsDynamic) Then FilePutArrayHeader6(fileNumber, value)
@@ -885,7 +885,7 @@ Public Module VB6FileMethods
     End Sub
     '
     <MethodImpl(MethodImplOptions.NoInlining)>
-    Public Sub FilePut6(Of T)(fileNumber%, value(,,) As T, Optional recordNumber& = -1, Optional arrayIsDynamic = False, _
+    Public Sub FilePut6(Of T)(fileNumber%, value(,,) As T, Optional recordNumber& = -1, Optional arrayIsDynamic As Boolean = False, _
         Optional stringIsFixedLength As Boolean = False)
         'we have to push the file pointer past the header
         If CBool(arrayIsDynamic) Then FilePutArrayHeader6(fileNumber, value)
@@ -912,7 +912,7 @@ Public Module VB6FileMethods
     End Sub
     '
     <MethodImpl(MethodImplOptions.NoInlining)>
-    Public Sub FilePut6(Of T)(fileNumber%, value(,,,) As T, Optional recordNumber& = -1, Optional arrayIsDynamic = False, _
+    Public Sub FilePut6(Of T)(fileNumber%, value(,,,) As T, Optional recordNumber& = -1, Optional arrayIsDynamic As Boolean = False, _
         Optional stringIsFixedLength As Boolean = False)
         'we have to push the file pointer past the header
         If CBool(arrayIsDynamic) Then FilePutArrayHeader6(fileNumber, value)

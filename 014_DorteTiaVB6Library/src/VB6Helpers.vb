@@ -903,13 +903,17 @@ Public Class VB6Helpers
 	End Sub
 
 
+#If SUPPORTS_DAO_DATA Then
 	Public Shared Sub UpdateBoundControls(data As VB6Data, Optional raiseRepositionEvent As Boolean = False)
 		VB6Support.UpdateBoundControls6(data, raiseRepositionEvent)
 	End Sub
+#End If
 
+#If SUPPORTS_RDO Then
 	Public Shared Sub UpdateBoundControls(data As VB6RemoteData, Optional raiseRepositionEvent As Boolean = False)
 		VB6Support.UpdateBoundControls6(data, raiseRepositionEvent)
 	End Sub
+#End If
 
 	Public Shared Sub UpdateBoundControls(data As Object, Optional raiseRepositionEvent As Boolean = False)
 		VB6Support.UpdateBoundControls6(data, raiseRepositionEvent)

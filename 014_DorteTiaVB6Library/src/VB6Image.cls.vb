@@ -1,4 +1,4 @@
-Imports System.ComponentModel, System.ComponentModel.Design, System.Drawing.Design, VBRUN
+Imports System.ComponentModel, System.ComponentModel.Design, System.Drawing.Design, DorteTia.VB6Library.VBRUN
 Imports DorteTia.VB6Library.Events
 
 ''' <summary>

@@ -38,7 +38,7 @@ Public Class VB6Nodes
 	' ***********************************************************************
 	' Public Methods
 	' ***********************************************************************
-	Public Function Add(Optional relative As Object = Nothing, Optional relationship As Integer = RelationshipConstants.tvwNext, Optional key As String = Nothing, Optional text As String = Nothing, Optional image As Object = 0, Optional selectedImage As Object = 0) As VB6Node
+	Public Function Add(Optional relative As Object = Nothing, Optional relationship As Integer = MSComctlLib.TreeRelationshipConstants.tvwNext, Optional key As String = Nothing, Optional text As String = Nothing, Optional image As Object = 0, Optional selectedImage As Object = 0) As VB6Node
 		OnAddItem(-1, key)
 		' reset the ImageList associations if its set
 		ParentControl.ImageList = ParentControl.ImageList
@@ -53,7 +53,7 @@ Public Class VB6Nodes
 		Dim outSorted = ParentControl.Sorted
 		If relative IsNot Nothing AndAlso Not VB6VariantMethods.IsNull6(relative) Then
 			Dim itemRel = FindItem(relative, True).Object
-			If relationship = RelationshipConstants.tvwChild Then
+			If relationship = MSComctlLib.TreeRelationshipConstants.tvwChild Then
 				outItems = itemRel.Nodes
 				outSorted = FindVB6Item(itemRel).Sorted
 			Else
@@ -63,17 +63,17 @@ Public Class VB6Nodes
 				End If
 			End If
 			Select Case relationship
-				Case RelationshipConstants.tvwChild
-				Case RelationshipConstants.tvwFirst
+				Case MSComctlLib.TreeRelationshipConstants.tvwChild
+				Case MSComctlLib.TreeRelationshipConstants.tvwFirst
 					index = 0
-				Case RelationshipConstants.tvwLast
-				Case RelationshipConstants.tvwNext
+				Case MSComctlLib.TreeRelationshipConstants.tvwLast
+				Case MSComctlLib.TreeRelationshipConstants.tvwNext
 					index = itemRel.Index + 1
-				Case RelationshipConstants.tvwPrevious
+				Case MSComctlLib.TreeRelationshipConstants.tvwPrevious
 					index = itemRel.Index
 			End Select
 		Else
-			If relationship = RelationshipConstants.tvwFirst Then
+			If relationship = MSComctlLib.TreeRelationshipConstants.tvwFirst Then
 				index = 0
 			End If
 		End If

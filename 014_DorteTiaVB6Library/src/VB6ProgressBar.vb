@@ -2,8 +2,8 @@ Imports System
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports VBRUN
-Imports MSComctlLib
+Imports DorteTia.VB6Library.VBRUN
+Imports DorteTia.VB6Library.MSComctlLib
 Imports DorteTia.VB6Library.Events
 
 ''' <summary>
@@ -511,7 +511,7 @@ Public Class VB6ProgressBar
     End Sub
 
     '-> make DragOver event visible to the parent
-    Private Sub ProcessDragOver(ByVal e As DragEventArgs, state As DragOverConstants)
+    Private Sub ProcessDragOver(ByVal e As DragEventArgs, state As VBRUN.DragOverConstants)
         VB6Utils.DispatchOLEDragOverEvent(Me, e, state)
     End Sub
 

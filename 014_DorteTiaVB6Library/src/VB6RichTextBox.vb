@@ -2,7 +2,7 @@ Imports System.Windows.Forms, System.ComponentModel, System.Drawing
 Imports System.Runtime.InteropServices
 Imports System.Drawing.Design
 Imports DorteTia.VB6Library.Events
-Imports VBRUN
+Imports DorteTia.VB6Library.VBRUN
 
 ''' <summary>
 ''' A replacement for the RichTextBox control found in VB6 project components.

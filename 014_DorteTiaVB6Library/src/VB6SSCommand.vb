@@ -562,7 +562,7 @@ Public Class VB6SSCommand
     ''' StringConverter lets the property grid edit this value as text. At run time it holds any
     ''' object, and it starts as Nothing.
     ''' </summary>
-    <DefaultValue(Nothing),
+    <DefaultValue(CType(Nothing, Object)),
     Category("Misc"),
     TypeConverter(GetType(StringConverter))>
     Public Property TagVariant() As Object

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports Threed
+Imports DorteTia.VB6Library.Threed
 
 ' Quick class re-implementing the ss3DOption control
 <DefaultEvent("Click")> _

@@ -3,7 +3,7 @@ Imports System.Drawing
 Imports System.Windows.Forms
 Imports DorteTia.VB6Library.Internals
 Imports DorteTia.VB6Library.Events
-Imports Threed
+Imports DorteTia.VB6Library.Threed
 
 
 '===================================================================================================

@@ -1,4 +1,4 @@
-Imports ActiveScroll
+Imports DorteTia.VB6Library.ActiveScroll
 
 ''' <summary>
 ''' The attribute maps the legacy AutoSize member onto AutoSize6 and lists the members that are not

@@ -1,8 +1,8 @@
-Imports TabDlg
+Imports DorteTia.VB6Library.TabDlg
 
 Imports DorteTia.VB6Library.Events
 
-Imports VBRUN
+Imports DorteTia.VB6Library.VBRUN
 Imports SD = System.Drawing
 Imports SDI = System.Drawing.Imaging
 Imports SW = System.Windows
@@ -234,7 +234,7 @@ Public Class VB6SSTab
         Return CInt(Me.ScaleX(x, , VBRUN.ScaleModeConstants.vbPixels))
     End Function
 
-    Private Function IVB6ControlContainer_ToPixelsX(ByVal x As Single, ByVal isSize As Boolean) As Integer Implements IVB6ControlContainer.ToPixelsX
+    Private Function IVB6ControlContainer_ToPixelsX(ByVal x As Single, Optional ByVal isSize As Boolean = False) As Integer Implements IVB6ControlContainer.ToPixelsX
         Return ToPixelsX(x, isSize)
     End Function
 
@@ -244,7 +244,7 @@ Public Class VB6SSTab
         Return CInt(Me.ScaleY(y, , VBRUN.ScaleModeConstants.vbPixels))
     End Function
 
-    Private Function IVB6ControlContainer_ToPixelsY(ByVal y As Single, ByVal isSize As Boolean, ByVal ignoreMenu As Boolean) As Integer Implements IVB6ControlContainer.ToPixelsY
+    Private Function IVB6ControlContainer_ToPixelsY(ByVal y As Single, Optional ByVal isSize As Boolean = False, Optional ByVal ignoreMenu As Boolean = False) As Integer Implements IVB6ControlContainer.ToPixelsY
         Return ToPixelsY(y, isSize, ignoreMenu)
     End Function
 
@@ -252,7 +252,7 @@ Public Class VB6SSTab
         Return Me.ScaleX(x, VBRUN.ScaleModeConstants.vbPixels)
     End Function
 
-    Private Function IVB6ControlContainer_FromPixelsX(ByVal x As Integer, ByVal isSize As Boolean) As Single Implements IVB6ControlContainer.FromPixelsX
+    Private Function IVB6ControlContainer_FromPixelsX(ByVal x As Integer, Optional ByVal isSize As Boolean = False) As Single Implements IVB6ControlContainer.FromPixelsX
         Return FromPixelsX(x, isSize)
     End Function
 
@@ -261,7 +261,7 @@ Public Class VB6SSTab
         Return Me.ScaleY(y, VBRUN.ScaleModeConstants.vbPixels)
     End Function
 
-    Private Function IVB6ControlContainer_FromPixelsY(ByVal y As Integer, ByVal isSize As Boolean, ByVal ignoreMenu As Boolean) As Single Implements IVB6ControlContainer.FromPixelsY
+    Private Function IVB6ControlContainer_FromPixelsY(ByVal y As Integer, Optional ByVal isSize As Boolean = False, Optional ByVal ignoreMenu As Boolean = False) As Single Implements IVB6ControlContainer.FromPixelsY
         Return FromPixelsY(y, isSize, ignoreMenu)
     End Function
 

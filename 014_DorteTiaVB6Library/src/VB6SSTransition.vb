@@ -1,6 +1,6 @@
 Imports System.ComponentModel
-Imports ActiveTransition
-Imports VBRUN
+Imports DorteTia.VB6Library.ActiveTransition
+Imports DorteTia.VB6Library.VBRUN
 Imports DorteTia.VB6Library.Events
 
 <VB6Object("ActiveTransition.SSTransition", IgnoreMembers:="AutoSize|MouseIcon|Picture*.|Locked", DefaultPropertyValues:="BackColor=&H8000000F", TranslateMembers:="AutoSize=AutoSize6", DefaultMember:="Caption")> _

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 Imports DorteTia.VB6Library.Events
-Imports MSComctlLib
+Imports DorteTia.VB6Library.MSComctlLib
 
 ''' <summary>
 ''' Exposes the old slider's members on a TrackBar. The logical Min, Max and Value may run in

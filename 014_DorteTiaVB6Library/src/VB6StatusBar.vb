@@ -1,11 +1,11 @@
-Imports MSComctlLib
+Imports DorteTia.VB6Library.MSComctlLib
 Imports DorteTia.VB6Library.Internals
 Imports System.Windows.Forms
 Imports VB = Microsoft.VisualBasic
 Imports System
 Imports System.ComponentModel
 Imports DorteTia.VB6Library.Events
-Imports VBRUN
+Imports DorteTia.VB6Library.VBRUN
 
 ''' <summary>
 ''' The pattern matches every member name except those beginning with one of the listed names.
@@ -340,13 +340,13 @@ Public Class VB6StatusBar : Inherits VB6ControlWrapper : Implements IVB6CopyProp
         StartOLEDragDrop(Me, Nothing)
     End Sub
     ' property for drag&drop
-    Private m_OLEDropMode As OLEDropConstants = OLEDropConstants.vbOLEDropNone
-    <Localizable(True), DefaultValue(GetType(OLEDropConstants), "0"), Category("Behavior")> _
-    Public Property OLEDropMode() As OLEDropConstants
+    Private m_OLEDropMode As VBRUN.OLEDropConstants = OLEDropConstants.vbOLEDropNone
+    <Localizable(True), DefaultValue(GetType(VBRUN.OLEDropConstants), "0"), Category("Behavior")> _
+    Public Property OLEDropMode() As VBRUN.OLEDropConstants
         Get
             Return m_OLEDropMode
         End Get
-        Set(ByVal value As OLEDropConstants)
+        Set(ByVal value As VBRUN.OLEDropConstants)
             m_OLEDropMode = value
             ' Every drop mode other than vbOLEDropNone enables dropping on the control.
             AllowDrop = value <> OLEDropConstants.vbOLEDropNone

@@ -2213,6 +2213,7 @@ Public Module VB6Support
         Next
     End Sub
 
+#If SUPPORTS_DAO_DATA Then
     ''' =========================================================================================
     ''' <summary>
     ''' Updates data-aware controls.
@@ -2225,7 +2226,9 @@ Public Module VB6Support
        Optional ByVal raiseRepositionEvent As Boolean = False)
         data.UpdateControls(raiseRepositionEvent)
     End Sub
+#End If
 
+#If SUPPORTS_RDO Then
     ''' =========================================================================================
     ''' <summary>
     ''' Updates data-aware controls.
@@ -2238,6 +2241,7 @@ Public Module VB6Support
        Optional ByVal raiseRepositionEvent As Boolean = False)
         data.UpdateControls(raiseRepositionEvent)
     End Sub
+#End If
 
     ''' <summary>
     ''' Updates data-aware controls.
@@ -2249,6 +2253,7 @@ Public Module VB6Support
        Optional ByVal raiseRepositionEvent As Boolean = False)
         ' Only VB6Data and VB6RemoteData are accepted. Nothing or any other type throws
         ' ArgumentException.
+#If SUPPORTS_DAO_DATA Or SUPPORTS_RDO Then
         If TypeOf data Is VB6Data Then
             UpdateBoundControls6(CType(data, VB6Data), raiseRepositionEvent)
         ElseIf TypeOf data Is VB6RemoteData Then
@@ -2256,6 +2261,9 @@ Public Module VB6Support
         Else
             Throw New ArgumentException("Unsupported data control")
         End If
+#Else
+        Throw New ArgumentException("Unsupported data control")
+#End If
     End Sub
 
     ''' <summary>

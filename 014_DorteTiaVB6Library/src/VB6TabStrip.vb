@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports VBRUN
+Imports DorteTia.VB6Library.VBRUN
 Imports DorteTia.VB6Library.Events
 
 ''' <summary>

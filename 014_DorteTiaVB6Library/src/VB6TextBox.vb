@@ -3,7 +3,7 @@ Imports System.ComponentModel
 Imports System.Drawing
 
 Imports DorteTia.VB6Library.Events
-Imports VBRUN
+Imports DorteTia.VB6Library.VBRUN
 
 ''' <summary>
 ''' Implements the VBTextBox control

@@ -1,4 +1,4 @@
-Imports ActiveTransition
+Imports DorteTia.VB6Library.ActiveTransition
 Imports DorteTia.VB6Library.Events
 
 Public Class VB6TransitionPrepareEventDispatcher

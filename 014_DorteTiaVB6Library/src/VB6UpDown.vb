@@ -250,7 +250,7 @@ Public Class VB6UpDown
     ''' This is the serialized form of the buddy. It writes the field with no checks and no
     ''' repositioning; the next EnsurePropertiesSet call applies it.
     ''' </summary>
-    <Category("Behavior"), EditorBrowsable(ComponentModel.EditorBrowsableState.Never), DefaultValue(GetType(Windows.Forms.Control), Nothing)> Public Property BuddyControl_() As Windows.Forms.Control
+    <Category("Behavior"), EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never), DefaultValue(GetType(Windows.Forms.Control), Nothing)> Public Property BuddyControl_() As Windows.Forms.Control
         Get
             Return m_BuddyControl
         End Get

@@ -2,7 +2,7 @@ Option Explicit On
 
 Imports System.ComponentModel
 Imports System.Text
-Imports MSWLess
+Imports DorteTia.VB6Library.MSWLess
 Imports DorteTia.VB6Library.Events
 
 ''' <summary>

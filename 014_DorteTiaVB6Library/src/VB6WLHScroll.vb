@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 Imports DorteTia.VB6Library.Events
-Imports MSWLess
+Imports DorteTia.VB6Library.MSWLess
 
 ''' <summary>
 ''' Hidden from the toolbox. Change is the default event and Value is the default member, as in the

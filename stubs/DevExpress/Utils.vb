@@ -1,0 +1,3 @@
+' Stand-in for DevExpress: placeholder
+Namespace DevExpress.Utils
+End Namespace

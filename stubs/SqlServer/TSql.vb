@@ -1,0 +1,184 @@
+' Stands in for Microsoft SQL Server: turns the T-SQL that the program's own code and EF6 send
+' into MariaDB's dialect (TOP, GETDATE, DATEADD/DATEDIFF, ISNULL, CHARINDEX, LEN, CONVERT/CAST,
+' IIF, [names], dbo., IDENTITY, @@IDENTITY/SCOPE_IDENTITY, nvarchar(max), datetime2, sp_rename,
+' ALTER COLUMN, OFFSET/FETCH, INFORMATION_SCHEMA, IF [NOT] EXISTS on sys.objects).
+Public Module TSql
+    Private Const RO As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
+
+    Public Function IsBegin(sql As String) As Boolean
+        Return Regex.IsMatch(sql, "^\s*BEGIN\s+TRAN(SACTION)?\s*(\w+)?\s*;?\s*$", RO)
+    End Function
+
+    Public Function IsEnd(sql As String) As String
+        Dim m = Regex.Match(sql, "^\s*(COMMIT|ROLLBACK)(\s+TRAN(SACTION)?)?\s*(\w+)?\s*;?\s*$", RO)
+        Return If(m.Success, m.Groups(1).Value.ToUpperInvariant(), "")
+    End Function
+
+    Public Function Rewrite(sql As String) As String
+        ' sp_rename of a column (the program's patch and EF migrations) becomes RENAME COLUMN.
+        sql = Regex.Replace(sql, "EXEC(UTE)?\s+sp_rename\s+(@objname\s*=\s*)?N?'(\[?dbo\]?\.)?\[?(\w+)\]?\.\[?(\w+)\]?'\s*,\s*(@newname\s*=\s*)?N?'(\w+)'\s*,\s*(@objtype\s*=\s*)?N?'COLUMN'",
+                            "ALTER TABLE `$4` RENAME COLUMN `$5` TO `$7`", RO)
+        ' Mask string literals so that nothing below touches their text.
+        Dim lits As New List(Of String)
+        Dim s = Regex.Replace(sql, "(?<![\w@])N?('(?:[^']|'')*')", Function(m)
+                                                                      lits.Add(m.Groups(1).Value)
+                                                                      Return ChrW(1) & (lits.Count - 1) & ChrW(2)
+                                                                  End Function)
+        ' IF [NOT] EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'x') ...) statement
+        s = Regex.Replace(s, "^\s*IF\s+(NOT\s+)?EXISTS\s*\(\s*SELECT\s+\*\s+FROM\s+sys\.objects\s+WHERE\s+object_id\s*=\s*OBJECT_ID\(\x01(\d+)\x02\)(.*?)\)\s*(BEGIN\s+)?(.*?)(\s+END)?\s*$",
+                          Function(m) IfObject(m, lits), RO)
+        ' Types and options of CREATE/ALTER TABLE.
+        If Regex.IsMatch(s, "^\s*(CREATE|ALTER)\s+TABLE", RO) Then
+            s = Regex.Replace(s, "\[?\b(n?varchar|varbinary)\b\]?\s*\(\s*max\s*\)", Function(m) If(m.Groups(1).Value.ToLower() = "varbinary", "LONGBLOB", "LONGTEXT"), RO)
+            For Each p In {"image=LONGBLOB", "ntext=LONGTEXT", "text=LONGTEXT", "datetime2=DATETIME(6)", "datetime=DATETIME(3)", "smalldatetime=DATETIME",
+                           "bit=TINYINT(1)", "tinyint=TINYINT UNSIGNED", "uniqueidentifier=CHAR(36)", "money=DECIMAL(19,4)", "float=DOUBLE", "real=FLOAT"}
+                Dim kv = p.Split("="c)
+                s = Regex.Replace(s, "(?<=[\s,(])\[?\b" & kv(0) & "\b\]?(?!\s*\()", kv(1), RO)
+            Next
+            s = Regex.Replace(s, "\bIDENTITY\s*(\(\s*\d+\s*,\s*\d+\s*\))?", "AUTO_INCREMENT", RO)
+            s = Regex.Replace(s, "\b(NON)?CLUSTERED\b", "", RO)
+            s = Regex.Replace(s, "\bWITH\s*\(\s*PAD_INDEX[^)]*\)", "", RO)
+            s = Regex.Replace(s, "\bON\s+\[PRIMARY\]", "", RO)
+            s = Regex.Replace(s, "\bWITH\s+(NO)?CHECK\s+ADD\b", "ADD", RO)
+            s = Regex.Replace(s, "\bALTER\s+COLUMN\b", "MODIFY COLUMN", RO)
+        End If
+        s = Regex.Replace(s, "^\s*SET\s+IDENTITY_INSERT\s+\S+\s+(ON|OFF)\s*;?\s*$", "", RO)
+        ' Names: [dbo].[x], dbo.x, [x]
+        s = Regex.Replace(s, "(\[dbo\]|(?<![\w.])dbo)\.", "", RO)
+        s = Regex.Replace(s, "\[((?:[^\]]|\]\])+)\]", Function(m) "`" & m.Groups(1).Value.Replace("]]", "]").Replace("`", "``") & "`")
+        ' Catalog views, in the shape SQL Server gives them.
+        s = Regex.Replace(s, "\bINFORMATION_SCHEMA\.TABLES\b", "(SELECT TABLE_SCHEMA AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME, TABLE_TYPE FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE())", RO)
+        s = Regex.Replace(s, "\bINFORMATION_SCHEMA\.COLUMNS\b", "(SELECT TABLE_SCHEMA AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, COLUMN_DEFAULT, IS_NULLABLE, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE())", RO)
+        s = Regex.Replace(s, "(\w+\.)?TABLE_SCHEMA\s*\+\s*(\x01\d+\x02)\s*\+\s*(\w+\.)?TABLE_NAME", "CONCAT($1TABLE_SCHEMA, $2, $3TABLE_NAME)", RO)
+        ' Functions and variables.
+        s = Regex.Replace(s, "\bGETDATE\s*\(\s*\)(\s*([+-])\s*(\d+)\b)?", Function(m) If(m.Groups(1).Success, "(NOW() " & m.Groups(2).Value & " INTERVAL " & m.Groups(3).Value & " DAY)", "NOW()"), RO)
+        s = Regex.Replace(s, "\bGETUTCDATE\s*\(\s*\)", "UTC_TIMESTAMP()", RO)
+        s = Regex.Replace(s, "\bSYSDATETIME\s*\(\s*\)", "NOW(6)", RO)
+        s = Regex.Replace(s, "@@IDENTITY\b|\bSCOPE_IDENTITY\s*\(\s*\)", "LAST_INSERT_ID()", RO)
+        s = Regex.Replace(s, "@@ROWCOUNT\b", "ROW_COUNT()", RO)
+        s = Regex.Replace(s, "@@TRANCOUNT\b", "0", RO)
+        s = Regex.Replace(s, "\bISNULL\s*\(", "IFNULL(", RO)
+        s = Regex.Replace(s, "\bCHARINDEX\s*\(", "LOCATE(", RO)
+        s = Regex.Replace(s, "\bIIF\s*\(", "IF(", RO)
+        s = Regex.Replace(s, "\bCOUNT_BIG\s*\(", "COUNT(", RO)
+        s = Calls(s, "LEN", Function(a) "CHAR_LENGTH(RTRIM(" & a(0) & "))")
+        s = Calls(s, "DATEADD", Function(a) "TIMESTAMPADD(" & Unit(a(0)) & "," & a(1) & "," & a(2) & ")")
+        s = Calls(s, "DATEDIFF", Function(a) DateDiff(Unit(a(0)), a(1), a(2)))
+        s = Calls(s, "DATEPART", Function(a) "EXTRACT(" & Unit(a(0)) & " FROM " & a(1) & ")")
+        s = Calls(s, "CONVERT", Function(a) If(a.Count > 2 AndAlso (a(2).Trim() = "0" OrElse a(2).Trim() = "100"),
+                                               "DATE_FORMAT(" & a(1) & ",'%b %e %Y %l:%i%p')", "CAST(" & a(1) & " AS " & CastType(a(0)) & ")"))
+        s = Calls(s, "CAST", Function(a)
+                                 Dim m = Regex.Match(a(0), "^(.*)\sAS\s+(.+)$", RO)
+                                 Return If(m.Success, "CAST(" & m.Groups(1).Value & " AS " & CastType(m.Groups(2).Value) & ")", "CAST(" & a(0) & ")")
+                             End Function)
+        ' EF writes DELETE without FROM; EF's identity read-back follows the INSERT without a ';'.
+        s = Regex.Replace(s, "^(\s*)DELETE\s+(?!FROM\b)", "$1DELETE FROM ", RO)
+        s = Regex.Replace(s, "^(\s*(INSERT\b.*?\bVALUES\b|UPDATE\b).*?)\r?\n(\s*SELECT\b)", "$1;" & vbLf & "$3", RO)
+        ' Paging: OFFSET/FETCH and TOP become LIMIT.
+        s = Regex.Replace(s, "\bOFFSET\s+(\S+)\s+ROWS\s+FETCH\s+NEXT\s+(\S+)\s+ROWS\s+ONLY", "LIMIT $2 OFFSET $1", RO)
+        s = Regex.Replace(s, "\bOFFSET\s+(\S+)\s+ROWS\b", "LIMIT 18446744073709551615 OFFSET $1", RO)
+        s = Top(s)
+        ' Put the literals back.
+        Return Regex.Replace(s, "\x01(\d+)\x02", Function(m) lits(Integer.Parse(m.Groups(1).Value)))
+    End Function
+
+    Private Function IfObject(m As Match, lits As List(Of String)) As String
+        Dim isNot = m.Groups(1).Success
+        Dim name = lits(Integer.Parse(m.Groups(2).Value)).Trim("'"c).Replace("[", "").Replace("]", "").Replace("dbo.", "")
+        Dim body = m.Groups(5).Value
+        ' MariaDB runs compound statements with IF as an anonymous block.
+        Return "BEGIN NOT ATOMIC IF " & If(isNot, "NOT ", "") & "EXISTS (SELECT 1 FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = '" & name & "' UNION SELECT 1 FROM information_schema.TABLE_CONSTRAINTS WHERE CONSTRAINT_SCHEMA = DATABASE() AND CONSTRAINT_NAME = '" & name & "') THEN " & body & "; END IF; END"
+    End Function
+
+    Private Function Unit(part As String) As String
+        Select Case part.Trim().ToLowerInvariant()
+            Case "year", "yy", "yyyy" : Return "YEAR"
+            Case "quarter", "qq", "q" : Return "QUARTER"
+            Case "month", "mm", "m" : Return "MONTH"
+            Case "week", "wk", "ww" : Return "WEEK"
+            Case "hour", "hh" : Return "HOUR"
+            Case "minute", "mi", "n" : Return "MINUTE"
+            Case "second", "ss", "s" : Return "SECOND"
+            Case "millisecond", "ms" : Return "MICROSECOND"
+            Case Else : Return "DAY"   ' day, dd, d, dayofyear, dy, y
+        End Select
+    End Function
+
+    ''' <summary>DATEDIFF counts the boundaries crossed, so both ends are cut to the unit first.</summary>
+    Private Function DateDiff(u As String, a As String, b As String) As String
+        Select Case u
+            Case "DAY" : Return "DATEDIFF(" & b & "," & a & ")"
+            Case "YEAR" : Return "(YEAR(" & b & ")-YEAR(" & a & "))"
+            Case "MONTH" : Return "PERIOD_DIFF(DATE_FORMAT(" & b & ",'%Y%m'),DATE_FORMAT(" & a & ",'%Y%m'))"
+            Case "HOUR" : Return "TIMESTAMPDIFF(HOUR,DATE_FORMAT(" & a & ",'%Y-%m-%d %H:00:00'),DATE_FORMAT(" & b & ",'%Y-%m-%d %H:00:00'))"
+            Case "MINUTE" : Return "TIMESTAMPDIFF(MINUTE,DATE_FORMAT(" & a & ",'%Y-%m-%d %H:%i:00'),DATE_FORMAT(" & b & ",'%Y-%m-%d %H:%i:00'))"
+            Case "SECOND" : Return "TIMESTAMPDIFF(SECOND,DATE_FORMAT(" & a & ",'%Y-%m-%d %H:%i:%s'),DATE_FORMAT(" & b & ",'%Y-%m-%d %H:%i:%s'))"
+            Case Else : Return "TIMESTAMPDIFF(" & u & "," & a & "," & b & ")"
+        End Select
+    End Function
+
+    Private Function CastType(t As String) As String
+        Dim m = Regex.Match(t.Trim(), "^`?(\w+)`?\s*(\(.*\))?$", RO)
+        Dim size = If(m.Groups(2).Success AndAlso Not m.Groups(2).Value.ToLower().Contains("max"), m.Groups(2).Value, "")
+        Select Case m.Groups(1).Value.ToLowerInvariant()
+            Case "int", "bigint", "smallint", "tinyint", "bit" : Return "SIGNED"
+            Case "varchar", "nvarchar", "char", "nchar", "text", "ntext" : Return "CHAR" & size
+            Case "float" : Return "DOUBLE"
+            Case "real" : Return "FLOAT"
+            Case "datetime", "datetime2", "smalldatetime" : Return "DATETIME"
+            Case "money" : Return "DECIMAL(19,4)"
+            Case "uniqueidentifier" : Return "CHAR(36)"
+            Case "varbinary", "binary", "image" : Return "BINARY" & size
+            Case Else : Return t
+        End Select
+    End Function
+
+    ''' <summary>Replaces each call NAME(args) by what make returns for its top-level arguments.</summary>
+    Private Function Calls(s As String, name As String, make As Func(Of List(Of String), String)) As String
+        Dim re As New Regex("\b" & name & "\s*\(", RO)
+        Dim start = 0
+        Do
+            Dim m = re.Match(s, start)
+            If Not m.Success Then Return s
+            Dim args As New List(Of String), depth = 0, argStart = m.Index + m.Length, i = argStart
+            Do While i < s.Length
+                Dim c = s(i)
+                If c = "("c Then
+                    depth += 1
+                ElseIf c = ")"c Then
+                    If depth = 0 Then Exit Do
+                    depth -= 1
+                ElseIf c = ","c AndAlso depth = 0 Then
+                    args.Add(s.Substring(argStart, i - argStart)) : argStart = i + 1
+                End If
+                i += 1
+            Loop
+            If i >= s.Length Then Return s
+            args.Add(s.Substring(argStart, i - argStart))
+            Dim repl = make(args)
+            s = s.Substring(0, m.Index) & repl & s.Substring(i + 1)
+            start = m.Index + If(repl.StartsWith(name, StringComparison.OrdinalIgnoreCase), name.Length, 0)
+        Loop
+    End Function
+
+    ''' <summary>SELECT [DISTINCT] TOP n ... becomes SELECT [DISTINCT] ... LIMIT n at the end of that SELECT.</summary>
+    Private Function Top(s As String) As String
+        Dim re As New Regex("\bSELECT(\s+DISTINCT)?\s+TOP\s*\(?\s*(\d+|@\w+)\s*\)?\s", RO)
+        Do
+            Dim m = re.Match(s)
+            If Not m.Success Then Return s
+            Dim depth = 0, i = m.Index + m.Length
+            Do While i < s.Length
+                Dim c = s(i)
+                If c = "("c Then depth += 1
+                If c = ")"c Then depth -= 1
+                If depth < 0 OrElse (depth = 0 AndAlso c = ";"c) Then Exit Do
+                i += 1
+            Loop
+            Dim body = "SELECT" & m.Groups(1).Value & " " & s.Substring(m.Index + m.Length, i - m.Index - m.Length).TrimEnd() & " LIMIT " & m.Groups(2).Value
+            ' MariaDB takes no LIMIT in an IN (...) subquery: wrap it in a derived table.
+            If depth < 0 AndAlso Regex.IsMatch(s.Substring(0, m.Index), "\bIN\s*\(\s*$", RO) Then body = "SELECT * FROM (" & body & ") AS top_sub"
+            s = s.Substring(0, m.Index) & body & s.Substring(i)
+        Loop
+    End Function
+End Module
