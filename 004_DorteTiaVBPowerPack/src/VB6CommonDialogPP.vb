@@ -335,7 +335,7 @@ Public Class VB6CommonDialogPP
     '' handle the default Flags values
     If Me.DefaultExt.Length > 0 Then
       ' The comparison ignores case, and it only runs when DefaultExt is non-empty.
-      If System.IO.Path.GetExtension(Me.FileName).ToLower() <> Me.DefaultExt.ToLower() Then
+      If System.IO.Path.GetExtension(Me.FileName).TrimStart("."c).ToLower() <> Me.DefaultExt.TrimStart("."c).ToLower() Then
         '' set the cdlOFNExtensionDifferent flag
         '' (as if user typed a wrong extension)
         Me.Flags = Me.Flags Or 1024
@@ -490,7 +490,7 @@ Public Class VB6CommonDialogPP
     Me.FromPage = CShort(ps.FromPage)
     Me.ToPage = CShort(ps.ToPage)
     Me.Orientation = Functions.IIF(ps.LandscapeAngle = 0, _
-        PrinterOrientationConstants.vbPRORPortrait, PrinterOrientationConstants.vbPRORLandscape)
+        PrinterOrientationConstants.cdlPortrait, PrinterOrientationConstants.cdlLandscape)
     ' The chosen copy count is copied back only when bit 262144 is set; otherwise Copies is
     ' reset to 1.
     Me.Copies = Functions.IIF(TestFlag(262144), ps.Copies, CShort(1))
@@ -909,7 +909,7 @@ Public Class VB6CommonDialogPP
     End Get
   End Property
 
-  Private m_Orientation As PrinterOrientationConstants = PrinterOrientationConstants.vbPRORPortrait
+  Private m_Orientation As PrinterOrientationConstants = PrinterOrientationConstants.cdlPortrait
   <Category("Behavior"), DefaultValue(GetType(PrinterOrientationConstants), "1"), Localizable(True)> _
   Public Property Orientation As PrinterOrientationConstants
     Get
@@ -993,7 +993,7 @@ Public Class VB6CommonDialogPP
   ''' </remarks>
   Private Function UsesHtmlHelp() As Boolean
     ' Only a HelpFile ending in ".hlp" goes to WinHelp; every other name goes to HtmlHelp.
-    Return Not HelpFile.EndsWithAnyOf(".hlp")
+    Return Not Functions.EndsWithAnyOf(HelpFile, ".hlp")
   End Function
 
 #End Region

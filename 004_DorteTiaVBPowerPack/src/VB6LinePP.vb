@@ -40,7 +40,7 @@ Public Class VB6LinePP
     ''' <summary>
     ''' Gets or sets the value from the Name property of the control.
     ''' </summary>
-    Public Shadows Property Name() As String Implements IVB6Control.Name_
+    Public Shadows Property Name() As String Implements IVB6Control.Name
         Get
             Return MyBase.Name
         End Get
@@ -52,7 +52,7 @@ Public Class VB6LinePP
     ''' <summary>
     ''' Gets the value from the Index property of the control.
     ''' </summary>
-    Public ReadOnly Property Index() As Short Implements IVB6Control.Index_
+    Public ReadOnly Property Index() As Short Implements IVB6Control.Index
         Get
             Return VB6Utils.GetControlIndex(Me)
         End Get
@@ -61,7 +61,7 @@ Public Class VB6LinePP
     ''' <summary>
     ''' Gets or sets the value from the Container property of the control.
     ''' </summary>
-    Public Property Container() As Object Implements IVB6Control.Container_
+    Public Property Container() As Object Implements IVB6Control.Container
         Get
             Return VB6UtilsPP.GetControlContainer(Me)
         End Get
@@ -75,7 +75,7 @@ Public Class VB6LinePP
     ''' <summary>
     ''' Gets the value from the Parent property of the control.
     ''' </summary>
-    Public Shadows ReadOnly Property Parent() As Object Implements IVB6Control.Parent_
+    Public Shadows ReadOnly Property Parent() As Object Implements IVB6Control.Parent
         Get
             Return VB6Utils.GetControlParent(Me)
         End Get

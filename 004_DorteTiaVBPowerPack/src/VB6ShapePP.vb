@@ -32,7 +32,7 @@ Public Class VB6ShapePP
     '''   Get the .NET shape implemented by this object, i.e. Rectangle or Square
     ''' </summary>
     <System.ComponentModel.Browsable(False)>
-    <System.ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public ReadOnly Property NetObject() As RectangleShape
         Get
             ' Returns the instance itself: this control is both the VB6 wrapper and the Power
@@ -94,7 +94,7 @@ Public Class VB6ShapePP
     ''' </summary>
     ''' <value>The index of the control within its parent or -1</value>
     ''' <returns>A zero-based value, or -1 if the control doesn't belong to an array</returns>
-    <System.ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
     Public ReadOnly Property Index As Short Implements IVB6Component.Index
         Get
@@ -141,7 +141,7 @@ Public Class VB6ShapePP
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
-    Public Shadows Property Left() As Single Implements IVB6Control.Left
+    Public Shadows Property Left() As Single
         Get
             ' MyBase.Left holds whole pixels and is converted to twips on every read, so a
             ' value just written may not read back exactly.
@@ -158,7 +158,7 @@ Public Class VB6ShapePP
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
-    Public Shadows Property Top() As Single Implements IVB6Control.Top
+    Public Shadows Property Top() As Single
         Get
             ' Use the same flags as the matching setter, so a read converts the same way the
             ' write did.
@@ -174,7 +174,7 @@ Public Class VB6ShapePP
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
-    Public Shadows Property Width() As Single Implements IVB6Control.Width
+    Public Shadows Property Width() As Single
         Get
             ' Sizes pass True as the flag and positions pass False. Getter and setter must use
             ' the same flag so their conversions mirror each other.
@@ -190,7 +190,7 @@ Public Class VB6ShapePP
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
-    Public Shadows Property Height() As Single Implements IVB6Control.Height
+    Public Shadows Property Height() As Single
         Get
             Return VB6UtilsPP.FromPixelY(Me, MyBase.Height, True, False)
         End Get
@@ -206,7 +206,7 @@ Public Class VB6ShapePP
     ''' <param name="top">The new Y coordinate, in twips</param>
     ''' <param name="width">AnOptional new width, in twips</param>
     ''' <param name="height">AnOptional new height, in twips</param>
-    Public Sub Move(ByVal left As Single, Optional ByVal top As Single = Single.MinValue, Optional ByVal width As Single = Single.MinValue, Optional ByVal height As Single = Single.MinValue) Implements IVB6Control.Move
+    Public Sub Move(ByVal left As Single, Optional ByVal top As Single = Single.MinValue, Optional ByVal width As Single = Single.MinValue, Optional ByVal height As Single = Single.MinValue)
         ' Single.MinValue marks an omitted argument, so passing Single.MinValue explicitly
         ' also keeps the current value. Current values are read in twips, before anything is
         ' converted.
@@ -343,9 +343,9 @@ Public Class VB6ShapePP
     '''   with existing VB6 code
     ''' </summary>
     <System.Obsolete("DrawMode property is partially supported and only works with the Line method")>
-    <VB6AnnotationAttribute(WarningID:=VB6WarningID.PartialImplementation)>
+    <VB6AnnotationAttribute(WarningID:=VB6WarningID.DrawMode)>
     <System.ComponentModel.Browsable(False)>
-    <System.ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public Shadows Property DrawMode As VBRUN.DrawModeConstants
         Get
             ' Always reports vbBlackness, whatever was assigned.
@@ -363,7 +363,7 @@ Public Class VB6ShapePP
     ''' <summary>
     '''   Change the z-order of the control
     ''' </summary>
-    Public Shadows Sub ZOrder(Optional ByVal position As Integer = VBRUN.ZOrderConstants.vbBringToFront) Implements IVB6Control.ZOrder
+    Public Shadows Sub ZOrder(Optional ByVal position As Integer = VBRUN.ZOrderConstants.vbBringToFront)
         ' use common code
         VB6UtilsPP.ZOrder(Me, position)
     End Sub
@@ -486,7 +486,7 @@ Public Class VB6ShapeOvalPP
     '''   Get the .NET shape implemented by this object, i.e. Oval or Circle
     ''' </summary>
     <System.ComponentModel.Browsable(False)>
-    <System.ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public ReadOnly Property NetObject() As OvalShape
         Get
             ' Returns the instance itself: this control is both the VB6 wrapper and the Power
@@ -544,7 +544,7 @@ Public Class VB6ShapeOvalPP
     ''' </summary>
     ''' <value>The index of the control within its parent or -1</value>
     ''' <returns>A zero-based value, or -1 if the control doesn't belong to an array</returns>
-    <System.ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
     Public ReadOnly Property Index As Short Implements IVB6Component.Index
         Get
@@ -592,7 +592,7 @@ Public Class VB6ShapeOvalPP
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
-    Public Shadows Property Left() As Single Implements IVB6Control.Left
+    Public Shadows Property Left() As Single
         Get
             ' The base stores whole pixels, so a value written in twips may not read back
             ' exactly.
@@ -609,7 +609,7 @@ Public Class VB6ShapeOvalPP
     ''' </summary>
     <System.ComponentModel.Browsable(False)>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
-    Public Shadows Property Top() As Single Implements IVB6Control.Top
+    Public Shadows Property Top() As Single
         Get
             Return VB6UtilsPP.FromPixelY(Me, MyBase.Top, False, False)
         End Get
@@ -623,7 +623,7 @@ Public Class VB6ShapeOvalPP
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
-    Public Shadows Property Width() As Single Implements IVB6Control.Width
+    Public Shadows Property Width() As Single
         Get
             Return VB6UtilsPP.FromPixelX(Me, MyBase.Width, True)
         End Get
@@ -638,7 +638,7 @@ Public Class VB6ShapeOvalPP
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
-    Public Shadows Property Height() As Single Implements IVB6Control.Height
+    Public Shadows Property Height() As Single
         Get
             Return VB6UtilsPP.FromPixelY(Me, MyBase.Height, True, False)
         End Get
@@ -654,7 +654,7 @@ Public Class VB6ShapeOvalPP
     ''' <param name="top">The new Y coordinate, in twips</param>
     ''' <param name="width">AnOptional new width, in twips</param>
     ''' <param name="height">AnOptional new height, in twips</param>
-    Public Sub Move(ByVal left As Single, Optional ByVal top As Single = Single.MinValue, Optional ByVal width As Single = Single.MinValue, Optional ByVal height As Single = Single.MinValue) Implements IVB6Control.Move
+    Public Sub Move(ByVal left As Single, Optional ByVal top As Single = Single.MinValue, Optional ByVal width As Single = Single.MinValue, Optional ByVal height As Single = Single.MinValue)
         ' Single.MinValue marks an omitted argument, so an explicit Single.MinValue also keeps
         ' the current value.
         If top = Single.MinValue Then top = Me.Top
@@ -788,9 +788,9 @@ Public Class VB6ShapeOvalPP
     '''   with existing VB6 code
     ''' </summary>
     <System.Obsolete("DrawMode property is partially supported and only works with the Line method")>
-    <VB6AnnotationAttribute(WarningID:=VB6WarningID.PartialImplementation)>
+    <VB6AnnotationAttribute(WarningID:=VB6WarningID.DrawMode)>
     <System.ComponentModel.Browsable(False)>
-    <System.ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public Shadows Property DrawMode As VBRUN.DrawModeConstants
         Get
             ' Always reports vbBlackness, whatever was assigned.
@@ -825,7 +825,7 @@ Public Class VB6ShapeOvalPP
     ''' <summary>
     '''   Change the z-order of the control
     ''' </summary>
-    Public Shadows Sub ZOrder(Optional ByVal position As Integer = VBRUN.ZOrderConstants.vbBringToFront) Implements IVB6Control.ZOrder
+    Public Shadows Sub ZOrder(Optional ByVal position As Integer = VBRUN.ZOrderConstants.vbBringToFront)
         ' use common code
         VB6UtilsPP.ZOrder(Me, position)
     End Sub

@@ -540,6 +540,12 @@ Public Enum ADOLibraryKind
     Odbc = 2
     SqlClient = 4
     OracleClient = 8
+    ' Names the callers use for the kinds above: Microsoft and ADO_LibXL open "DSN=..." strings
+    ' (ODBC), Custom an SqlClient connection string, AccessDatabaseEngine the Access OLE DB engine.
+    Microsoft = Odbc
+    ADO_LibXL = Odbc
+    Custom = SqlClient
+    AccessDatabaseEngine = OleDb
 End Enum
 
 ''' <summary>

@@ -29,7 +29,7 @@ Imports System.Data.Odbc
         End Get
     End Property
 
-    <DispId(0)> Public ReadOnly Property Item(ByVal index As Object) As ADOError
+    <DispId(0)> Default Public ReadOnly Property Item(ByVal index As Object) As ADOError
         Get
             index = ADOHelpers.GetRealValue(index)
             ' Byte, Short and Integer indexes are zero-based and shifted onto the one-based

@@ -10,24 +10,6 @@ Imports System.Data
 Partial Public Class ADORecordset
     Inherits ADOElementBase
 
-    <NonSerializedAttribute()> Private CursorRow As Integer
-    <NonSerializedAttribute()> Friend Standalone As Boolean
-
-    <NonSerializedAttribute()> Private m_DataAdapter As DbDataAdapter
-    <NonSerializedAttribute()> Private m_CommandBehavior As System.Data.CommandBehavior
-
-    <NonSerializedAttribute()> Private RecordsetIsOpen As Boolean
-    <NonSerializedAttribute()> Private RecordsetIsUpdateable As Boolean
-    <NonSerializedAttribute()> Private CurrentRecordExists As Boolean
-
-    <NonSerializedAttribute()> Private m_ActiveConnection As ADOConnection
-    <NonSerializedAttribute()> Private m_ActiveCommand As ADOCommand
-    <NonSerializedAttribute()> Private m_DataMember As String
-    <NonSerializedAttribute()> Private m_DataSource As Object
-    <NonSerializedAttribute()> Private m_BOF As Boolean
-    <NonSerializedAttribute()> Private m_EOF As Boolean
-    <NonSerializedAttribute()> Private m_RecordCount As Integer
-    <NonSerializedAttribute()> Private CursorRowCount As Integer
 
     Friend Sub AppendLongFieldChunk(fieldIndex As Integer, data As Object)
         CheckIsUpdatable()

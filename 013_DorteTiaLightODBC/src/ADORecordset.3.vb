@@ -9,10 +9,6 @@ Imports DorteTia.VB6Library
 Partial Public Class ADORecordset
    Inherits ADOElementBase
 
-#Region "Private members"
-   Private Const DeltaBookmark As Int32 = 10
-#End Region
-
 #Region "Move methods"
    ''' <summary>
    ''' Moves a SQL Server server cursor and sets CursorRow, BOF and EOF. rowNumber is ByRef: callers

@@ -438,7 +438,7 @@ Friend Module APIWrappers
     Public Function GetSerialNumber(ByVal path As String) As Int32
         ' A bare drive such as "C:" becomes "C:\", since a volume root path must end in a
         ' backslash.
-        If Text.RegularExpressions.Regex.IsMatch(path, "^\w:$") Then path &= "\"
+        If System.Text.RegularExpressions.Regex.IsMatch(path, "^\w:$") Then path &= "\"
         Dim serial As Int32 = 0
         Dim max As Int32 = 0
         Dim flags As Int32 = 0
@@ -646,7 +646,7 @@ Friend Module APIWrappers
                     WinHelpShow(handle, 1, helpFile, helpContextID)
                 End If
             End If
-        ElseIf Text.RegularExpressions.Regex.IsMatch(helpFile, "\.chm(\s*::/.+)?$", Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+        ElseIf System.Text.RegularExpressions.Regex.IsMatch(helpFile, "\.chm(\s*::/.+)?$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
             If showWhatsThisHelp Then
                 If whatsThisHelpID <> 0 Then
                     Dim textPopupMargins As Int32 = 5

@@ -714,6 +714,11 @@ Implements IDisposable
         VB6EventDispatcher.Raise(IVB6Control, "LinkClose")
     End Sub
 
+    ' the source control got a new window: later requests and pokes go there
+    Private Sub HandleChanged(dde As DDEData)
+        DDEServer = dde.Sender
+    End Sub
+
 #End Region
 
 End Class

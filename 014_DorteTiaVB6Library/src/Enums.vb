@@ -10,8 +10,10 @@ Public Enum AppTraceOptions
     IncludeTerminate = 4
     IncludeImplicit = 8
     OmitFile = 16
+    ''' <summary>Append to the trace file instead of starting it anew; the first free bit.</summary>
+    FileAppend = 32
     ''' <summary>
-    ''' Values jump from 16 to 256, leaving bits 32 to 128 free. A new option must take a bit no
+    ''' Values jump from 32 to 256, leaving bits 64 and 128 free. A new option must take a bit no
     ''' other member uses.
     ''' </summary>
     AutoGC = 256

@@ -290,7 +290,7 @@ Public Class VB6ControlArray(Of T As IVB6Component)
         UnregisterEvents(thisComp)
 
         If TypeOf thisComp Is Control Then
-            Dim ctrl = CType(thisComp, Control)
+            Dim ctrl = CType(CObj(thisComp), Control)
             ctrl.Parent.Controls.Remove(ctrl)                              ' remove the control from the parent's Controls collection
             ' The form is refreshed only when the removed control had children.
             If ctrl.HasChildren Then
@@ -299,7 +299,7 @@ Public Class VB6ControlArray(Of T As IVB6Component)
             End If
 
         ElseIf TypeOf thisComp Is VB6Menu Then
-            Dim menu = CType(thisComp, VB6Menu)
+            Dim menu = CType(CObj(thisComp), VB6Menu)
             If menu.Separator IsNot Nothing Then
                 ' An element shown as a separator is removed through the separator's owner,
                 ' not through the menu item.

@@ -133,6 +133,7 @@ Public Interface IVB6ControlContainer
     Function FromPixelsY(ByVal y As Integer, Optional ByVal isSize As Boolean = False, Optional ByVal ignoreMenu As Boolean = False) As Single
     Function AllocateGraphics(Optional ByVal defaultGraphics As Graphics = Nothing) As Graphics
     Sub ReleaseGraphics(gr As Graphics)
+    Property TransparentControls() As List(Of IVB6TransparentControl)
     Sub Invalidate()
 End Interface
 
@@ -170,6 +171,7 @@ Public Interface IVB6ComponentContainer
     ReadOnly Property ComponentsNET As System.ComponentModel.IContainer
     ReadOnly Property TooltipControl As System.Windows.Forms.ToolTip
     Function EventsAreDisabled() As Boolean
+    Property LightweightControls() As List(Of VB6LightweightControl)
 End Interface
 Public Interface IVB6UserControl
     Property ObjectIsInitializing As Boolean

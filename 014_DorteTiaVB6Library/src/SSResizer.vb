@@ -29,10 +29,10 @@ Public Class VB6SSResizer
       If Not form Is Nothing Then
          ' Values loaded during initialisation are taken as pixels and converted into the form's
          ' ScaleMode. SetParentFormSize converts them back to pixels.
-         Me.m_MinWidth = form.ScaleX(Me.m_MinWidth, Constants_ScaleX.vbPixels, form.ScaleMode)
-         Me.m_MinHeight = form.ScaleY(Me.m_MinHeight, Constants_ScaleY.vbPixels, form.ScaleMode)
-         Me.m_MaxWidth = form.ScaleX(Me.m_MaxWidth, Constants_ScaleX.vbPixels, form.ScaleMode)
-         Me.m_MaxHeight = form.ScaleY(Me.m_MaxHeight, Constants_ScaleY.vbPixels, form.ScaleMode)
+         Me.m_MinWidth = form.ScaleX(Me.m_MinWidth, VBRUN.ScaleModeConstants.vbPixels, form.ScaleMode)
+         Me.m_MinHeight = form.ScaleY(Me.m_MinHeight, VBRUN.ScaleModeConstants.vbPixels, form.ScaleMode)
+         Me.m_MaxWidth = form.ScaleX(Me.m_MaxWidth, VBRUN.ScaleModeConstants.vbPixels, form.ScaleMode)
+         Me.m_MaxHeight = form.ScaleY(Me.m_MaxHeight, VBRUN.ScaleModeConstants.vbPixels, form.ScaleMode)
          ' Apply the converted limits to the form before Reset captures the form's size.
          Me.SetParentFormSize()
       End If
@@ -114,12 +114,12 @@ Public Class VB6SSResizer
       ' cleared with (0,0), which Windows Forms treats as no limit. Disabling the resizer clears
       ' both limits.
       If Me.Enabled AndAlso (Me.MaxWidth > 0) AndAlso (Me.MaxHeight > 0) Then
-         form.MaximumSize = New Drawing.Size(CInt(form.ScaleX(Me.MaxWidth, form.ScaleMode, Constants_ScaleX.vbPixels)), CInt(form.ScaleY(Me.MaxHeight, form.ScaleMode, Constants_ScaleY.vbPixels)))
+         form.MaximumSize = New Drawing.Size(CInt(form.ScaleX(Me.MaxWidth, form.ScaleMode, VBRUN.ScaleModeConstants.vbPixels)), CInt(form.ScaleY(Me.MaxHeight, form.ScaleMode, VBRUN.ScaleModeConstants.vbPixels)))
       Else
          form.MaximumSize = New Drawing.Size(0, 0)
       End If
       If Me.Enabled AndAlso (Me.MinWidth > 0) AndAlso (Me.MinHeight > 0) Then
-         form.MinimumSize = New Drawing.Size(CInt(form.ScaleX(Me.MinWidth, form.ScaleMode, Constants_ScaleX.vbPixels)), CInt(form.ScaleY(Me.MinHeight, form.ScaleMode, Constants_ScaleY.vbPixels)))
+         form.MinimumSize = New Drawing.Size(CInt(form.ScaleX(Me.MinWidth, form.ScaleMode, VBRUN.ScaleModeConstants.vbPixels)), CInt(form.ScaleY(Me.MinHeight, form.ScaleMode, VBRUN.ScaleModeConstants.vbPixels)))
       Else
          form.MinimumSize = New Drawing.Size(0, 0)
       End If

@@ -78,7 +78,7 @@ Public Class VB6WLFrame
     '---******************************************************---
 
     Private m_Appearance As AppearanceConstants = AppearanceConstants.wl3D
-    Private m_BorderStyle As MSWLess.BorderStyleConstants = BorderStyleConstants.wlFixedSingle
+    Private m_BorderStyle As MSWLess.BorderStyleConstants = MSWLess.BorderStyleConstants.wlFixedSingle
 
 
     ''' <summary>
@@ -87,7 +87,7 @@ Public Class VB6WLFrame
     ''' only when a value actually changes.
     ''' </summary>
     Private Sub SetBorderStyle()
-        If BorderStyle = BorderStyleConstants.wlFixedSingle OrElse Appearance = AppearanceConstants.wlFlat Then
+        If BorderStyle = MSWLess.BorderStyleConstants.wlFixedSingle OrElse Appearance = AppearanceConstants.wlFlat Then
             FlatStyle = Windows.Forms.FlatStyle.Flat
         Else
             FlatStyle = Windows.Forms.FlatStyle.Standard
@@ -129,7 +129,7 @@ Public Class VB6WLFrame
         Set(ByVal Value As MSWLess.BorderStyleConstants)
             ' Only wlFixedSingle and wlNone are accepted. Any other value goes to
             ' VB6Errors.InvalidPropertyValue before the change check.
-            If (Value <> BorderStyleConstants.wlFixedSingle) AndAlso (Value <> BorderStyleConstants.wlNone) Then
+            If (Value <> MSWLess.BorderStyleConstants.wlFixedSingle) AndAlso (Value <> MSWLess.BorderStyleConstants.wlNone) Then
                 VB6Errors.InvalidPropertyValue(Nothing)
             End If
 
@@ -190,7 +190,7 @@ Public Class VB6WLFrame
 
 #Region "MousePointer"
 
-    Private m_MousePointer As MSWLess.MousePointerConstants = MousePointerConstants.wlDefault
+    Private m_MousePointer As MSWLess.MousePointerConstants = MSWLess.MousePointerConstants.wlDefault
 
     '--- Implement new WLFrame MousePointer property.
     <DefaultValue(GetType(MSWLess.MousePointerConstants), "0"),
@@ -249,7 +249,7 @@ Public Class VB6WLFrame
         VB6Utils.StartOLEDragDrop(Me, Nothing)
     End Sub
 
-    Private m_OLEDropMode As VBRUN.OLEDropConstants = OLEDropConstants.vbOLEDropNone
+    Private m_OLEDropMode As VBRUN.OLEDropConstants = VBRUN.OLEDropConstants.vbOLEDropNone
 
     <Localizable(True),
     DefaultValue(GetType(VBRUN.OLEDropConstants), "0"),
@@ -262,18 +262,18 @@ Public Class VB6WLFrame
             m_OLEDropMode = value
             ' AllowDrop follows the mode, so any mode other than vbOLEDropNone lets the form
             ' deliver drag events to this control.
-            AllowDrop = value <> OLEDropConstants.vbOLEDropNone
+            AllowDrop = value <> VBRUN.OLEDropConstants.vbOLEDropNone
         End Set
     End Property
 
     Protected Overrides Sub OnDragEnter(ByVal e As System.Windows.Forms.DragEventArgs)
         MyBase.OnDragEnter(e)
-        ProcessDragOver(e, DragOverConstants.vbEnter)
+        ProcessDragOver(e, VBRUN.DragOverConstants.vbEnter)
     End Sub
 
     Protected Overrides Sub OnDragOver(ByVal e As System.Windows.Forms.DragEventArgs)
         MyBase.OnDragOver(e)
-        ProcessDragOver(e, DragOverConstants.vbOver)
+        ProcessDragOver(e, VBRUN.DragOverConstants.vbOver)
     End Sub
 
     Protected Overrides Sub OnDragLeave(ByVal e As EventArgs)
@@ -281,7 +281,7 @@ Public Class VB6WLFrame
         ' DragLeave only supplies plain EventArgs, so a DragEventArgs is built for the vbLeave
         ' dispatch. It has no data, zero key state and coordinates, and all effects allowed.
         Dim args As New DragEventArgs(Nothing, 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
-        ProcessDragOver(args, DragOverConstants.vbLeave)
+        ProcessDragOver(args, VBRUN.DragOverConstants.vbLeave)
     End Sub
 
     Protected Overrides Sub OnDragDrop(ByVal e As System.Windows.Forms.DragEventArgs)

@@ -149,6 +149,24 @@ Public Module VB6ArrayMethods
   ''' This method should only be used when the array variable type is not known at compile time,
   ''' i.e. the variable is declared As Variant.
   ''' </remarks>
+ ''' <summary>ReDim of a Variant: the Variant gets a new array of the given bounds.</summary>
+ Public Sub Redim6(ByRef obj As VB6Variant, ByVal ParamArray bounds() As Integer)
+  obj = New VB6Variant(CreateArray(obj.Value, bounds))
+ End Sub
+
+ ''' <summary>ReDim Preserve of a Variant: its array keeps the elements that fit the new bounds.</summary>
+ Public Sub RedimPreserve6(ByRef obj As VB6Variant, ByVal ParamArray bounds() As Integer)
+  Dim value As Object = obj.Value
+  RedimPreserve6(value, bounds)
+  obj = New VB6Variant(value)
+ End Sub
+
+ ''' <summary>Erase of a Variant holding an array: the array's elements are reset.</summary>
+ Public Sub ClearArray6(ByRef obj As VB6Variant)
+  Dim value As Object = obj.Value
+  ClearArray6(value)
+ End Sub
+
  Public Sub Redim6(ByRef obj As Object, ByVal ParamArray bounds() As Integer)
   ' The contents are discarded, but the element type of an existing array is kept.
   obj = CreateArray(obj, bounds)
@@ -598,12 +616,13 @@ Public Module VB6ArrayMethods
   Dim maxY As Integer = arr.GetUpperBound(1)
   ' The dimension order is reversed. Example: a (0..1, 0..2) source gives a (0..2, 0..1) result.
   ' Lower bounds are taken as 0.
-  TransposeArray6 = New T(maxY, maxX) {}
+  Dim result = New T(maxY, maxX) {}
   For i As Integer = 0 To maxX
    For j As Integer = 0 To maxY
-    TransposeArray6(j, i) = arr(i, j)
+    result(j, i) = arr(i, j)
    Next j
   Next i
+  Return result
  End Function
 
  ''' <summary>
@@ -619,14 +638,15 @@ Public Module VB6ArrayMethods
   Dim maxY As Integer = arr.GetUpperBound(1)
   Dim maxZ As Integer = arr.GetUpperBound(2)
   ' Element (i, j, k) moves to (k, j, i). The middle dimension keeps its position.
-  TransposeArray6 = New T(maxZ, maxY, maxX) {}
+  Dim result = New T(maxZ, maxY, maxX) {}
   For i As Integer = 0 To maxX
    For j As Integer = 0 To maxY
     For k As Integer = 0 To maxZ
-     TransposeArray6(k, j, i) = arr(i, j, k)
+     result(k, j, i) = arr(i, j, k)
     Next k
    Next j
   Next i
+  Return result
  End Function
 
  ''' <summary>
@@ -643,16 +663,17 @@ Public Module VB6ArrayMethods
   Dim maxZ As Integer = arr.GetUpperBound(2)
   Dim maxW As Integer = arr.GetUpperBound(3)
   ' Element (i, j, k, l) moves to (l, k, j, i), so all four dimensions are reversed.
-  TransposeArray6 = New T(maxW, maxZ, maxY, maxX) {}
+  Dim result = New T(maxW, maxZ, maxY, maxX) {}
   For i As Integer = 0 To maxX
    For j As Integer = 0 To maxY
     For k As Integer = 0 To maxZ
      For l As Integer = 0 To maxW
-      TransposeArray6(l, k, j, i) = arr(i, j, k, l)
+      result(l, k, j, i) = arr(i, j, k, l)
      Next l
     Next k
    Next j
   Next i
+  Return result
  End Function
 
  ''' <summary>

@@ -1205,8 +1205,8 @@ Public Property ItemDataValues() As String
         Implements IVB6DragDropSource.OLEStart
         ' With nothing selected, no data is offered and effects stay as they were passed in.
         If SelectedText.Length > 0 Then
-            data.SetData(SelectedText, VB6ClipBoardConstants.vbCFText)
-            effects = VB6DragDropEffectsConstants.vbDropEffectMove Or VB6DragDropEffectsConstants.vbDropEffectCopy
+            data.SetData(SelectedText, VBRUN.ClipBoardConstants.vbCFText)
+            effects = VBRUN.DragDropEffectsConstants.vbDropEffectMove Or VBRUN.DragDropEffectsConstants.vbDropEffectCopy
         End If
     End Sub
 
@@ -1218,7 +1218,7 @@ Public Property ItemDataValues() As String
     Private Sub IVB6DragDropSource_OLECompleteDrag(ByRef effects As Integer) _
         Implements IVB6DragDropSource.OLECompleteDrag
         ' delete text if changed to another control
-        If effects = VB6DragDropEffectsConstants.vbDropEffectMove Then SelectedText = ""
+        If effects = VBRUN.DragDropEffectsConstants.vbDropEffectMove Then SelectedText = ""
     End Sub
 
 #End Region

@@ -386,7 +386,7 @@ Public Class VB6Form
 
     Private m_TransparentControls As List(Of IVB6TransparentControl)
 
-    Protected Friend Property TransparentControls() As List(Of IVB6TransparentControl)
+    Protected Friend Property TransparentControls() As List(Of IVB6TransparentControl) Implements IVB6ControlContainer.TransparentControls
         Get
             ' The cache field is passed in. Clearing it makes the next read rebuild the list from
             ' Controls.
@@ -407,7 +407,7 @@ Public Class VB6Form
 
     Private m_LightweightControls As List(Of VB6LightweightControl)
 
-    Friend Property LightweightControls() As List(Of VB6LightweightControl)
+    Friend Property LightweightControls() As List(Of VB6LightweightControl) Implements IVB6ComponentContainer.LightweightControls
         Get
             ' The list is built on first use. Assigning Nothing forces a rebuild on the next read.
             If m_LightweightControls Is Nothing Then

@@ -153,7 +153,7 @@ Public Class VB6Frame
     ' The collection of transparent controls belonging to this container
     ' Internally it caches the result but the cache is reset when new
     ' controls are added
-    Protected Friend Property TransparentControls() As List(Of IVB6TransparentControl)
+    Protected Friend Property TransparentControls() As List(Of IVB6TransparentControl) Implements IVB6ControlContainer.TransparentControls
         Get
             ' The cached list and the live Controls collection are both handed over. A Nothing
             ' field is what the ControlAdded/ControlRemoved handler leaves behind to force the

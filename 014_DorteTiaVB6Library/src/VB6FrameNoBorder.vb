@@ -173,7 +173,7 @@ Implements IClassicDragDrop
         ReleaseGraphics(gr)
     End Sub
 
-    Protected Friend Property TransparentControls As List(Of IVB6TransparentControl)
+    Protected Friend Property TransparentControls As List(Of IVB6TransparentControl) Implements IVB6ControlContainer.TransparentControls
         Get
             ' m_TransparentControls is the cached list handed to VB6Utils together with the
             ' current Controls collection. ControlAdded_Handler resets it to Nothing.

@@ -930,6 +930,7 @@ Public Class VB6Helpers
 	End Function
 
 
+#If SUPPORTS_ADODB Then
 	Public Shared Sub SetRecordsetActiveConnection(rsObj As Object, connectionValue As Object)
 		VB6Support.SetRecordsetActiveConnection6(rsObj, connectionValue)
 	End Sub
@@ -938,6 +939,7 @@ Public Class VB6Helpers
 	Public Shared Sub SetRecordsetSource(rsObj As Object, sourceValue As Object)
 		VB6Support.SetRecordsetSource6(rsObj, sourceValue)
 	End Sub
+#End If
 
 #End Region
 

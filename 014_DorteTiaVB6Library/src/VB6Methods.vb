@@ -813,7 +813,7 @@ Public Module VB6Methods
     Private Function StrConv6(ByVal value As String, ByVal convType As VBA.VbStrConv, Optional ByVal localeID As Integer = 0) As String
         If (convType And VBA.VbStrConv.vbUnicode) <> 0 Then
             ' convert to Unicode array by assigning one byte each character
-            Dim sb As New Text.StringBuilder()
+            Dim sb As New System.Text.StringBuilder()
             ' Each character becomes two characters, its low byte then its high byte, so "AB"
             ' turns into &H41, 0, &H42, 0 and the length doubles.
             For Each ch As Char In value
@@ -826,7 +826,7 @@ Public Module VB6Methods
 
         ElseIf (convType And VBA.VbStrConv.vbFromUnicode) <> 0 Then
             ' convert from Unicode assuming two bytes for each character
-            Dim sb As New Text.StringBuilder()
+            Dim sb As New System.Text.StringBuilder()
             ' One character is rebuilt from each pair, low byte first, e.g. Chr(&H41) & Chr(0)
             ' becomes "A". An odd trailing character is used alone with a zero high byte.
             For indx% = 0 To value.Length - 1 Step 2
@@ -873,7 +873,7 @@ Public Module VB6Methods
                 End If
                 Dim ch As Char = ChrW(c)
                 ' convert in default code page
-                result2.AddRange(Text.Encoding.Default.GetBytes(CStr(ch)))
+                result2.AddRange(System.Text.Encoding.Default.GetBytes(CStr(ch)))
             Next
             result = result2.ToArray()
         End If

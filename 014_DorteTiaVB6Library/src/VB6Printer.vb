@@ -57,7 +57,7 @@ Imports Microsoft.VisualBasic.Compatibility
                     ' member throws here on first use rather than at construction.
                     Throw New ArgumentException("No default printer")
                 End If
-                m_Printer = CreateObject("VB6SupportLib.Printer")
+                m_Printer = CreateObject6("VB6SupportLib.Printer")
                 m_Printer.SetPrinterByName(m_DeviceName)
             End If
             Return m_Printer

@@ -485,11 +485,11 @@ Public Class VB6ProgressBar
     Protected Overrides Sub OnDragEnter(e As DragEventArgs)
         MyBase.OnDragEnter(e)
         ' Enter and Over share one dispatch path and differ only in the state passed.
-        ProcessDragOver(e, DragOverConstants.vbEnter)
+        ProcessDragOver(e, VBRUN.DragOverConstants.vbEnter)
     End Sub
     Protected Overrides Sub OnDragOver(e As DragEventArgs)
         MyBase.OnDragOver(e)
-        ProcessDragOver(e, DragOverConstants.vbOver)
+        ProcessDragOver(e, VBRUN.DragOverConstants.vbOver)
     End Sub
     Protected Overrides Sub OnDragLeave(e As EventArgs)
         MyBase.OnDragLeave(e)
@@ -499,7 +499,7 @@ Public Class VB6ProgressBar
         ' DragLeave carries no drag data, so vbLeave handlers receive an args object with no
         ' data, zero key state and zero coordinates. They must not read Data or position from
         ' it.
-        ProcessDragOver(de, DragOverConstants.vbLeave)
+        ProcessDragOver(de, VBRUN.DragOverConstants.vbLeave)
     End Sub
 
     '-> handle user-defined OLEDragDrop event

@@ -351,7 +351,7 @@ Public Class VB6SSOption
         ' selected, 0 when it is not. It is passed by reference, so a handler can change the
         ' value.
         Dim clickValue As Short = Functions.IIF(Of Short)(Me.Value, -1, 0)
-        Events.VB6ByrefShortEventDispatcher.Raise(Me, "Click", clickValue)
+        DorteTia.VB6Library.Events.VB6ByrefShortEventDispatcher.Raise(Me, "Click", clickValue)
     End Sub
 
     Public Shadows Event MouseDown As Events.VB6MouseEventHandler

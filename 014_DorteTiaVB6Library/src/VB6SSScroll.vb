@@ -564,7 +564,7 @@ Public Class VB6SSScroll
 	''' </summary>
 	Private Sub hsbBottom_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles hsbBottom.ValueChanged
 		pnlViewport.Left = -CInt(hsbBottom.Value / VB6Utils.UnitToPixelRatio(1, True))
-		Events.VB6EventDispatcher.Raise(Me, "HChange")
+		DorteTia.VB6Library.Events.VB6EventDispatcher.Raise(Me, "HChange")
 	End Sub
 
 	''' <summary>
@@ -573,7 +573,7 @@ Public Class VB6SSScroll
 	''' </summary>
 	Private Sub vsbRight_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles vsbRight.ValueChanged
 		pnlViewport.Top = -CInt(vsbRight.Value / VB6Utils.UnitToPixelRatio(1, False))
-		Events.VB6EventDispatcher.Raise(Me, "VChange")
+		DorteTia.VB6Library.Events.VB6EventDispatcher.Raise(Me, "VChange")
 	End Sub
 
 #End Region

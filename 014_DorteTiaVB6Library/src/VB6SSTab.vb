@@ -1618,7 +1618,7 @@ Public Class VB6SSTab
 
     Private m_TransparentControls As List(Of IVB6TransparentControl)
     ' the collection of all light-weight controls
-    Protected Friend Shadows Property TransparentControls As List(Of IVB6TransparentControl)
+    Protected Friend Shadows Property TransparentControls As List(Of IVB6TransparentControl) Implements IVB6ControlContainer.TransparentControls
         Get
             Return VB6Utils.GetTransparentControls(Me.m_TransparentControls, Me.Controls)
         End Get

@@ -12,7 +12,7 @@ Public Module VB6SpecialMethods
         Return level < WarningLevel AndAlso False
     End Function
 
-    Friend WarningLevel As Integer = ConditionalBreakLevel
+    Friend WarningLevel As Integer = DebugHelpers.ConditionalBreakLevel
 
     Friend ClientAssembly As Assembly
     Friend ClientProcess As Process
@@ -116,7 +116,7 @@ Public Module VB6SpecialMethods
                         If parts.Length >= 2 AndAlso EqualStrings(parts(parts.Length - 2), shortName) Then
                             result = AssemblyLoader.LoadFromManifestResources(loadedAssembly, manifestName)
 
-                            Trace(1, "AssemblyResolve: " & e.Name & " -> " & manifestName)
+                            DebugHelpers.Trace(1, "AssemblyResolve: " & e.Name & " -> " & manifestName)
                             ' This leaves only the resource loop; the outer loop keeps scanning
                             ' the remaining assemblies.
                             Exit For
@@ -129,7 +129,7 @@ Public Module VB6SpecialMethods
         Next
 
         If result Is Nothing Then
-            Trace(1, "AssemblyResolve: " & e.Name & " ->  (failed)")
+            DebugHelpers.Trace(1, "AssemblyResolve: " & e.Name & " ->  (failed)")
         End If
         ' Failed lookups are cached as Nothing, so a repeated request for the same name returns at
         ' once without rescanning.

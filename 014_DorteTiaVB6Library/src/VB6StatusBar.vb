@@ -321,7 +321,7 @@ Public Class VB6StatusBar : Inherits VB6ControlWrapper : Implements IVB6CopyProp
         ' What's This help is shown only when the containing form has WhatsThisHelp set. Otherwise
         ' the standard handling runs.
         If parentForm IsNot Nothing AndAlso parentForm.WhatsThisHelp Then
-            ShowHelp(Handle, App6.HelpFile, HelpContextID, WhatsThisHelpID, parentForm.WhatsThisHelp)
+            APIWrappers.ShowHelp(Handle, App6.HelpFile, HelpContextID, WhatsThisHelpID, parentForm.WhatsThisHelp)
         Else
             MyBase.OnHelpRequested(e)
         End If
@@ -340,7 +340,7 @@ Public Class VB6StatusBar : Inherits VB6ControlWrapper : Implements IVB6CopyProp
         StartOLEDragDrop(Me, Nothing)
     End Sub
     ' property for drag&drop
-    Private m_OLEDropMode As VBRUN.OLEDropConstants = OLEDropConstants.vbOLEDropNone
+    Private m_OLEDropMode As VBRUN.OLEDropConstants = VBRUN.OLEDropConstants.vbOLEDropNone
     <Localizable(True), DefaultValue(GetType(VBRUN.OLEDropConstants), "0"), Category("Behavior")> _
     Public Property OLEDropMode() As VBRUN.OLEDropConstants
         Get
@@ -349,23 +349,23 @@ Public Class VB6StatusBar : Inherits VB6ControlWrapper : Implements IVB6CopyProp
         Set(ByVal value As VBRUN.OLEDropConstants)
             m_OLEDropMode = value
             ' Every drop mode other than vbOLEDropNone enables dropping on the control.
-            AllowDrop = value <> OLEDropConstants.vbOLEDropNone
+            AllowDrop = value <> VBRUN.OLEDropConstants.vbOLEDropNone
         End Set
     End Property
     ' handle mouse over events for OLE drag-drop
     Protected Overridable Sub InnerControl_DragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles InnerControl.DragEnter
-        DispatchOLEDragOverEvent(Me, e, DragOverConstants.vbEnter)
+        DispatchOLEDragOverEvent(Me, e, VBRUN.DragOverConstants.vbEnter)
     End Sub
 
     Protected Overridable Sub InnerControl_DragOver(ByVal sender As Object, ByVal e As DragEventArgs) Handles InnerControl.DragOver
-        DispatchOLEDragOverEvent(Me, e, DragOverConstants.vbOver)
+        DispatchOLEDragOverEvent(Me, e, VBRUN.DragOverConstants.vbOver)
     End Sub
 
     Protected Overridable Sub InnerControl_DragLeave(ByVal sender As Object, ByVal e As EventArgs) Handles InnerControl.DragLeave
         ' DragLeave carries no data, so the arguments are synthesized with no data, zero keys and
         ' coordinates, and all effects allowed.
         Dim dragEvent As New DragEventArgs(Nothing, 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
-        DispatchOLEDragOverEvent(Me, dragEvent, DragOverConstants.vbLeave)
+        DispatchOLEDragOverEvent(Me, dragEvent, VBRUN.DragOverConstants.vbLeave)
     End Sub
 
     Protected Overridable Sub InnerControl_DragDrop(ByVal sender As Object, ByVal e As DragEventArgs) Handles InnerControl.DragDrop

@@ -762,6 +762,7 @@ Public Module VB6Support
         InitializeArray6(Of T)(array, array.GetUpperBound(0), array.GetUpperBound(1), array.GetUpperBound(2))
     End Sub
 
+#If SUPPORTS_ADODB Then
     ' *** Recordset ActiveConnection
 
     ''' <summary>Sets the active connection, making the <c>Recordset</c> object associated
@@ -805,6 +806,7 @@ Public Module VB6Support
             CType(recordset, ADODB._Recordset).Source = sourceValue
         End If
     End Sub
+#End If
 
     ' *** Comparison functions
 

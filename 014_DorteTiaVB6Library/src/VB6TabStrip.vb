@@ -248,7 +248,7 @@ Public Class VB6TabStrip : Inherits TabControl : Implements IVB6Control, ISuppor
   ''' Returns a list of all the transparent child controls.
   ''' </summary>
   ''' 
-  Protected Friend Property TransparentControls As List(Of IVB6TransparentControl)
+  Protected Friend Property TransparentControls As List(Of IVB6TransparentControl) Implements IVB6ControlContainer.TransparentControls
     Get
       ' GetTransparentControls receives the cached field together with the live Controls
       ' collection; the field is set back to Nothing whenever a VB6Image or VB6Label is added or

@@ -874,7 +874,7 @@ Public Class VB6TextBox
         ' With an empty selection nothing is offered, and data and effects are left as
         ' received.
         If Me.SelectedText.Length > 0 Then
-            data.SetData(Me.SelectedText, VB6ClipBoardConstants.vbCFText)
+            data.SetData(Me.SelectedText, VBRUN.ClipBoardConstants.vbCFText)
             effects = DragDropEffectsConstants.vbDropEffectCopy Or DragDropEffectsConstants.vbDropEffectMove
         End If
     End Sub

@@ -427,7 +427,7 @@ Partial Public Class VB6UserControl
         Return VB6Utils.IsDesignMode OrElse ObjectIsInitializing OrElse VB6Methods.ApplicationIsExiting
     End Function
 
-    Protected Friend Property TransparentControls As List(Of IVB6TransparentControl)
+    Protected Friend Property TransparentControls As List(Of IVB6TransparentControl) Implements IVB6ControlContainer.TransparentControls
         Get
             Return VB6Utils.GetTransparentControls(m_TransparentControls, Me.Controls)
         End Get
@@ -444,7 +444,7 @@ Partial Public Class VB6UserControl
         End If
     End Sub
 
-    Friend Property LightweightControls As List(Of VB6LightweightControl)
+    Friend Property LightweightControls As List(Of VB6LightweightControl) Implements IVB6ComponentContainer.LightweightControls
         Get
             ' The list is built on first read and kept until it is reassigned.
             If m_LightweightControls Is Nothing Then

@@ -134,8 +134,8 @@ Public Module VB6VariantMethods
         ' A VB6Variant that holds a marker is handled separately so that the parameter stays a
         ' VB6Variant. It receives a wrapper around the configured value rather than the raw
         ' value.
-        Dim var As VB6Variant = TryCast(value, VB6Variant)
-        If var IsNot Nothing Then
+        If TypeOf value Is VB6Variant Then
+            Dim var As VB6Variant = CType(value, VB6Variant)
             With var
                 If MissingEmpty6.Equals(.Value) Then
                     ' The wrapper passed in is not modified; the parameter is reassigned.
@@ -1084,8 +1084,8 @@ Public Module VB6VariantMethods
     Public Function IsMissing6(ByVal value As Object) As Boolean
         ' A VB6Variant answers for itself. The zero-length-array and marker rules below are
         ' not applied to its content.
-        Dim var As VB6Variant = TryCast(value, VB6Variant)
-        If var IsNot Nothing Then
+        If TypeOf value Is VB6Variant Then
+            Dim var As VB6Variant = CType(value, VB6Variant)
             Return var.IsMissing
         End If
         Dim arr As Array = TryCast(value, Array)
@@ -1119,8 +1119,8 @@ Public Module VB6VariantMethods
     Public Function IsNull6(ByVal obj As Object) As Boolean
         ' A VB6Variant answers through its own IsNull, and the default-member lookup below is
         ' not applied to it.
-        Dim var As VB6Variant = TryCast(obj, VB6Variant)
-        If var IsNot Nothing Then
+        If TypeOf obj Is VB6Variant Then
+            Dim var As VB6Variant = CType(obj, VB6Variant)
             Return var.IsNull
         End If
         ' The shared Object.Equals accepts Nothing on either side. So if Null6 has been set to
@@ -1178,8 +1178,8 @@ Public Module VB6VariantMethods
     ' this method returns always False instead
     ''
     Public Function IsEmpty6(ByVal obj As Object) As Boolean
-        Dim var As VB6Variant = TryCast(obj, VB6Variant)
-        If var IsNot Nothing Then
+        If TypeOf obj Is VB6Variant Then
+            Dim var As VB6Variant = CType(obj, VB6Variant)
             Return var.IsEmpty
         End If
         ' With the default Empty6 of Nothing, an Object variable that was never set is Empty.
@@ -1220,10 +1220,10 @@ Public Module VB6VariantMethods
     ''
     Public Function CVar6(ByVal value As Object) As VB6Variant
         ' no need to make copy, just return it
-        Dim var As VB6Variant = TryCast(value, VB6Variant)
+        If TypeOf value Is VB6Variant Then
         ' The same instance is returned, not a copy. A change made through the result is
         ' therefore visible through the argument.
-        If var IsNot Nothing Then
+            Dim var As VB6Variant = CType(value, VB6Variant)
             Return var
         End If
         ' essentially VB6Variant assignment
@@ -1248,8 +1248,8 @@ Public Module VB6VariantMethods
         ' A VB6Variant, fixed string or StringBuilder6 whose content is Nothing also yields
         ' Nothing, not an error. DBNull is not Nothing, so it ends in Type Mismatch.
         If value Is Nothing OrElse GetVB6VariantValue(value) Is Nothing Then Return Nothing
-        Dim var As VB6Variant = TryCast(value, VB6Variant)
-        If var IsNot Nothing AndAlso var.IsArray Then
+        Dim var As VB6Variant = If(TypeOf value Is VB6Variant, CType(value, VB6Variant), Nothing)
+        If TypeOf value Is VB6Variant AndAlso var.IsArray Then
             ' The contained array is always copied into a new VB6Variant array, even when it
             ' already is one. Only a bare VB6Variant array skips the copy.
             value = var.Value
@@ -1369,11 +1369,11 @@ Public Module VB6VariantMethods
         If value Is Nothing Then
             Return True
         End If
-        Dim var As VB6Variant = TryCast(value, VB6Variant)
-        If var IsNot Nothing Then
+        If TypeOf value Is VB6Variant Then
+            Dim var As VB6Variant = CType(value, VB6Variant)
             ' Only the Object and DataObject subtypes count. A VB6Variant wrapping a number, a
             ' string, Null or Empty does not.
-            If Not (var.VarType = vbObject OrElse var.VarType = vbDataObject) Then
+            If Not (var.VarType = vbObject OrElse var.VarType = VariantType.DataObject) Then
                 Return False ' All VB6variants other than Object and DataObject return false in this function
             End If
             Return True

@@ -994,7 +994,7 @@ Public Class VB6WLList
   ' Override the handle to implement the HelpContext and WhatsThisHelpID properties.
   Protected Overrides Sub OnHelpRequested(e As HelpEventArgs)
     ' The base help handling runs only when ShowHelp reports that it did not show a topic.
-    If Not ShowHelp(Me, App6.HelpFile, Handle, HelpContextID, WhatsThisHelpID) Then
+    If Not VB6Utils.ShowHelp(Me, App6.HelpFile, Handle, HelpContextID, WhatsThisHelpID) Then
       MyBase.OnHelpRequested(e)
     End If
   End Sub

@@ -24,7 +24,7 @@ Public Class VB6Winsock
         ' The dispatcher must exist before the control is initialized, because Initialize
         ' receives it to route events back to this component.
         EventDispatcher = New VB6OcxEventDispatcher(Me)
-        Control = CreateObject("VB6SupportLib.Winsock")
+        Control = CreateObject6("VB6SupportLib.Winsock")
         Control.Initialize(EventDispatcher)
     End Sub
 

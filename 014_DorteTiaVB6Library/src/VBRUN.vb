@@ -42,6 +42,11 @@ Public Class VBRUN
         vbBSDashDot = 4
         vbBSDashDotDot = 5
         vbBSInsideSolid = 6
+        BorderSolidLine = 1
+        BorderDash = 2
+        BorderDot = 3
+        BorderDashDot = 4
+        BorderDashDotDot = 5
     End Enum
 
     Public Enum ButtonConstants
@@ -197,6 +202,12 @@ Public Class VBRUN
         Step2 = 2
         Box = 4
         BoxFilled = 8
+        vbGraphicsDefault = 0
+        vbRelative1 = 1
+        vbRelative2 = 2
+        vbBorder = 4
+        vbFilled = 8
+        vbBoxFilled = 8
     End Enum
 
     Public Enum LinkModeConstants

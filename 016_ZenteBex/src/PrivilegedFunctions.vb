@@ -101,7 +101,7 @@ Module PrivilegedFunctions
         block = -1
 
         FileOpen(1, path, OpenMode.Input)
-        sAll = Split(FileInputString(1, CInt(LOF(1))), vbCrLf)
+        sAll = Split(InputString(1, CInt(LOF(1))), vbCrLf)
         FileClose(1)
         max = UBound(sAll)
 

@@ -112,6 +112,8 @@ Public Class Form1
     Protected Overrides Sub SetVisibleCore(value As Boolean)
         If Not Me.IsHandleCreated Then
             Me.CreateHandle()
+            ' Mono ticks a main form's timers only once the form has loaded, which a hidden form never does.
+            Me.OnCreateControl()
             MyBase.SetVisibleCore(If(value AndAlso allowShow, True, False))
             handleStartup()
         Else

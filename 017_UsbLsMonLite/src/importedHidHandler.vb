@@ -335,7 +335,9 @@ Public Class MyDebugging
 
         ' Get the result of the API call
 
-        Dim errFmt As Integer = FormatMessage(FORMAT_MESSAGE_FROM_SYSTEM, Nothing, apiError, 0, resultMessage, 128, 0)
+        ' FormatMessage (kernel32) is not there under Mono; Win32Exception gives the same system text.
+        resultMessage = New System.ComponentModel.Win32Exception(apiError).Message
+        Dim errFmt As Integer = 0
         ' errFmt is the count of characters written; system messages end in a CR LF pair, which
         ' removing these two characters strips.
         If errFmt > 2 Then

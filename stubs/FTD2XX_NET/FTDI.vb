@@ -100,8 +100,7 @@ Public Class FTDI
         Dim node = devices().Find(Function(d) d.LocId = location)
         If node Is Nothing Then Return FT_STATUS.FT_DEVICE_NOT_FOUND
         Try
-            ' RTS/CTS handshake: Mono then sets no modem line, which a pseudo-terminal refuses.
-            port = New SerialPort(node.Port) With {.Handshake = Handshake.RequestToSend}
+            port = New SerialPort(node.Port)
             port.Open()
         Catch ex As Exception
             port = Nothing

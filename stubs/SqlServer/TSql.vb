@@ -14,42 +14,82 @@ Public Module TSql
         Return If(m.Success, m.Groups(1).Value.ToUpperInvariant(), "")
     End Function
 
-    Public Function Rewrite(sql As String) As String
+    ''' <param name="bitColumns">gets the names of result columns made by CAST(... AS bit), which MariaDB returns as numbers</param>
+    ''' <param name="isBit">tells whether a column name is a bit column: 'True' and 'False' given to it become 1 and 0</param>
+    Public Function Rewrite(sql As String, Optional bitColumns As HashSet(Of String) = Nothing, Optional isBit As Func(Of String, Boolean) = Nothing) As String
         ' sp_rename of a column (the program's patch and EF migrations) becomes RENAME COLUMN.
         sql = Regex.Replace(sql, "EXEC(UTE)?\s+sp_rename\s+(@objname\s*=\s*)?N?'(\[?dbo\]?\.)?\[?(\w+)\]?\.\[?(\w+)\]?'\s*,\s*(@newname\s*=\s*)?N?'(\w+)'\s*,\s*(@objtype\s*=\s*)?N?'COLUMN'",
                             "ALTER TABLE `$4` RENAME COLUMN `$5` TO `$7`", RO)
+        ' EF6's database checks: existence by db_id/sys.databases, and the snapshot setting (MariaDB's InnoDB reads snapshots already).
+        sql = Regex.Replace(sql, "^\s*IF\s+db_id\s*\(\s*N?('[^']*')\s*\)\s+IS\s+NOT\s+NULL\s+SELECT\s+1\s+ELSE\s+SELECT\s+Count\(\*\)\s+FROM\s+sys\.databases\b.*$",
+                            "SELECT COUNT(*) FROM information_schema.SCHEMATA WHERE SCHEMA_NAME = $1", RO)
+        sql = Regex.Replace(sql, "^.*\balter\s+database\s+\S+\s+set\s+read_committed_snapshot\b.*$", "", RO)
+        sql = Regex.Replace(sql, "serverproperty\s*\(\s*N?'EngineEdition'\s*\)", "3", RO)
+        ' The catalog procedures behind SqlConnection.GetSchema("Columns") and ("Indexes").
+        sql = Regex.Replace(sql, "^\s*EXEC\s+sys\.sp_columns_managed\s+(@\w+),\s*(@\w+),\s*(@\w+),\s*(@\w+).*$",
+            "SELECT TABLE_SCHEMA AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, COLUMN_DEFAULT, IS_NULLABLE, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, " &
+            "CHARACTER_OCTET_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE, DATETIME_PRECISION, CHARACTER_SET_NAME, COLLATION_NAME FROM information_schema.COLUMNS " &
+            "WHERE TABLE_SCHEMA = DATABASE() AND ($3 IS NULL OR TABLE_NAME = $3) AND ($4 IS NULL OR COLUMN_NAME = $4) ORDER BY TABLE_NAME, ORDINAL_POSITION", RO)
+        sql = Regex.Replace(sql, "^\s*EXEC\s+sys\.sp_indexes_managed\s+(@\w+),\s*(@\w+),\s*(@\w+),\s*(@\w+).*$",
+            "SELECT DISTINCT TABLE_SCHEMA AS constraint_catalog, 'dbo' AS constraint_schema, INDEX_NAME AS constraint_name, TABLE_SCHEMA AS table_catalog, 'dbo' AS table_schema, " &
+            "TABLE_NAME AS table_name, INDEX_NAME AS index_name, IF(INDEX_NAME = 'PRIMARY', 'CLUSTERED', 'NONCLUSTERED') AS type_desc FROM information_schema.STATISTICS " &
+            "WHERE TABLE_SCHEMA = DATABASE() AND ($3 IS NULL OR TABLE_NAME = $3) AND ($4 IS NULL OR INDEX_NAME = $4)", RO)
+        ' 020 PatchDB drops a column's default constraint through sys.default_constraints.
+        sql = Regex.Replace(sql, "^\s*DECLARE\s+@tableName\s+VARCHAR\(MAX\)\s*=\s*'([^']*)';\s*DECLARE\s+@columnName\s+VARCHAR\(MAX\)\s*=\s*'([^']*)';.*SYS\.DEFAULT_CONSTRAINTS.*$",
+                            "ALTER TABLE `$1` ALTER COLUMN `$2` DROP DEFAULT", RO)
         ' Mask string literals so that nothing below touches their text.
         Dim lits As New List(Of String)
-        Dim s = Regex.Replace(sql, "(?<![\w@])N?('(?:[^']|'')*')", Function(m)
+        Dim s = Regex.Replace(sql, "(?:(?<![\w@])N)?('(?:[^']|'')*')", Function(m)
                                                                       lits.Add(m.Groups(1).Value)
                                                                       Return ChrW(1) & (lits.Count - 1) & ChrW(2)
                                                                   End Function)
         ' IF [NOT] EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'x') ...) statement
-        s = Regex.Replace(s, "^\s*IF\s+(NOT\s+)?EXISTS\s*\(\s*SELECT\s+\*\s+FROM\s+sys\.objects\s+WHERE\s+object_id\s*=\s*OBJECT_ID\(\x01(\d+)\x02\)(.*?)\)\s*(BEGIN\s+)?(.*?)(\s+END)?\s*$",
+        s = Regex.Replace(s, "^\s*IF\s+(NOT\s+)?EXISTS\s*\(\s*SELECT\s+\*\s+FROM\s+sys\.objects\s+WHERE\s+object_id\s*=\s*OBJECT_ID\(\x01(\d+)\x02\)((?:[^()]|\([^()]*\))*)\)\s*(BEGIN\s+)?(.*?)(\s+END)?\s*$",
                           Function(m) IfObject(m, lits), RO)
         ' Types and options of CREATE/ALTER TABLE.
-        If Regex.IsMatch(s, "^\s*(CREATE|ALTER)\s+TABLE", RO) Then
-            s = Regex.Replace(s, "\[?\b(n?varchar|varbinary)\b\]?\s*\(\s*max\s*\)", Function(m) If(m.Groups(1).Value.ToLower() = "varbinary", "LONGBLOB", "LONGTEXT"), RO)
+        If Regex.IsMatch(s, "\b(CREATE|ALTER)\s+TABLE\b", RO) Then
+            Const typePos = "(?<=[\w\]`]\s+)(?<!\b(?:ADD|COLUMN|TABLE|CONSTRAINT)\s+)"    ' a type follows the column's name
+            s = Regex.Replace(s, "\bWITH\s*\(\s*PAD_INDEX[^)]*\)", "", RO)
+            s = Regex.Replace(s, "\bON\s+\[PRIMARY\]", "", RO)
+            s = Regex.Replace(s, typePos & "\[(int|bigint|smallint|tinyint|bit|n?varchar|n?char|decimal|numeric|float|real|datetime2?|smalldatetime|date|time|image|n?text|varbinary|binary|uniqueidentifier|money)\]", "$1", RO)
+            s = Regex.Replace(s, typePos & "\b(n?varchar|varbinary)\s*\(\s*max\s*\)", Function(m) If(m.Groups(1).Value.ToLower() = "varbinary", "LONGBLOB", "LONGTEXT"), RO)
             For Each p In {"image=LONGBLOB", "ntext=LONGTEXT", "text=LONGTEXT", "datetime2=DATETIME(6)", "datetime=DATETIME(3)", "smalldatetime=DATETIME",
                            "bit=TINYINT(1)", "tinyint=TINYINT UNSIGNED", "uniqueidentifier=CHAR(36)", "money=DECIMAL(19,4)", "float=DOUBLE", "real=FLOAT"}
                 Dim kv = p.Split("="c)
-                s = Regex.Replace(s, "(?<=[\s,(])\[?\b" & kv(0) & "\b\]?(?!\s*\()", kv(1), RO)
+                s = Regex.Replace(s, typePos & "\b" & kv(0) & "\b(?!\s*\()", kv(1), RO)
             Next
             s = Regex.Replace(s, "\bIDENTITY\s*(\(\s*\d+\s*,\s*\d+\s*\))?", "AUTO_INCREMENT", RO)
             s = Regex.Replace(s, "\b(NON)?CLUSTERED\b", "", RO)
-            s = Regex.Replace(s, "\bWITH\s*\(\s*PAD_INDEX[^)]*\)", "", RO)
-            s = Regex.Replace(s, "\bON\s+\[PRIMARY\]", "", RO)
             s = Regex.Replace(s, "\bWITH\s+(NO)?CHECK\s+ADD\b", "ADD", RO)
-            s = Regex.Replace(s, "\bALTER\s+COLUMN\b", "MODIFY COLUMN", RO)
+            s = Regex.Replace(s, "\bALTER\s+COLUMN\b(?!\s+\S+\s+DROP\s+DEFAULT)", "MODIFY COLUMN", RO)
+            ' MariaDB names no primary key or default: PK_... is the primary key, DF_table_column the column's default.
+            s = Regex.Replace(s, "\bCONSTRAINT\s+\[?DF_\w+\]?\s+DEFAULT\b", "DEFAULT", RO)
+            s = Regex.Replace(s, "\bDROP\s+CONSTRAINT\s+\[?PK_[^\]\s;]*\]?", "DROP PRIMARY KEY", RO)
+            s = Regex.Replace(s, "\bALTER\s+TABLE\s+(\[?(\w+)\]?)\s+DROP\s+CONSTRAINT\s+\[?DF_\2_(\w+)\]?", "ALTER TABLE $1 ALTER COLUMN $3 DROP DEFAULT", RO)
         End If
         s = Regex.Replace(s, "^\s*SET\s+IDENTITY_INSERT\s+\S+\s+(ON|OFF)\s*;?\s*$", "", RO)
         ' Names: [dbo].[x], dbo.x, [x]
         s = Regex.Replace(s, "(\[dbo\]|(?<![\w.])dbo)\.", "", RO)
         s = Regex.Replace(s, "\[((?:[^\]]|\]\])+)\]", Function(m) "`" & m.Groups(1).Value.Replace("]]", "]").Replace("`", "``") & "`")
         ' Catalog views, in the shape SQL Server gives them.
-        s = Regex.Replace(s, "\bINFORMATION_SCHEMA\.TABLES\b", "(SELECT TABLE_SCHEMA AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME, TABLE_TYPE FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE())", RO)
-        s = Regex.Replace(s, "\bINFORMATION_SCHEMA\.COLUMNS\b", "(SELECT TABLE_SCHEMA AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME, COLUMN_NAME, ORDINAL_POSITION, COLUMN_DEFAULT, IS_NULLABLE, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE())", RO)
+        s = Regex.Replace(s, "\bINFORMATION_SCHEMA\.(TABLES|COLUMNS)\b(\s+AS\s+\w+|\s+(?!(?i:WHERE|ORDER|GROUP|JOIN|INNER|LEFT|ON)\b)\w+)?",
+                          Function(m) "(SELECT TABLE_SCHEMA AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME, " &
+                              If(m.Groups(1).Value = "TABLES", "TABLE_TYPE", "COLUMN_NAME, ORDINAL_POSITION, COLUMN_DEFAULT, IS_NULLABLE, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE") &
+                              " FROM information_schema." & m.Groups(1).Value & " WHERE TABLE_SCHEMA = DATABASE())" & If(m.Groups(2).Success, m.Groups(2).Value, " AS " & m.Groups(1).Value), RegexOptions.None)
         s = Regex.Replace(s, "(\w+\.)?TABLE_SCHEMA\s*\+\s*(\x01\d+\x02)\s*\+\s*(\w+\.)?TABLE_NAME", "CONCAT($1TABLE_SCHEMA, $2, $3TABLE_NAME)", RO)
+        ' SQL Server turns 'True' and 'False' into bit values; MariaDB would store 0 for both.
+        If isBit IsNot Nothing Then
+            Dim bool = Function(lit As String, col As String) As String
+                           Dim v = lits(Integer.Parse(lit.Trim().Trim(ChrW(1), ChrW(2)))).ToLowerInvariant()
+                           Return If((v = "'true'" OrElse v = "'false'") AndAlso isBit(col.Trim().Trim("`"c)), If(v = "'true'", "1", "0"), lit)
+                       End Function
+            s = Regex.Replace(s, "(`[^`]+`|\w+)(\s*(=|<>|!=)\s*)(\x01\d+\x02)", Function(m) m.Groups(1).Value & m.Groups(2).Value & bool(m.Groups(4).Value, m.Groups(1).Value))
+            Dim ins = Regex.Match(s, "^\s*INSERT\s+(INTO\s+)?\S+\s*\(([^()]*)\)\s*VALUES\s*\(", RO)
+            If ins.Success Then
+                Dim cols = ins.Groups(2).Value.Split(","c)
+                s = Calls(s, "VALUES", Function(a) "VALUES(" & String.Join(",", a.Select(Function(v, i) If(i < cols.Length AndAlso Regex.IsMatch(v, "^\s*\x01\d+\x02\s*$"), bool(v, cols(i)), v))) & ")")
+            End If
+        End If
         ' Functions and variables.
         s = Regex.Replace(s, "\bGETDATE\s*\(\s*\)(\s*([+-])\s*(\d+)\b)?", Function(m) If(m.Groups(1).Success, "(NOW() " & m.Groups(2).Value & " INTERVAL " & m.Groups(3).Value & " DAY)", "NOW()"), RO)
         s = Regex.Replace(s, "\bGETUTCDATE\s*\(\s*\)", "UTC_TIMESTAMP()", RO)
@@ -66,11 +106,23 @@ Public Module TSql
         s = Calls(s, "DATEDIFF", Function(a) DateDiff(Unit(a(0)), a(1), a(2)))
         s = Calls(s, "DATEPART", Function(a) "EXTRACT(" & Unit(a(0)) & " FROM " & a(1) & ")")
         s = Calls(s, "CONVERT", Function(a) If(a.Count > 2 AndAlso (a(2).Trim() = "0" OrElse a(2).Trim() = "100"),
-                                               "DATE_FORMAT(" & a(1) & ",'%b %e %Y %l:%i%p')", "CAST(" & a(1) & " AS " & CastType(a(0)) & ")"))
+                                               "CONCAT(DATE_FORMAT(" & a(1) & ",'%b '),LPAD(DAY(" & a(1) & "),2,' '),DATE_FORMAT(" & a(1) & ",' %Y '),LPAD(DATE_FORMAT(" & a(1) & ",'%l'),2,' '),DATE_FORMAT(" & a(1) & ",':%i%p'))", "CAST(" & a(1) & " AS " & CastType(a(0)) & ")"))
+        If bitColumns IsNot Nothing Then
+            For Each m As Match In Regex.Matches(s, "\bAS\s+bit\s*\).*?\bAS\s+`([^`]+)`", RO)
+                bitColumns.Add(m.Groups(1).Value)
+            Next
+        End If
         s = Calls(s, "CAST", Function(a)
                                  Dim m = Regex.Match(a(0), "^(.*)\sAS\s+(.+)$", RO)
                                  Return If(m.Success, "CAST(" & m.Groups(1).Value & " AS " & CastType(m.Groups(2).Value) & ")", "CAST(" & a(0) & ")")
                              End Function)
+        ' String concatenation with + (one operand at least a literal) becomes CONCAT.
+        Const operand = "(?:\x01\d+\x02|[\w.`@]+(?:\([^()]*\))?)"
+        s = Regex.Replace(s, operand & "(?:\s*\+\s*" & operand & ")+", Function(m) If(m.Value.Contains(ChrW(1)), "CONCAT(" & Regex.Replace(m.Value, "\s*\+\s*", ", ") & ")", m.Value))
+        ' UPDATE alias SET ... FROM table AS alias JOIN ... (020 PatchDB) is MariaDB's UPDATE table AS alias JOIN ... SET ...
+        s = Regex.Replace(s, "^\s*UPDATE\s+(\w+)\s+SET\s+([^()]*?)\s+FROM\s+(.*?\bAS\s+\1\b.*?)(\s+WHERE\s+.*)?$", "UPDATE $3 SET $2$4", RO)
+        s = Regex.Replace(s, "^\s*ALTER\s+TABLE\s+\S+\s+(NO)?CHECK\s+CONSTRAINT\s+\S+\s*$", "", RO)
+        s = Regex.Replace(s, "\bDEFAULT\s+VALUES\b", "() VALUES ()", RO)
         ' EF writes DELETE without FROM; EF's identity read-back follows the INSERT without a ';'.
         s = Regex.Replace(s, "^(\s*)DELETE\s+(?!FROM\b)", "$1DELETE FROM ", RO)
         s = Regex.Replace(s, "^(\s*(INSERT\b.*?\bVALUES\b|UPDATE\b).*?)\r?\n(\s*SELECT\b)", "$1;" & vbLf & "$3", RO)
@@ -83,11 +135,11 @@ Public Module TSql
     End Function
 
     Private Function IfObject(m As Match, lits As List(Of String)) As String
-        Dim isNot = m.Groups(1).Success
+        Dim negate = m.Groups(1).Success
         Dim name = lits(Integer.Parse(m.Groups(2).Value)).Trim("'"c).Replace("[", "").Replace("]", "").Replace("dbo.", "")
         Dim body = m.Groups(5).Value
         ' MariaDB runs compound statements with IF as an anonymous block.
-        Return "BEGIN NOT ATOMIC IF " & If(isNot, "NOT ", "") & "EXISTS (SELECT 1 FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = '" & name & "' UNION SELECT 1 FROM information_schema.TABLE_CONSTRAINTS WHERE CONSTRAINT_SCHEMA = DATABASE() AND CONSTRAINT_NAME = '" & name & "') THEN " & body & "; END IF; END"
+        Return "BEGIN NOT ATOMIC IF " & If(negate, "NOT ", "") & "EXISTS (SELECT 1 FROM information_schema.TABLES WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = '" & name & "' UNION SELECT 1 FROM information_schema.TABLE_CONSTRAINTS WHERE CONSTRAINT_SCHEMA = DATABASE() AND CONSTRAINT_NAME = '" & name & "') THEN " & body & "; END IF; END"
     End Function
 
     Private Function Unit(part As String) As String

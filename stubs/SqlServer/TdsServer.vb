@@ -16,15 +16,25 @@ Public Module Program
             MariaDbHost = p(0)
             If p.Length > 1 Then MariaDbPort = Integer.Parse(p(1))
         End If
+        Start(port)
+        Console.WriteLine("SQL Server stand-in listening on 127.0.0.1:" & port & " (MariaDB at " & MariaDbHost & ":" & MariaDbPort & ")")
+        Thread.Sleep(Timeout.Infinite)
+    End Sub
+
+    ''' <summary>Listens on 127.0.0.1:port (0 takes a free one) and serves each client on a thread of its own.</summary>
+    Public Function Start(port As Integer) As Integer
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()
-        Console.WriteLine("SQL Server stand-in listening on 127.0.0.1:" & port & " (MariaDB at " & MariaDbHost & ":" & MariaDbPort & ")")
-        Do
-            Dim client = listener.AcceptTcpClient()
-            Dim t As New Thread(Sub() Call New TdsSession(client).Run()) With {.IsBackground = True}
-            t.Start()
-        Loop
-    End Sub
+        Dim accept As New Thread(Sub()
+                                     Do
+                                         Dim client = listener.AcceptTcpClient()
+                                         Dim t As New Thread(Sub() Call New TdsSession(client).Run()) With {.IsBackground = True}
+                                         t.Start()
+                                     Loop
+                                 End Sub) With {.IsBackground = True}
+        accept.Start()
+        Return CType(listener.LocalEndpoint, IPEndPoint).Port
+    End Function
 End Module
 
 ''' <summary>One client connection: reads TDS messages, answers them with token streams.</summary>
@@ -36,7 +46,11 @@ Public Class TdsSession
     Private outBuf As New MemoryStream()
     Private dbName As String = ""
     Private tranId As Long = 0
-    Private bulkTable As String, bulkColumns As List(Of String)
+    Private bulkTable As String
+    Private inTran As Boolean
+    Private wide, bits As HashSet(Of String)   ' see WideColumns
+    Private ReadOnly bitColumns As New HashSet(Of String)
+    Private ReadOnly prepared As New Dictionary(Of Integer, String())
     Private Shared ReadOnly Collation As Byte() = {&H9, &H4, &HD0, &H0, &H34}   ' SQL_Latin1_General_CP1_CI_AS
     Private Shared ReadOnly Latin1 As Encoding = Encoding.GetEncoding(1252)
 
@@ -100,6 +114,7 @@ Public Class TdsSession
     ''' <summary>Sends what was written to outBuf as one tabular-result message.</summary>
     Private Sub Flush()
         Dim data = outBuf.ToArray()
+        If Trace Then Console.Error.WriteLine("  <= " & BitConverter.ToString(data, 0, Math.Min(300, data.Length)))
         outBuf = New MemoryStream()
         Dim pos = 0, id = 1
         Do
@@ -164,6 +179,7 @@ Public Class TdsSession
             pwBytes(i) = CByte(((b << 4) Or (b >> 4)) And &HFF)
         Next
         dbName = field(68)
+        If dbName.Equals("master", StringComparison.OrdinalIgnoreCase) Then dbName = ""   ' MariaDB has no master: no default database
         Try
             Dim csb As New MySqlConnectionStringBuilder With {
                 .Server = MariaDbHost, .Port = CUInt(MariaDbPort), .UserID = user,
@@ -172,7 +188,7 @@ Public Class TdsSession
                 .CharacterSet = "utf8mb4", .Pooling = False}
             db = New MySqlConnection(csb.ConnectionString)
             db.Open()
-            If dbName = "" Then dbName = db.Database
+            If dbName = "" Then dbName = "master"
             Using c As New MySqlCommand("SET SESSION sql_mode='ANSI_QUOTES,NO_ENGINE_SUBSTITUTION,NO_AUTO_VALUE_ON_ZERO'", db)
                 c.ExecuteNonQuery()
             End Using
@@ -200,6 +216,7 @@ Public Class TdsSession
 
 #Region "Tokens"
     Private Sub WriteDone(token As Byte, status As Integer, curCmd As Integer, count As Long)
+        If token = &HFF Then status = status Or 1   ' more follows a DONEINPROC: at least the DONEPROC
         W(token) : W16(status) : W16(curCmd) : W64(count)
     End Sub
 
@@ -220,7 +237,7 @@ Public Class TdsSession
                 Case MySqlErrorCode.ParseError : num = 102
                 Case MySqlErrorCode.TableExists : num = 2714
                 Case MySqlErrorCode.NoReferencedRow2, MySqlErrorCode.RowIsReferenced2 : num = 547
-                Case MySqlErrorCode.BadNullError : num = 515
+                Case MySqlErrorCode.ColumnCannotBeNull : num = 515
                 Case MySqlErrorCode.DataTooLong : num = 8152
             End Select
         End If
@@ -228,7 +245,7 @@ Public Class TdsSession
     End Sub
 
     Private Class Col
-        Public Name As String, Tds As Byte, Size As Integer, Prec As Byte, Scale As Byte, Nullable As Boolean
+        Public Name As String, Tds As Byte, Size As Integer, Prec As Byte, Scale As Byte, Identity As Boolean
     End Class
 
     ''' <summary>Picks the SQL Server type that the client expects for each MariaDB column.</summary>
@@ -238,12 +255,13 @@ Public Class TdsSession
         For i = 0 To r.FieldCount - 1
             Dim s = schema.Rows(i)
             Dim t = r.GetFieldType(i)
-            Dim c As New Col With {.Name = r.GetName(i), .Nullable = Not (TypeOf s("AllowDBNull") Is Boolean) OrElse CBool(s("AllowDBNull"))}
-            Dim computed = IsDBNull(s("BaseColumnName")) OrElse CStr(s("BaseColumnName")) = ""
+            Dim c As New Col With {.Name = r.GetName(i), .Identity = s("IsAutoIncrement") IsNot DBNull.Value AndAlso CBool(s("IsAutoIncrement"))}, k = i
+            Dim computed = Not If(wide, New HashSet(Of String)).Contains((s("BaseTableName").ToString() & "." & s("BaseColumnName").ToString()).ToLowerInvariant())
             If computed AndAlso (t Is GetType(Long) OrElse t Is GetType(ULong) OrElse (t Is GetType(Decimal) AndAlso CInt(If(IsDBNull(s("NumericScale")), 0, s("NumericScale"))) = 0)) AndAlso
-               rows.All(Function(row) IsDBNull(row(i)) OrElse (CDec(row(i)) >= Integer.MinValue AndAlso CDec(row(i)) <= Integer.MaxValue)) Then
+               rows.All(Function(row) IsDBNull(row(k)) OrElse (CDec(row(k)) >= Integer.MinValue AndAlso CDec(row(k)) <= Integer.MaxValue)) Then
                 t = GetType(Integer)   ' COUNT, SUM and casts of int columns are int in SQL Server
             End If
+            If computed AndAlso bitColumns.Contains(c.Name) Then t = GetType(Boolean)
             Select Case True
                 Case t Is GetType(Boolean) : c.Tds = &H68 : c.Size = 1
                 Case t Is GetType(Byte) : c.Tds = &H26 : c.Size = 1
@@ -269,10 +287,23 @@ Public Class TdsSession
         Return cols
     End Function
 
+    ''' <summary>bigint and whole-number decimal columns of the database's tables; other such values are int in SQL Server.</summary>
+    Private Function WideColumns() As HashSet(Of String)
+        If wide Is Nothing Then
+            wide = New HashSet(Of String) : bits = New HashSet(Of String)
+            Using cmd As New MySqlCommand("SELECT LOWER(TABLE_NAME), LOWER(COLUMN_NAME), COLUMN_TYPE = 'tinyint(1)' FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = DATABASE() AND (DATA_TYPE = 'bigint' OR (DATA_TYPE = 'decimal' AND NUMERIC_SCALE = 0) OR COLUMN_TYPE = 'tinyint(1)')", db), r = cmd.ExecuteReader()
+                While r.Read()
+                    If r.GetBoolean(2) Then bits.Add(r.GetString(1)) Else wide.Add(r.GetString(0) & "." & r.GetString(1))
+                End While
+            End Using
+        End If
+        Return wide
+    End Function
+
     Private Sub WriteColMetadata(cols As List(Of Col))
         W(&H81) : W16(cols.Count)
         For Each c In cols
-            W32(0) : W16(If(c.Nullable, 1, 0) Or 8)
+            W32(0) : W16(9 Or If(c.Identity, &H10, 0))   ' nullable: this client reads a non-nullable INTN or BITN as fixed-length
             W(c.Tds)
             Select Case c.Tds
                 Case &H6A : W(CByte(c.Size), c.Prec, c.Scale)
@@ -323,6 +354,24 @@ Public Class TdsSession
         Next
     End Sub
 
+    ''' <summary>TABNAME and COLINFO: each column's base table and name, and whether it is a key (for SqlCommandBuilder and KeyInfo).</summary>
+    Private Sub WriteBrowseInfo(schema As DataTable)
+        Dim tables = schema.Rows.Cast(Of DataRow)().Select(Function(x) x("BaseTableName").ToString()).Where(Function(x) x <> "").Distinct().ToList()
+        W(&HA4) : W16(tables.Sum(Function(t) 3 + t.Length * 2))
+        For Each t In tables : W(1) : WUSVar(t) : Next
+        Dim info As New MemoryStream(), saved = outBuf
+        outBuf = info
+        For i = 0 To schema.Rows.Count - 1
+            Dim row = schema.Rows(i), baseName = row("BaseColumnName").ToString()
+            Dim tableNum = tables.IndexOf(row("BaseTableName").ToString()) + 1
+            Dim status = If(tableNum = 0, 4, 0) Or If(row("IsKey") IsNot DBNull.Value AndAlso CBool(row("IsKey")), 8, 0) Or If(baseName <> "", &H20, 0)
+            W(CByte(i + 1), CByte(tableNum), CByte(status))
+            If (status And &H20) <> 0 Then WBVar(baseName)
+        Next
+        outBuf = saved
+        W(&HA5) : W16(CInt(info.Length)) : W(info.ToArray())
+    End Sub
+
     Private Shared Function EncodeDecimal(v As Decimal, scale As Byte) As Byte()
         Dim n = Numerics.BigInteger.Parse(Decimal.Round(Math.Abs(v), scale).ToString("F" & scale, Globalization.CultureInfo.InvariantCulture).Replace(".", ""))
         Dim mag = n.ToByteArray()
@@ -335,19 +384,25 @@ Public Class TdsSession
 
 #Region "Statements"
     ''' <summary>Runs rewritten SQL; writes each result set, then the closing DONE (or DONEPROC).</summary>
-    Private Function Execute(sql As String, params As List(Of MySqlParameter), inProc As Boolean) As Boolean
+    Private Function Execute(sql As String, params As List(Of MySqlParameter), inProc As Boolean, Optional metaOnly As Boolean = False) As Boolean
         Dim doneTok As Byte = If(inProc, CByte(&HFF), CByte(&HFD))
-        Dim mysql = TSql.Rewrite(sql)
+        bitColumns.Clear()
+        WideColumns()
+        Dim mysql = TSql.Rewrite(sql, bitColumns, Function(c) bits.Contains(c.ToLowerInvariant()))
         If Trace Then Console.Error.WriteLine("T-SQL: " & sql & vbLf & "  -> " & mysql)
         If TSql.IsBegin(mysql) Then
-            Exec("START TRANSACTION", Nothing) : BeginTran()
+            Exec("START TRANSACTION") : BeginTran()
             WriteDone(doneTok, 0, 0, 0) : Return True
         ElseIf TSql.IsEnd(mysql) <> "" Then
             Dim kind = TSql.IsEnd(mysql)
-            Exec(kind, Nothing) : EndTran(If(kind = "COMMIT", CByte(9), CByte(10)))
+            Exec(kind) : EndTran(If(kind = "COMMIT", CByte(9), CByte(10)))
             WriteDone(doneTok, 0, 0, 0) : Return True
         End If
+        ' Session options that SqlClient sends around a KeyInfo or schema-only read.
+        Dim fmtOnly = metaOnly OrElse Regex.IsMatch(mysql, "SET\s+FMTONLY\s+ON", RegexOptions.IgnoreCase)
+        mysql = Regex.Replace(mysql, "\s*SET\s+(FMTONLY|NO_BROWSETABLE)\s+(ON|OFF)\s*;?", " ", RegexOptions.IgnoreCase)
         If mysql.Trim() = "" Then WriteDone(doneTok, 0, 0, 0) : Return True
+        If Regex.IsMatch(mysql, "\b(CREATE|ALTER|DROP|RENAME)\s+(TABLE|DATABASE)\b|^\s*USE\b", RegexOptions.IgnoreCase) Then wide = Nothing
         Try
             Using cmd As New MySqlCommand(mysql, db)
                 If params IsNot Nothing Then cmd.Parameters.AddRange(params.ToArray())
@@ -362,11 +417,14 @@ Public Class TdsSession
                             End While
                             Dim cols = Describe(r, rows)
                             WriteColMetadata(cols)
+                            WriteBrowseInfo(r.GetSchemaTable())
+                            If fmtOnly Then rows.Clear()
                             For Each row In rows : WriteRow(cols, row) : Next
                             WriteDone(doneTok, &H11, &HC1, rows.Count)
                         End If
                     Loop While r.NextResult()
-                    If r.RecordsAffected >= 0 Then WriteDone(doneTok, &H10, 0, r.RecordsAffected)
+                    Dim verb = Regex.Match(mysql, "^\s*(INSERT|DELETE|UPDATE)", RegexOptions.IgnoreCase).Value.Trim().ToUpperInvariant()
+                    WriteDone(doneTok, If(r.RecordsAffected >= 0, &H10, 0), If(verb = "INSERT", &HC3, If(verb = "DELETE", &HC4, If(verb = "UPDATE", &HC5, 0))), Math.Max(0, r.RecordsAffected))
                 End Using
             End Using
             Return True
@@ -377,18 +435,18 @@ Public Class TdsSession
         End Try
     End Function
 
-    Private Sub Exec(sql As String, params As List(Of MySqlParameter))
+    Private Sub Exec(sql As String)
         Using cmd As New MySqlCommand(sql, db)
-            If params IsNot Nothing Then cmd.Parameters.AddRange(params.ToArray())
             cmd.ExecuteNonQuery()
         End Using
     End Sub
 
     Private Sub BeginTran()
-        tranId += 1
+        tranId += 1 : inTran = True
         W(&HE3) : W16(1 + 1 + 8 + 1) : W(8, 8) : W64(tranId) : W(0)
     End Sub
     Private Sub EndTran(type As Byte)
+        inTran = False
         W(&HE3) : W16(1 + 1 + 1 + 8) : W(type, 0, 8) : W64(tranId)
     End Sub
 
@@ -397,7 +455,6 @@ Public Class TdsSession
         If m.Success Then
             ' SqlBulkCopy announces the table and columns; the rows follow in a bulk-load message.
             bulkTable = TSql.Rewrite(m.Groups(1).Value)
-            bulkColumns = Regex.Matches(m.Groups(2).Value, "\[((?:[^\]]|\]\])+)\]\s+\w+").Cast(Of Match)().Select(Function(x) x.Groups(1).Value.Replace("]]", "]")).ToList()
             WriteDone(&HFD, 0, 0, 0)
         ElseIf Regex.IsMatch(text, "^\s*select\s+@@trancount;\s*SET\s+FMTONLY\s+ON", RegexOptions.IgnoreCase) Then
             BulkMetadata(text)
@@ -418,7 +475,7 @@ Public Class TdsSession
         End Using
         Dim cols As New List(Of Col) From {
             New Col With {.Name = "colid", .Tds = &H26, .Size = 4}, New Col With {.Name = "name", .Tds = &HE7, .Size = 128},
-            New Col With {.Name = "tds_collation_100", .Tds = &HA5, .Size = 5, .Nullable = True}, New Col With {.Name = "collation_name", .Tds = &HE7, .Size = 128, .Nullable = True}}
+            New Col With {.Name = "tds_collation_100", .Tds = &HA5, .Size = 5}, New Col With {.Name = "collation_name", .Tds = &HE7, .Size = 128}}
         WriteColMetadata(cols)
         For i = 0 To names.Count - 1
             WriteRow(cols, New Object() {i + 1, names(i), Collation, "SQL_Latin1_General_CP1_CI_AS"})
@@ -430,9 +487,9 @@ Public Class TdsSession
         Dim pos = HeadersLength(msg)
         Dim req = BitConverter.ToUInt16(msg, pos)
         Select Case req
-            Case 5 : Exec("START TRANSACTION", Nothing) : BeginTran()
-            Case 7 : Exec("COMMIT", Nothing) : EndTran(9)
-            Case 8 : Exec("ROLLBACK", Nothing) : EndTran(10)
+            Case 5 : Exec("START TRANSACTION") : BeginTran()
+            Case 7 : Exec("COMMIT") : EndTran(9)
+            Case 8 : Exec("ROLLBACK") : EndTran(10)
         End Select
         WriteDone(&HFD, 0, 0, 0)
         Flush()
@@ -461,24 +518,60 @@ Public Class TdsSession
                 values.Add(ReadValue(msg, pos, ti))
             End While
             If pos < msg.Length Then pos += 1
-            Dim ok As Boolean
-            If procName.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) AndAlso values.Count > 0 Then
+            ' sp_executesql(stmt, decl, values), sp_prepare(handle, decl, stmt), sp_execute(handle, values),
+            ' sp_prepexec(handle, decl, stmt, values), sp_unprepare(handle)
+            Dim ok = True, handle = 0, stmt As String = Nothing, decl = "", first = 0, metaOnly = False
+            Select Case procName.ToLowerInvariant()
+                Case "sp_executesql", "proc#10" : stmt = Str(values(0)) : decl = If(values.Count > 1, Str(values(1)), "") : first = 2
+                Case "sp_prepare", "proc#11", "sp_prepexec"
+                    handle = prepared.Count + 1
+                    prepared(handle) = {Str(values(2)), Str(values(1))}
+                    stmt = Str(values(2)) : decl = Str(values(1)) : first = 3
+                    ' sp_prepare answers with the statement's columns only (no rows; nothing but a SELECT is run)
+                    metaOnly = procName <> "sp_prepexec"
+                    If metaOnly AndAlso Not Regex.IsMatch(stmt, "^\s*SELECT\b", RegexOptions.IgnoreCase) Then stmt = Nothing
+                Case "sp_execute", "proc#12"
+                    stmt = prepared(CInt(values(0)))(0) : decl = prepared(CInt(values(0)))(1) : first = 1
+                Case "sp_pkeys", "sp_statistics", "sp_special_columns"
+                    ' ODBC's SQLPrimaryKeys, SQLStatistics and SQLSpecialColumns (FreeTDS): key information from MariaDB's catalog
+                    stmt = CatalogQueries(procName)
+                Case "sp_unprepare", "proc#15"
+                Case Else
+                    WriteError(2812, "Could not find stored procedure '" & procName & "'.")
+                    WriteDone(&HFF, 2, 0, 0)
+                    ok = False
+            End Select
+            If stmt IsNot Nothing Then
+                Dim declNames = Regex.Matches(decl, "(?:^|,)\s*(@\w+)").Cast(Of Match)().Select(Function(x) x.Groups(1).Value).ToList()
                 Dim ps As New List(Of MySqlParameter)
-                For i = 2 To values.Count - 1
-                    Dim n = If(names(i) = "", "@P" & (i - 1), names(i))
-                    ps.Add(New MySqlParameter(n, values(i)))
+                For i = first To Math.Max(values.Count, first + If(metaOnly, declNames.Count, 0)) - 1
+                    Dim n = If(i < names.Count AndAlso names(i) <> "", names(i), If(i - first < declNames.Count, declNames(i - first), "@P" & (i - first + 1)))
+                    ps.Add(New MySqlParameter(n, If(i < values.Count, values(i), DBNull.Value)))
                 Next
-                ok = Execute(CStr(values(0)), ps, True)
-            Else
-                WriteError(2812, "Could not find stored procedure '" & procName & "'.")
-                WriteDone(&HFF, 2, 0, 0)
-                ok = False
+                ok = Execute(stmt, ps, True, metaOnly)
+            End If
+            If handle > 0 Then
+                ' the prepared handle goes back in the first (output) parameter
+                W(&HAC) : W16(0) : WBVar(names(0)) : W(1) : W32(0) : W16(9) : W(&H26, 4) : W(4) : W32(handle)
             End If
             W(&H79) : W32(If(ok, 0, -6))
             WriteDone(&HFE, If(pos < msg.Length, 1, 0), &HE0, 0)
         Loop
         Flush()
     End Sub
+
+    Private Shared ReadOnly CatalogQueries As New Dictionary(Of String, String) From {
+        {"sp_pkeys", "SELECT TABLE_SCHEMA AS TABLE_QUALIFIER, 'dbo' AS TABLE_OWNER, TABLE_NAME, COLUMN_NAME, SEQ_IN_INDEX AS KEY_SEQ, INDEX_NAME AS PK_NAME " &
+            "FROM information_schema.STATISTICS WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = @table_name AND INDEX_NAME = 'PRIMARY' ORDER BY SEQ_IN_INDEX"},
+        {"sp_statistics", "SELECT TABLE_SCHEMA AS TABLE_QUALIFIER, 'dbo' AS TABLE_OWNER, TABLE_NAME, NON_UNIQUE, TABLE_NAME AS INDEX_QUALIFIER, INDEX_NAME, 3 AS TYPE, SEQ_IN_INDEX, " &
+            "COLUMN_NAME, COLLATION, CARDINALITY, NULL AS PAGES, NULL AS FILTER_CONDITION FROM information_schema.STATISTICS WHERE TABLE_SCHEMA = DATABASE() AND TABLE_NAME = @table_name " &
+            "AND (@is_unique IS NULL OR @is_unique <> 'Y' OR NON_UNIQUE = 0) ORDER BY NON_UNIQUE, INDEX_NAME, SEQ_IN_INDEX"},
+        {"sp_special_columns", "SELECT 2 AS SCOPE, c.COLUMN_NAME, IF(c.DATA_TYPE LIKE '%int', 4, 12) AS DATA_TYPE, c.DATA_TYPE AS TYPE_NAME, c.NUMERIC_PRECISION AS `PRECISION`, " &
+            "c.CHARACTER_MAXIMUM_LENGTH AS LENGTH, c.NUMERIC_SCALE AS SCALE, 1 AS PSEUDO_COLUMN FROM information_schema.COLUMNS c WHERE c.TABLE_SCHEMA = DATABASE() AND c.TABLE_NAME = @table_name AND c.COLUMN_KEY = 'PRI'"}}
+
+    Private Shared Function Str(v As Object) As String
+        Return If(IsDBNull(v), "", CStr(v))
+    End Function
 
     Private Class TypeInfo
         Public Tds As Byte, MaxLen As Integer, Scale As Byte
@@ -534,7 +627,6 @@ Public Class TdsSession
                 End If
                 Return Decode(ti.Tds, bytes)
             Case &H23, &H63, &H22
-                If ti.MaxLen <> 0 AndAlso False Then Return Nothing
                 len = BitConverter.ToInt32(m, pos) : pos += 4
                 If len = -1 Then Return DBNull.Value
                 Dim b(len - 1) As Byte : Array.Copy(m, pos, b, 0, len) : pos += len
@@ -601,7 +693,7 @@ Public Class TdsSession
         Dim tis As New List(Of TypeInfo), names As New List(Of String)
         Dim count = 0
         Dim ok = True
-        Dim tx = db.BeginTransaction()
+        If Not inTran Then Exec("START TRANSACTION")
         Try
             Do While pos < msg.Length
                 Dim tok = msg(pos) : pos += 1
@@ -624,7 +716,7 @@ Public Class TdsSession
                             ps.Add(New MySqlParameter("@b" & i, ReadValue(msg, pos, tis(i))))
                         Next
                         Dim sql = "INSERT INTO " & bulkTable & " (" & String.Join(",", names.Select(Function(x) "`" & x & "`")) & ") VALUES (" & String.Join(",", ps.Select(Function(p) p.ParameterName)) & ")"
-                        Using cmd As New MySqlCommand(sql, db, tx)
+                        Using cmd As New MySqlCommand(sql, db)
                             cmd.Parameters.AddRange(ps.ToArray())
                             cmd.ExecuteNonQuery()
                         End Using
@@ -632,9 +724,9 @@ Public Class TdsSession
                     Case Else : Exit Do
                 End Select
             Loop
-            tx.Commit()
+            If Not inTran Then Exec("COMMIT")
         Catch ex As Exception When TypeOf ex Is MySqlException OrElse TypeOf ex Is NotSupportedException
-            tx.Rollback()
+            If Not inTran Then Exec("ROLLBACK")
             WriteDbError(ex) : ok = False
         End Try
         WriteDone(&HFD, If(ok, &H10, 2), 0, If(ok, count, 0))

@@ -1,0 +1,1051 @@
+' Stand-in for DevExpress.XtraGrid views (DevExpress is not to be had): ColumnView keeps the rows of
+' its GridControl's data source, filters and sorts them, and shows them in a virtual-mode
+' DataGridView. Row handles are positions in that filtered, sorted order.
+Imports DevExpress.XtraGrid.Columns
+Imports DevExpress.XtraGrid.Views.Base
+Imports DevExpress.XtraGrid.Views.Grid
+
+Namespace DevExpress.XtraGrid.Views.Base
+    Public Class ColumnView
+        Inherits BaseView
+        Private ReadOnly grid As New DataGridView With {.VirtualMode = True, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False,
+            .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .RowHeadersVisible = False, .AutoGenerateColumns = False, .MultiSelect = False}
+        Private dataRows As IList = New ArrayList()
+        Private visibleRows As New List(Of Integer)
+        Private shownColumns As New List(Of GridColumn)
+        Private ReadOnly unboundValues As New Dictionary(Of Tuple(Of Integer, GridColumn), Object)
+        Private _focused As Integer = GridControl.InvalidRowHandle
+        Private _focusedColumn As GridColumn
+        Private _filterCriteria As CriteriaOperator
+        Private layingOut As Boolean
+        Public ReadOnly Property Columns As GridColumnCollection
+        Public ReadOnly Property SortInfo As New GridColumnSortInfoCollection
+        Public ReadOnly Property ActiveFilter As ActiveFilter
+        Public ReadOnly Property OptionsBehavior As New ColumnViewOptionsBehavior
+        Public ReadOnly Property OptionsView As New ColumnViewOptionsView
+        Public ReadOnly Property OptionsSelection As New ColumnViewOptionsSelection
+        Public ReadOnly Property OptionsFilter As New ColumnViewOptionsFilter
+        Public ReadOnly Property OptionsFind As New ColumnViewOptionsFind
+        Public ReadOnly Property FormatConditions As New List(Of StyleFormatCondition)
+        Public Property NewItemRowText As String = ""
+
+        Public Event CustomColumnDisplayText As CustomColumnDisplayTextEventHandler
+        Public Event CustomUnboundColumnData As CustomColumnDataEventHandler
+        Public Event FocusedRowChanged As FocusedRowChangedEventHandler
+        Public Event FocusedColumnChanged As EventHandler
+        Public Event CellValueChanged As CellValueChangedEventHandler
+        Public Event ValidateRow As ValidateRowEventHandler
+        Public Event InvalidRowException As InvalidRowExceptionEventHandler
+        Public Event RowUpdated As RowObjectEventHandler
+        Public Event InitNewRow As InitNewRowEventHandler
+        Public Event RowDeleting As Data.RowDeletingEventHandler
+        Public Event RowDeleted As Data.RowDeletedEventHandler
+        Public Event SelectionChanged As EventHandler
+        Public Event ColumnFilterChanged As EventHandler
+        Public Event KeyDown As KeyEventHandler
+        Public Event KeyPress As KeyPressEventHandler
+        Public Event Click As EventHandler
+        Public Event DoubleClick As EventHandler
+        Public Event DataSourceChanged As EventHandler
+
+        Public Sub New()
+            Columns = New GridColumnCollection(Me)
+            ActiveFilter = New ActiveFilter(Me)
+            SortInfo.View = Me
+            AddHandler grid.CellValueNeeded, Sub(s, e)
+                                                 If e.RowIndex < visibleRows.Count AndAlso e.ColumnIndex < shownColumns.Count Then e.Value = GetRowCellDisplayText(e.RowIndex, shownColumns(e.ColumnIndex))
+                                             End Sub
+            AddHandler grid.CellValuePushed, Sub(s, e) PushCell(e.RowIndex, shownColumns(e.ColumnIndex), e.Value)
+            AddHandler grid.CurrentCellChanged, Sub()
+                                                    If layingOut OrElse grid.CurrentCell Is Nothing Then Return
+                                                    MoveFocus(grid.CurrentCell.RowIndex)
+                                                    If grid.CurrentCell.ColumnIndex < shownColumns.Count Then FocusedColumn = shownColumns(grid.CurrentCell.ColumnIndex)
+                                                End Sub
+            AddHandler grid.SelectionChanged, Sub() If Not layingOut Then RaiseEvent SelectionChanged(Me, EventArgs.Empty)
+            AddHandler grid.ColumnHeaderMouseClick, Sub(s, e) ToggleSort(shownColumns(e.ColumnIndex))
+            AddHandler grid.ColumnWidthChanged, Sub(s, e)
+                                                    If Not layingOut AndAlso e.Column.Index < shownColumns.Count Then shownColumns(e.Column.Index).Width = e.Column.Width
+                                                End Sub
+            AddHandler grid.CellFormatting, AddressOf FormatCell
+            AddHandler grid.KeyDown, Sub(s, e) RaiseEvent KeyDown(Me, e)
+            AddHandler grid.KeyPress, Sub(s, e) RaiseEvent KeyPress(Me, e)
+            AddHandler grid.Click, Sub() RaiseEvent Click(Me, EventArgs.Empty)
+            AddHandler grid.DoubleClick, Sub() RaiseEvent DoubleClick(Me, EventArgs.Empty)
+            AddHandler grid.CellMouseClick, Sub(s, e) OnCellClick(e, 1)
+            AddHandler grid.CellMouseDoubleClick, Sub(s, e) OnCellClick(e, 2)
+        End Sub
+
+        Friend Overrides ReadOnly Property Display As Control
+            Get
+                Return grid
+            End Get
+        End Property
+
+        Protected Overridable Sub OnCellClick(e As DataGridViewCellMouseEventArgs, clicks As Integer)
+        End Sub
+
+        ''' <summary>Reads the rows of the GridControl's data source again.</summary>
+        Friend Overrides Sub Reload()
+            Dim gc = GridControl
+            dataRows = If(gc Is Nothing, New ArrayList(), Data.DataHelper.GetRows(gc.DataSource, gc.DataMember))
+            unboundValues.Clear()
+            If Columns.Count = 0 AndAlso gc IsNot Nothing AndAlso gc.DataSource IsNot Nothing AndAlso OptionsBehavior.AutoPopulateColumns Then PopulateColumns()
+            RefreshData()
+            RaiseEvent DataSourceChanged(Me, EventArgs.Empty)
+        End Sub
+
+        ''' <summary>One visible column for each field of the data source.</summary>
+        Public Sub PopulateColumns()
+            Dim gc = GridControl
+            If gc Is Nothing Then Return
+            layingOut = True
+            Columns.Clear()
+            For Each n In Data.DataHelper.GetFieldNames(ListBindingHelper.GetList(gc.DataSource, gc.DataMember), dataRows)
+                Columns.AddVisible(n)
+            Next
+            layingOut = False
+            LayoutColumns()
+        End Sub
+
+        ''' <summary>Filters and sorts the rows again and redraws.</summary>
+        Public Sub RefreshData()
+            Dim crit = ActiveFilterCriteria
+            visibleRows = Enumerable.Range(0, dataRows.Count).Where(Function(i) CriteriaOperator.Fits(crit, Function(f) FieldValue(i, f))).ToList()
+            Dim sorts = Columns.Where(Function(c) c.SortOrder <> Data.ColumnSortOrder.None).OrderBy(Function(c) c.SortIndex).ToList()
+            If sorts.Count > 0 Then
+                visibleRows.Sort(Function(a, b)
+                                     For Each c In sorts
+                                         Dim r = CriteriaOperator.Compare(GetListSourceRowCellValue(a, c), GetListSourceRowCellValue(b, c))
+                                         If r <> 0 Then Return If(c.SortOrder = Data.ColumnSortOrder.Descending, -r, r)
+                                     Next
+                                     Return a.CompareTo(b)
+                                 End Function)
+            End If
+            layingOut = True
+            grid.RowCount = 0
+            grid.RowCount = visibleRows.Count
+            layingOut = False
+            If visibleRows.Count = 0 Then
+                MoveFocus(GridControl.InvalidRowHandle)
+            ElseIf _focused < 0 OrElse _focused >= visibleRows.Count Then
+                MoveFocus(0)
+            Else
+                ShowFocus()
+            End If
+            grid.Invalidate()
+        End Sub
+
+        Public Sub BeginDataUpdate()
+            If GridControl IsNot Nothing Then GridControl.BeginUpdate()
+        End Sub
+
+        Public Sub EndDataUpdate()
+            If GridControl IsNot Nothing Then GridControl.EndUpdate()
+        End Sub
+
+        Public Sub RefreshRow(rowHandle As Integer)
+            If rowHandle >= 0 AndAlso rowHandle < grid.RowCount Then grid.InvalidateRow(rowHandle)
+        End Sub
+
+        Private Function FieldValue(listIndex As Integer, name As String) As Object
+            Dim c = Columns.FirstOrDefault(Function(x) String.Equals(x.FieldName, name, StringComparison.OrdinalIgnoreCase))
+            If c IsNot Nothing Then Return GetListSourceRowCellValue(listIndex, c)
+            Return Data.DataHelper.GetField(dataRows(listIndex), name)
+        End Function
+
+        ''' <summary>Rebuilds the DataGridView's columns from the visible GridColumns.</summary>
+        Friend Sub LayoutColumns()
+            If layingOut Then Return
+            layingOut = True
+            shownColumns = Columns.Where(Function(c) c.Visible).OrderBy(Function(c) c.VisibleIndex).ToList()
+            grid.Columns.Clear()
+            For Each c In shownColumns
+                Dim col As New DataGridViewTextBoxColumn With {.HeaderText = c.GetCaption(), .Width = Math.Max(2, c.Width), .SortMode = DataGridViewColumnSortMode.Programmatic,
+                    .ReadOnly = c.OptionsColumn.ReadOnly OrElse Not c.OptionsColumn.AllowEdit, .Name = c.Name}
+                Select Case c.AppearanceCell.TextOptions.HAlignment
+                    Case HorzAlignment.Center : col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+                    Case HorzAlignment.Far : col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+                End Select
+                grid.Columns.Add(col)
+            Next
+            grid.ColumnHeadersVisible = OptionsView.ShowColumnHeaders
+            grid.RowHeadersVisible = OptionsView.ShowIndicator
+            grid.ReadOnly = Not OptionsBehavior.Editable OrElse OptionsBehavior.ReadOnly
+            grid.MultiSelect = OptionsSelection.MultiSelect
+            grid.AutoSizeColumnsMode = If(OptionsView.ColumnAutoWidth, DataGridViewAutoSizeColumnsMode.Fill, DataGridViewAutoSizeColumnsMode.None)
+            grid.RowCount = visibleRows.Count
+            layingOut = False
+            If _focusedColumn IsNot Nothing AndAlso Not Columns.Contains(_focusedColumn) Then _focusedColumn = Nothing
+        End Sub
+
+        Protected Overridable Sub FormatCell(sender As Object, e As DataGridViewCellFormattingEventArgs)
+            If e.RowIndex < 0 OrElse e.ColumnIndex >= shownColumns.Count Then Return
+            Dim col = shownColumns(e.ColumnIndex)
+            For Each fc In FormatConditions
+                If fc.Column IsNot Nothing AndAlso fc.Column IsNot col AndAlso Not fc.ApplyToRow Then Continue For
+                Dim target = If(fc.Column, col)
+                If fc.Condition = FormatConditionEnum.Equal AndAlso CriteriaOperator.Compare(GetRowCellValue(e.RowIndex, target), fc.Value1) = 0 Then
+                    If fc.Appearance.Options.UseBackColor Then e.CellStyle.BackColor = fc.Appearance.BackColor
+                    If fc.Appearance.Options.UseForeColor Then e.CellStyle.ForeColor = fc.Appearance.ForeColor
+                End If
+            Next
+        End Sub
+
+        Public ReadOnly Property RowCount As Integer
+            Get
+                Return visibleRows.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property DataRowCount As Integer
+            Get
+                Return visibleRows.Count
+            End Get
+        End Property
+
+        Public Function IsValidRowHandle(rowHandle As Integer) As Boolean
+            Return rowHandle >= 0 AndAlso rowHandle < visibleRows.Count
+        End Function
+
+        Public Function IsGroupRow(rowHandle As Integer) As Boolean
+            Return False
+        End Function
+
+        Public Function IsNewItemRow(rowHandle As Integer) As Boolean
+            Return rowHandle = GridControl.NewItemRowHandle
+        End Function
+
+        Public Function GetVisibleRowHandle(rowVisibleIndex As Integer) As Integer
+            Return If(IsValidRowHandle(rowVisibleIndex), rowVisibleIndex, GridControl.InvalidRowHandle)
+        End Function
+
+        Public Function GetDataSourceRowIndex(rowHandle As Integer) As Integer
+            Return If(IsValidRowHandle(rowHandle), visibleRows(rowHandle), -1)
+        End Function
+
+        Public Function GetRowHandle(dataSourceIndex As Integer) As Integer
+            Dim i = visibleRows.IndexOf(dataSourceIndex)
+            Return If(i < 0, GridControl.InvalidRowHandle, i)
+        End Function
+
+        Public Function GetRow(rowHandle As Integer) As Object
+            Return If(IsValidRowHandle(rowHandle), dataRows(visibleRows(rowHandle)), Nothing)
+        End Function
+
+        Public Function GetDataRow(rowHandle As Integer) As DataRow
+            Dim r = GetRow(rowHandle)
+            If TypeOf r Is DataRowView Then Return DirectCast(r, DataRowView).Row
+            Return TryCast(r, DataRow)
+        End Function
+
+        Public Function GetFocusedRow() As Object
+            Return GetRow(FocusedRowHandle)
+        End Function
+
+        Public Function GetFocusedDataRow() As DataRow
+            Return GetDataRow(FocusedRowHandle)
+        End Function
+
+        Private Function ColumnOf(column As Object) As GridColumn
+            If TypeOf column Is GridColumn Then Return DirectCast(column, GridColumn)
+            Dim name = CStr(column)
+            Return If(Columns.ColumnByFieldName(name), New GridColumn With {.FieldName = name})
+        End Function
+
+        Friend Function GetListSourceRowCellValue(listIndex As Integer, col As GridColumn) As Object
+            If listIndex < 0 OrElse listIndex >= dataRows.Count Then Return Nothing
+            If col.UnboundType <> Data.UnboundColumnType.Bound Then
+                Dim key = Tuple.Create(listIndex, col)
+                Dim stored As Object = Nothing
+                unboundValues.TryGetValue(key, stored)
+                Dim e As New CustomColumnDataEventArgs(col, listIndex, dataRows(listIndex), stored, True)
+                RaiseEvent CustomUnboundColumnData(Me, e)
+                Return e.Value
+            End If
+            Return Data.DataHelper.GetField(dataRows(listIndex), col.FieldName)
+        End Function
+
+        Public Function GetRowCellValue(rowHandle As Integer, column As Object) As Object
+            If Not IsValidRowHandle(rowHandle) Then Return Nothing
+            Return GetListSourceRowCellValue(visibleRows(rowHandle), ColumnOf(column))
+        End Function
+
+        Public Function GetListSourceRowCellValue(listSourceRowIndex As Integer, column As Object) As Object
+            Return GetListSourceRowCellValue(listSourceRowIndex, ColumnOf(column))
+        End Function
+
+        Public Function GetRowCellDisplayText(rowHandle As Integer, column As Object) As String
+            Dim col = ColumnOf(column)
+            If Not IsValidRowHandle(rowHandle) OrElse col Is Nothing Then Return ""
+            Dim v = GetRowCellValue(rowHandle, col)
+            Dim text = If(col.ColumnEdit IsNot Nothing AndAlso col.DisplayFormat.FormatString = "", col.ColumnEdit.GetDisplayText(v), col.DisplayFormat.GetDisplayText(v))
+            Dim e As New CustomColumnDisplayTextEventArgs(col, v, text, rowHandle, visibleRows(rowHandle))
+            RaiseEvent CustomColumnDisplayText(Me, e)
+            Return e.DisplayText
+        End Function
+
+        Public Function GetFocusedRowCellValue(column As Object) As Object
+            Return GetRowCellValue(FocusedRowHandle, column)
+        End Function
+
+        Public Function GetFocusedRowCellDisplayText(column As Object) As String
+            Return GetRowCellDisplayText(FocusedRowHandle, column)
+        End Function
+
+        Public Property FocusedValue As Object
+            Get
+                Return If(FocusedColumn Is Nothing, Nothing, GetFocusedRowCellValue(FocusedColumn))
+            End Get
+            Set(value As Object)
+                If FocusedColumn IsNot Nothing Then SetRowCellValue(FocusedRowHandle, FocusedColumn, value)
+            End Set
+        End Property
+
+        ''' <summary>Writes a cell into the data source (or the unbound column's store).</summary>
+        Public Sub SetRowCellValue(rowHandle As Integer, column As Object, value As Object)
+            If Not IsValidRowHandle(rowHandle) Then Return
+            Dim col = ColumnOf(column)
+            Dim listIndex = visibleRows(rowHandle)
+            Pushing = True
+            Try
+                If col.UnboundType <> Data.UnboundColumnType.Bound OrElse String.IsNullOrEmpty(col.FieldName) Then
+                    unboundValues(Tuple.Create(listIndex, col)) = value
+                    RaiseEvent CustomUnboundColumnData(Me, New CustomColumnDataEventArgs(col, listIndex, dataRows(listIndex), value, False))
+                Else
+                    Data.DataHelper.SetField(dataRows(listIndex), col.FieldName, value)
+                End If
+            Finally
+                Pushing = False
+            End Try
+            RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs(rowHandle, col, value))
+            RefreshRow(rowHandle)
+        End Sub
+
+        Public Sub SetFocusedRowCellValue(column As Object, value As Object)
+            SetRowCellValue(FocusedRowHandle, column, value)
+        End Sub
+
+        Private Sub PushCell(rowHandle As Integer, col As GridColumn, value As Object)
+            Dim row = GetRow(rowHandle)
+            Dim editText = If(value, "").ToString()
+            Dim parsed As Object = editText
+            Dim lookup = TryCast(col.ColumnEdit, RepositoryItemLookUpEditBase)
+            If lookup IsNot Nothing Then
+                For Each r In lookup.GetRows()
+                    If lookup.GetRowDisplay(r) = editText Then parsed = lookup.GetRowValue(r) : Exit For
+                Next
+            End If
+            Try
+                SetRowCellValue(rowHandle, col, parsed)
+                Dim e As New ValidateRowEventArgs(rowHandle, row)
+                RaiseEvent ValidateRow(Me, e)
+                If e.Valid Then
+                    RaiseEvent RowUpdated(Me, New RowObjectEventArgs(rowHandle, row))
+                Else
+                    RaiseInvalidRow(rowHandle, row, e.ErrorText, Nothing)
+                End If
+            Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is InvalidCastException OrElse TypeOf ex Is ArgumentException
+                RaiseInvalidRow(rowHandle, row, ex.Message, ex)
+            End Try
+        End Sub
+
+        Protected Sub RaiseRowUpdated(rowHandle As Integer)
+            RaiseEvent RowUpdated(Me, New RowObjectEventArgs(rowHandle, GetRow(rowHandle)))
+        End Sub
+
+        Private Sub RaiseInvalidRow(rowHandle As Integer, row As Object, text As String, ex As Exception)
+            Dim ie As New InvalidRowExceptionEventArgs(rowHandle, row, text) With {.Exception = ex}
+            RaiseEvent InvalidRowException(Me, ie)
+            If ie.ExceptionMode = ExceptionMode.DisplayError Then MessageBox.Show(ie.ErrorText, ie.WindowCaption)
+        End Sub
+
+        Public Property FocusedRowHandle As Integer
+            Get
+                Return _focused
+            End Get
+            Set(value As Integer)
+                MoveFocus(If(IsValidRowHandle(value), value, If(visibleRows.Count = 0, GridControl.InvalidRowHandle, _focused)))
+            End Set
+        End Property
+
+        Private Sub MoveFocus(handle As Integer)
+            If handle = _focused Then Return
+            Dim prev = _focused
+            _focused = handle
+            ShowFocus()
+            RaiseEvent FocusedRowChanged(Me, New FocusedRowChangedEventArgs(prev, handle))
+        End Sub
+
+        Private Sub ShowFocus()
+            If layingOut OrElse Not IsValidRowHandle(_focused) OrElse grid.ColumnCount = 0 OrElse grid.RowCount <= _focused Then Return
+            layingOut = True
+            Try
+                If grid.CurrentCell Is Nothing OrElse grid.CurrentCell.RowIndex <> _focused Then
+                    Dim ci = If(grid.CurrentCell Is Nothing, 0, grid.CurrentCell.ColumnIndex)
+                    If grid.Columns(ci).Visible Then grid.CurrentCell = grid(ci, _focused)
+                End If
+            Catch ex As InvalidOperationException
+            Finally
+                layingOut = False
+            End Try
+        End Sub
+
+        Public Property FocusedColumn As GridColumn
+            Get
+                If _focusedColumn Is Nothing Then Return shownColumns.FirstOrDefault()
+                Return _focusedColumn
+            End Get
+            Set(value As GridColumn)
+                _focusedColumn = value
+                RaiseEvent FocusedColumnChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Sub MoveFirst()
+            FocusedRowHandle = 0
+        End Sub
+        Public Sub MoveLast()
+            FocusedRowHandle = RowCount - 1
+        End Sub
+        Public Sub MoveNext()
+            FocusedRowHandle = FocusedRowHandle + 1
+        End Sub
+        Public Sub MovePrev()
+            FocusedRowHandle = FocusedRowHandle - 1
+        End Sub
+
+        Public Function GetSelectedRows() As Integer()
+            Dim sel = grid.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(r) r.Index).OrderBy(Function(i) i).ToArray()
+            If sel.Length = 0 AndAlso IsValidRowHandle(_focused) Then Return {_focused}
+            Return sel
+        End Function
+
+        Public ReadOnly Property SelectedRowsCount As Integer
+            Get
+                Return GetSelectedRows().Length
+            End Get
+        End Property
+
+        Public Sub SelectRow(rowHandle As Integer)
+            If IsValidRowHandle(rowHandle) Then grid.Rows(rowHandle).Selected = True
+        End Sub
+
+        Public Sub UnselectRow(rowHandle As Integer)
+            If IsValidRowHandle(rowHandle) Then grid.Rows(rowHandle).Selected = False
+        End Sub
+
+        Public Sub ClearSelection()
+            grid.ClearSelection()
+        End Sub
+
+        Public Sub SelectAll()
+            grid.SelectAll()
+        End Sub
+
+        ''' <summary>Removes a row from the data source after RowDeleting lets it.</summary>
+        Public Sub DeleteRow(rowHandle As Integer)
+            If Not IsValidRowHandle(rowHandle) Then Return
+            Dim row = GetRow(rowHandle)
+            Dim e As New Data.RowDeletingEventArgs(rowHandle, row)
+            RaiseEvent RowDeleting(Me, e)
+            If e.Cancel Then Return
+            Pushing = True
+            Try
+                If TypeOf row Is DataRowView Then
+                    DirectCast(row, DataRowView).Delete()
+                ElseIf Not dataRows.IsFixedSize Then
+                    Dim src = TryCast(ListBindingHelper.GetList(GridControl.DataSource, GridControl.DataMember), IList)
+                    If src IsNot Nothing AndAlso Not src.IsFixedSize Then src.Remove(row) Else dataRows.Remove(row)
+                End If
+            Finally
+                Pushing = False
+            End Try
+            Reload()
+            RaiseEvent RowDeleted(Me, New Data.RowDeletedEventArgs(rowHandle, row))
+        End Sub
+
+        Public Sub DeleteSelectedRows()
+            For Each h In GetSelectedRows().OrderByDescending(Function(i) i)
+                DeleteRow(h)
+            Next
+        End Sub
+
+        ''' <summary>Adds a row to an IBindingList source and raises InitNewRow for it.</summary>
+        Public Sub AddNewRow()
+            Dim bl = TryCast(ListBindingHelper.GetList(GridControl.DataSource, GridControl.DataMember), IBindingList)
+            If bl Is Nothing OrElse Not bl.AllowNew Then Return
+            Pushing = True
+            Dim row = bl.AddNew()
+            Pushing = False
+            Reload()
+            Dim h = GetRowHandle(dataRows.IndexOf(row))
+            FocusedRowHandle = h
+            RaiseEvent InitNewRow(Me, New InitNewRowEventArgs(h))
+        End Sub
+
+        Public Function LocateByValue(fieldName As String, value As Object, ParamArray args As Object()) As Integer
+            For h = 0 To visibleRows.Count - 1
+                If CriteriaOperator.Compare(GetRowCellValue(h, fieldName), value) = 0 Then Return h
+            Next
+            Return GridControl.InvalidRowHandle
+        End Function
+
+        Public Function LocateByDisplayText(startRowHandle As Integer, column As GridColumn, text As String) As Integer
+            For h = Math.Max(0, startRowHandle) To visibleRows.Count - 1
+                If GetRowCellDisplayText(h, column) = text Then Return h
+            Next
+            Return GridControl.InvalidRowHandle
+        End Function
+
+        ''' <summary>The column filters and NonColumnFilter joined by And.</summary>
+        Public Property ActiveFilterCriteria As CriteriaOperator
+            Get
+                Dim parts As New List(Of CriteriaOperator)
+                If _filterCriteria IsNot Nothing Then parts.Add(_filterCriteria)
+                If ActiveFilter IsNot Nothing AndAlso ActiveFilter.NonColumnFilter <> "" Then parts.Add(CriteriaOperator.Parse(ActiveFilter.NonColumnFilter))
+                For Each c In Columns
+                    If c.FilterInfo.FilterCriteria IsNot Nothing Then parts.Add(c.FilterInfo.FilterCriteria)
+                Next
+                If parts.Count = 0 Then Return Nothing
+                If parts.Count = 1 Then Return parts(0)
+                Return New GroupOperator(GroupOperatorType.And, parts.ToArray())
+            End Get
+            Set(value As CriteriaOperator)
+                _filterCriteria = value
+                RefreshData()
+                RaiseEvent ColumnFilterChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property ActiveFilterString As String
+            Get
+                Return CriteriaOperator.ToString(ActiveFilterCriteria)
+            End Get
+            Set(value As String)
+                ActiveFilterCriteria = CriteriaOperator.Parse(value)
+            End Set
+        End Property
+
+        Public Sub ClearColumnsFilter()
+            _filterCriteria = Nothing
+            ActiveFilter.Clear()
+            RefreshData()
+        End Sub
+
+        Private Sub ToggleSort(col As GridColumn)
+            If Not OptionsCustomizationAllowSort() Then Return
+            Dim order = If(col.SortOrder = Data.ColumnSortOrder.Ascending, Data.ColumnSortOrder.Descending, Data.ColumnSortOrder.Ascending)
+            For Each c In Columns
+                c.SortOrder = Data.ColumnSortOrder.None
+            Next
+            col.SortOrder = order
+            col.SortIndex = 0
+            RefreshData()
+        End Sub
+
+        Protected Overridable Function OptionsCustomizationAllowSort() As Boolean
+            Return True
+        End Function
+
+        Public Sub ClearSorting()
+            For Each c In Columns
+                c.SortOrder = Data.ColumnSortOrder.None
+            Next
+            RefreshData()
+        End Sub
+
+        Friend Sub BestFitColumn(col As GridColumn)
+            Dim i = shownColumns.IndexOf(col)
+            If i < 0 Then Return
+            Dim w = TextRenderer.MeasureText(col.GetCaption(), grid.Font).Width
+            For h = 0 To visibleRows.Count - 1
+                w = Math.Max(w, TextRenderer.MeasureText(GetRowCellDisplayText(h, col), grid.Font).Width)
+            Next
+            col.Width = w + 12
+        End Sub
+
+        Public Sub BestFitColumns()
+            For Each c In shownColumns.ToList()
+                BestFitColumn(c)
+            Next
+        End Sub
+
+        Public Sub CloseEditor()
+            grid.EndEdit()
+        End Sub
+
+        Public Function PostEditor() As Boolean
+            Return grid.EndEdit()
+        End Function
+
+        Public Function UpdateCurrentRow() As Boolean
+            Return grid.EndEdit()
+        End Function
+
+        Public Sub ShowEditor()
+            grid.BeginEdit(True)
+        End Sub
+
+        Public Sub HideEditor()
+            grid.CancelEdit()
+        End Sub
+
+        Public Sub LayoutChanged()
+            LayoutColumns()
+        End Sub
+
+        Public Sub Invalidate()
+            grid.Invalidate()
+        End Sub
+
+        ''' <summary>Writes the visible columns and rows as a spreadsheet.</summary>
+        Public Overrides Sub ExportToXls(filePath As String)
+            XtraPrinting.SheetWriter.WriteXls(filePath, ExportTable())
+        End Sub
+
+        Public Overrides Sub ExportToCsv(filePath As String)
+            Dim t = ExportTable()
+            IO.File.WriteAllLines(filePath, t.Select(Function(r) String.Join(",", r.Select(Function(c) """" & c.Replace("""", """""") & """"))))
+        End Sub
+
+        ''' <summary>Header and display texts of the visible columns, row by row.</summary>
+        Friend Function ExportTable() As List(Of String())
+            Dim cols = Columns.Where(Function(c) c.Visible).OrderBy(Function(c) c.VisibleIndex).ToList()
+            Dim t As New List(Of String())
+            If OptionsView.ShowColumnHeaders Then t.Add(cols.Select(Function(c) c.GetCaption()).ToArray())
+            For h = 0 To visibleRows.Count - 1
+                Dim hh = h
+                t.Add(cols.Select(Function(c) GetRowCellDisplayText(hh, c)).ToArray())
+            Next
+            Return t
+        End Function
+
+        Public Overrides Sub ShowPrintPreview()
+            XtraPrinting.TablePrinter.Preview(ExportTable(), ViewCaption)
+        End Sub
+
+        Public Overrides Sub Print()
+            XtraPrinting.TablePrinter.Print(ExportTable(), ViewCaption)
+        End Sub
+    End Class
+End Namespace
+
+Namespace DevExpress.XtraGrid.Views.Grid
+    Public Enum GridMultiSelectMode
+        RowSelect
+        CellSelect
+        CheckBoxRowSelect
+    End Enum
+    Public Enum DrawFocusRectStyle
+        None
+        CellFocus
+        RowFocus
+        RowFullFocus
+    End Enum
+    Public Enum NewItemRowPosition
+        None
+        Top
+        Bottom
+    End Enum
+    Public Enum GridEditingMode
+        [Default]
+        Inplace
+        EditForm
+        EditFormInplace
+        EditFormInplaceHideCurrentRow
+    End Enum
+    Public Enum EditFormModifiedAction
+        [Default]
+        Save
+        Cancel
+        [Nothing]
+    End Enum
+    Public Enum ShowFilterPanelMode
+        [Default]
+        ShowAlways
+        Never
+    End Enum
+    Public Enum GridMenuType
+        User
+        Summary
+        Column
+        Group
+        Row
+    End Enum
+
+    ''' <summary>A user control whose controls are bound to fields of the row being edited.</summary>
+    Public Class EditFormUserControl
+        Inherits XtraEditors.XtraUserControl
+        Friend ReadOnly BoundFields As New Dictionary(Of Control, String)
+        Private ReadOnly boundProps As New Dictionary(Of Control, String)
+        Public Sub SetBoundFieldName(control As Control, fieldName As String)
+            BoundFields(control) = fieldName
+        End Sub
+        Public Sub SetBoundPropertyName(control As Control, propertyName As String)
+            boundProps(control) = propertyName
+        End Sub
+        Private Function Prop(control As Control) As PropertyDescriptor
+            Dim name As String = Nothing
+            If Not boundProps.TryGetValue(control, name) OrElse String.IsNullOrEmpty(name) Then name = If(TypeOf control Is XtraEditors.BaseEdit, "EditValue", "Text")
+            Return TypeDescriptor.GetProperties(control).Find(name, False)
+        End Function
+        Friend Sub SetBoundValue(control As Control, value As Object)
+            Dim p = Prop(control)
+            If p IsNot Nothing Then p.SetValue(control, If(TypeOf value Is DBNull, Nothing, value))
+        End Sub
+        Friend Function GetBoundValue(control As Control) As Object
+            Dim p = Prop(control)
+            Return If(p Is Nothing, Nothing, p.GetValue(control))
+        End Function
+    End Class
+
+    Public Class InitNewRowEventArgs
+        Inherits EventArgs
+        Public Sub New(rowHandle As Integer)
+            Me.RowHandle = rowHandle
+        End Sub
+        Public ReadOnly Property RowHandle As Integer
+    End Class
+    Public Delegate Sub InitNewRowEventHandler(sender As Object, e As InitNewRowEventArgs)
+
+    Public Class RowClickEventArgs
+        Inherits MouseEventArgs
+        Public Sub New(e As MouseEventArgs, rowHandle As Integer)
+            MyBase.New(e.Button, e.Clicks, e.X, e.Y, e.Delta)
+            Me.RowHandle = rowHandle
+        End Sub
+        Public ReadOnly Property RowHandle As Integer
+        Public Property Handled As Boolean
+        Public ReadOnly Property Location As Point
+            Get
+                Return New Point(X, Y)
+            End Get
+        End Property
+    End Class
+    Public Delegate Sub RowClickEventHandler(sender As Object, e As RowClickEventArgs)
+
+    Public Class RowCellStyleEventArgs
+        Inherits EventArgs
+        Public Sub New(rowHandle As Integer, column As GridColumn, appearance As AppearanceObject)
+            Me.RowHandle = rowHandle : Me.Column = column : Me.Appearance = appearance
+        End Sub
+        Public ReadOnly Property RowHandle As Integer
+        Public ReadOnly Property Column As GridColumn
+        Public ReadOnly Property Appearance As AppearanceObject
+    End Class
+    Public Delegate Sub RowCellStyleEventHandler(sender As Object, e As RowCellStyleEventArgs)
+
+    Public Class GridViewMenu
+        Inherits Utils.Menu.DXPopupMenu
+        Public Property MenuType As GridMenuType
+    End Class
+
+    Public Class PopupMenuShowingEventArgs
+        Inherits EventArgs
+        Public Sub New(menu As GridViewMenu, rowHandle As Integer)
+            Me.Menu = menu : Me.HitInfo = New ViewInfo.GridHitInfo With {.RowHandle = rowHandle}
+        End Sub
+        Public Property Menu As GridViewMenu
+        Public ReadOnly Property MenuType As GridMenuType
+            Get
+                Return Menu.MenuType
+            End Get
+        End Property
+        Public ReadOnly Property HitInfo As ViewInfo.GridHitInfo
+        Public Property Allow As Boolean = True
+        Public ReadOnly Property Point As Point
+    End Class
+    Public Delegate Sub PopupMenuShowingEventHandler(sender As Object, e As PopupMenuShowingEventArgs)
+
+    Public Class MasterRowEmptyEventArgs
+        Inherits EventArgs
+        Public Property RowHandle As Integer
+        Public Property RelationIndex As Integer
+        Public Property IsEmpty As Boolean
+    End Class
+    Public Delegate Sub MasterRowEmptyEventHandler(sender As Object, e As MasterRowEmptyEventArgs)
+    Public Class MasterRowGetChildListEventArgs
+        Inherits EventArgs
+        Public Property RowHandle As Integer
+        Public Property RelationIndex As Integer
+        Public Property ChildList As IList
+    End Class
+    Public Delegate Sub MasterRowGetChildListEventHandler(sender As Object, e As MasterRowGetChildListEventArgs)
+    Public Class MasterRowGetRelationNameEventArgs
+        Inherits EventArgs
+        Public Property RowHandle As Integer
+        Public Property RelationIndex As Integer
+        Public Property RelationName As String
+    End Class
+    Public Delegate Sub MasterRowGetRelationNameEventHandler(sender As Object, e As MasterRowGetRelationNameEventArgs)
+    Public Class MasterRowGetRelationCountEventArgs
+        Inherits EventArgs
+        Public Property RowHandle As Integer
+        Public Property RelationCount As Integer
+    End Class
+    Public Delegate Sub MasterRowGetRelationCountEventHandler(sender As Object, e As MasterRowGetRelationCountEventArgs)
+    Public Class CustomMasterRowEventArgs
+        Inherits EventArgs
+        Public Property RowHandle As Integer
+        Public Property RelationIndex As Integer
+    End Class
+    Public Delegate Sub CustomMasterRowEventHandler(sender As Object, e As CustomMasterRowEventArgs)
+
+    Public Class FilterPopupListBoxEventArgs
+        Inherits EventArgs
+        Public Property Column As GridColumn
+        Public Property ComboBox As RepositoryItemComboBox = New RepositoryItemComboBox()
+    End Class
+    Public Delegate Sub FilterPopupListBoxEventHandler(sender As Object, e As FilterPopupListBoxEventArgs)
+    Public Class FilterPopupDateEventArgs
+        Inherits EventArgs
+        Public Property Column As GridColumn
+        Public ReadOnly Property List As New List(Of Object)
+    End Class
+    Public Delegate Sub FilterPopupDateEventHandler(sender As Object, e As FilterPopupDateEventArgs)
+
+    ''' <summary>The table view: ColumnView plus group panel, row click, style and menu events.</summary>
+    Public Class GridView
+        Inherits ColumnView
+        Public Property FocusRectStyle As DrawFocusRectStyle
+        Public Property VertScrollVisibility As Integer
+        Public Property HorzScrollVisibility As Integer
+        Public Property RowHeight As Integer = -1
+        Public Property GroupPanelText As String = ""
+        Public ReadOnly Property GroupSummary As New GridGroupSummaryItemCollection
+        Public ReadOnly Property OptionsCustomization As New GridOptionsCustomization
+        Public ReadOnly Property OptionsDetail As New GridOptionsDetail
+        Public ReadOnly Property OptionsMenu As New GridOptionsMenu
+        Public ReadOnly Property OptionsPrint As New GridOptionsPrint
+        Public ReadOnly Property OptionsEditForm As New GridOptionsEditForm
+        Public Property CustomizationForm As Form
+        Public Event RowClick As RowClickEventHandler
+        Public Event RowCellStyle As RowCellStyleEventHandler
+        Public Event PopupMenuShowing As PopupMenuShowingEventHandler
+        Public Event MasterRowEmpty As MasterRowEmptyEventHandler
+        Public Event MasterRowGetChildList As MasterRowGetChildListEventHandler
+        Public Event MasterRowGetRelationName As MasterRowGetRelationNameEventHandler
+        Public Event MasterRowGetRelationCount As MasterRowGetRelationCountEventHandler
+        Public Event MasterRowExpanded As CustomMasterRowEventHandler
+        Public Event ShowFilterPopupListBox As FilterPopupListBoxEventHandler
+        Public Event ShowFilterPopupDate As FilterPopupDateEventHandler
+
+        Public Sub New()
+        End Sub
+        Public Sub New(grid As GridControl)
+            GridControl = grid
+        End Sub
+
+        Protected Overrides Function OptionsCustomizationAllowSort() As Boolean
+            Return OptionsCustomization.AllowSort
+        End Function
+
+        Protected Overrides Sub OnCellClick(e As DataGridViewCellMouseEventArgs, clicks As Integer)
+            If e.RowIndex < 0 Then Return
+            Dim me2 As New MouseEventArgs(e.Button, clicks, e.X, e.Y, e.Delta)
+            RaiseEvent RowClick(Me, New RowClickEventArgs(me2, e.RowIndex))
+            If e.Button = MouseButtons.Right AndAlso clicks = 1 Then
+                Dim menu As New GridViewMenu With {.MenuType = GridMenuType.Row}
+                Dim pe As New PopupMenuShowingEventArgs(menu, e.RowIndex)
+                RaiseEvent PopupMenuShowing(Me, pe)
+                If pe.Allow AndAlso pe.Menu IsNot Nothing AndAlso pe.Menu.Items.Count > 0 Then
+                    Dim cms As New ContextMenuStrip()
+                    For Each it In pe.Menu.Items
+                        Dim item = it
+                        cms.Items.Add(it.Caption, Nothing, Sub() item.PerformClick()).Enabled = it.Enabled
+                    Next
+                    cms.Show(Cursor.Position)
+                End If
+            End If
+        End Sub
+
+        Protected Overrides Sub FormatCell(sender As Object, e As DataGridViewCellFormattingEventArgs)
+            MyBase.FormatCell(sender, e)
+            If e.RowIndex < 0 Then Return
+            Dim shown = Columns.Where(Function(c) c.Visible).OrderBy(Function(c) c.VisibleIndex).ToList()
+            If e.ColumnIndex >= shown.Count Then Return
+            Dim ap As New AppearanceObject
+            RaiseEvent RowCellStyle(Me, New RowCellStyleEventArgs(e.RowIndex, shown(e.ColumnIndex), ap))
+            If Not ap.BackColor.IsEmpty Then e.CellStyle.BackColor = ap.BackColor
+            If Not ap.ForeColor.IsEmpty Then e.CellStyle.ForeColor = ap.ForeColor
+            If ap.Font IsNot Nothing Then e.CellStyle.Font = ap.Font
+        End Sub
+
+        Public Function GetDetailView(rowHandle As Integer, relationIndex As Integer) As BaseView
+            Return Nothing
+        End Function
+        Public Sub SetMasterRowExpanded(rowHandle As Integer, expand As Boolean)
+            If expand Then RaiseEvent MasterRowExpanded(Me, New CustomMasterRowEventArgs With {.RowHandle = rowHandle})
+        End Sub
+        Public Sub CollapseAllDetails()
+        End Sub
+        Public Sub ExpandAllGroups()
+        End Sub
+        Public Sub CollapseAllGroups()
+        End Sub
+        Public Sub ShowCustomization()
+        End Sub
+        Public Sub HideCustomization()
+        End Sub
+        ''' <summary>Edits the focused row in OptionsEditForm.CustomEditFormLayout, shown as a dialog
+        ''' (or in place when there is none); OK writes the bound controls back into the row.</summary>
+        Public Sub ShowEditForm()
+            Dim form = TryCast(OptionsEditForm.CustomEditFormLayout, EditFormUserControl)
+            Dim h = FocusedRowHandle
+            If form Is Nothing OrElse Not IsValidRowHandle(h) Then
+                ShowEditor()
+                Return
+            End If
+            For Each kv In form.BoundFields
+                form.SetBoundValue(kv.Key, GetRowCellValue(h, kv.Value))
+            Next
+            Dim caption = If(OptionsEditForm.FormCaptionFormat <> "", OptionsEditForm.FormCaptionFormat, ViewCaption)
+            If XtraEditors.XtraDialog.Show(New XtraEditors.XtraDialogArgs With {.Content = form, .Caption = caption}) <> DialogResult.OK Then Return
+            For Each kv In form.BoundFields
+                SetRowCellValue(h, kv.Value, form.GetBoundValue(kv.Key))
+            Next
+            RaiseRowUpdated(h)
+        End Sub
+        Public Sub HideEditForm()
+            CloseEditor()
+        End Sub
+        Public Sub ShowFindPanel()
+        End Sub
+    End Class
+End Namespace
+
+Namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
+    Public Class GridHitInfo
+        Public Property RowHandle As Integer = GridControl.InvalidRowHandle
+        Public Property Column As GridColumn
+        Public ReadOnly Property InRow As Boolean
+            Get
+                Return RowHandle >= 0
+            End Get
+        End Property
+        Public ReadOnly Property InRowCell As Boolean
+            Get
+                Return RowHandle >= 0
+            End Get
+        End Property
+    End Class
+End Namespace
+
+Namespace DevExpress.XtraGrid.Views.Tile
+    Public Enum TileViewLayoutMode
+        [Default]
+        List
+        Kanban
+    End Enum
+    Public Class TileViewItemElement
+        Inherits XtraEditors.TileItemElement
+        Public Property Column As GridColumn
+        Public Property ImageAlignment As XtraEditors.TileItemContentAlignment
+    End Class
+    Public Class TileViewColumns
+        Public Property CheckedColumn As GridColumn
+        Public Property GroupColumn As GridColumn
+        Public Property BackgroundImageColumn As GridColumn
+    End Class
+    Public Class TileViewOptionsTiles
+        Public Property AllowItemHover As Boolean
+        Public Property AllowPressAnimation As Boolean = True
+        Public Property ItemSize As Size = New Size(248, 120)
+        Public Property LayoutMode As TileViewLayoutMode
+        Public Property Orientation As Orientation = Orientation.Horizontal
+        Public Property RowCount As Integer
+        Public Property ColumnCount As Integer
+    End Class
+    Public Class TileViewItem
+        Public ReadOnly Property Elements As New List(Of XtraEditors.TileItemElement)
+        Public Property Checked As Boolean
+    End Class
+    Public Class TileViewItemCustomizeEventArgs
+        Inherits EventArgs
+        Public Sub New(rowHandle As Integer, item As TileViewItem)
+            Me.RowHandle = rowHandle : Me.Item = item
+        End Sub
+        Public ReadOnly Property RowHandle As Integer
+        Public ReadOnly Property Item As TileViewItem
+    End Class
+    Public Delegate Sub TileViewItemCustomizeEventHandler(sender As Object, e As TileViewItemCustomizeEventArgs)
+
+    ''' <summary>Rows shown as tiles: each tile lists its template elements' column texts.</summary>
+    Public Class TileView
+        Inherits ColumnView
+        Public ReadOnly Property TileTemplate As New List(Of TileViewItemElement)
+        Public ReadOnly Property ColumnSet As New TileViewColumns
+        Public ReadOnly Property OptionsTiles As New TileViewOptionsTiles
+        Public Event ItemCustomize As TileViewItemCustomizeEventHandler
+        Public Event ItemClick As EventHandler
+        ''' <summary>The elements of a row's tile, after ItemCustomize.</summary>
+        Public Function GetTileItem(rowHandle As Integer) As TileViewItem
+            Dim it As New TileViewItem()
+            For Each t In TileTemplate
+                it.Elements.Add(New XtraEditors.TileItemElement With {.Text = If(t.Column Is Nothing, t.Text, GetRowCellDisplayText(rowHandle, t.Column)), .TextAlignment = t.TextAlignment})
+            Next
+            If ColumnSet.CheckedColumn IsNot Nothing Then it.Checked = CBool(If(GetRowCellValue(rowHandle, ColumnSet.CheckedColumn), False))
+            RaiseEvent ItemCustomize(Me, New TileViewItemCustomizeEventArgs(rowHandle, it))
+            Return it
+        End Function
+    End Class
+End Namespace
+
+Namespace DevExpress.XtraGrid.Extensions
+    Public Interface IColumnViewSettings(Of T)
+        ReadOnly Property Columns As ColumnsSettings(Of T)
+    End Interface
+
+    ''' <summary>Adds to a view one column for each member of T named by an expression.</summary>
+    Public Class ColumnsSettings(Of T)
+        Private ReadOnly view As ColumnView
+        Friend Sub New(view As ColumnView)
+            Me.view = view
+        End Sub
+        Public Function Add(Of TValue)(member As System.Linq.Expressions.Expression(Of Func(Of T, TValue)), Optional configure As Action(Of GridColumn) = Nothing) As GridColumn
+            Dim body = member.Body
+            If TypeOf body Is System.Linq.Expressions.UnaryExpression Then body = DirectCast(body, System.Linq.Expressions.UnaryExpression).Operand
+            Dim name = DirectCast(body, System.Linq.Expressions.MemberExpression).Member.Name
+            Dim caption = System.Text.RegularExpressions.Regex.Replace(name, "(?<=[a-z])(?=[A-Z])", " ")
+            Dim col As New GridColumn With {.FieldName = name, .Name = "col" & name, .Caption = caption}
+            view.Columns.Add(col)
+            col.Visible = True
+            If configure IsNot Nothing Then configure(col)
+            Return col
+        End Function
+    End Class
+
+    Friend Class ColumnViewSettings(Of T)
+        Implements IColumnViewSettings(Of T)
+        Public Sub New(view As ColumnView)
+            Columns = New ColumnsSettings(Of T)(view)
+        End Sub
+        Public ReadOnly Property Columns As ColumnsSettings(Of T) Implements IColumnViewSettings(Of T).Columns
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraGrid
+    Public Module ColumnViewExtensions
+        ''' <summary>Lets configure add columns for the members of T.</summary>
+        <Runtime.CompilerServices.Extension>
+        Public Sub [With](Of T)(view As ColumnView, configure As Action(Of Extensions.IColumnViewSettings(Of T)))
+            configure(New Extensions.ColumnViewSettings(Of T)(view))
+        End Sub
+    End Module
+End Namespace
+
+Namespace DevExpress.XtraGrid.Localization
+    Public Class GridLocalizer
+        Public Shared Property Active As GridLocalizer = New GridLocalizer()
+        Public Overridable Function GetLocalizedString(id As Integer) As String
+            Return ""
+        End Function
+    End Class
+End Namespace
+
+Namespace DevExpress.XtraGrid.Controls
+    Public Class FindControl
+        Inherits Control
+    End Class
+End Namespace

@@ -1,0 +1,35 @@
+/* Test aid for the FTD2XX_NET stand-in, not product code: Mono 6.8's System.IO.Ports cannot open a
+ * pseudo-terminal. SerialPort.Open sets the DTR line (and RTS without RTS handshake) through the
+ * modem-line ioctls (TIOCMGET/TIOCMSET/TIOCMBIS/TIOCMBIC), which a pseudo-terminal has not, so it
+ * throws "Inappropriate ioctl for device". Loaded with LD_PRELOAD, this library answers those four
+ * ioctls on a terminal that refuses them as a port with no modem lines raised would: TIOCMGET gives
+ * 0, the others do nothing. Every other call goes to the real ioctl unchanged.
+ * Build: gcc -shared -fPIC -o libptytiocm.so ptytiocm.c -ldl */
+#define _GNU_SOURCE
+#include <dlfcn.h>
+#include <errno.h>
+#include <stdarg.h>
+#include <sys/ioctl.h>
+#include <unistd.h>
+
+int ioctl(int fd, unsigned long request, ...)
+{
+    static int (*real_ioctl)(int, unsigned long, void *);
+    va_list ap;
+    void *arg;
+    int r;
+    va_start(ap, request);
+    arg = va_arg(ap, void *);
+    va_end(ap);
+    if (!real_ioctl)
+        real_ioctl = (int (*)(int, unsigned long, void *))dlsym(RTLD_NEXT, "ioctl");
+    r = real_ioctl(fd, request, arg);
+    if (r == -1 && errno == ENOTTY &&
+        (request == TIOCMGET || request == TIOCMSET || request == TIOCMBIS || request == TIOCMBIC) &&
+        isatty(fd)) {
+        if (request == TIOCMGET)
+            *(int *)arg = 0;
+        return 0;
+    }
+    return r;
+}

@@ -1,0 +1,147 @@
+Public Class VB6LibraryTests
+
+    Private Shared Function VbErrorNumber(action As Action) As Integer
+        Try
+            action()
+        Catch ex As Exception
+            Return Err.Number
+        End Try
+        Return 0
+    End Function
+
+    <Fact>
+    Public Sub TwipsOfAControlBecomePixelsOfItsForm()
+        Using f As New TestForm()
+            Dim tpp As Single = SupportMethods.TwipsPerPixelX()
+            Assert.Equal(CInt(1500 / tpp), VB6Utils.ToPixelX(f.txtName, 1500, False))
+            Assert.Equal(100 * tpp, VB6Utils.FromPixelX(f.txtName, 100, True))
+            f.ScaleMode = VBRUN.ScaleModeConstants.vbPixels
+            Assert.Equal(1500, VB6Utils.ToPixelX(f.txtName, 1500, False))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FormControlsRaiseTheirVB6EventsAndKeepTheirValues()
+        Using f As New TestForm()
+            f.txtName.Text = "Door 1"
+            Assert.Equal(1, f.ChangeCount)
+            Assert.Equal("Door 1", f.txtName.Text)
+
+            f.chkActive.Value = VBRUN.CheckBoxConstants.vbChecked
+            Assert.Equal(1, f.ChkClicks)
+            Assert.Equal(VBRUN.CheckBoxConstants.vbChecked, f.chkActive.Value)
+            Assert.True(f.chkActive.Checked)
+
+            f.cboKind.AddItem("Lock")
+            f.cboKind.AddItem("Cabinet")
+            f.cboKind.ListIndex = 1
+            Assert.Equal(1, f.CboClicks)
+            Assert.Equal("Cabinet", f.cboKind.Text)
+
+            f.chkDay(1).Value = VBRUN.CheckBoxConstants.vbChecked
+            Assert.Equal(New Short() {1}, f.DayClicks.ToArray())
+            Assert.Equal(CShort(1), f.chkDay_001.Index)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CheckBoxRefusesAValueOutsideVB6Range()
+        Using chk As New VB6CheckBox()
+            Assert.Equal(380, VbErrorNumber(Sub() chk.Value = CType(5, VBRUN.CheckBoxConstants)))
+            Assert.Equal(VBRUN.CheckBoxConstants.vbUnchecked, chk.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MissingControlArrayElementIsError340()
+        Using f As New TestForm()
+            Assert.Equal(340, VbErrorNumber(Sub() f.chkDay(7).Value = VBRUN.CheckBoxConstants.vbChecked))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StringHelpersWorkAsInVB6()
+        Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
+        Assert.Equal("1234.50", Format6(1234.5, "0.00"))
+        Assert.Equal("  abc", Format6("abc", "@@@@@"))
+        Assert.Equal("abc  ", Format6("abc", "!@@@@@"))
+        Assert.Equal("ell", Mid6("Hello", 2, 3))
+        Assert.Equal(5, Len6("Hello"))
+    End Sub
+
+    <Fact>
+    Public Sub VariantConvertsGoodInputAndRefusesBadInput()
+        Dim v As VB6Variant = CVar6("12")
+        Assert.Equal(12, CInt6(v))
+        Assert.Equal(4, CInt6(" 3.5 "))
+        Assert.ThrowsAny(Of InvalidCastException)(Sub() CInt6(CVar6("twelve")))
+    End Sub
+
+    <Fact>
+    Public Sub FileSystemObjectWritesAndReadsATextFile()
+        Dim folder = Path.Combine(Path.GetTempPath(), "vb6lib-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Try
+            Dim fso As New VB6FileSystemObject()
+            Dim file = fso.BuildPath(folder, "Locks.txt")
+            Dim ts = fso.CreateTextFile(file)
+            ts.WriteLine("Lock 1")
+            ts.Write("Lock 2")
+            ts.Close()
+            Assert.True(fso.FileExists(file))
+            Dim rd = fso.OpenTextFile(file)
+            Assert.Equal("Lock 1", rd.ReadLine())
+            Assert.Equal("Lock 2", rd.ReadAll())
+            rd.Close()
+            ' file names in a folder's Files are keys without regard to case
+            Assert.Equal("Locks.txt", fso.GetFolder(folder).Files("LOCKS.TXT").Name)
+            Assert.Equal(5, VbErrorNumber(Sub() fso.GetFolder(folder).Files("missing.txt").ToString()))
+        Finally
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ListViewSortsItsItemsAndKeepsTheSelection()
+        Using f As New VB6Form()
+            Dim inner As New ListView()
+            f.Controls.Add(inner)
+            Dim lv As New VB6ListView()
+            lv.ListView = inner
+            lv.ListItems.Add(-1, "k3", "Zeta")
+            lv.ListItems.Add(-1, "k1", "Alpha")
+            lv.ListItems.Add(-1, "k2", "Mid")
+            ' the first item added to an empty list is selected
+            Assert.Equal("Zeta", lv.SelectedItem.Text)
+            lv.Sorted = True
+            Assert.Equal("Alpha", lv.ListItems(1).Text)
+            Assert.Equal("Zeta", lv.ListItems(3).Text)
+            lv.SelectedItem = lv.ListItems("k2")
+            Assert.Equal("Mid", lv.SelectedItem.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoRedrawFormKeepsWhatLineDraws()
+        Using f As New VB6Form()
+            f.ScaleMode = VBRUN.ScaleModeConstants.vbPixels
+            f.ClientSize = New Size(120, 80)
+            f.BackColor = Color.White
+            f.AutoRedraw = True
+            f.Line(VBRUN.GraphicsOptions.BoxFilled, 10, 10, 60, 50, ColorTranslator.ToOle(Color.Red))
+            Using bmp As New Bitmap(f.Size.Width, f.Size.Height)
+                f.DrawToBitmap(bmp, New Rectangle(Point.Empty, f.Size))
+                ' the filled box from (10,10) to (60,50) is 50 x 40 red pixels, wherever the
+                ' platform puts the client area in the bitmap
+                Dim red As Integer = 0
+                For x = 0 To bmp.Width - 1
+                    For y = 0 To bmp.Height - 1
+                        If bmp.GetPixel(x, y).ToArgb() = Color.Red.ToArgb() Then red += 1
+                    Next
+                Next
+                Assert.Equal(50 * 40, red)
+            End Using
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,80 @@
+Imports System.IO
+
+''' <summary>VB6CommonDialogPP shows the real dialog; a timer presses its button.</summary>
+Public Class CommonDialogTests
+
+    Private Shared Function FindButton(c As Control, texts As String()) As Button
+        For Each k As Control In c.Controls
+            Dim b = TryCast(k, Button)
+            If b IsNot Nothing AndAlso Array.IndexOf(texts, b.Text) >= 0 Then Return b
+            Dim r = FindButton(k, texts)
+            If r IsNot Nothing Then Return r
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Presses the first of these buttons that the open dialog shows.</summary>
+    Private Shared Function Press(ParamArray texts() As String) As Timer
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               If Application.OpenForms.Count = 0 Then Return
+                               Dim b = FindButton(Application.OpenForms(Application.OpenForms.Count - 1), texts)
+                               If b IsNot Nothing Then t.Stop() : b.PerformClick()
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub ShowOpenReturnsFileNameTitleAndExtensionFlag()
+        Dim file = Path.Combine(Path.GetTempPath(), "cdlg_" & Guid.NewGuid().ToString("N") & ".csv")
+        IO.File.WriteAllText(file, "a")
+        Dim dlg As New VB6CommonDialogPP With {.FileName = file, .Filter = "CSV|*.csv|All", .DefaultExt = "csv"}
+        Using Press("Open", "&Open")
+            dlg.ShowOpen()
+        End Using
+        Assert.Equal(file, dlg.FileName)
+        Assert.Equal(Path.GetFileName(file), dlg.FileTitle)
+        Assert.Equal(0, dlg.Flags And 1024)
+        dlg.DefaultExt = "txt"
+        Using Press("Open", "&Open")
+            dlg.ShowOpen()
+        End Using
+        Assert.Equal(1024, dlg.Flags And 1024)
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub ShowColorStartsFromColorWithRgbInitFlag()
+        Dim dlg As New VB6CommonDialogPP With {.Flags = 1, .Color = Color.FromArgb(255, 0, 0)}
+        Using Press("OK")
+            dlg.ShowColor()
+        End Using
+        Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), dlg.Color.ToArgb())
+    End Sub
+
+    Private Shared Function ErrorNumberOf(action As Action) As Integer
+        Try
+            action()
+        Catch ex As Exception
+            Return Err.Number
+        End Try
+        Return 0
+    End Function
+
+    <Fact>
+    Public Sub CancelRaisesErrorWhenCancelErrorIsSet()
+        Dim dlg As New VB6CommonDialogPP With {.CancelError = True}
+        Using Press("Cancel")
+            Assert.Equal(32755, ErrorNumberOf(Sub() dlg.ShowColor()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BadActionAndFileTitleAssignmentRaiseErrors()
+        Dim dlg As New VB6CommonDialogPP()
+        Assert.Equal(380, ErrorNumberOf(Sub() dlg.Action = 9))
+        Assert.Equal(383, ErrorNumberOf(Sub() dlg.FileTitle = "x"))
+    End Sub
+
+End Class
