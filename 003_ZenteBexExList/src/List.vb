@@ -63,7 +63,7 @@ Public Class VB6ExList
     ''' They are hidden from the designer, so only the base pixel values are serialized.
     ''' </summary>
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)>
-    Public Shadows Property Left() As Single Implements IVB6Control.Left
+    Public Shadows Property Left() As Single
         Get
             Return VB6Utils.FromPixelX(Me, MyBase.Left, False)
         End Get
@@ -74,7 +74,7 @@ Public Class VB6ExList
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)>
-    Public Shadows Property Top() As Single Implements IVB6Control.Top
+    Public Shadows Property Top() As Single
         Get
             Return VB6Utils.FromPixelY(Me, MyBase.Top, False, False)
         End Get
@@ -85,7 +85,7 @@ Public Class VB6ExList
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)>
-    Public Shadows Property Width() As Single Implements IVB6Control.Width
+    Public Shadows Property Width() As Single
         Get
             Return VB6Utils.FromPixelX(Me, MyBase.Width, True)
         End Get
@@ -96,7 +96,7 @@ Public Class VB6ExList
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)>
-    Public Shadows Property Height() As Single Implements IVB6Control.Height
+    Public Shadows Property Height() As Single
         Get
             Return VB6Utils.FromPixelY(Me, MyBase.Height, True, False)
         End Get
@@ -107,7 +107,7 @@ Public Class VB6ExList
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)>
-    Public Property ToolTipText() As String Implements IVB6Control.ToolTipText
+    Public Property ToolTipText() As String
         Get
             Return VB6Utils.GetTooltip(Me)
         End Get
@@ -117,7 +117,7 @@ Public Class VB6ExList
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)>
-    Public ReadOnly Property NetObject As TreeList Implements IVB6Control.NetControl
+    Public ReadOnly Property NetObject As TreeList
         Get
             Return Me
         End Get
@@ -197,31 +197,5 @@ Public Class VB6ExList
         End If
 
     End Sub
-
-End Class
-
-<VB6ControlSupport(GetType(VB6ExList))>
-Public Class VB6List_Support
-    Inherits VB6ObjectSupportBase
-
-    Public Overrides Function ParseProperties(objInfo As Object) As Object
-
-        ' Every failing step is skipped, and the function returns Nothing in all cases.
-        On Error Resume Next
-
-        Dim coreObject = CType(objInfo, ControlSupportInfo)
-        Dim fGrid = CType(coreObject.Component, VB6ExList)
-
-        Dim state = OcxHelpers.GetOcxState(coreObject.VbObjectInfo)
-        Return Nothing
-    End Function
-
-    Public Overrides Function GeneratePropertyCode(objInfo As Object) As String
-
-        ' Throws if objInfo is not a ControlSupportInfo.
-        Dim coreObject = CType(objInfo, ControlSupportInfo)
-
-        Return OcxHelpers.GenerateOcxStateCode(coreObject)
-    End Function
 
 End Class

@@ -91,7 +91,7 @@ Public Class VB6MSHFlexGrid
         End Get
     End Property
 
-    Public Overloads Property Container As Object Implements IVB6Component.Container
+    Public Overloads Property Container As Object Implements IVB6Control.Container
         Get
             Return VB6Utils.GetControlContainer(Me)
         End Get
@@ -108,7 +108,7 @@ Public Class VB6MSHFlexGrid
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
     <Browsable(True)>
-    Public Shadows Property Left As Single Implements IVB6Control.Left
+    Public Shadows Property Left As Single
         Get
             Return VB6Utils.FromPixelX(Me, MyBase.Left, False)
         End Get
@@ -119,7 +119,7 @@ Public Class VB6MSHFlexGrid
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
     <Browsable(True)>
-    Public Shadows Property Top As Single Implements IVB6Control.Top
+    Public Shadows Property Top As Single
         Get
             Return VB6Utils.FromPixelY(Me, MyBase.Top, False, False)
         End Get
@@ -130,7 +130,7 @@ Public Class VB6MSHFlexGrid
 
     <browsable(False)>
     <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>
-    Public Shadows Property Width As Single Implements IVB6Control.Width
+    Public Shadows Property Width As Single
         Get
             Return VB6Utils.FromPixelX(Me, MyBase.Width, True)
         End Get
@@ -141,7 +141,7 @@ Public Class VB6MSHFlexGrid
 
     <browsable(False)>
     <DesignerSerializationVisibilityAttribute(DesignerSerializationVisibility.Hidden)>
-    Public Shadows Property Height As Single Implements IVB6Control.Height
+    Public Shadows Property Height As Single
         Get
             Return VB6Utils.FromPixelY(Me, MyBase.Height, True, False)
         End Get
@@ -473,39 +473,5 @@ Public Class VB6MSHFlexGrid
         ' the front, and any other value sends it to the back.
         If position = Nothing Then BringToFront() Else SendToBack()
     End Sub
-
-End Class
-
-''' <summary>
-''' Used during migration to adjust the properties of converted grid controls.
-''' </summary>
-<VB6ControlSupport(GetType(VB6MSHFlexGrid))>
-Public Class VB6MSHFlexGrid_Support
-    Inherits VB6ObjectSupportBase
-
-    Public Overrides Function ParseProperties(objInfo As Object) As Object
-        ' Any failing step is skipped and the remaining removals still run. The function
-        ' always returns Nothing.
-        On Error Resume Next
-        With CType(objInfo, ControlSupportInfo)
-            Dim vbComp As VBComponent = .Component
-            vbComp.RemoveProperty("HighLight")
-            vbComp.RemoveProperty("FocusRect")
-            vbComp.RemoveProperty("ScrollTrack")
-            vbComp.RemoveProperty("FillStyle")
-            vbComp.RemoveProperty("SelectionMode")
-            ' FixedCols is read-only here, so an assignment carried over from a migrated form
-            ' would not compile.
-            vbComp.RemoveProperty("FixedCols")
-        End With
-        Return Nothing
-    End Function
-
-    Public Overrides Function GeneratePropertyCode(objInfo As Object) As String
-        Dim retval As String
-        Dim info As ControlSupportInfo = CType(objInfo, ControlSupportInfo)
-        retval = OcxHelpers.GenerateOcxStateCode(info)
-        Return retval
-    End Function
 
 End Class

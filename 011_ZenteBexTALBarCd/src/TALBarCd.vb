@@ -58,7 +58,7 @@ Public Class VB6TALBarCd
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)> _
-    Public Overloads Property Left() As Single Implements IVB6Control.Left
+    Public Overloads Property Left() As Single
         Get
             ' Legacy coordinates are converted to and from pixels. The Boolean is False for
             ' positions and True for sizes.
@@ -70,7 +70,7 @@ Public Class VB6TALBarCd
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)> _
-    Public Overloads Property Top() As Single Implements IVB6Control.Top
+    Public Overloads Property Top() As Single
         Get
             Return VB6Utils.FromPixelY(Me, MyBase.Top, False, False)
         End Get
@@ -80,7 +80,7 @@ Public Class VB6TALBarCd
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)> _
-    Public Overloads Property Width() As Single Implements IVB6Control.Width
+    Public Overloads Property Width() As Single
         Get
             Return VB6Utils.FromPixelX(Me, MyBase.Width, True)
         End Get
@@ -90,7 +90,7 @@ Public Class VB6TALBarCd
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)> _
-    Public Overloads Property Height() As Single Implements IVB6Control.Height
+    Public Overloads Property Height() As Single
         Get
             Return VB6Utils.FromPixelY(Me, MyBase.Height, True, False)
         End Get
@@ -159,7 +159,7 @@ Public Class VB6TALBarCd
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)> _
-    Public Property ToolTipText() As String Implements IVB6Control.ToolTipText
+    Public Property ToolTipText() As String
         Get
             Return VB6Utils.GetTooltip(Me)
         End Get
@@ -168,7 +168,7 @@ Public Class VB6TALBarCd
         End Set
     End Property
 
-    Public Sub ZOrder(Optional ByVal position As Integer = 0) Implements IVB6Control.ZOrder
+    Public Sub ZOrder(Optional ByVal position As Integer = 0)
         ' Only 0 brings the control to the front; any other value sends it to the back.
         If position = 0 Then
             MyBase.BringToFront()
@@ -274,44 +274,6 @@ Public Class VB6TALBarCd
         End Set
     End Property
 
-End Class
-
-<VB6ControlSupportAttribute(GetType(VB6TALBarCd))> _
-Public Class VB6TALBarCd_Support
-    Inherits VB6ObjectSupportBase
-
-    Public Overrides Function ParseProperties(ByVal objInfo As Object) As Object
-        'Remove unsupported properties
-
-        On Error Resume Next
-        Dim csi As ControlSupportInfo = objInfo
-        Dim c As VBComponent = csi.Component
-
-        Dim strProperites As String
-        ' These names must match the legacy property names exactly. Each listed setting is
-        ' dropped from the migrated form. The trailing separator leaves an empty last entry,
-        ' which the error handling absorbs.
-        strProperites = "CtlAutoSize|Comment|BarHeight|NarrowBarWidth|BarWidthReduction|NarrowToWideRatio|MatrixModuleSize|CommentAlignment|TextOnTop|CommentOnTop|QuietZones|BearerBars|ShowCheckDigit|AztecSymbolType|MaxiZipCode|Code39StartStopChars|Code39OptionalCheckDigit|I2of5OptionalCheckDigit|CodaBarOptionalCheckDigit|UccEan128OptionalCheckDigit|AztecTotalLayers|AztecPctECC|MaxiSymbolNum|MaxiNumSymbols|MaxiCodeMode|MaxiCountryCode|MaxiCodeClass|BackStyle|Rotation|TextColor|FontTextColor|FontStrikeout|BitsPerPixel|RasterImageResolution|JPEGQuality|PNGInterlace|BMPCompression|TGACompression|GIFCompression|LZWUnlockKey|TIFFCompression|PNGFilter|CtlWidth|CtlHeight|DataMatrixECC|TabIndex|BackColor|ForeColor|DataMatrixFormatID|PDFModuleWidth|PDFModuleHeight|PDFSecurityLevel|PDFPctOverhead|PDFMaxRows|PDFMaxCols|ShowHRText|"
-        Dim astrProperties() As String
-        astrProperties = VB6Methods.Split6(strProperites, "|", -1, CompareMethod.Binary)
-        Dim strProperty As String
-        For Each strProperty In astrProperties
-            c.RemoveProperty(strProperty)
-        Next
-
-        ' Properties are removed from the component; no value is returned.
-        Return Nothing
-    End Function
-
-    Public Overrides Function GeneratePropertyCode(ByVal objInfo As Object) As String
-        Dim csi As ControlSupportInfo = objInfo
-        Dim strCode As String
-
-        ' No extra initialisation code is emitted for this control.
-        strCode = ""
-
-        Return strCode
-    End Function
 End Class
 
 <VB6ObjectAttribute("TALBarCodeCtl.TALSYMBOLOGYENUM")> _

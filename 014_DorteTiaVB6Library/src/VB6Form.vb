@@ -2468,7 +2468,7 @@ Public Class VB6Form
         End If
 
         'keep the collection of loaded forms in sync with the form's visibility
-        If VB6Methods.Forms6.EnforceOldBehavior AndAlso VB6Methods.Forms6 IsNot Nothing Then
+        If VB6Methods.Forms6 IsNot Nothing AndAlso VB6Methods.Forms6.EnforceOldBehavior Then
             If Visible Then
                 VB6Forms.RemoveLoadedForm(Me)
             ElseIf Not Visible AndAlso MDIChild AndAlso Not HasBeenDisposed Then

@@ -17,7 +17,7 @@ Public MustInherit Class VB6LightweightControl
 
     ''' <summary>The VB6 container; the parent form when none was set.</summary>
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-    Public Property Container() As Object Implements IVB6Control.Container
+    Public Shadows Property Container() As Object Implements IVB6Control.Container
         Get
             If m_Container Is Nothing Then Return ParentForm
             Return m_Container

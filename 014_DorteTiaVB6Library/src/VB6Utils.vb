@@ -134,6 +134,9 @@ Public Module VB6Utils
             ctrl = item.Owner
         ElseIf TypeOf comp Is Control Then
             ctrl = CType(comp, Control).Parent
+        ElseIf comp IsNot Nothing AndAlso Functions.IsDefinedInCAPowerPack(comp.GetType().FullName) Then
+            ' a PowerPacks shape: its ShapeContainer is a control on the form
+            ctrl = TryCast(ExternalObjectsHelpers.GetControlParentProperty(comp), Control)
         End If
         Do While ctrl IsNot Nothing
             If TypeOf ctrl Is IVB6ComponentContainer Then Return CType(ctrl, IVB6ComponentContainer)
@@ -156,8 +159,12 @@ Public Module VB6Utils
         If TypeOf comp Is VB6LightweightControl Then Return TryCast(CType(comp, VB6LightweightControl).Container, IVB6ControlContainer)
         If TypeOf comp Is IVB6HasParentForm Then Return CType(comp, IVB6HasParentForm).ParentForm
         Dim ctrl = TryCast(comp, Control)
-        If ctrl Is Nothing Then Return Nothing
-        ctrl = ctrl.Parent
+        If ctrl IsNot Nothing Then
+            ctrl = ctrl.Parent
+        ElseIf comp IsNot Nothing AndAlso Functions.IsDefinedInCAPowerPack(comp.GetType().FullName) Then
+            ' a PowerPacks shape lies in the VB6 container of its ShapeContainer
+            ctrl = TryCast(ExternalObjectsHelpers.GetControlParentProperty(comp), Control)
+        End If
         Do While ctrl IsNot Nothing
             If TypeOf ctrl Is IVB6ControlContainer Then Return CType(ctrl, IVB6ControlContainer)
             ctrl = ctrl.Parent

@@ -11,10 +11,20 @@ Module PrivilegedFunctions
     Public LsHandle As IntPtr
     Public Const PROCESS_TERMINATE As Short = &H1S
 
-    Public Declare Function OpenProcess Lib "kernel32.dll" (ByVal dwDA As Integer, ByVal bIH As Integer, ByVal dwPID As Integer) As IntPtr
-    Public Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Integer
+    ' kernel32's OpenProcess and CloseHandle are not there under Mono: the same through Process.
+    Public Function OpenProcess(ByVal dwDA As Integer, ByVal bIH As Integer, ByVal dwPID As Integer) As IntPtr
+        Try
+            Return Process.GetProcessById(dwPID).Handle
+        Catch ex As ArgumentException
+            Return IntPtr.Zero
+        End Try
+    End Function
+    Public Function CloseHandle(ByVal hObject As IntPtr) As Integer
+        Return If(hObject = IntPtr.Zero, 0, 1)
+    End Function
 
-    Private Declare Function SQLConfigDataSource Lib "ODBCCP32.DLL" (ByVal hwndParent As Integer, ByVal fRequest As Integer, ByVal lpszDriver As String, ByVal lpszAttributes As String) As Integer
+    ' The attributes go as bytes: Mono cuts a String at its first NUL, and they are NUL-separated.
+    Private Declare Function SQLConfigDataSource Lib "ODBCCP32.DLL" (ByVal hwndParent As Integer, ByVal fRequest As Integer, ByVal lpszDriver As String, ByVal lpszAttributes As Byte()) As Integer
     Private Const ODBC_ADD_SYS_DSN As Short = 4
     Private Const ODBC_REMOVE_SYS_DSN As Short = 6
 
@@ -187,7 +197,7 @@ Whoa:
             strAttrib = strAttrib & "DESCRIPTION=NewDSN" & vbNullChar
             strAttrib = strAttrib & "DSN=" & name & vbNullChar
 
-            If SQLConfigDataSource(0, ODBC_ADD_SYS_DSN, "Microsoft Access Driver (*.mdb)", strAttrib) = 0 Then
+            If SQLConfigDataSource(0, ODBC_ADD_SYS_DSN, "Microsoft Access Driver (*.mdb)", Text.Encoding.Default.GetBytes(strAttrib & vbNullChar)) = 0 Then
                 Return False
             End If
 
@@ -205,7 +215,7 @@ Whoa:
 
         Try
             strAttrib = "DSN=" & name & vbNullChar
-            If SQLConfigDataSource(0, ODBC_REMOVE_SYS_DSN, driver, strAttrib) = 0 Then
+            If SQLConfigDataSource(0, ODBC_REMOVE_SYS_DSN, driver, Text.Encoding.Default.GetBytes(strAttrib & vbNullChar)) = 0 Then
                 Return False
             End If
 

@@ -114,8 +114,9 @@ Public Class Form1
             Me.CreateHandle()
             ' Mono ticks a main form's timers only once the form has loaded, which a hidden form never does.
             Me.OnCreateControl()
-            MyBase.SetVisibleCore(If(value AndAlso allowShow, True, False))
+            ' handleStartup first, so -show is known also when this first call comes from Application.Run (Mono).
             handleStartup()
+            MyBase.SetVisibleCore(If(value AndAlso allowShow, True, False))
         Else
             MyBase.SetVisibleCore(If(value AndAlso allowShow, True, False))
         End If

@@ -117,16 +117,32 @@ Namespace DevExpress.XtraEditors
         End Function
     End Class
 
-    ''' <summary>A prompt with one text box; returns what was typed, or "" on Cancel.</summary>
+    Public Class XtraInputBoxArgs
+        Public Property Prompt As String = ""
+        Public Property Caption As String = ""
+        Public Property DefaultResponse As Object
+        Public Property Editor As BaseEdit
+        Public Property Owner As IWin32Window
+    End Class
+
+    ''' <summary>A prompt with one editor (a TextEdit unless one is given).</summary>
     Public Class XtraInputBox
-        Public Shared Function Show(prompt As String, title As String, defaultResponse As String) As String
+        ''' <summary>What was typed, or "" on Cancel.</summary>
+        Public Shared Function Show(prompt As String, Optional title As String = "", Optional defaultResponse As String = "") As String
+            Return CStr(If(Show(New XtraInputBoxArgs With {.Prompt = prompt, .Caption = title, .DefaultResponse = defaultResponse}), ""))
+        End Function
+        ''' <summary>The editor's value, or Nothing on Cancel.</summary>
+        Public Shared Function Show(args As XtraInputBoxArgs) As Object
             Dim panel As New Panel With {.Size = New Size(320, 60)}
-            Dim lbl As New Label With {.Text = prompt, .Dock = DockStyle.Top, .AutoSize = False, .Height = 30}
-            Dim tb As New TextBox With {.Text = defaultResponse, .Dock = DockStyle.Bottom}
-            panel.Controls.Add(tb)
+            Dim lbl As New Label With {.Text = args.Prompt, .Dock = DockStyle.Top, .AutoSize = False, .Height = 30}
+            Dim ed = If(args.Editor, New TextEdit())
+            ed.Dock = DockStyle.Bottom
+            ed.EditValue = args.DefaultResponse
+            panel.Controls.Add(ed)
             panel.Controls.Add(lbl)
-            Dim r = XtraDialog.Show(New XtraDialogArgs With {.Content = panel, .Caption = title, .Buttons = {DialogResult.OK, DialogResult.Cancel}})
-            Return If(r = DialogResult.OK, tb.Text, "")
+            Dim r = XtraDialog.Show(New XtraDialogArgs With {.Owner = args.Owner, .Content = panel, .Caption = args.Caption, .Buttons = {DialogResult.OK, DialogResult.Cancel}})
+            panel.Controls.Remove(ed)
+            Return If(r = DialogResult.OK, ed.EditValue, Nothing)
         End Function
     End Class
 
@@ -237,6 +253,83 @@ Namespace DevExpress.XtraEditors.DXErrorProvider
         User8
         User9
     End Enum
+
+    Public Enum ConditionOperator
+        None
+        Equals
+        NotEquals
+        Between
+        NotBetween
+        Less
+        Greater
+        GreaterOrEqual
+        LessOrEqual
+        BeginsWith
+        EndsWith
+        Contains
+        NotContains
+        [Like]
+        NotLike
+        IsBlank
+        IsNotBlank
+        AnyOf
+        NotAnyOf
+    End Enum
+    Public Enum ValidationMode
+        [Default]
+        Manual
+        Auto
+    End Enum
+
+    Public MustInherit Class ValidationRule
+        Public Property ErrorText As String = ""
+        Public Property ErrorType As ErrorType = ErrorType.Default
+        Public MustOverride Function Validate(control As Control, value As Object) As Boolean
+    End Class
+
+    Public Class ConditionValidationRule
+        Inherits ValidationRule
+        Public Property ConditionOperator As ConditionOperator
+        Public Property Value1 As Object
+        Public Property Value2 As Object
+        Public Property CaseSensitive As Boolean
+        Public Overrides Function Validate(control As Control, value As Object) As Boolean
+            Dim blank = value Is Nothing OrElse TypeOf value Is DBNull OrElse value.ToString() = ""
+            Select Case ConditionOperator
+                Case ConditionOperator.IsBlank : Return blank
+                Case ConditionOperator.IsNotBlank : Return Not blank
+                Case ConditionOperator.Equals : Return CriteriaOperator.Compare(value, Value1) = 0
+                Case ConditionOperator.NotEquals : Return CriteriaOperator.Compare(value, Value1) <> 0
+                Case ConditionOperator.Between : Return CriteriaOperator.Compare(value, Value1) >= 0 AndAlso CriteriaOperator.Compare(value, Value2) <= 0
+                Case ConditionOperator.Greater : Return CriteriaOperator.Compare(value, Value1) > 0
+                Case ConditionOperator.Less : Return CriteriaOperator.Compare(value, Value1) < 0
+                Case Else : Return True
+            End Select
+        End Function
+    End Class
+
+    ''' <summary>Checks the editors' values against their rules (on leaving them when Auto).</summary>
+    Public Class DXValidationProvider
+        Inherits Component
+        Private ReadOnly rules As New Dictionary(Of Control, ValidationRule)
+        Private ReadOnly errors As New DXErrorProvider()
+        Public Property ValidationMode As ValidationMode
+        Public Sub SetValidationRule(control As Control, rule As ValidationRule)
+            rules(control) = rule
+            If rule IsNot Nothing Then AddHandler control.Validating, Sub(s, e) If ValidationMode = ValidationMode.Auto AndAlso Not Validate(control) Then e.Cancel = True
+        End Sub
+        Public Function Validate(control As Control) As Boolean
+            Dim rule As ValidationRule = Nothing
+            If Not rules.TryGetValue(control, rule) OrElse rule Is Nothing Then Return True
+            Dim value = If(TypeOf control Is BaseEdit, DirectCast(control, BaseEdit).EditValue, CObj(control.Text))
+            Dim ok = rule.Validate(control, value)
+            errors.SetError(control, If(ok, "", rule.ErrorText), rule.ErrorType)
+            Return ok
+        End Function
+        Public Function Validate() As Boolean
+            Return rules.Keys.ToList().All(Function(c) Validate(c))
+        End Function
+    End Class
 
     ''' <summary>A Windows Forms ErrorProvider that also remembers each error's type.</summary>
     Public Class DXErrorProvider

@@ -25,14 +25,19 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property Appearance As New AppearanceObject
     End Class
 
+    Public Interface IStyleController
+        ReadOnly Property Appearance As AppearanceObject
+    End Interface
+
     Public Class StyleController
         Inherits Component
+        Implements IStyleController
         Public Sub New()
         End Sub
         Public Sub New(container As IContainer)
             container.Add(Me)
         End Sub
-        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property Appearance As New AppearanceObject Implements IStyleController.Appearance
         Public ReadOnly Property AppearanceFocused As New AppearanceObject
         Public ReadOnly Property AppearanceDisabled As New AppearanceObject
         Public ReadOnly Property AppearanceDropDown As New AppearanceObject
@@ -45,7 +50,7 @@ Namespace DevExpress.XtraEditors
         Private _tip As String
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
-        Public Property StyleController As StyleController
+        Public Property StyleController As IStyleController
         Public Property ToolTipTitle As String
         Public Property ToolTipIconType As ToolTipIconType
         Public Property ToolTipAnchor As ToolTipAnchor
@@ -98,6 +103,13 @@ Namespace DevExpress.XtraEditors
         End Sub
     End Class
 
+    Public Enum LabelAutoSizeMode
+        [Default]
+        None
+        Horizontal
+        Vertical
+    End Enum
+
     Public Class LabelControl
         Inherits Label
         Private _tip As String
@@ -105,8 +117,19 @@ Namespace DevExpress.XtraEditors
         Public Property AllowHtmlString As Boolean
         Public Property AutoSizeInLayoutControl As Boolean = True
         Public Property LineVisible As Boolean
-        Public Property AutoSizeMode As Integer
-        Public Property StyleController As StyleController
+        Private _autoSizeMode As LabelAutoSizeMode
+        Public Property StyleController As IStyleController
+        ''' <summary>Horizontal grows the label to its text; Vertical wraps the text within its width.</summary>
+        Public Property AutoSizeMode As LabelAutoSizeMode
+            Get
+                Return _autoSizeMode
+            End Get
+            Set(value As LabelAutoSizeMode)
+                _autoSizeMode = value
+                AutoSize = value = LabelAutoSizeMode.Horizontal OrElse value = LabelAutoSizeMode.Vertical
+                If value = LabelAutoSizeMode.Vertical Then MaximumSize = New Size(Math.Max(1, Width), 0)
+            End Set
+        End Property
         Public Property ToolTipTitle As String
         Public Property ToolTipIconType As ToolTipIconType
         Public Property ToolTipAnchor As ToolTipAnchor
@@ -182,7 +205,7 @@ Namespace DevExpress.XtraEditors
         Public Event EditValueChanging As ChangingEventHandler
         Public Event ParseEditValue As ConvertEditValueEventHandler
         Public Event FormatEditValue As ConvertEditValueEventHandler
-        Public Property StyleController As StyleController
+        Public Property StyleController As IStyleController
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public Property ToolTipTitle As String
         Public Property ToolTipIconType As ToolTipIconType

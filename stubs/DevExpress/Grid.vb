@@ -67,6 +67,18 @@ Namespace DevExpress.XtraGrid
         Inherits List(Of GridSummaryItem)
     End Class
 
+    ''' <summary>An entry of a column's filter list.</summary>
+    Public Class FilterItem
+        Public Sub New(text As String, value As Object)
+            Me.Text = text : Me.Value = value
+        End Sub
+        Public Property Text As String
+        Public Property Value As Object
+        Public Overrides Function ToString() As String
+            Return Text
+        End Function
+    End Class
+
     Public Class StyleFormatCondition
         Public Property Condition As FormatConditionEnum
         Public Property Column As GridColumn
@@ -462,6 +474,12 @@ Namespace DevExpress.XtraGrid.Columns
 End Namespace
 
 Namespace DevExpress.XtraGrid.Views.Base
+    Public Enum ScrollVisibility
+        Never
+        Always
+        Auto
+    End Enum
+
     Public Class CustomColumnDisplayTextEventArgs
         Inherits EventArgs
         Public Sub New(column As GridColumn, value As Object, displayText As String, rowHandle As Integer, listSourceRowIndex As Integer)
@@ -679,6 +697,8 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public Sub ExportToXlsx(filePath As String)
             ExportToXls(filePath)
         End Sub
+        Public MustOverride Sub SaveLayoutToStream(stream As IO.Stream)
+        Public MustOverride Sub RestoreLayoutFromStream(stream As IO.Stream)
         Public MustOverride Sub ShowPrintPreview()
         Public MustOverride Sub Print()
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

@@ -62,7 +62,9 @@ Namespace DevExpress.XtraGrid.Views.Base
                                                     If grid.CurrentCell.ColumnIndex < shownColumns.Count Then FocusedColumn = shownColumns(grid.CurrentCell.ColumnIndex)
                                                 End Sub
             AddHandler grid.SelectionChanged, Sub() If Not layingOut Then RaiseEvent SelectionChanged(Me, EventArgs.Empty)
-            AddHandler grid.ColumnHeaderMouseClick, Sub(s, e) ToggleSort(shownColumns(e.ColumnIndex))
+            AddHandler grid.ColumnHeaderMouseClick, Sub(s, e)
+                                                        If e.Button = MouseButtons.Left Then ToggleSort(shownColumns(e.ColumnIndex)) Else OnCellClick(e, 1)
+                                                    End Sub
             AddHandler grid.ColumnWidthChanged, Sub(s, e)
                                                     If Not layingOut AndAlso e.Column.Index < shownColumns.Count Then shownColumns(e.Column.Index).Width = e.Column.Width
                                                 End Sub
@@ -83,6 +85,10 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Protected Overridable Sub OnCellClick(e As DataGridViewCellMouseEventArgs, clicks As Integer)
         End Sub
+
+        Friend Function ShownColumnAt(index As Integer) As GridColumn
+            Return If(index >= 0 AndAlso index < shownColumns.Count, shownColumns(index), Nothing)
+        End Function
 
         ''' <summary>Reads the rows of the GridControl's data source again.</summary>
         Friend Overrides Sub Reload()
@@ -547,6 +553,36 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return True
         End Function
 
+        ''' <summary>Writes each column's place, width, sort and filter, and the view's filter.</summary>
+        Public Overrides Sub SaveLayoutToStream(stream As IO.Stream)
+            Using w As New IO.StreamWriter(stream, Encoding.UTF8, 1024, True)
+                w.WriteLine(If(ActiveFilter.NonColumnFilter, ""))
+                For Each c In Columns
+                    w.WriteLine(String.Join(vbTab, c.FieldName, c.VisibleIndex, c.Width, CInt(c.SortOrder), c.SortIndex, c.FilterInfo.FilterString))
+                Next
+            End Using
+        End Sub
+
+        ''' <summary>Puts back what SaveLayoutToStream wrote, for the columns of the same field names.</summary>
+        Public Overrides Sub RestoreLayoutFromStream(stream As IO.Stream)
+            Using r As New IO.StreamReader(stream, Encoding.UTF8, False, 1024, True)
+                Dim nonColumn = r.ReadLine()
+                Do
+                    Dim line = r.ReadLine()
+                    If line Is Nothing Then Exit Do
+                    Dim f = line.Split(CChar(vbTab))
+                    Dim c = Columns.ColumnByFieldName(f(0))
+                    If c Is Nothing OrElse f.Length < 6 Then Continue Do
+                    c.VisibleIndex = CInt(f(1))
+                    c.Width = CInt(f(2))
+                    c.SortOrder = CType(CInt(f(3)), Data.ColumnSortOrder)
+                    c.SortIndex = CInt(f(4))
+                    c.FilterInfo = New ColumnFilterInfo(f(5))
+                Loop
+                ActiveFilter.NonColumnFilter = If(nonColumn, "")
+            End Using
+        End Sub
+
         Public Sub ClearSorting()
             For Each c In Columns
                 c.SortOrder = Data.ColumnSortOrder.None
@@ -808,8 +844,8 @@ Namespace DevExpress.XtraGrid.Views.Grid
     Public Class GridView
         Inherits ColumnView
         Public Property FocusRectStyle As DrawFocusRectStyle
-        Public Property VertScrollVisibility As Integer
-        Public Property HorzScrollVisibility As Integer
+        Public Property VertScrollVisibility As ScrollVisibility = ScrollVisibility.Auto
+        Public Property HorzScrollVisibility As ScrollVisibility = ScrollVisibility.Auto
         Public Property RowHeight As Integer = -1
         Public Property GroupPanelText As String = ""
         Public ReadOnly Property GroupSummary As New GridGroupSummaryItemCollection
@@ -840,23 +876,54 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Return OptionsCustomization.AllowSort
         End Function
 
+        ''' <summary>The column header menu: sort, hide, show all.</summary>
+        Private Function ColumnMenu(col As GridColumn) As GridViewMenu
+            Dim loc = Localization.GridLocalizer.Active
+            Dim m As New GridViewMenu With {.MenuType = GridMenuType.Column}
+            m.Items.Add(New Utils.Menu.DXMenuItem(loc.GetLocalizedString(Localization.GridStringId.MenuColumnSortAscending), Sub() SortBy(col, Data.ColumnSortOrder.Ascending)))
+            m.Items.Add(New Utils.Menu.DXMenuItem(loc.GetLocalizedString(Localization.GridStringId.MenuColumnSortDescending), Sub() SortBy(col, Data.ColumnSortOrder.Descending)))
+            m.Items.Add(New Utils.Menu.DXMenuItem(loc.GetLocalizedString(Localization.GridStringId.MenuColumnClearSorting), Sub() ClearSorting()))
+            m.Items.Add(New Utils.Menu.DXMenuItem(loc.GetLocalizedString(Localization.GridStringId.MenuColumnRemoveColumn), Sub() col.Visible = False))
+            m.Items.Add(New Utils.Menu.DXMenuItem(loc.GetLocalizedString(Localization.GridStringId.MenuColumnShowAllColumns), Sub()
+                                                                                                                          For Each c In Columns
+                                                                                                                              c.Visible = True
+                                                                                                                          Next
+                                                                                                                      End Sub))
+            Return m
+        End Function
+
+        Private Sub SortBy(col As GridColumn, order As Data.ColumnSortOrder)
+            For Each c In Columns
+                c.SortOrder = Data.ColumnSortOrder.None
+            Next
+            col.SortOrder = order
+            col.SortIndex = 0
+            RefreshData()
+        End Sub
+
         Protected Overrides Sub OnCellClick(e As DataGridViewCellMouseEventArgs, clicks As Integer)
-            If e.RowIndex < 0 Then Return
+            If e.RowIndex < 0 Then
+                Dim col = ShownColumnAt(e.ColumnIndex)
+                If col Is Nothing OrElse e.Button <> MouseButtons.Right OrElse Not OptionsMenu.EnableColumnMenu Then Return
+                ShowMenu(New PopupMenuShowingEventArgs(ColumnMenu(col), GridControl.InvalidRowHandle))
+                Return
+            End If
             Dim me2 As New MouseEventArgs(e.Button, clicks, e.X, e.Y, e.Delta)
             RaiseEvent RowClick(Me, New RowClickEventArgs(me2, e.RowIndex))
             If e.Button = MouseButtons.Right AndAlso clicks = 1 Then
-                Dim menu As New GridViewMenu With {.MenuType = GridMenuType.Row}
-                Dim pe As New PopupMenuShowingEventArgs(menu, e.RowIndex)
-                RaiseEvent PopupMenuShowing(Me, pe)
-                If pe.Allow AndAlso pe.Menu IsNot Nothing AndAlso pe.Menu.Items.Count > 0 Then
-                    Dim cms As New ContextMenuStrip()
-                    For Each it In pe.Menu.Items
-                        Dim item = it
-                        cms.Items.Add(it.Caption, Nothing, Sub() item.PerformClick()).Enabled = it.Enabled
-                    Next
-                    cms.Show(Cursor.Position)
-                End If
+                ShowMenu(New PopupMenuShowingEventArgs(New GridViewMenu With {.MenuType = GridMenuType.Row}, e.RowIndex))
             End If
+        End Sub
+
+        Private Sub ShowMenu(pe As PopupMenuShowingEventArgs)
+            RaiseEvent PopupMenuShowing(Me, pe)
+            If Not pe.Allow OrElse pe.Menu Is Nothing OrElse Not pe.Menu.Items.Any(Function(i) i.Visible) Then Return
+            Dim cms As New ContextMenuStrip()
+            For Each it In pe.Menu.Items.Where(Function(i) i.Visible)
+                Dim item = it
+                cms.Items.Add(it.Caption, Nothing, Sub() item.PerformClick()).Enabled = it.Enabled
+            Next
+            cms.Show(Cursor.Position)
         End Sub
 
         Protected Overrides Sub FormatCell(sender As Object, e As DataGridViewCellFormattingEventArgs)
@@ -978,6 +1045,11 @@ Namespace DevExpress.XtraGrid.Views.Tile
         Public ReadOnly Property OptionsTiles As New TileViewOptionsTiles
         Public Event ItemCustomize As TileViewItemCustomizeEventHandler
         Public Event ItemClick As EventHandler
+        Public Sub New()
+        End Sub
+        Public Sub New(grid As GridControl)
+            GridControl = grid
+        End Sub
         ''' <summary>The elements of a row's tile, after ItemCustomize.</summary>
         Public Function GetTileItem(rowHandle As Integer) As TileViewItem
             Dim it As New TileViewItem()
@@ -1002,7 +1074,10 @@ Namespace DevExpress.XtraGrid.Extensions
         Friend Sub New(view As ColumnView)
             Me.view = view
         End Sub
-        Public Function Add(Of TValue)(member As System.Linq.Expressions.Expression(Of Func(Of T, TValue)), Optional configure As Action(Of GridColumn) = Nothing) As GridColumn
+        Public Function Add(Of TValue)(member As System.Linq.Expressions.Expression(Of Func(Of T, TValue)), caption As String) As GridColumn
+            Return Add(member, Sub(ByRef c As GridColumn) c.Caption = caption)
+        End Function
+        Public Function Add(Of TValue)(member As System.Linq.Expressions.Expression(Of Func(Of T, TValue)), Optional configure As ColumnSetup = Nothing) As GridColumn
             Dim body = member.Body
             If TypeOf body Is System.Linq.Expressions.UnaryExpression Then body = DirectCast(body, System.Linq.Expressions.UnaryExpression).Operand
             Dim name = DirectCast(body, System.Linq.Expressions.MemberExpression).Member.Name
@@ -1015,7 +1090,10 @@ Namespace DevExpress.XtraGrid.Extensions
         End Function
     End Class
 
-    Friend Class ColumnViewSettings(Of T)
+    Public Delegate Sub ColumnSetup(ByRef column As GridColumn)
+    Public Delegate Sub ColumnViewSettingsHandler(settings As Object)
+
+    Public Class ColumnViewSettings(Of T)
         Implements IColumnViewSettings(Of T)
         Public Sub New(view As ColumnView)
             Columns = New ColumnsSettings(Of T)(view)
@@ -1025,21 +1103,75 @@ Namespace DevExpress.XtraGrid.Extensions
 
 End Namespace
 
-Namespace DevExpress.XtraGrid
+' The With extensions are reached from files that import DevExpress.XtraGrid, .Views.Base or
+' .Extensions, so their module stands in the global namespace.
+Namespace Global
     Public Module ColumnViewExtensions
         ''' <summary>Lets configure add columns for the members of T.</summary>
         <Runtime.CompilerServices.Extension>
-        Public Sub [With](Of T)(view As ColumnView, configure As Action(Of Extensions.IColumnViewSettings(Of T)))
-            configure(New Extensions.ColumnViewSettings(Of T)(view))
+        Public Sub [With](Of T)(view As DevExpress.XtraGrid.Views.Base.ColumnView, configure As Action(Of DevExpress.XtraGrid.Extensions.IColumnViewSettings(Of T)))
+            configure(New DevExpress.XtraGrid.Extensions.ColumnViewSettings(Of T)(view))
         End Sub
+
+        ''' <summary>For a method given by AddressOf without (Of T): T is read from the settings type
+        ''' that the method (or the stub Visual Basic puts before it) takes.</summary>
+        <Runtime.CompilerServices.Extension>
+        Public Sub [With](view As DevExpress.XtraGrid.Views.Base.ColumnView, configure As DevExpress.XtraGrid.Extensions.ColumnViewSettingsHandler)
+            Dim t = SettingsItemType(configure.Method, 0)
+            If t Is Nothing Then Throw New ArgumentException("The method does not take an IColumnViewSettings(Of T).")
+            configure(Activator.CreateInstance(GetType(DevExpress.XtraGrid.Extensions.ColumnViewSettings(Of )).MakeGenericType(t), view))
+        End Sub
+
+        Private Function SettingsItemType(m As Reflection.MethodBase, depth As Integer) As Type
+            For Each p In m.GetParameters()
+                Dim pt = p.ParameterType
+                If pt.IsGenericType AndAlso pt.GetGenericTypeDefinition() Is GetType(DevExpress.XtraGrid.Extensions.IColumnViewSettings(Of )) Then Return pt.GetGenericArguments()(0)
+            Next
+            Dim body = m.GetMethodBody()
+            If depth > 1 OrElse body Is Nothing Then Return Nothing
+            Dim il = body.GetILAsByteArray()
+            For i = 0 To il.Length - 5
+                If il(i) <> &H28 AndAlso il(i) <> &H6F Then Continue For
+                Try
+                    Dim called = m.Module.ResolveMethod(BitConverter.ToInt32(il, i + 1))
+                    Dim t = SettingsItemType(called, depth + 1)
+                    If t IsNot Nothing Then Return t
+                Catch ex As ArgumentException
+                End Try
+            Next
+            Return Nothing
+        End Function
     End Module
 End Namespace
 
 Namespace DevExpress.XtraGrid.Localization
+    Public Enum GridStringId
+        MenuColumnSortAscending
+        MenuColumnSortDescending
+        MenuColumnClearSorting
+        MenuColumnRemoveColumn
+        MenuColumnShowAllColumns
+        MenuColumnShowColumnChooser
+        MenuColumnFilter
+        MenuColumnFilterEditor
+        MenuColumnShowVisualEditor
+    End Enum
+
+    ''' <summary>The captions of the grid's menu items.</summary>
     Public Class GridLocalizer
         Public Shared Property Active As GridLocalizer = New GridLocalizer()
-        Public Overridable Function GetLocalizedString(id As Integer) As String
-            Return ""
+        Public Overridable Function GetLocalizedString(id As GridStringId) As String
+            Select Case id
+                Case GridStringId.MenuColumnSortAscending : Return "Sort Ascending"
+                Case GridStringId.MenuColumnSortDescending : Return "Sort Descending"
+                Case GridStringId.MenuColumnClearSorting : Return "Clear Sorting"
+                Case GridStringId.MenuColumnRemoveColumn : Return "Remove This Column"
+                Case GridStringId.MenuColumnShowAllColumns : Return "Show All Columns"
+                Case GridStringId.MenuColumnShowColumnChooser : Return "Column Chooser"
+                Case GridStringId.MenuColumnFilter : Return "Filter..."
+                Case GridStringId.MenuColumnFilterEditor : Return "Filter Editor..."
+                Case Else : Return "Visual Editor..."
+            End Select
         End Function
     End Class
 End Namespace

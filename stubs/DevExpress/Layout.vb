@@ -287,6 +287,11 @@ Namespace DevExpress.XtraLayout
             Items.Add(g)
             Return g
         End Function
+        Public Function AddGroup(group As LayoutGroup) As LayoutGroup
+            Items.Add(group)
+            Owner?.PerformLayout()
+            Return group
+        End Function
         Public Function AddTabbedGroup() As TabbedControlGroup
             Dim g As New TabbedControlGroup()
             Items.Add(g)
@@ -329,12 +334,12 @@ Namespace DevExpress.XtraLayout
     ''' <summary>Places the controls of Root's items; draws their captions.</summary>
     Public Class LayoutControl
         Inherits Panel
-        Implements ISupportInitialize
+        Implements ISupportInitialize, XtraEditors.IStyleController
         Private _root As LayoutControlGroup
         Public Property AllowCustomization As Boolean = True
         Public ReadOnly Property OptionsCustomizationForm As New OptionsCustomizationForm
         Public ReadOnly Property LookAndFeel As New LookAndFeel.UserLookAndFeel
-        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property Appearance As New AppearanceObject Implements XtraEditors.IStyleController.Appearance
         Public Sub New()
             Root = New LayoutControlGroup With {.Name = "Root", .GroupBordersVisible = False}
             AutoScroll = True

@@ -467,6 +467,16 @@ Namespace DevExpress.XtraTreeList
             End Try
         End Sub
 
+        ''' <summary>The position in Nodes of the first node shown, or -1.</summary>
+        Public ReadOnly Property TopVisibleNodeIndex As Integer
+            Get
+                For i = 0 To Nodes.Count - 1
+                    If Nodes(i).Visible Then Return i
+                Next
+                Return -1
+            End Get
+        End Property
+
         Public Sub ShowLoadingPanel()
             Cursor = Cursors.WaitCursor
         End Sub
@@ -553,6 +563,22 @@ Namespace DevExpress.XtraTreeList.Nodes
                 Return Enumerable.Range(0, Math.Max(Tree.Columns.Count, If(cells.Count = 0, 0, cells.Keys.Max() + 1))).Select(Function(i) GetValue(i)).ToArray()
             End Get
         End Property
+        ''' <summary>The next node shown after this one (children first), or Nothing.</summary>
+        Public ReadOnly Property NextVisibleNode As TreeListNode
+            Get
+                Dim all = TreeList.AllNodes(Tree.Nodes).Where(Function(n) n.Visible).ToList()
+                Dim i = all.IndexOf(Me)
+                Return If(i >= 0 AndAlso i + 1 < all.Count, all(i + 1), Nothing)
+            End Get
+        End Property
+        Public Property Selected As Boolean
+            Get
+                Return Tree.FocusedNode Is Me
+            End Get
+            Set(value As Boolean)
+                If value Then Tree.FocusedNode = Me Else If Tree.FocusedNode Is Me Then Tree.FocusedNode = Nothing
+            End Set
+        End Property
         Public ReadOnly Property HasChildren As Boolean
             Get
                 Return Nodes.Count > 0
@@ -608,6 +634,7 @@ Namespace DevExpress.XtraTreeList.Nodes
         Protected Overrides Sub ClearItems()
             Dim had = Count > 0
             MyBase.ClearItems()
+            If parent Is Nothing Then tree.NextId = 0
             If had Then tree.NodeRemoved(Nothing)
         End Sub
     End Class

@@ -246,9 +246,12 @@ Namespace DevExpress.Utils.Menu
     Public Class DXMenuItemCollection
         Inherits List(Of DXMenuItem)
     End Class
-    Public Class DXPopupMenu
+    Public Class DXSubMenuItem
         Inherits DXMenuItem
         Public ReadOnly Property Items As New DXMenuItemCollection
+    End Class
+    Public Class DXPopupMenu
+        Inherits DXSubMenuItem
     End Class
 End Namespace
 

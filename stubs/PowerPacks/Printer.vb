@@ -330,8 +330,9 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
         ''' <summary>Draws picture (or the part x2, y2, width2, height2 of it) at x1, y1, sized to
         ''' width1 x height1; a NaN size is the picture's own.</summary>
         Public Sub PaintPicture(picture As Image, x1 As Single, y1 As Single, Optional width1 As Single = Single.NaN, Optional height1 As Single = Single.NaN, Optional x2 As Single = 0, Optional y2 As Single = 0, Optional width2 As Single = Single.NaN, Optional height2 As Single = Single.NaN)
-            ' image pixels in one scale unit
-            Dim kx = TwipsPer(-1, True) * picture.HorizontalResolution / 1440, ky = TwipsPer(-1, False) * picture.VerticalResolution / 1440
+            ' image pixels in one scale unit (an image without a resolution counts as 96 dpi)
+            Dim kx = TwipsPer(-1, True) * If(picture.HorizontalResolution > 0, picture.HorizontalResolution, 96) / 1440
+            Dim ky = TwipsPer(-1, False) * If(picture.VerticalResolution > 0, picture.VerticalResolution, 96) / 1440
             If Single.IsNaN(width1) Then width1 = picture.Width / kx
             If Single.IsNaN(height1) Then height1 = picture.Height / ky
             If Single.IsNaN(width2) Then width2 = picture.Width / kx - x2

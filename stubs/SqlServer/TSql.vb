@@ -37,10 +37,11 @@ Public Module TSql
         ' 020 PatchDB drops a column's default constraint through sys.default_constraints.
         sql = Regex.Replace(sql, "^\s*DECLARE\s+@tableName\s+VARCHAR\(MAX\)\s*=\s*'([^']*)';\s*DECLARE\s+@columnName\s+VARCHAR\(MAX\)\s*=\s*'([^']*)';.*SYS\.DEFAULT_CONSTRAINTS.*$",
                             "ALTER TABLE `$1` ALTER COLUMN `$2` DROP DEFAULT", RO)
-        ' Mask string literals so that nothing below touches their text.
+        ' Mask string literals so that nothing below touches their text. Dates written the way the
+        ' program writes them for SQL Server (yyyyMMdd HH:mm:ss) get the form MariaDB reads.
         Dim lits As New List(Of String)
         Dim s = Regex.Replace(sql, "(?:(?<![\w@])N)?('(?:[^']|'')*')", Function(m)
-                                                                      lits.Add(m.Groups(1).Value)
+                                                                      lits.Add(Regex.Replace(m.Groups(1).Value, "^'(\d{4})(\d\d)(\d\d)( \d\d:\d\d(:\d\d(\.\d+)?)?)'$", "'$1-$2-$3$4'"))
                                                                       Return ChrW(1) & (lits.Count - 1) & ChrW(2)
                                                                   End Function)
         ' IF [NOT] EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'x') ...) statement

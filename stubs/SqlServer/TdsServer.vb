@@ -2,7 +2,6 @@
 ' System.Data.SqlClient (and FreeTDS's ODBC driver) uses, and hands each statement to MariaDB
 ' through MySqlConnector after TSql.Rewrite has turned the T-SQL into MariaDB's dialect.
 ' Start: mono SqlServer.exe <port> [MariaDB server[:port]]
-Imports System.Threading
 
 Public Module Program
     Public MariaDbHost As String = "127.0.0.1"
@@ -357,6 +356,7 @@ Public Class TdsSession
     ''' <summary>TABNAME and COLINFO: each column's base table and name, and whether it is a key (for SqlCommandBuilder and KeyInfo).</summary>
     Private Sub WriteBrowseInfo(schema As DataTable)
         Dim tables = schema.Rows.Cast(Of DataRow)().Select(Function(x) x("BaseTableName").ToString()).Where(Function(x) x <> "").Distinct().ToList()
+        If tables.Count = 0 Then Return
         W(&HA4) : W16(tables.Sum(Function(t) 3 + t.Length * 2))
         For Each t In tables : W(1) : WUSVar(t) : Next
         Dim info As New MemoryStream(), saved = outBuf

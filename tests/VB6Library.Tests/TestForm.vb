@@ -31,6 +31,15 @@ Public Class TestForm
         ChangeCount += 1
     End Sub
 
+    Private Sub txtName_KeyPress(ByRef KeyAscii As Short) Handles txtName.KeyPress
+        ' digits are refused, letters typed in upper case
+        If KeyAscii >= 48 AndAlso KeyAscii <= 57 Then
+            KeyAscii = 0
+        Else
+            KeyAscii = CShort(Asc(UCase(Chr(KeyAscii))))
+        End If
+    End Sub
+
     Private Sub chkActive_Click() Handles chkActive.Click
         ChkClicks += 1
     End Sub

@@ -1,0 +1,3 @@
+' The sibling library 004 (DorteTia.VBPowerPack) calls the Friend helpers of Module Functions;
+' it is signed with this library's key file, so the public key below is this library's own.
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("DorteTiaVBPowerPack, PublicKey=0024000004800000940000000602000000240000525341310004000001000100a5a1d0ef39c652e5ca75632b7ef7d1aa8e66b37cc2506d5d7945d733d932289c25a4721ea95f6b3d0a0f77d5b45681e0655cf062e84dec4163541d3f3c0e2ab8e54da7bdb6a6ad6dff4e9a135f9eb329b436cba3f66ce6838fce0b2e5feab43acf8c0648ba62cd322cc17b16a41da80b155f54ee039a5f4f5ec411ee62abf7c2")>
