@@ -1,20 +1,20 @@
 ''' <summary>
-''' Runs the library against MariaDB through the ODBC driver (database lightodbc_test, made by
-''' .ci/run). LIGHTODBC_TEST_CS overrides the connection string.
+''' Runs the library through the ODBC DSN LockView5-Main (driver "SQL Server") against the SQL
+''' Server stand-in that .ci/run starts. LIGHTODBC_TEST_CS overrides the connection string.
 ''' </summary>
 Public Class LightOdbcTests
     Implements IDisposable
 
     Private Shared ReadOnly ConnStr As String =
         If(Environment.GetEnvironmentVariable("LIGHTODBC_TEST_CS"),
-           "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Database=lightodbc_test;Uid=lightodbc;Pwd=lightodbc;")
+           "DSN=LockView5-Main;UID=lockview;PWD=lockview")
 
     Private ReadOnly conn As New ADOConnection(ADOLibraryKind.Odbc)
 
     Public Sub New()
         conn.Open(ConnStr)
         conn.Execute("DROP TABLE IF EXISTS items")
-        conn.Execute("CREATE TABLE items (id INT NOT NULL AUTO_INCREMENT PRIMARY KEY, name VARCHAR(50) NOT NULL, qty INT NULL)")
+        conn.Execute("CREATE TABLE items (id INT IDENTITY(1,1) NOT NULL PRIMARY KEY, name NVARCHAR(50) NOT NULL, qty INT NULL)")
         conn.Execute("INSERT INTO items (name, qty) VALUES ('bolt', 5), ('nut', NULL), ('washer', 12)")
     End Sub
 
@@ -36,7 +36,7 @@ Public Class LightOdbcTests
     <Fact>
     Public Sub ConnectionOpensAndCloses()
         Assert.Equal(CInt(ADOObjectStateEnum.adStateOpen), conn.State)
-        Assert.Equal("lightodbc_test", conn.DefaultDatabase)
+        Assert.Equal("lockview", conn.DefaultDatabase.ToLower())
         conn.Close()
         Assert.Equal(CInt(ADOObjectStateEnum.adStateClosed), conn.State)
     End Sub
