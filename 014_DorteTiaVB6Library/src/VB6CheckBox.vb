@@ -1,13 +1,6 @@
 Option Explicit On
 Option Strict On
 
-Imports VB = Microsoft.VisualBasic
-Imports System
-Imports System.Drawing
-Imports System.ComponentModel
-Imports System.Windows.Forms
-Imports DorteTia.VB6Library.Events
-
 ''' <summary>
 ''' A basic wrapper to provide the functionally for a VB6 OptionButton.
 ''' </summary>

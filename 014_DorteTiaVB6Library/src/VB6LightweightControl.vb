@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 ''' <summary>
 ''' Base of the windowless VB6 controls (VB6Line, VB6Shape): a component drawn by its container
 ''' (form, user control, tab) through Refresh, with the border properties the two share.

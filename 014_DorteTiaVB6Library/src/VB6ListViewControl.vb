@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 ''' <summary>
 ''' The VB6 ListView (MSComctlLib.ListView) as a wrapper around a .NET ListView, like
 ''' VB6StatusBar: ListItems and ColumnHeaders hold the VB6 item objects, Icons and SmallIcons the

@@ -1,5 +1,3 @@
-Imports System.ComponentModel
-
 ''' <summary>
 ''' The VB6 MonthView (MSComCtl2.MonthView) over the .NET MonthCalendar: Value is the selected
 ''' date, StartOfWeek the VB6 day numbering (Sunday = 1), and clicking a date raises DateClick,

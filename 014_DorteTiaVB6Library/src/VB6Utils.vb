@@ -351,7 +351,12 @@ Public Module VB6Utils
             If evt IsNot Nothing Then field = t.GetField(evt.Name & "Event", flags)
             t = t.BaseType
         Loop
-        If evt Is Nothing Then Return
+        If evt Is Nothing Then
+            ' a VB6 event the class declares under another name (TranslateEvents "Close=CloseEvent6")
+            Dim netName As String = TranslatedEventName(sender.GetType(), eventName)
+            If netName IsNot Nothing Then DispatchEvent(sender, netName, args)
+            Return
+        End If
 
         Dim dispatcher As Events.VB6EventDispatcherBase = Nothing
         EventDispatchers.TryGetValue(evt.EventHandlerType, dispatcher)
@@ -377,6 +382,17 @@ Public Module VB6Utils
         Dim arrayHandler = dispatcher.GetControlArrayHandler(owner, method)
         If arrayHandler IsNot Nothing Then dispatcher.Dispatch(arrayHandler, index, args)
     End Sub
+
+    Private Function TranslatedEventName(ByVal t As Type, ByVal eventName As String) As String
+        For Each attr As VB6ObjectAttribute In t.GetCustomAttributes(GetType(VB6ObjectAttribute), True)
+            If String.IsNullOrEmpty(attr.TranslateEvents) Then Continue For
+            For Each pair In attr.TranslateEvents.Split(","c)
+                Dim parts = pair.Split("="c)
+                If parts.Length = 2 AndAlso String.Equals(parts(0).Trim(), eventName, StringComparison.OrdinalIgnoreCase) Then Return parts(1).Trim()
+            Next
+        Next
+        Return Nothing
+    End Function
 
     ''' <summary>Raises an event whose one ByRef argument a handler may set (a cancel flag, ...).</summary>
     Public Sub DispatchCancelableEvent(Of T)(ByVal sender As Object, ByVal eventName As String, ByRef value As T)
@@ -1065,17 +1081,30 @@ Public Module VB6Utils
         End Get
     End Property
 
-    ''' <summary>Builds TypesWithProgID from the loaded assemblies (once; new assemblies are added later).</summary>
+    ''' <summary>
+    ''' Builds TypesWithProgID from the loaded assemblies and the program's own assemblies they
+    ''' reference (each assembly once; later ones are added on the next call).
+    ''' </summary>
     Public Sub ParseClientAssembly()
         If m_TypesWithProgID Is Nothing Then m_TypesWithProgID = New Dictionary(Of String, Type)(StringComparer.OrdinalIgnoreCase)
-        For Each asm In AppDomain.CurrentDomain.GetAssemblies()
-            If asm.IsDynamic OrElse ParsedAssemblies.Contains(asm) Then Continue For
+        Dim queue As New Queue(Of Reflection.Assembly)(AppDomain.CurrentDomain.GetAssemblies())
+        Do While queue.Count > 0
+            Dim asm = queue.Dequeue()
+            If asm.IsDynamic OrElse ParsedAssemblies.Contains(asm) Then Continue Do
             ParsedAssemblies.Add(asm)
+            For Each ref In asm.GetReferencedAssemblies()
+                If ref.Name = "mscorlib" OrElse ref.Name.StartsWith("System") OrElse ref.Name.StartsWith("Microsoft.") Then Continue For
+                Try
+                    queue.Enqueue(Reflection.Assembly.Load(ref))
+                Catch ex As Exception
+                    ' an assembly that is not there offers no ProgIDs
+                End Try
+            Next
             Dim types As Type()
             Try
                 types = asm.GetExportedTypes()
             Catch ex As Exception
-                Continue For
+                Continue Do
             End Try
             For Each t In types
                 If Not t.IsClass OrElse t.IsAbstract Then Continue For
@@ -1085,7 +1114,7 @@ Public Module VB6Utils
                     If Not m_TypesWithProgID.ContainsKey(vb6Obj.TypeName) Then m_TypesWithProgID.Add(vb6Obj.TypeName, t)
                 Next
             Next
-        Next
+        Loop
     End Sub
 
     Private ReadOnly ParsedAssemblies As New HashSet(Of Reflection.Assembly)

@@ -108,13 +108,13 @@ Public Class jSQLdb
         Cmd.CommandText = sb.ToString
         Return Cmd
     End Function
-    Function doCmd(Optional st As String = Nothing) As Integer
+    Function doCmd(Optional st As String = Nothing) As Integer Implements jsql.doCmd
         Return gcCmd(st).ExecuteNonQuery()
     End Function
-    Function doObjScalar(Optional st As String = Nothing) As Object
+    Function doObjScalar(Optional st As String = Nothing) As Object Implements jsql.doObjScalar
         Return gcCmd(st).ExecuteScalar
     End Function
-    Function doReader(Optional st As String = Nothing) As IDataReader
+    Function doReader(Optional st As String = Nothing) As IDataReader Implements jsql.doReader
         Return gcCmd(st).ExecuteReader
     End Function
 

@@ -14,7 +14,7 @@ Public Class jSQLodbc
     Public errors As New List(Of Exception)
     ' used when building command
     Public _myParamCount As Integer
-    Public ReadOnly Property myParamCount As Integer
+    Public ReadOnly Property myParamCount As Integer Implements jsql.myParamCount
         Get
             Return _myParamCount
         End Get
@@ -22,7 +22,7 @@ Public Class jSQLodbc
     ''' <summary>
     ''' This ODBC implementation always returns Nothing here.
     ''' </summary>
-    Public ReadOnly Property sqlCon As SqlClient.SqlConnection
+    Public ReadOnly Property sqlCon As SqlClient.SqlConnection Implements jsql.sqlCon
         Get
             Return Nothing
         End Get

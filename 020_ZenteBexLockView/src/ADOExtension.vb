@@ -9,6 +9,7 @@ Public Module ADOExtension
     '''https://github.com/dortetia/LightODBC
     '''This is required for ADOConnection related unit tests!
 
+    <System.Runtime.CompilerServices.Extension>
     Public Function ExecuteQuery(conn As ADOConnection, sql As String) As ADORecordset
         ' In test runs the passed connection is replaced by a newly opened one built from the test
         ' connection string.
@@ -36,6 +37,7 @@ Public Module ADOExtension
         End If
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Public Sub ExecuteSqlNonQuery(conn As ADOConnection, sql As String)
         If ZenteBex.lvupdate.Models.ContextSQL.OrmGlobal.IsTesting Then
             ' In test runs the statement goes through SqlClient, and conn is ignored.

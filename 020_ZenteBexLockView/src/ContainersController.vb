@@ -10,7 +10,7 @@ Public NotInheritable Class ContainersController
 
     End Sub
 
-    Public Shared Async Function GetAsBinding(ByVal DbContext As ContextSql) As Task(Of BindingList(Of Container))
+    Public Shared Async Function GetAsBinding(ByVal DbContext As ContextSql) As Task(Of BindingList(Of lvupdate.Models.ContextSQL.Container))
 
 
         ' Only undeleted rows are loaded, but Local also keeps containers this context tracked

@@ -1,4 +1,4 @@
-Imports ZenteBex.IxlaLix.Product
+Imports IxlaLix.Product
 Imports ZenteBex.lvupdate.Models.ContextSQL
 
 Public NotInheritable Class LockSyncController

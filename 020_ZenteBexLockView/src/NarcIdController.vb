@@ -18,7 +18,7 @@ Public NotInheritable Class NarcIdController
     ''' Returns a deferred query. It runs only when enumerated, so the context must still be open at
     ''' that point.
     ''' </summary>
-    Public Shared Function DrugLogsUnion(db As Models.ContextSQL.ContextSql) As IQueryable(Of DrugLogCommon)
+    Public Shared Function DrugLogsUnion(db As lvupdate.Models.ContextSQL.ContextSql) As IQueryable(Of DrugLogCommon)
 
 
         ' The left join keeps logs whose LockSN matches no lock. For those rows LockLocation comes
@@ -63,7 +63,7 @@ Public NotInheritable Class NarcIdController
 
     End Function
 
-    Public Shared Function DrugLogsUnionForTagEditor(db As Models.ContextSQL.ContextSql) As IQueryable(Of DrugLogCommon)
+    Public Shared Function DrugLogsUnionForTagEditor(db As lvupdate.Models.ContextSQL.ContextSql) As IQueryable(Of DrugLogCommon)
         ' Drops logs with a null, empty or whitespace-only status, the same filter the SQL in
         ' GetDrugsNew applies.
         Dim tagQuery = From log In db.DrugLogs
@@ -82,19 +82,19 @@ Public NotInheritable Class NarcIdController
                                    .TagNumber = logArchive.TagNumber}
         Return tagQuery.Union(logsArchiveQuery)
     End Function
-    Public Shared Function TagEditor(db As Models.ContextSQL.ContextSql) As IQueryable(Of Models.ContextSQL.Drug)
+    Public Shared Function TagEditor(db As lvupdate.Models.ContextSQL.ContextSql) As IQueryable(Of lvupdate.Models.ContextSQL.Drug)
         ' Container and DrugType are loaded in the same query, so callers can read them without
         ' further queries.
         Return From e In db.Drugs.Include(Function(e) e.Container).Include(Function(e) e.DrugType) Where e.Deleted = False
 
     End Function
 
-    Public Shared Function GetContainers(db As Models.ContextSQL.ContextSql) As IQueryable(Of Models.ContextSQL.Container)
+    Public Shared Function GetContainers(db As lvupdate.Models.ContextSQL.ContextSql) As IQueryable(Of lvupdate.Models.ContextSQL.Container)
         Dim q = From container In db.Containers Where container.Deleted = False Order By container.ContainerName
         Return q
     End Function
 
-    Public Shared Function GetDrugs(db As Models.ContextSQL.ContextSql) As IQueryable(Of Models.ContextSQL.Drug)
+    Public Shared Function GetDrugs(db As lvupdate.Models.ContextSQL.ContextSql) As IQueryable(Of lvupdate.Models.ContextSQL.Drug)
         Dim q = From drug In db.Drugs Where drug.Deleted = False
 
         Return q
@@ -102,7 +102,7 @@ Public NotInheritable Class NarcIdController
     ''' <summary>
     ''' Runs at once with ToList, unlike the deferred queries above.
     ''' </summary>
-    Public Shared Function GetDrugsNew(db As Models.ContextSQL.ContextSql) As List(Of DrugWithLatestStatus)
+    Public Shared Function GetDrugsNew(db As lvupdate.Models.ContextSQL.ContextSql) As List(Of DrugWithLatestStatus)
 
         ' For each tag the newest EventDate wins, and ties go to the higher ID. The filtered logs
         ' never carry a null status, so a null l.Status means the drug had no log and is kept.
@@ -128,12 +128,12 @@ Public NotInheritable Class NarcIdController
         Return db.Database.SqlQuery(Of DrugWithLatestStatus)(sql).ToList
 
     End Function
-    Public Shared Function GetDrugTypes(db As Models.ContextSQL.ContextSql) As IQueryable(Of Models.ContextSQL.DrugType)
+    Public Shared Function GetDrugTypes(db As lvupdate.Models.ContextSQL.ContextSql) As IQueryable(Of lvupdate.Models.ContextSQL.DrugType)
         Dim q = From drugType In db.DrugTypes Where drugType.Deleted = False
 
         Return q
     End Function
-    Public Shared Function GetIncidents(db As Models.ContextSQL.ContextSql) As IQueryable(Of Models.ContextSQL.Incident)
+    Public Shared Function GetIncidents(db As lvupdate.Models.ContextSQL.ContextSql) As IQueryable(Of lvupdate.Models.ContextSQL.Incident)
         Return From e In db.Incidents Where e.Deleted = False
 
     End Function

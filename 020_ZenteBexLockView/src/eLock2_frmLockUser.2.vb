@@ -30,7 +30,6 @@ Partial Friend Class eLock2_frmLockUser
     'new or deleted users, as well as just deleted users
 
     'Declare tooltip variable
-    Private WithEvents PriralixTooltip As clsToolTip
     Private Sub PRIRALIXToolTip_Popup(sender As Object, e As PopupEventArgs) Handles PriralixTooltip.Popup
         e.ToolTipSize = New System.Drawing.Size(189, 129)
     End Sub

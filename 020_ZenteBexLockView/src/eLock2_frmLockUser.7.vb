@@ -167,7 +167,7 @@ Partial Friend Class eLock2_frmLockUser
 
     Private _tooltip As New cTooltip
     Private _lvu As New lvupdate.clsUpdate
-    Public PriralixTooltip As New clsToolTip(cmdPRIRALIXToolTip)
+    Public WithEvents PriralixTooltip As New clsToolTip(cmdPRIRALIXToolTip)
 
     Private txtFromTimeSelectedDone As Boolean = False
 

@@ -12,7 +12,6 @@ Imports LvCommonAppdata
 Partial Friend Class frmDayTime
     Inherits DorteTia.VB6Library.VB6Form
 
-    Public Property LockUserForm() As eLock2_frmLockUser
 
     Private Sub cmdOK_Click() Handles cmdOK.Click
         Const cSub = "cmdOK_Click"

@@ -12,12 +12,6 @@ Partial Friend Class frmManufacturer
 
 #Region "Constants"
 
-    ''' <summary>
-    ''' Both constants are also column widths in MakeRowString, so changing them changes the printed
-    ''' and saved layouts.
-    ''' </summary>
-    Private Const ElockDefaultArylockIndex As Int32 = 13
-    Private Const DortatroDefaultArylockIndex As Int32 = 16
 
 #End Region
 

@@ -22,7 +22,7 @@ Partial Public Class frmNarcId
 
     End Sub
 
-    Private Async Function LoadContainers() As Task(Of BindingList(Of Container))
+    Private Async Function LoadContainers() As Task(Of BindingList(Of lvupdate.Models.ContextSQL.Container))
         ' Local lists only entities the context already tracks, so this load must come first.
         NarcIdController.GetContainers(_dbContext).Load()
 

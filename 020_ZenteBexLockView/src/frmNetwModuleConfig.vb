@@ -50,7 +50,7 @@ Partial Friend Class frmNetwModuleConfig : Inherits VB6Form
     Friend WithEvents optEAPType_01 As RadioButton
     Friend WithEvents optEAPType_00 As RadioButton
     Friend WithEvents chkSkipRootCA As CheckBox
-    Friend WithEvents pnlShowLastCerts As Panel
+    Friend WithEvents pnlShowLastCerts As System.Windows.Forms.Panel
     Friend WithEvents optBand_02 As RadioButton
 
     ''' <summary>

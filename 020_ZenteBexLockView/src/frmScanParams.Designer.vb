@@ -536,8 +536,8 @@ Partial Class frmScanParams
     Friend WithEvents btnWriteScan As SimpleButton
     Friend WithEvents btnExit As SimpleButton
     Friend WithEvents btnWrite As SimpleButton
-    Friend WithEvents pnlButtonsMoreWin As Panel
-    Friend WithEvents pnlButtonsManuf As Panel
+    Friend WithEvents pnlButtonsMoreWin As System.Windows.Forms.Panel
+    Friend WithEvents pnlButtonsManuf As System.Windows.Forms.Panel
     Friend WithEvents btnSave As SimpleButton
     Friend WithEvents lblTagPop As LabelControl
     Friend WithEvents txtTagPop As TextEdit

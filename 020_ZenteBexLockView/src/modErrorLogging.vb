@@ -1,6 +1,6 @@
 Imports System.Text
 Imports ZenteBex.lvupdate
-Imports ZenteBex.IxlaLix
+Imports IxlaLix
 Imports ZenteBex.LockView.Helpers
 
 Module modErrorLogging

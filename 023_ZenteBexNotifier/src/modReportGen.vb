@@ -365,7 +365,7 @@ ErrHandler:
             Else     ' monthly target
                 ' The monthly case covers every RepFreq other than 0 and 1. In this branch
                 ' iHourDiff holds a difference in days, not hours.
-                Dim iCurMthDay As Short = Day(datServerNow)
+                Dim iCurMthDay As Short = DateAndTime.Day(datServerNow)
                 Dim iTargMthDay As Short = rsSRDD.Fields("TargetDay").Value + 1 ' +1 b/c of user-unfriendly difference btw Mthday values here & targdayOfMth ComboBox
                 iHourDiff = iTargMthDay - iCurMthDay
                 If iHourDiff = 0 Then                   ' set for a month from yest'y
@@ -384,7 +384,7 @@ ErrHandler:
                     ' DateSerial with day 0 of the next month gives the last day of the current
                     ' month. Example: on April 10 with target day 31, the last day is 30, so the
                     ' difference becomes 20 and the report is due April 30.
-                    Dim targDay As Short = Day(DateSerial(Year(datServerNow), Month(datServerNow) + 1, 0)) ' curr mth still has the targ day
+                    Dim targDay As Short = DateAndTime.Day(DateSerial(Year(datServerNow), Month(datServerNow) + 1, 0)) ' curr mth still has the targ day
                     If iTargMthDay > targDay Then           ' targ Mthday hasn't occurred, but this month has less days than targ Mthday
                         iHourDiff = targDay - iCurMthDay    ' so earlier in next month
                     End If

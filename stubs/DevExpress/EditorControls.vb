@@ -162,6 +162,11 @@ Namespace DevExpress.XtraEditors
 
     Public Class PanelControl
         Inherits Panel
+        Implements ISupportInitialize
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public Shadows Property BorderStyle As BorderStyles
@@ -1057,6 +1062,11 @@ Namespace DevExpress.XtraEditors
     ''' <summary>A CheckedListBox over Items, or over the rows of DataSource (CheckMember holds the check).</summary>
     Public Class CheckedListBoxControl
         Inherits Control
+        Implements ISupportInitialize
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
         Private ReadOnly box As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False}
         Private _dataSource As Object
         Private syncing As Boolean

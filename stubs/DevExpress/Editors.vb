@@ -5,6 +5,7 @@
 Namespace DevExpress.XtraEditors.Repository
     Public Class RepositoryItem
         Inherits Component
+        Implements ISupportInitialize
         Friend Owner As BaseEdit
         Private _readOnly, _enabled As Boolean
         Public Sub New()
@@ -45,6 +46,11 @@ Namespace DevExpress.XtraEditors.Repository
         Public Event EditValueChanged As EventHandler
         Friend Sub RaiseEditValueChanged(sender As Object)
             RaiseEvent EditValueChanged(sender, EventArgs.Empty)
+        End Sub
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+            Changed()
         End Sub
         ''' <summary>Tells the owning editor that something it shows has changed.</summary>
         Protected Friend Sub Changed()

@@ -122,7 +122,7 @@ Namespace DevExpress.XtraGrid
 
         Public Property MainView As BaseView
             Get
-                If _mainView Is Nothing Then MainView = New GridView()
+                If _mainView Is Nothing Then Me.MainView = New GridView()
                 Return _mainView
             End Get
             Set(value As BaseView)

@@ -166,7 +166,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             shownColumns = Columns.Where(Function(c) c.Visible).OrderBy(Function(c) c.VisibleIndex).ToList()
             grid.Columns.Clear()
             For Each c In shownColumns
-                Dim col As New DataGridViewTextBoxColumn With {.HeaderText = c.GetCaption(), .Width = Math.Max(2, c.Width), .SortMode = DataGridViewColumnSortMode.Programmatic,
+                Dim col As New DataGridViewTextBoxColumn With {.HeaderText = c.GetCaption(), .MinimumWidth = 2, .Width = Math.Max(2, c.Width), .SortMode = DataGridViewColumnSortMode.Programmatic,
                     .ReadOnly = c.OptionsColumn.ReadOnly OrElse Not c.OptionsColumn.AllowEdit, .Name = c.Name}
                 Select Case c.AppearanceCell.TextOptions.HAlignment
                     Case HorzAlignment.Center : col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -1077,6 +1077,10 @@ Namespace DevExpress.XtraGrid.Extensions
         Public Function Add(Of TValue)(member As System.Linq.Expressions.Expression(Of Func(Of T, TValue)), caption As String) As GridColumn
             Return Add(member, Sub(ByRef c As GridColumn) c.Caption = caption)
         End Function
+        Public Function Add(Of TValue)(member As System.Linq.Expressions.Expression(Of Func(Of T, TValue)), configure As Action(Of GridColumn)) As GridColumn
+            Return Add(member, If(configure Is Nothing, Nothing, New ColumnSetup(Sub(ByRef c As GridColumn) configure(c))))
+        End Function
+        ''' <summary>A column for the member; configure (a lambda or a method taking the column ByRef) then sets it up.</summary>
         Public Function Add(Of TValue)(member As System.Linq.Expressions.Expression(Of Func(Of T, TValue)), Optional configure As ColumnSetup = Nothing) As GridColumn
             Dim body = member.Body
             If TypeOf body Is System.Linq.Expressions.UnaryExpression Then body = DirectCast(body, System.Linq.Expressions.UnaryExpression).Operand

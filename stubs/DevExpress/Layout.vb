@@ -179,6 +179,7 @@ Namespace DevExpress.XtraLayout
         Private _control As Control
         Public Property ControlAlignment As ContentAlignment = ContentAlignment.TopLeft
         Public Property ContentVisible As Boolean = True
+        Friend FillsItem As Boolean
         Public Property FillControlToClientArea As Boolean = True
         Public Property Enabled As Boolean
             Get
@@ -200,6 +201,11 @@ Namespace DevExpress.XtraLayout
             End Get
             Set(value As Control)
                 _control = value
+                ' The layout places the control itself; a docked control fills its item instead.
+                If value IsNot Nothing AndAlso value.Dock <> DockStyle.None Then
+                    FillsItem = True
+                    value.Dock = DockStyle.None
+                End If
                 Dim o = Owner
                 If value IsNot Nothing AndAlso o IsNot Nothing AndAlso value.Parent IsNot o Then o.Controls.Add(value)
             End Set
@@ -413,7 +419,7 @@ Namespace DevExpress.XtraLayout
         End Function
 
         ''' <summary>Places one item in r; returns the height it took.</summary>
-        Private Function Place(it As BaseLayoutItem, r As Rectangle) As Integer
+        Private Function Place(it As BaseLayoutItem, r As Rectangle, Optional fill As Boolean = False) As Integer
             it.Bounds = r
             If TypeOf it Is LayoutGroup Then
                 Dim g = DirectCast(it, LayoutGroup)
@@ -425,9 +431,9 @@ Namespace DevExpress.XtraLayout
             ci.Control.Visible = Not ci.IsHidden AndAlso ci.ContentVisible
             Dim cw = If(ci.TextLocation = Locations.Top, 0, CaptionWidth(ci))
             Dim ch = If(ci.TextLocation = Locations.Top AndAlso ci.TextVisible AndAlso ci.Text <> "", Font.Height + 2, 0)
-            Dim height = If(r.Height > 0 AndAlso ci.Size.Height > 0, r.Height, ci.Control.Height + ch)
-            ci.Control.SetBounds(r.X + cw + 2, r.Y + ch + 2, Math.Max(10, r.Width - cw - 4), Math.Max(10, height - ch - 4))
-            Return height
+            Dim controlHeight = If(r.Height > 0 AndAlso (fill OrElse ci.Size.Height > 0), r.Height - ch - 4, ci.Control.Height)
+            ci.Control.SetBounds(r.X + cw + 2, r.Y + ch + 2, Math.Max(10, r.Width - cw - 4), Math.Max(10, controlHeight))
+            Return Math.Max(10, controlHeight) + ch + 4
         End Function
 
         ''' <summary>Places a group's items in r; returns the height used.</summary>
@@ -494,7 +500,7 @@ Namespace DevExpress.XtraLayout
             End While
             If items.Count = 1 AndAlso r.Height > yy - r.Y AndAlso TypeOf items(0) Is LayoutControlItem Then
                 Dim ci = DirectCast(items(0), LayoutControlItem)
-                If ci.Control IsNot Nothing AndAlso ci.Control.Dock = DockStyle.Fill Then Place(ci, New Rectangle(r.X, r.Y, r.Width, r.Height))
+                If ci.Control IsNot Nothing AndAlso ci.FillsItem Then Place(ci, New Rectangle(r.X, r.Y, r.Width, r.Height), True)
             End If
             Return yy - r.Y
         End Function

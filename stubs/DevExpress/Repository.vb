@@ -179,10 +179,10 @@ Namespace DevExpress.XtraEditors.Controls
 
     Public Class ComboBoxItemCollection
         Inherits NotifyingCollection(Of Object)
-        Public Overloads Sub AddRange(items As Object())
+        Public Shadows Sub AddRange(items As Object())
             MyBase.AddRange(items)
         End Sub
-        Public Overloads Sub AddRange(items As ICollection)
+        Public Shadows Sub AddRange(items As ICollection)
             MyBase.AddRange(items.Cast(Of Object)())
         End Sub
         Public Sub BeginUpdate()
@@ -247,6 +247,9 @@ Namespace DevExpress.XtraEditors.Controls
             Me.FormatType = formatType : Me.FormatString = formatString : Me.Visible = visible
         End Sub
         Public Sub New(fieldName As String, caption As String, width As Integer, formatType As FormatType, formatString As String, visible As Boolean, alignment As HorzAlignment, sortOrder As Data.ColumnSortOrder)
+            Me.New(fieldName, caption, width, formatType, formatString, visible, alignment)
+        End Sub
+        Public Sub New(fieldName As String, caption As String, width As Integer, formatType As FormatType, formatString As String, visible As Boolean, alignment As HorzAlignment, sortOrder As Data.ColumnSortOrder, allowSort As DefaultBoolean)
             Me.New(fieldName, caption, width, formatType, formatString, visible, alignment)
         End Sub
     End Class

@@ -5,7 +5,8 @@
 ' by ";", each as  ID:port[:serial[:description]]  with ID in hex (e.g. 1C411004) and port a serial
 ' port or pseudo-terminal of this machine (e.g. /dev/pts/5, or COM3 on Windows). GetCOMPort hands
 ' back that port, and Read/Write/GetRxBytesAvailable/SetEventNotification work on it through
-' System.IO.Ports.SerialPort. Unset, the device list is empty.
+' System.IO.Ports.SerialPort. Unset, the device list is empty. Mono's SerialPort opens a
+' pseudo-terminal only with ptyfix/libptytiocm.so loaded (LD_PRELOAD); see ptyfix/ptytiocm.c.
 '   FTD2XX_DEVICES=1C411004:/dev/pts/5:FT12AB:USB lock
 Public Class FTDI
 

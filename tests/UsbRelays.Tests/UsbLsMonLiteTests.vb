@@ -60,6 +60,22 @@ Public Class UsbLsMonLiteTests
     End Sub
 
     <Fact>
+    Public Sub RebootReportGoesStraightToTheUnit()
+        Using r As New Relay
+            Environment.SetEnvironmentVariable("HID_DEVICES", Hid(r))
+            Try
+                Assert.True(UsbLsMonLite.impH.findHID())
+                Dim reboot(62) As Byte
+                Array.Copy(New Byte() {0, &H80, &HF7, 1, 1, 1, 0}, reboot, 7)
+                UsbLsMonLite.impH.SendTest(reboot, 0, reboot.Length)
+                Assert.Equal(reboot, r.LockReads(63))
+            Finally
+                Environment.SetEnvironmentVariable("HID_DEVICES", Nothing)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WithoutTheDeviceItEndsWithoutCallingLockServ()
         Using r As New Relay
             r.Start("UsbLsMonLite.exe", "-P" & r.Port & " -Tabc123", "HID_DEVICES", "")

@@ -21,6 +21,21 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub PictureBoxScalesItsControlsInItsOwnScaleMode()
+        Using f As New VB6Form()
+            Dim pic As New VB6PictureBox()
+            Dim txt As New VB6TextBox()
+            f.Controls.Add(pic)
+            pic.Controls.Add(txt)
+            pic.ScaleMode = VBRUN.ScaleModeConstants.vbPoints
+            ' a point is 20 twips
+            Assert.Equal(CInt(72 * 20 / SupportMethods.TwipsPerPixelX()), VB6Utils.ToPixelX(txt, 72, False))
+            pic.ScaleMode = VBRUN.ScaleModeConstants.vbPixels
+            Assert.Equal(72, VB6Utils.ToPixelX(txt, 72, False))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FormControlsRaiseTheirVB6EventsAndKeepTheirValues()
         Using f As New TestForm()
             f.txtName.Text = "Door 1"

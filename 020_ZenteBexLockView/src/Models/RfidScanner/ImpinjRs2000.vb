@@ -1,8 +1,8 @@
 Imports System.ComponentModel
 Imports System.ComponentModel.DataAnnotations
 Imports System.Text
-Imports ZenteBex.IxlaLix.Extension
-Imports ZenteBex.IxlaLix.PropertyGrid.Converter
+Imports IxlaLix.Extension
+Imports IxlaLix.PropertyGrid.Converter
 
 Namespace Models.RfidScanner
 ''' <summary>

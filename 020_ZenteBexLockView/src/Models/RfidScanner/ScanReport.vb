@@ -1,4 +1,4 @@
-Imports ZenteBex.IxlaLix.Extension
+Imports IxlaLix.Extension
 
 Namespace Models.RfidScanner
 Public Structure ScanReportItem
