@@ -1,5 +1,5 @@
 Imports System.Collections.Generic
-Imports DorteTia.VB6Library.ADODB
+Imports ADODB
 
 
 ' VB6DataSoruceWrapper can wrap a standard 6.3 ADODB.Recordset

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports DorteTia.VB6Library.InetCtlsObjects
+Imports InetCtlsObjects
 Imports DorteTia.VB6Library.Events
 
 <VB6Object("InetCtlsObjects.Inet", TypeLibrary:="InetCtlsObjects", AlternateName:="InetCtls.Inet.1", DefaultMember:="URL", IgnoreMembers:="Left|Top", DependsOnAssemblies:="InetCtlsObjects.dll")> _

@@ -3,7 +3,7 @@ Imports System.ComponentModel
 Imports System.ComponentModel.Design
 Imports System.Linq
 Imports DorteTia.VB6Library.Events
-Imports DorteTia.VB6Library.RDO
+Imports RDO
 
 ''' <summary>
 ''' This is a data control that opens an RDO resultset from the Connect, DataSourceName and SQL

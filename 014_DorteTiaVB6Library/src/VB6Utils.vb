@@ -192,9 +192,16 @@ Public Module VB6Utils
         ctrl.BringToFront()
     End Sub
 
-    ''' <summary>Remembers the owning form of a component and adds it to the form's components.</summary>
+    ''' <summary>
+    ''' Remembers the owning form of a component and adds it to the form's components; a line or
+    ''' shape makes the form collect its lightweight controls again and repaint.
+    ''' </summary>
     Public Function SetParentForm(ByVal comp As System.ComponentModel.Component, ByVal parentForm As IVB6ComponentContainer) As Object
         If parentForm IsNot Nothing AndAlso Not parentForm.Components6.Contains(comp) Then parentForm.Components6.Add(comp)
+        If parentForm IsNot Nothing AndAlso TypeOf comp Is VB6LightweightControl Then
+            parentForm.LightweightControls = Nothing
+            parentForm.Invalidate()
+        End If
         Return parentForm
     End Function
 

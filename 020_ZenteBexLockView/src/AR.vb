@@ -4,6 +4,7 @@ Option Explicit On
 Imports System.ComponentModel.DataAnnotations
 Imports System.ComponentModel.DataAnnotations.Schema
 
+#If Not LVUPDATE Then ' 022 (which builds this file) holds the fuller UserDef in Models\ContextSQL
 <Table("UserDef")>
 Public Class UserDef
     ''' <summary>
@@ -42,6 +43,7 @@ Public Class UserDef
     Public Property Deleted As Boolean
     Public Property MiscObj As String
 End Class
+#End If
 
 <Table("UserGroup")>
 Public Class UserGroup
@@ -51,6 +53,7 @@ Public Class UserGroup
     Property GroupID As Integer
 End Class
 
+#If Not LVUPDATE Then ' and the fuller UserHistory
 <Table("UserHistory")>
 Public Class UserHistory
     ''' <summary>
@@ -70,6 +73,7 @@ Public Class UserHistory
     Property ValidDateTime As DateTime
     Property InvalidDateTime As DateTime
 End Class
+#End If
 
 <Table("zTmpAR")>
 Public Class zTmpAR

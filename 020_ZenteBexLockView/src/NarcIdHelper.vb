@@ -150,7 +150,7 @@ Public Class NarcIdSettingsContainers
 
         Using ctx = New ContextSql
             ' Lists the names of containers that are not deleted, joined by ", ".
-            ret = String.Join(", ", ctx.Containers.Where(Function(e As Container) e.Deleted = False).Select(Function(e As Container) e.ContainerName).ToList)
+            ret = String.Join(", ", ctx.Containers.Where(Function(e As lvupdate.Models.ContextSQL.Container) e.Deleted = False).Select(Function(e As lvupdate.Models.ContextSQL.Container) e.ContainerName).ToList)
         End Using
 
         Return ret

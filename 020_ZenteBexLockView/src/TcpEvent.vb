@@ -12,7 +12,7 @@ Public Class TcpEvent
 
     Public Overrides Function ToString() As String
         ' Every type other than Rx is labelled Tx.
-        Dim s = If(Type = TcpEventType.Rx, "Rx", "Tx")
+        Dim s = If(Type = TcpEventType.Received, "Rx", "Tx")
         Return $"[{Timestamp.ToString("HH:mm:ss.fff")}] {s}: {Msg}"
     End Function
 End Class

@@ -21,7 +21,7 @@ Partial Friend Class eLock2_frmLockUser
     Private Sub ShowNodeInAccessLabels(ByVal node As VB6Node)
         Dim name As String
         name = modAccessRights.GetNameFromNode(node, False)
-        Dim nodeString As String = Left(node.Key, 1)
+        Dim nodeString As String = Strings.Left(node.Key, 1)
         If (nodeString = "X") Then
             If (NodeIsMain(node)) Then
                 name = name & "-Main"
@@ -78,8 +78,8 @@ Partial Friend Class eLock2_frmLockUser
                 tvAccess.BeginUpdate()
                 ClearArTrees()
                 name = modAccessRights.GetNameFromNode(node, False)
-                FillLblAccessDescr(Left(node.Key, 1), name)
-                lstr = Left(node.Key, 1)
+                FillLblAccessDescr(Strings.Left(node.Key, 1), name)
+                lstr = Strings.Left(node.Key, 1)
                 Select Case lstr
                     Case "L" '-LOCKS
                         ' Lock nodes that have children are skipped; only leaf lock nodes fill the
@@ -148,11 +148,11 @@ Partial Friend Class eLock2_frmLockUser
 
     Dim jcLanIs As New jCollection
 
-    Dim jcLanToBe As New jCollection
+    Friend jcLanToBe As New jCollection
 
     Dim jcBadCredIs As New jCollection
 
-    Private jcBadCredToBe As New jCollection
+    Friend jcBadCredToBe As New jCollection
 
     Dim _dayTime As String = ""
     Dim _origLockName As String = ""

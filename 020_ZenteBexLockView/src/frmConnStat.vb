@@ -595,7 +595,7 @@ DatabaseFail:
         'eg:  "SM" & vbCrLf
         '"Seq" requires a different acknowledgement
 
-        If Left(cmd, 2) = "PI" Then
+        If Strings.Left(cmd, 2) = "PI" Then
             ' A PING is acknowledged with "Seq" rather than the ">" prompt.
             WaitFor = "Seq"
         Else
@@ -885,7 +885,7 @@ AllPass:
         txtMAC.Text = mac
         If IsManufOpen Then
             ' Left caps the text at 50 characters.
-            frmManufacturer.lblMAC.Caption = Left(mac, 50)
+            frmManufacturer.lblMAC.Caption = Strings.Left(mac, 50)
         End If
     End Sub
 
@@ -1518,7 +1518,7 @@ HandleError:
         End If
 
         txtPort.Text = Mid(Response, i + 1)
-        txtSIP.Text = Left(Response, i - 1)
+        txtSIP.Text = Strings.Left(Response, i - 1)
 
     End Sub
 

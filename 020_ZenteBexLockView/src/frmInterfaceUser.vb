@@ -101,7 +101,7 @@ Friend Class frmInterfaceUser
             Exit Sub
         End If
 
-        If InStr(1, txtUserName.Text, "'") <> 0 Or InStr(1, txtUserName.Text, Chr$(34)) <> 0 Then
+        If InStr(1, txtUserName.Text, "'") <> 0 Or InStr(1, txtUserName.Text, Chr(34)) <> 0 Then
             Helpers.FormHelper.ModalMsgError("The username may not contain quote marks.")
             txtUserName.SetFocus()
             Exit Sub

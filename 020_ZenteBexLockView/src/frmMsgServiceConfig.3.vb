@@ -174,7 +174,7 @@ Partial Friend Class frmMsgServiceConfig
                     End If
                 Else
                     ' Monthly
-                    tmDayOrDOW = CShort(Day(tm1)) 'Day of month, 1 thru 31 (or 32 to represent last day of the month)
+                    tmDayOrDOW = CShort(DateAndTime.Day(tm1)) 'Day of month, 1 thru 31 (or 32 to represent last day of the month)
                     dayFound = asOf.Fields!TargetDay.Value + 1                              'TargetDay: sql 0 thru 31, convert to 1 thru 32
                     ' The sign is the reverse of the weekly branch: here gap is target minus
                     ' today, so a negative gap means the day has already passed this month.
@@ -197,7 +197,7 @@ Partial Friend Class frmMsgServiceConfig
                     Else
                         'gap > 0
                         maxDay =
-                            Day(DateSerial(Year(tm1), Month(tm1) + 1, 0)) 'Return last day of targetMonth (or this month, depending on how late you are for the reprt)
+                            DateAndTime.Day(DateSerial(Year(tm1), Month(tm1) + 1, 0)) 'Return last day of targetMonth (or this month, depending on how late you are for the reprt)
                         ' Clamp a target past the end of this month, including 32 ("last day"), to
                         ' the month's last day. Example: 10 April, TargetDay 31 (dayFound 32),
                         ' maxDay 30, gap 20, giving 30 April.

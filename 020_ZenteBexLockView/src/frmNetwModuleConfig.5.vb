@@ -243,7 +243,7 @@ L5:
 
     Private Sub SelectBand(ByVal idx As Long)
         ' On this system the band is always option 0, whatever idx is.
-        If modGlobal.IsDortaTroSystem() Then
+        If modGlobal.IsDortaTroSystem Then
             optBand_00.Checked = True
         Else
             Select Case idx

@@ -416,7 +416,7 @@ Partial Friend Class frmPersonalMessages
         ' Sums the text of every unexpired reminder across all users and locks. This is the system
         ' total checked against MAX_TOTAL_MSG_CHARS.
         rs.Open("SELECT RemText FROM Reminders WHERE (Expires IS NULL) OR (Expires > (" & TIMEFUNCTION & "-1))", _
-               sConnect:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
+               activeConnection:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
         Do Until rs.EOF
             iLen = iLen + Len6((rs("RemText").Value))
             rs.MoveNext()
@@ -430,14 +430,14 @@ Partial Friend Class frmPersonalMessages
             bUserMsg = True
             sItemName = My.Forms.eLock2_frmLockUser.lstUserEdit.Text
             rs.Open("SELECT UserID from UserDef WHERE UserName= '" & Replace(sItemName, "'", "''") & "'", _
-                    sConnect:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
+                    activeConnection:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
             glbUserID = rs(0).Value
 
         Else
             bUserMsg = False
             sItemName = My.Forms.eLock2_frmLockUser.lstLocks.Text
             rs.Open("SELECT LockSN from Locks WHERE LockName= '" & Replace(sItemName, "'", "''") & "'", _
-                    sConnect:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
+                    activeConnection:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
             _lsn = rs(0).Value
 
         End If
@@ -498,7 +498,7 @@ FormLoadError:
         Dim rs As ADORecordset = New ADORecordset
         Try
             rs.Open(String.Format("SELECT R.* FROM Reminders as R, LockUserReminders as LUR WHERE R.ReminderID = LUR.ReminderID AND LUR.UserID={0} AND LUR.LockSN = '{1}' ORDER BY R.ReminderID", glbUserID, Replace(_lsn, "'", "''")), _
-                                  sConnect:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
+                                  activeConnection:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
             Me.lstMsgs.Clear()
             Me.lblBegins.Caption = ""
             Me.lblRepeats.Caption = ""
@@ -567,7 +567,7 @@ FormLoadError:
         Try
             iRemID = GetListID()
             sql = "SELECT * FROM Reminders WHERE ReminderID=" & iRemID
-            rs.Open(sql, sConnect:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
+            rs.Open(sql, activeConnection:=db, LockType:=ADOLockTypeEnum.adLockReadOnly)
             If Not rs.EOF Then
                 Me.datBegins = rs("Begins").Value
                 Me.lblBegins.Caption = ShowDate(datBegins, False, False) & " (" & datBegins.ToString("dddd") & ")"

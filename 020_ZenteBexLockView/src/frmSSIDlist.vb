@@ -197,7 +197,7 @@ Friend Class frmSSIDlist
                     ClearArrays()
                     FillArray("_scan=0")
 
-                    TransmitZCmdLargeResponse(Me, AssembleWirelessCommand(), 520, vbCrLf, True)
+                    TransmitZCmdLargeResponse(Me, AssembleWirelessCommand(SelectedIdx), 520, vbCrLf, True)
 
                     ' Parse results here
                     ProcessRpSsid(HexToString(Mid(Me.Tag, 20)))

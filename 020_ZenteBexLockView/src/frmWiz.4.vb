@@ -284,7 +284,7 @@ Partial Friend Class frmWiz
         AddSummaryLine(iIdx, sDescr, sVal, bShowCmdEdit, 10)
 
         'LAN Times
-        If Not IsAccessDb() Then
+        If Not IsAccessDb Then
             If jcIs.qi("HardNetEnable").ii(1) = 1 Then
                 sDescr = "LAN Times"
 

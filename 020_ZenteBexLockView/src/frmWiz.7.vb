@@ -412,8 +412,8 @@ Partial Friend Class frmWiz
         For i = 0 To nPnlCount
             '* Each Panel's Header and Footer is searched for "X$" (the dummy name stored there by default)
             '* and every occurrence is replaced with the selected wizard name
-            Panels(i).Header = Replace(Panels(i).Header, "X$", sThisLUname, 1, -1)
-            Panels(i).Footer = Replace(Panels(i).Footer, "X$", sThisLUname, 1, -1)
+            Panels(i).Header = Strings.Replace(Panels(i).Header, "X$", sThisLUname, 1, -1)
+            Panels(i).Footer = Strings.Replace(Panels(i).Footer, "X$", sThisLUname, 1, -1)
         Next i
 
         Exit Sub
@@ -440,8 +440,8 @@ ErrHandler:
             ' Every occurrence of the current name is turned back into "X$", not only the ones
             ' InsertNameToPanels put there. sThisLUname must still hold the name that was
             ' inserted.
-            Panels(i).Header = Replace(Panels(i).Header, sThisLUname, "X$", 1, -1)
-            Panels(i).Footer = Replace(Panels(i).Footer, sThisLUname, "X$", 1, -1)
+            Panels(i).Header = Strings.Replace(Panels(i).Header, sThisLUname, "X$", 1, -1)
+            Panels(i).Footer = Strings.Replace(Panels(i).Footer, sThisLUname, "X$", 1, -1)
 
         Next i
 

@@ -962,7 +962,7 @@ Public Module modAccessRights
             ElseIf lockCount > 1 Then
                 Dim lstLocks As String = ""
 
-                For Each lock In lstLockOverflows
+                For Each lock As String In lstLockOverflows
                     If lstLocks = "" Then
                         lstLocks = lock
                     Else

@@ -4,7 +4,7 @@ Imports ZenteBex.JColDLL
 Imports ZenteBex.lvupdate
 Module modAlerts
 
-    Public Sub EnableFrmAlerts(ByVal frmIn As VB6Form, Optional ByVal bEnable As Boolean = True)
+    Public Sub EnableFrmAlerts(ByVal frmIn As Object, Optional ByVal bEnable As Boolean = True)
 
         frmIn.chkAuxAlerts.Enabled = bEnable
         EnableMyFrame(frmIn, frmIn.fraOverdue, bEnable)
@@ -60,7 +60,7 @@ Module modAlerts
         End Select
     End Function
 
-    Public Sub ChkEscalate_Clicked(ByVal frmIn As VB6Form, ByVal ii As Int16)
+    Public Sub ChkEscalate_Clicked(ByVal frmIn As Object, ByVal ii As Int16)
 
         If ii = 1 Then
             ' Unchecking level 1 also clears and locks level 2, so level 2 cannot be active
@@ -87,7 +87,7 @@ Module modAlerts
 
     End Sub
 
-    Public Sub UpdateMyAlertsObject(ByVal inpForm As VB6Form, ByVal jcAlertIn As jCollection)
+    Public Sub UpdateMyAlertsObject(ByVal inpForm As Object, ByVal jcAlertIn As jCollection)
 
         Dim jcAltIn2 As New jCollection
         With inpForm
@@ -272,7 +272,7 @@ HandleErr:
 
     End Function
 
-    Public Sub ShowMyAlertsObject(ByVal inpForm As VB6Form, ByVal jcAlert As jCollection)
+    Public Sub ShowMyAlertsObject(ByVal inpForm As Object, ByVal jcAlert As jCollection)
 
         With inpForm
 

@@ -88,7 +88,7 @@ Module modDayTimeRestricts
     End Function
 
     ' accepts an open recordset from the calling procedure
-    Sub ShowDbRestrictSettings(ByVal rs As DorteTia.LightODBC.ADORecordset, ByVal form As VB6Form)
+    Sub ShowDbRestrictSettings(ByVal rs As DorteTia.LightODBC.ADORecordset, ByVal form As Object)
         Dim j As Short
         Dim sOrig As String
         Dim sRecFrom As String
@@ -134,7 +134,7 @@ Module modDayTimeRestricts
         End If
     End Sub
 
-    Sub ResetFraAvail(ByVal inFrm As VB6Form)
+    Sub ResetFraAvail(ByVal inFrm As Object)
         Dim i As Short
 
         For i = 0 To 6
@@ -143,7 +143,7 @@ Module modDayTimeRestricts
         Next i
     End Sub
 
-    Sub cmbFromTime_Clicked(ByVal Index As Short, ByVal inFrm As VB6Form)
+    Sub cmbFromTime_Clicked(ByVal Index As Short, ByVal inFrm As Object)
         On Error Resume Next
         ' Noon and midnight are rewritten into the "12:00 PM" and "12:00 AM" forms that
         ' MakeAccessString can parse.
@@ -157,7 +157,7 @@ Module modDayTimeRestricts
         inFrm.txtFromTime(Index).SetFocus()
     End Sub
 
-    Sub cmbToTime_Clicked(ByVal Index As Short, ByVal inFrm As VB6Form)
+    Sub cmbToTime_Clicked(ByVal Index As Short, ByVal inFrm As Object)
         On Error Resume Next
         If inFrm.cmbToTime(Index).text = "12:00 noon" Then
             inFrm.txtToTime(Index).text = "12:00 PM"
@@ -169,7 +169,7 @@ Module modDayTimeRestricts
         inFrm.txtToTime(Index).SetFocus()
     End Sub
 
-    Sub chkAllDay_Clicked(ByVal Index As Short, ByVal inFrm As VB6Form)
+    Sub chkAllDay_Clicked(ByVal Index As Short, ByVal inFrm As Object)
         If inFrm.chkAllDay(Index).Checked = True Then
             ' An all-day day still counts as having access, so its set-time box stays checked.
             inFrm.chkSetTime(Index).Checked = True
@@ -180,7 +180,7 @@ Module modDayTimeRestricts
         End If
     End Sub
 
-    Sub ShowTimes(ByVal iIdx As Short, ByVal inFrm As VB6Form, Optional ByVal bShow As Boolean = True)
+    Sub ShowTimes(ByVal iIdx As Short, ByVal inFrm As Object, Optional ByVal bShow As Boolean = True)
         inFrm.cmbFromTime(iIdx).Visible = bShow
         inFrm.cmbToTime(iIdx).Visible = bShow
         inFrm.txtFromTime(iIdx).Visible = bShow
@@ -194,7 +194,7 @@ Module modDayTimeRestricts
         End If
     End Sub
 
-    Sub SetDayAfter(ByVal Index As Short, ByVal inFrm As VB6Form)
+    Sub SetDayAfter(ByVal Index As Short, ByVal inFrm As Object)
         Dim textfromfield, txttofield, lbldayafter As Object
         textfromfield = inFrm.txtFromTime(Index)
         txttofield = inFrm.txtToTime(Index)
@@ -202,7 +202,7 @@ Module modDayTimeRestricts
         frmDayTime.SafeDateDiff(txttofield, textfromfield, lbldayafter)
     End Sub
 
-    Sub cmdChkAllDay_Clicked(ByVal inFrm As VB6Form)
+    Sub cmdChkAllDay_Clicked(ByVal inFrm As Object)
         Dim i As Short
         Dim iCheck As Short
         ' Day 3 decides the direction. If it is checked, every day is cleared; otherwise every day
@@ -219,7 +219,7 @@ Module modDayTimeRestricts
         Next i
     End Sub
 
-    Sub cmdChkAllTimes_Clicked(ByVal inFrm As VB6Form)
+    Sub cmdChkAllTimes_Clicked(ByVal inFrm As Object)
         Dim i As Short
         Dim iCheck As Short
         If inFrm.chkSetTime(3).Checked = True Then
@@ -234,7 +234,7 @@ Module modDayTimeRestricts
         Next i
     End Sub
 
-    Sub chkSetTime_Clicked(ByVal Index As Short, ByVal inFrm As VB6Form)
+    Sub chkSetTime_Clicked(ByVal Index As Short, ByVal inFrm As Object)
         Dim i As Short
         i = Index
         If inFrm.chkSetTime(i).Checked = True Then

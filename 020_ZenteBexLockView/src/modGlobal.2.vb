@@ -197,7 +197,7 @@ Partial Public Module modGlobal
         Return ""
     End Function
 
-    Public Sub ShowLanTimes(form As VB6Form, jc As jCollection)
+    Public Sub ShowLanTimes(form As Object, jc As jCollection)
         ' Stored values are in seconds, and the current globals are the fallback: SRhh 12 gives
         ' 43200 s, shown as "12" and "00".
         form.txtLanTimeHH(0).Text = Right$(ZeroZero & GetTxtHHfromSecs(jc.qi("LanTimes").qi("SuccessRepeat").ii(SRhh * 3600)), 2)
@@ -290,7 +290,7 @@ Partial Public Module modGlobal
 
 #Region "InitSetFields"
 
-    Public Sub InitLanFields(frm As VB6Form)
+    Public Sub InitLanFields(frm As Object)
         ' Fra Communication
         frm.txtLanTimeHH(0).Text = Format6(CStr(SRhh), ZeroZero)
         frm.txtLanTimeMM(0).Text = ZeroZero
@@ -387,7 +387,7 @@ Partial Public Module modGlobal
         box2.Text = Right$(ZeroZero & CStr(Val(box2.Text) - 60), 2)
     End Sub
 
-    Public Function ValidateFraGalletec(frm As VB6Form) As Boolean
+    Public Function ValidateFraGalletec(frm As Object) As Boolean
         ' Buffer value overflows. This handles '90 min' and '99 min'.
         FixHhMm(frm.txtTSALhrs, frm.txtTSALmins)
 

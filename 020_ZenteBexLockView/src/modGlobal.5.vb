@@ -6,7 +6,7 @@ Imports ZenteBex.LockView.lvCred.CredServiceConst
 
 Partial Public Module modGlobal
 
-    Public Sub MakeLanControls(frm As VB6Form)
+    Public Sub MakeLanControls(frm As Object)
 
         Dim iIdxCount As Short
 

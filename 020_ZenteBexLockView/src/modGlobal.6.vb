@@ -18,7 +18,7 @@ Imports System.Runtime.CompilerServices
 
 Partial Public Module modGlobal
 
-    Public Function ValidateLanTimes(ByVal frm As VB6Form) As Boolean
+    Public Function ValidateLanTimes(ByVal frm As Object) As Boolean
         Dim i As Integer
         For i = 0 To 3
             Try

@@ -526,7 +526,7 @@ Partial Public Module modGlobal
 
         ' This is checked only after a successful send. A failed send returns False without
         ' looking at byteUSBstatus.
-        Return byteUSBstatus <> UsbType.Unknown
+        Return byteUSBstatus <> UsbType.NoUsb
 
     End Function
 

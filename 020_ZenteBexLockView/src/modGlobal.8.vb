@@ -12,7 +12,7 @@ Partial Public Module modGlobal
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths
 
-    Public Sub ConfigOptions(form As VB6Form, Optional isFridge As Boolean = False,
+    Public Sub ConfigOptions(form As Object, Optional isFridge As Boolean = False,
         Optional editing As Boolean = False,
         Optional isLtE150 As Boolean = False,
         Optional isMetro As Boolean = False,

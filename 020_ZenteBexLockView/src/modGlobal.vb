@@ -306,7 +306,7 @@ Partial Public Module modGlobal
     Public Function FormatFwVersionMfrPerSsn(ByVal str As String, ByVal lsn As String) As String
         If modLockServ.IsDylan(lsn) Then
             ' Every occurrence is replaced, and matching ignores case.
-            Return Replace(str, "Metro", "BrasaLor", 1, -1, CompareMethod.Text)
+            Return Strings.Replace(str, "Metro", "BrasaLor", 1, -1, CompareMethod.Text)
         Else
             Return str
         End If

@@ -127,7 +127,7 @@ Module modManufacture
         Return out90
     End Function
 
-    Public Function UploadFW1(ByVal lsn As String, ByVal form As VB6Form, Optional ByVal isHub As Boolean = False) As Boolean
+    Public Function UploadFW1(ByVal lsn As String, ByVal form As Object, Optional ByVal isHub As Boolean = False) As Boolean
 
         UploadFW1 = False
         Dim rplySent As String
@@ -237,7 +237,7 @@ Module modManufacture
 
     End Function
 
-    Public Function UploadFW2(ByVal lsn As String, ByVal form As VB6Form, Optional ByVal isHub As Boolean = False, Optional ByVal isIxtavioOEM As Boolean = False) As Boolean
+    Public Function UploadFW2(ByVal lsn As String, ByVal form As Object, Optional ByVal isHub As Boolean = False, Optional ByVal isIxtavioOEM As Boolean = False) As Boolean
 
         UploadFW2 = False
         Dim rplySent As String
@@ -345,7 +345,7 @@ Module modManufacture
     ''' <summary>
     ''' Exclusive mode uses lsn1, while the ZS confirmation is awaited for lsn2.
     ''' </summary>
-    Public Function SendReboot(ByVal form As VB6Form, ByVal lsn1 As String, ByVal lsn2 As String) As Boolean
+    Public Function SendReboot(ByVal form As Object, ByVal lsn1 As String, ByVal lsn2 As String) As Boolean
 
         SendReboot = False
 
@@ -440,7 +440,7 @@ Module modManufacture
 
     End Function
 
-    Public Function SendUploadBoot(ByVal form As VB6Form, ByVal lsn1 As String, ByVal lsn2 As String) As Boolean
+    Public Function SendUploadBoot(ByVal form As Object, ByVal lsn1 As String, ByVal lsn2 As String) As Boolean
 
         SendUploadBoot = False
 
@@ -578,7 +578,7 @@ Module modManufacture
         Return False
     End Function
 
-    Public Function SendZPrepString(ByVal str As String, ByVal lsn As String, ByVal form As VB6Form, ByVal label As VB6Label, ByVal hasDelay As Boolean) As Boolean
+    Public Function SendZPrepString(ByVal str As String, ByVal lsn As String, ByVal form As Object, ByVal label As VB6Label, ByVal hasDelay As Boolean) As Boolean
         Try
             Application.UseWaitCursor = True
 
@@ -652,7 +652,7 @@ Module modManufacture
     ''' Returns True only when "%ZS" appears in form.Tag; abort, timeout or an exception gives
     ''' False.
     ''' </summary>
-    Public Function WaitForZS(ByVal form As VB6Form, ByVal lsn As String) As Boolean
+    Public Function WaitForZS(ByVal form As Object, ByVal lsn As String) As Boolean
         Try
 
             Dim rplyReceived As Boolean = False

@@ -10,7 +10,7 @@ Module modTemperature
     ''' Runs only while the control array still holds just its design-time box, so calling it again
     ''' neither reloads the boxes nor resets the presets.
     ''' </summary>
-    Public Sub LoadTempCheckBoxes(ByVal form As VB6Form)
+    Public Sub LoadTempCheckBoxes(ByVal form As Object)
         'Load the checkboxes.
         If Not form.chkSU.Count > 1 Then
             Dim i As Int16
@@ -38,7 +38,7 @@ Module modTemperature
     ''' Second column checked means some permit, and first column checked means select user only.
     ''' Rows 2, 5 and 6 therefore start as code 1 and the rest as 9.
     ''' </summary>
-    Public Sub PresetTempOptions(ByVal form As VB6Form)
+    Public Sub PresetTempOptions(ByVal form As Object)
 
         'Preset the temperature checkboxes.
         '0-Reset Min/Max, 1-Set Limits, 2-Mute, 3-Set Volume
@@ -90,7 +90,7 @@ Module modTemperature
     ''' idx ranges from 0 through 13. The pairing keeps a first-column check from existing without
     ''' its second-column partner.
     ''' </summary>
-    Public Sub chkSU_Clicked(ByVal form As VB6Form, ByVal idx As Int16)
+    Public Sub chkSU_Clicked(ByVal form As Object, ByVal idx As Int16)
         'Unchecking a checkbox in the second column also unchecks its partner in the first column.
         If idx > 6 And form.chkSU(idx).Checked = False Then
             form.chkSU(idx - 7).Checked = False
@@ -132,7 +132,7 @@ Module modTemperature
     ''' reads blank or non-numeric text as 0, so a blank alarm time fails here, while a blank delay
     ''' passes the next check.
     ''' </summary>
-    Public Function ValidateTemp(ByVal form As VB6Form) As Boolean
+    Public Function ValidateTemp(ByVal form As Object) As Boolean
 
         Try
             If Val(form.txtAlTime.Text) < 1 Or Val(form.txtAlTime.Text) > 99 Then
@@ -276,7 +276,7 @@ Module modTemperature
 
 #Region "FILL AND SAVE JCOLLECTIONS"
 
-    Public Sub FillFrmTempOptionsFromLockObj(ByVal form As VB6Form, ByVal jc1 As jCollection)
+    Public Sub FillFrmTempOptionsFromLockObj(ByVal form As Object, ByVal jc1 As jCollection)
         Try
             'Get Units (optC/optF).
             'Change them if they are different than the default settings in the form itself.
@@ -343,7 +343,7 @@ Module modTemperature
     ''' <summary>
     ''' row is 0 through 6. Any val other than 0 or 1 is treated as all users.
     ''' </summary>
-    Public Sub SetPermits(ByVal form As VB6Form, ByVal row As Int16, ByVal val As Int16)
+    Public Sub SetPermits(ByVal form As Object, ByVal row As Int16, ByVal val As Int16)
         If val = 0 Then
             'Neither user type is selected
             form.chkSU(row + 7).Checked = False
@@ -363,7 +363,7 @@ Module modTemperature
     ''' Returns 0 for none, 1 for a select user, and 9 for all users; these codes are what txtSL and
     ''' the lock object store.
     ''' </summary>
-    Public Function GetPermits(ByVal form As VB6Form, ByVal row As Int16) As Int16
+    Public Function GetPermits(ByVal form As Object, ByVal row As Int16) As Int16
         If form.chkSU(row + 7).Checked = False Then
             'There are no permits for this function.
             GetPermits = 0
@@ -379,7 +379,7 @@ Module modTemperature
         End If
     End Function
 
-    Public Sub SaveFrmTempConfigToLockObject(ByVal form As VB6Form, ByVal jc As jCollection)
+    Public Sub SaveFrmTempConfigToLockObject(ByVal form As Object, ByVal jc As jCollection)
         Dim jc1 As New jCollection
 
         ' txtSL holds the 0/1/9 permit codes written by chkSU_Clicked. There is no handler here,

@@ -178,7 +178,7 @@ Public Module SqlDb
                 ' ".mdb". It can only be built after the ODBC open.
                 OleDbConnString = String.Format("Provider=Microsoft.Jet.OLEDB.4.0;Data Source='{0}.mdb';Jet OLEDB:Database Password={1};", conn.DefaultDatabase, password)
 
-                Models.ContextSQL.OrmGlobal.ConnectionString = OleDbConnString
+                lvupdate.Models.ContextSQL.OrmGlobal.ConnectionString = OleDbConnString
                 ' A failed probe is only logged as a warning and does not fail the connection.
                 TestOrm()
 
@@ -214,9 +214,9 @@ Public Module SqlDb
                 ' prompt.
                 If password <> "" Then
                     SetDatabasePassword(connStr, encodeString(password))
-                    Models.ContextSQL.OrmGlobal.ConnectionString = $"Server={GetDatabaseServer(connStr)};Database={GetDatabaseName(connStr)};UID={user};PWD={password}"
+                    lvupdate.Models.ContextSQL.OrmGlobal.ConnectionString = $"Server={GetDatabaseServer(connStr)};Database={GetDatabaseName(connStr)};UID={user};PWD={password}"
                 Else
-                    Models.ContextSQL.OrmGlobal.ConnectionString = $"Server={GetDatabaseServer(connStr)};Database={GetDatabaseName(connStr)};Integrated Security=True"
+                    lvupdate.Models.ContextSQL.OrmGlobal.ConnectionString = $"Server={GetDatabaseServer(connStr)};Database={GetDatabaseName(connStr)};Integrated Security=True"
                 End If
             Else
                 Throw New Exception("Unsupported ODBC database driver.")
@@ -241,7 +241,7 @@ Public Module SqlDb
 
     Private Sub TestOrm()
         Try
-            Using ctx = New Models.ContextSQL.ContextSql
+            Using ctx = New lvupdate.Models.ContextSQL.ContextSql
                 ' First throws when Locks is empty, so an empty table is also logged as a warning.
                 Dim t = ctx.Locks.First()
             End Using

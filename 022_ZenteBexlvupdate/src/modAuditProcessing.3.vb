@@ -6,12 +6,6 @@ Imports ZenteBex.lvCred
 Imports IxlaLix.Prox
 
 Partial Public Module modAuditProcessing
-    ''' <summary>
-    ''' In Visual Basic a backslash is not an escape character, so this literal holds both
-    ''' backslashes and anything that compares against it must match that exact text.
-    ''' </summary>
-    Private Const NA As String = "N\\A" 'Value stored in database when a column value was not supplied by the committing lvOS
-    Public Const MagicKeyOverride As String = "z6F953627EC6144D0"
 
 
     Private Sub ProcessDrugFate(lsn As String, packet As String, [date] As Date, sessionId As String)

@@ -22,15 +22,6 @@ Partial Public Module modAuditProcessing
 #End Region
 
 #Region "Constants"
-    ''' <summary>
-    ''' Returns up to 500 rows of the earliest-occurring ChangeSeed other than {1}, in eventID
-    ''' order. {0} must go through SqlText, and {1} is inserted without quotes.
-    ''' </summary>
-    Private Const SqlLogProcessInit = "SELECT TOP 500 ChangeSeed, eventID, eventMore, eventWhat, eventActor, eventTarget, eventWhen as Occurred FROM lsLog WHERE LockSN = '{0}' AND Ready = 1 AND ChangeSeed IN (SELECT TOP 1 ChangeSeed FROM lsLog WHERE LockSN = '{0}' AND ChangeSeed <> {1} ORDER BY eventWhen) ORDER BY eventID"
-    ''' <summary>
-    ''' Uses the same batch size as the Init query, limited to the single ChangeSeed given as {1}.
-    ''' </summary>
-    Private Const SqlLogProcessContinue = "SELECT TOP 500 ChangeSeed, eventID, eventMore, eventWhat, eventActor, eventTarget, eventWhen as Occurred FROM lsLog WHERE LockSN = '{0}' AND Ready = 1 AND ChangeSeed = {1} ORDER BY eventID"
 #End Region
 
     'Access to old codes 

@@ -2,8 +2,6 @@
 ' constants that 004 names). Output is drawn onto page images at 300 dpi; EndDoc sends them to
 ' the printer through a PrintDocument or, with PrintAction = PrintToFile, saves them as PNG
 ' images at PrintFileName (page 2 on gets "_2", "_3"... before the extension).
-Imports System.Drawing.Imaging
-Imports System.Drawing.Text
 
 Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
 

@@ -1,6 +1,5 @@
 ' Stand-in for Microsoft.VisualBasic.PowerPacks (Shape, LineShape, OvalShape, RectangleShape,
 ' ShapeContainer): the container is a control that paints its shapes and hands them the mouse.
-Imports System.Collections.ObjectModel
 
 Namespace Microsoft.VisualBasic.PowerPacks
 

@@ -161,6 +161,36 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub LineControlIsDrawnOnItsForm()
+        Using f As New VB6Form()
+            f.ScaleMode = VBRUN.ScaleModeConstants.vbPixels
+            f.ClientSize = New Size(120, 80)
+            f.BackColor = Color.White
+            Dim line As New VB6Line()
+            line.ParentForm = f
+            line.BorderColor = Color.Blue
+            line.BorderWidth = 2
+            line.X1 = 10 : line.Y1 = 40 : line.X2 = 110 : line.Y2 = 40
+            Using bmp As New Bitmap(f.Size.Width, f.Size.Height)
+                f.DrawToBitmap(bmp, New Rectangle(Point.Empty, f.Size))
+                Dim blue As Integer = 0
+                For x = 0 To bmp.Width - 1
+                    For y = 0 To bmp.Height - 1
+                        If bmp.GetPixel(x, y).ToArgb() = Color.Blue.ToArgb() Then blue += 1
+                    Next
+                Next
+                ' a horizontal line 100 pixels long and 2 wide
+                Assert.InRange(blue, 180, 220)
+            End Using
+            line.Visible = False
+            Using bmp As New Bitmap(f.Size.Width, f.Size.Height)
+                f.DrawToBitmap(bmp, New Rectangle(Point.Empty, f.Size))
+                Assert.NotEqual(Color.Blue.ToArgb(), bmp.GetPixel(60, 40).ToArgb())
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AutoRedrawFormKeepsWhatLineDraws()
         Using f As New VB6Form()
             f.ScaleMode = VBRUN.ScaleModeConstants.vbPixels

@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>VB6CommonDialogPP shows the real dialog; a timer presses its button.</summary>
 Public Class CommonDialogTests

@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>VB6PrinterPP as 020 prints labels and pictures: output goes to a file here.</summary>
 Public Class PrinterTests

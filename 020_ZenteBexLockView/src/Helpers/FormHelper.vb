@@ -228,6 +228,7 @@ Public Module FormHelper
     ''' <param name="txt">String</param>
     ''' <returns>DialogResult</returns>
     ''' <remarks></remarks>
+    <Extension()>
     Public Function ModalMsgError(txt As String) As DialogResult
         XtraMessageBox.SmartTextWrap = True
         XtraMessageBox.AllowHtmlText = True
@@ -236,6 +237,7 @@ Public Module FormHelper
         Return XtraMessageBox.Show(txt, title, MessageBoxButtons.OK, icon)
     End Function
 
+    <Extension()>
     Public Function ModalMsgError(ex As Exception) As DialogResult
         ' The exception is logged first. The dialog shows only ex.Message.
         LogThisIDE(ex)
@@ -642,7 +644,7 @@ Public Module FormHelper
     ''' </summary>
     ''' <returns>LookUpEdit</returns>
     ''' <remarks></remarks>
-    Public Function PriralixLookUpControl(ds As Object, Optional allowNull As DefaultBoolean = DefaultBoolean.Default) As LookUpEdit
+    Public Function PriralixLookUpControl(Optional ds As Object = Nothing, Optional allowNull As DefaultBoolean = DefaultBoolean.Default) As LookUpEdit
         Dim myCombo As New LookUpEdit
         myCombo.Properties.DataSource = ds
         ' This text shows while EditValue is null.

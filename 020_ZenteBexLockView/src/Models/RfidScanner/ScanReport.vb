@@ -93,7 +93,7 @@ Public Class ScanReport
     Private Function AsTime(str As String) As String
         ' The raw value counts seconds from 2000-01-01. ToLocalTime treats that unspecified-kind
         ' date as UTC.
-        Return DateAdd(DateInterval.Second, CDbl(str.FromHexString(Endianness.LittleEndian)), "2000-1-1").ToLocalTime()
+        Return DateAdd(DateInterval.Second, CDbl(str.FromHexString(Endianness.LittleEndian)), CDate("2000-1-1")).ToLocalTime()
     End Function
 End Class
 End Namespace

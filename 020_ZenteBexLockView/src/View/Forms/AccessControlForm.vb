@@ -236,13 +236,13 @@ Namespace View.Forms
             ctrl.OptionsView.ShowVertLines = False
             ctrl.Columns.AddRange(New TreeListColumn() {
                                   New TreeListColumn With {
-                                  .Name = NameOf(LockLatchesTreeList.LockName),
+                                  .Name = NameOf(Lock.LockName),
                                   .Caption = "Lock Name",
-                                  .FieldName = NameOf(LockLatchesTreeList.LockName),
+                                  .FieldName = NameOf(Lock.LockName),
                                   .Visible = True
                                   }
                                   })
-            ctrl.Columns(NameOf(LockLatchesTreeList.LockName)).OptionsColumn.AllowEdit = False
+            ctrl.Columns(NameOf(Lock.LockName)).OptionsColumn.AllowEdit = False
             ctrl.OptionsBehavior.AllowBoundCheckBoxesInVirtualMode = True
             ctrl.OptionsBehavior.Editable = False
             ' Multi-select lets several locks or latches be dragged together.

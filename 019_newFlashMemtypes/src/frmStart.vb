@@ -1,0 +1,120 @@
+Imports System.Threading
+
+''' <summary>
+''' The lock server's start form: opens the TCP server (port 4308, or -P&lt;port&gt; on the command
+''' line) and the serial ports named by -C&lt;port&gt;, shows the server's messages, starts the USB
+''' relay when a client asks for USB, and closes on #BYE.
+''' </summary>
+Public Class frmStart
+    Public Shared theFrmStart As frmStart
+    ''' <summary>Relay tokens handed out on a relay's command line; clsTcpConn takes a relay only with one.</summary>
+    Public Shared expectedUsbTokens As New Dictionary(Of String, DateTime)
+    Public Shared usbHidLsmonName As String
+    Public Shared ForceDetailCapture As Boolean
+    Private Shared usbHoldoffUntil As DateTime
+
+    Public disableUSB As Boolean
+    Public usbTurnOnRequests As Integer
+    Public newFlashCode As Boolean
+    Public theTalsanix As New clsTalsanix
+    Public theTalsanixOk As Boolean = True
+    Public tcpPort As Integer = 4308
+    Public serialPorts As New List(Of String)
+
+    Private tcpServer As New clsTcpServer
+    Private showRequested As Boolean
+    Private relayProcess As Process
+
+    Public Sub New()
+        InitializeComponent()
+        theFrmStart = Me
+        For Each arg As String In My.Application.CommandLineArgs
+            Dim p As Integer
+            If arg.StartsWith("-P", StringComparison.OrdinalIgnoreCase) AndAlso Integer.TryParse(arg.Substring(2), p) Then tcpPort = p
+            If arg.StartsWith("-C", StringComparison.OrdinalIgnoreCase) Then serialPorts.Add(arg.Substring(2))
+            If arg.Equals("-Q", StringComparison.OrdinalIgnoreCase) Then mnuBackground.Checked = True
+        Next
+    End Sub
+
+    ''' <summary>Opens the server on tcpPort and polls it on a background thread until the server stops.</summary>
+    Public Sub startServer()
+        tcpServer.runServer(tcpPort)
+        Dim th As New Thread(Sub()
+                                 ThreadName = "TCP server"
+                                 While sysAlive
+                                     tcpServer.pollServer()
+                                 End While
+                             End Sub)
+        th.IsBackground = True
+        th.Start()
+        showEvtMsg("LockServ listening on port " & tcpPort)
+        For Each port As String In serialPorts
+            clsLockProc.StartMonitoredConnection(clsSerComm.newSerComm(port))
+        Next
+    End Sub
+
+    Private Sub frmStart_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Text = "LockServ " & My.Resources.Version
+        startServer()
+        If mnuBackground.Checked Then BeginInvoke(New MethodInvoker(AddressOf Hide))
+    End Sub
+
+    Public Sub requestQuit()
+        quitRequested = True
+    End Sub
+
+    Public Sub requestShow()
+        showRequested = True
+    End Sub
+
+    ''' <summary>After a port fails to open, no relay is started for ten seconds.</summary>
+    Public Shared Sub holdoffNewUsbs()
+        usbHoldoffUntil = AdjNow().AddSeconds(10)
+    End Sub
+
+    ''' <summary>
+    ''' Shows whether USB is wanted; while a client wants it the relay (usbLockServ.exe beside this
+    ''' program) runs with a fresh token, and it is stopped when nobody wants it.
+    ''' </summary>
+    Public Sub updateIcons()
+        Dim wanted As Boolean = usbTurnOnRequests > 0 AndAlso Not disableUSB
+        If wanted AndAlso (relayProcess Is Nothing OrElse relayProcess.HasExited) AndAlso AdjNow() >= usbHoldoffUntil Then
+            Dim relay As String = IO.Path.Combine(Application.StartupPath, "usbLockServ.exe")
+            If IO.File.Exists(relay) Then
+                Dim token As String = Convert.ToBase64String(Guid.NewGuid.ToByteArray)
+                SyncLock expectedUsbTokens
+                    expectedUsbTokens(token) = AdjNow()
+                End SyncLock
+                relayProcess = Process.Start(relay, String.Format("-EXT -T{0} -P{1}", token, tcpPort))
+            End If
+        ElseIf Not wanted AndAlso relayProcess IsNot Nothing AndAlso Not relayProcess.HasExited Then
+            relayProcess.Kill()
+            relayProcess = Nothing
+        End If
+    End Sub
+
+    Private Sub tmrMain_Tick(sender As Object, e As EventArgs) Handles tmrMain.Tick
+        Static reader As New clsQueue(Of String).reader(msgQueue)
+        While reader.anyData()
+            lstMsgs.Items.Add(reader.read())
+            If lstMsgs.Items.Count > 1000 Then lstMsgs.Items.RemoveAt(0)
+        End While
+        If showRequested Then
+            showRequested = False
+            Show()
+            WindowState = FormWindowState.Normal
+            Activate()
+        End If
+        If quitRequested Then Close()
+    End Sub
+
+    Private Sub frmStart_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        quitRequested = True
+        sysAlive = False
+        If relayProcess IsNot Nothing AndAlso Not relayProcess.HasExited Then relayProcess.Kill()
+    End Sub
+
+    Private Sub mnuExit_Click(sender As Object, e As EventArgs) Handles mnuExit.Click
+        requestQuit()
+    End Sub
+End Class

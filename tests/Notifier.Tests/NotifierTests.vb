@@ -1,0 +1,199 @@
+''' <summary>The Notifier's jobs, one test each, through modMain's own routines against the SQL Server stand-in.</summary>
+Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
+    Private Const Lsn As String = "0000A1B2C3D4E5F6"
+    Private ReadOnly db As NotifierDb
+    Private ReadOnly crypt As New ZenteBex.lvCred.clsCrypt()
+
+    Public Sub New(fixture As NotifierDb)
+        db = fixture
+        For Each t In {"Notifications", "NotificationsArchive", "NotifiedRecipDevice", "RecipDevice", "Recipients", "LockRecip",
+                       "LockStatus", "LockStatusArchive", "EntryLog", "EntryLogHistory", "ServiceProviders", "ReportDef",
+                       "ReportDestination", "Destination", "ReportLock", "Locks", "DbKeys"}
+            NotifierDb.Exec("DELETE FROM " & t)
+        Next
+        Dim jc As New ZenteBex.JColDLL.jCollection
+        jc.qi("Alerts").qi("Global").i = 0
+        jc.qi("Alerts").qi("BreakIn").i = 1
+        For lvl = 1 To 3
+            jc.qi("Alerts").qi("AlertRepeats").qi("TimesLevel" & lvl).i = If(lvl = 1, 1, 0)
+            jc.qi("Alerts").qi("AlertRepeats").qi("MinsLevel" & lvl).i = 5
+        Next
+        NotifierDb.Exec("INSERT INTO Locks (LockSN, LockName, JCObject, DrawerAlarm, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA, LatchConfig) VALUES (?, 'Front Cabinet', ?, 0, 0, 0, 0, 0, 0, 0)", Lsn, jc.dumpString())
+    End Sub
+
+    ''' <summary>A LockStatus row for the lock; returns its StatusID.</summary>
+    Private Shared Function AddStatus(status As String, flags As String) As Integer
+        NotifierDb.Exec("INSERT INTO LockStatus (LockSN, InsertDate, OverdueTime, AjarPeriod, Breakin, CurrTemp, MinTemp, MaxTemp, BatteryState, MoreData, Status, Flags) VALUES (?, GETDATE(), DATEADD(yy, 1, GETDATE()), 0, 0, 29815, 0, 0, 0, '', ?, ?)", Lsn, status, flags)
+        Return CInt(NotifierDb.Scalar("SELECT MAX(StatusID) FROM LockStatus"))
+    End Function
+
+    ''' <summary>A responder available all week for alert type B, with one device.</summary>
+    Private Shared Sub AddResponder(deviceType As String, deviceNumber As String)
+        NotifierDb.Exec("INSERT INTO Recipients (RecipName, Availability, AvailableNow, Notes, Deleted, [Global], NotifyLevel, NotifyOf) VALUES ('Ann', ?, 0, '', 0, 1, 1, 'B')",
+                        "xx" & String.Concat(Enumerable.Repeat("00001440xx", 7)))
+        NotifierDb.Exec("INSERT INTO RecipDevice (RecipID, DeviceType, DeviceNumber, DeviceActive) VALUES (?, ?, ?, 1)",
+                        CInt(NotifierDb.Scalar("SELECT MAX(RecipID) FROM Recipients")), deviceType, deviceNumber)
+    End Sub
+
+    ''' <summary>An open break-in alert, due since ten minutes ago.</summary>
+    Private Shared Sub AddDueAlert(status As String)
+        NotifierDb.Exec("INSERT INTO Notifications (StatusID, FirstSent, Subject, Body, RepeatTime, Status, AlertMore) VALUES (?, GETDATE(), 'LockView Alert: Unauthorized Entry', 'Lock: Front Cabinet reported unauthorized entry', DATEADD(mi, -10, GETDATE()), ?, 'B')",
+                        AddStatus("OK", ""), status)
+    End Sub
+
+    Private Sub AddSmtpProvider(port As Integer)
+        Dim jc As New ZenteBex.JColDLL.jCollection
+        jc.qi("SmtpHost").st = "127.0.0.1"
+        jc.qi("SmtpPort").st = CStr(port)
+        jc.qi("Timeout").i = 5
+        jc.qi("FromAddress").st = "notifier@example.com"
+        jc.qi("fromName").st = "LockView Notifier"
+        jc.qi("EncryptType").st = "NONE"
+        jc.qi("AuthMethod").st = "AUTODETECT"
+        NotifierDb.Exec("INSERT INTO ServiceProviders (ProviderName, ProviderType, LoginName, LoginPW, MiscObj, URL) VALUES ('SMTP Server', 'SMTP', '', ?, ?, '')",
+                        crypt.encrypt_password(""), jc.dumpString())
+    End Sub
+
+    Private Shared Function Text(sql As String, ParamArray args() As Object) As String
+        Return Convert.ToString(NotifierDb.Scalar(sql, args))
+    End Function
+
+    <Fact>
+    Public Sub StartedNotifierWritesItsHeartbeat()
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Notifier.exe") & """") With {.UseShellExecute = False}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using p = Process.Start(psi)
+            Try
+                Dim deadline = Date.Now.AddSeconds(60)
+                Do Until CInt(NotifierDb.Scalar("SELECT COUNT(*) FROM DbKeys WHERE DbKeyName='NotifierPing'")) > 0 OrElse Date.Now > deadline OrElse p.HasExited
+                    Thread.Sleep(1000)
+                Loop
+            Finally
+                If Not p.HasExited Then p.Kill()
+            End Try
+        End Using
+        Assert.True(CDate(NotifierDb.Scalar("SELECT DbKeyDate FROM DbKeys WHERE DbKeyName='NotifierPing'")) > Date.Now.AddMinutes(-2))
+    End Sub
+
+    <Fact>
+    Public Sub BreakInReportedByALockBecomesANotification()
+        Dim sid = AddStatus("NEW", "fj")
+        Assert.True(modMain.DoYourThing())
+        Dim subjects = Text("SELECT Subject FROM Notifications WHERE StatusID=?", sid) & Text("SELECT Subject FROM NotificationsArchive WHERE StatusID=?", sid)
+        Assert.Equal("LockView Alert: Unauthorized Entry", subjects)
+        Assert.Equal("Alerts: Breakin", Text("SELECT Status FROM LockStatus WHERE StatusID=?", sid))
+        Assert.Equal(1, CInt(NotifierDb.Scalar("SELECT COUNT(*) FROM EntryLog WHERE LockSN=? AND Status='LockView Alert: Unauthorized Entry SENT'", Lsn)))
+    End Sub
+
+    <Fact>
+    Public Sub DueAlertIsMailedToTheResponderThroughSmtp()
+        Using smtp As New SmtpSink
+            AddSmtpProvider(smtp.Port)
+            AddResponder("Email", "ann@example.com")
+            AddDueAlert("REPEATL1T2M5L2T0M0L3T0M0")
+            Assert.True(modMain.DoYourThing())
+            Dim mail As String = Nothing
+            Assert.True(smtp.Messages.TryTake(mail, 10000))
+            Assert.Contains("Subject: LockView Alert: Unauthorized Entry", mail)
+            Assert.Contains("ann@example.com", mail)
+        End Using
+        Assert.Equal("100", Text("SELECT Msg_Response_STATUS FROM NotifiedRecipDevice WHERE DeviceNumber='ann@example.com'"))
+        Assert.Equal("REPEATL1T1M5L2T0M0L3T0M0", Text("SELECT Status FROM Notifications"))
+    End Sub
+
+    <Fact>
+    Public Sub DueAlertIsPostedToTheSmsServiceAsXml()
+        Using sms As New HttpSink("<TELEMESSAGE><RESPONSE><MESSAGE_ID>M7</MESSAGE_ID><MESSAGE_KEY>K7</MESSAGE_KEY><RESPONSE_STATUS>100</RESPONSE_STATUS><RESPONSE_STATUS_DESC>OK</RESPONSE_STATUS_DESC></RESPONSE></TELEMESSAGE>")
+            NotifierDb.Exec("INSERT INTO ServiceProviders (ProviderName, ProviderType, LoginName, LoginPW, MiscObj, URL) VALUES ('TeleMessage', 'SMS', 'acct', ?, '', ?)",
+                            crypt.encrypt_password("secret"), sms.Url)
+            AddResponder("SMS", "5551234")
+            AddDueAlert("REPEATL1T1M5L2T0M0L3T0M0")
+            Assert.True(modMain.DoYourThing())
+            Dim post As String = Nothing
+            Assert.True(sms.Bodies.TryTake(post, 10000))
+            Dim xml = XDocument.Parse(post)
+            Assert.Equal("SMS", xml.Descendants("DEVICE_TYPE").Single().Attribute("DEVICE_TYPE").Value)
+            Assert.Equal("5551234", xml.Descendants("DEVICE_VALUE").Single().Value)
+            Assert.Equal("secret", xml.Descendants("PASSWORD").Single().Value)
+            Assert.Equal("LockView Alert: Unauthorized Entry", xml.Descendants("SUBJECT").Single().Value)
+        End Using
+        Assert.Equal("M7", Text("SELECT Message_ID FROM NotifiedRecipDevice WHERE DeviceNumber='5551234'"))
+        Assert.Equal("100", Text("SELECT Msg_Response_STATUS FROM NotifiedRecipDevice WHERE DeviceNumber='5551234'"))
+    End Sub
+
+    <Fact>
+    Public Sub UnreachableSmtpServerIsRecordedAndTheAlertRetried()
+        Dim closed As New TcpListener(IPAddress.Loopback, 0)
+        closed.Start()
+        Dim port = CType(closed.LocalEndpoint, IPEndPoint).Port
+        closed.Stop()
+        AddSmtpProvider(port)
+        AddResponder("Email", "ann@example.com")
+        AddDueAlert("REPEATL1T2M0L2T0M0L3T0M0")
+        Assert.True(modMain.DoYourThing())
+        Thread.Sleep(1500)
+        Assert.True(modMain.DoYourThing())
+        Assert.Equal(2, CInt(NotifierDb.Scalar("SELECT COUNT(*) FROM NotifiedRecipDevice WHERE Msg_Response_STATUS='0'")))
+        Assert.NotEqual("", Text("SELECT MAX(Msg_Response_DESC) FROM NotifiedRecipDevice"))
+    End Sub
+
+    <Fact>
+    Public Sub DueReportIsMailedAsACsvAttachment()
+        NotifierDb.Exec("INSERT INTO EntryLogHistory (SessionID, DateTimeRead, Archived, LockSN, LockName) VALUES ('S1', GETDATE(), 0, ?, 'Front Cabinet')", Lsn)
+        NotifierDb.Exec("INSERT INTO EntryLog (SessionID, LockSN, UserName, TypeofAccess, AccessCodeUsed, Status, StatusCode, ExtraData, DateOfEntry, TimeOfEntry) VALUES ('S1', ?, 'jdoe', 'PIN', 'N/A', 'Opened', '00', '', GETDATE(), GETDATE())", Lsn)
+        NotifierDb.Exec("INSERT INTO ReportDef (RepTitle, RepTypesFormats, RepFreq, IncludeAll, TargetDay, TargetTime, RepDue, Notes) VALUES ('Nightly', '1', 0, 1, 0, 3, DATEADD(mi, -5, GETDATE()), '')")
+        Dim repId = CInt(NotifierDb.Scalar("SELECT MAX(RepID) FROM ReportDef"))
+        NotifierDb.Exec("INSERT INTO Destination (DestName, DestType, DestAddress) VALUES ('Boss', 'E', 'boss@example.com')")
+        NotifierDb.Exec("INSERT INTO ReportDestination (RepID, DestID) VALUES (?, ?)", repId, CInt(NotifierDb.Scalar("SELECT MAX(DestID) FROM Destination")))
+        NotifierDb.Exec("INSERT INTO ReportLock (RepID, LockSN, NextStartTimeAudit, NextStartTimeTemp) VALUES (?, ?, DATEADD(d, -1, GETDATE()), DATEADD(d, -1, GETDATE()))", repId, Lsn)
+        Using smtp As New SmtpSink
+            AddSmtpProvider(smtp.Port)
+            modReportGen.SendReports()
+            Dim mail As String = Nothing
+            Assert.True(smtp.Messages.TryTake(mail, 10000))
+            Assert.Contains("Subject: eReport Nightly", mail)
+            Assert.Contains(Lsn.Substring(8) & "_" & Date.Now.ToString("yyMMdd") & "_A" & repId & ".csv", mail)
+            Dim part = mail.Substring(mail.IndexOf("Content-Disposition: attachment"))
+            part = part.Substring(part.IndexOf(vbCrLf & vbCrLf) + 4)
+            part = part.Substring(0, part.IndexOf("--"))
+            Dim csv = Encoding.UTF8.GetString(Convert.FromBase64String(part.Replace(vbCrLf, "")))
+            Assert.Contains("Front Cabinet,jdoe,PIN,Opened,", csv)
+        End Using
+        Assert.True(CDate(NotifierDb.Scalar("SELECT RepDue FROM ReportDef")) > Date.Now)
+    End Sub
+
+    <Fact>
+    Public Sub EmployeeCsvInTheImportFolderBecomesUsers()
+        Dim import = Path.Combine(db.Folder, "import")
+        Directory.CreateDirectory(import)
+        modMain.SetDbKeyValue("EFI_ImportFolder", import)
+        modMain.SetDbKeyValue("EFI_LogFolder", db.Folder)
+        NotifierDb.Exec("DELETE FROM UserGroup")
+        NotifierDb.Exec("DELETE FROM UserDef")
+        File.WriteAllLines(Path.Combine(import, "staff.csv"), {
+            "Username,Full Name,Company,CREDENTIAL**,PIN Type,Passage,Super,PIN Based,Dual PIN,Notes,Deleted",
+            "jdoe,John Doe,Acme,123456,0,0,0,1,,,0",
+            "asmith,Ann Smith,Acme,654321,0,0,0,1,,,0"})
+        modEFI.DoEFI()
+        Assert.Equal(2, CInt(NotifierDb.Scalar("SELECT COUNT(*) FROM UserDef WHERE ModifyUser='EF Import' AND Deleted=0")))
+        Assert.Equal("654321", Text("SELECT PIN FROM UserDef WHERE Username='asmith'"))
+        Assert.Empty(Directory.GetFiles(import))
+        Assert.Single(Directory.GetFiles(Path.Combine(import, "ImportArchive")))
+    End Sub
+
+    <Theory>
+    <InlineData("REPEATL1T2M5L2T1M10L3T1M30", 1, "REPEATL1T1M5L2T1M10L3T1M30")>
+    <InlineData("REPEATL1T1M5L2T1M10L3T1M30", 1, "REPEATL1T0M5L2T1M10L3T1M30")>
+    <InlineData("REPEATL1T0M5L2T0M10L3T1M30", 3, "COMPLETE")>
+    Public Sub RepeatLevelCountsDownAndCompletesAfterLevelThree(status As String, level As Integer, expected As String)
+        Assert.Equal(expected, modMain.SetRepeatLevelTimes(status, CShort(level)))
+    End Sub
+
+    <Fact>
+    Public Sub ExhaustedLevelPassesToTheNext()
+        Assert.Equal("REPEATL1T0M5L2T0M10L3T1M30", modMain.SetRepeatLevelTimes("REPEATL1T0M5L2T1M10L3T1M30", 2, "0"))
+        Assert.Equal(2, modMain.GetCurrentNotifyLevel("REPEATL1T0M5L2T1M10L3T1M30"))
+        Assert.Equal(0, modMain.GetCurrentNotifyLevel("SQUELCH"))
+        Assert.Equal(10, modMain.GetLevelRepeatVal("REPEATL1T2M5L2T1M10L3T1M30", 2, "M"))
+    End Sub
+End Class
