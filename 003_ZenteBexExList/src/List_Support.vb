@@ -1,6 +1,3 @@
-Imports DorteTia.VB6Library
-Imports DorteTia.VBMigrationEngine
-
 <VB6ControlSupport(GetType(VB6ExList))>
 Public Class VB6List_Support
     Inherits VB6ObjectSupportBase

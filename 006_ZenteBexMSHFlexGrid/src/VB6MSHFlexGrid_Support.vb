@@ -1,6 +1,3 @@
-Imports DorteTia.VB6Library
-Imports DorteTia.VBMigrationEngine
-
 ''' <summary>
 ''' Used during migration to adjust the properties of converted grid controls.
 ''' </summary>

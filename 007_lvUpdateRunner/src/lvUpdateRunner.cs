@@ -7,7 +7,7 @@ namespace lvUpdateRunner
     [StandardModule]
     internal sealed class lvUpdateRunner
     {
-        static private lvupdate.clsUpdate theUpdater = new lvupdate.clsUpdate();
+        static private ZenteBex.lvupdate.clsUpdate theUpdater = new ZenteBex.lvupdate.clsUpdate();
 
         [STAThread]
         public static void Main()

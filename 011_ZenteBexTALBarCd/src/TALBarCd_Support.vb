@@ -1,6 +1,3 @@
-Imports DorteTia.VB6Library
-Imports DorteTia.VBMigrationEngine
-
 <VB6ControlSupportAttribute(GetType(VB6TALBarCd))> _
 Public Class VB6TALBarCd_Support
     Inherits VB6ObjectSupportBase

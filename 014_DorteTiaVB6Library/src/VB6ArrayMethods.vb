@@ -140,15 +140,6 @@ Public Module VB6ArrayMethods
   array = New VB6ArrayNew(Of T)(bounds)
  End Sub
 
- ''' <summary>
-  ''' Redim wrapper for arrays held in Object variables, to replicate VB6 semantics
-  ''' </summary>
-  ''' <param name="obj">Array to be redimmed</param>
-  ''' <param name="bounds">New array bounds</param>
-  ''' <remarks>
-  ''' This method should only be used when the array variable type is not known at compile time,
-  ''' i.e. the variable is declared As Variant.
-  ''' </remarks>
  ''' <summary>ReDim of a Variant: the Variant gets a new array of the given bounds.</summary>
  Public Sub Redim6(ByRef obj As VB6Variant, ByVal ParamArray bounds() As Integer)
   obj = New VB6Variant(CreateArray(obj.Value, bounds))
@@ -167,6 +158,15 @@ Public Module VB6ArrayMethods
   ClearArray6(value)
  End Sub
 
+ ''' <summary>
+  ''' Redim wrapper for arrays held in Object variables, to replicate VB6 semantics
+  ''' </summary>
+  ''' <param name="obj">Array to be redimmed</param>
+  ''' <param name="bounds">New array bounds</param>
+  ''' <remarks>
+  ''' This method should only be used when the array variable type is not known at compile time,
+  ''' i.e. the variable is declared As Variant.
+  ''' </remarks>
  Public Sub Redim6(ByRef obj As Object, ByVal ParamArray bounds() As Integer)
   ' The contents are discarded, but the element type of an existing array is kept.
   obj = CreateArray(obj, bounds)

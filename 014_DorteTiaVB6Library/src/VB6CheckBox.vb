@@ -27,17 +27,6 @@ Public Class VB6CheckBox
     Private m_Style As VBRUN.ButtonConstants = VBRUN.ButtonConstants.vbButtonStandard
 
     ''' <summary>
-    ''' The alternate picture shown when the button state is down if the button
-    ''' style is graphical.
-    ''' </summary>
-    Private m_DownPicture As System.Drawing.Image
-
-    ''' <summary>
-    ''' The alternate picture to show when the button is disabled.
-    ''' </summary>
-    Private m_DisabledPicture As System.Drawing.Image
-
-    ''' <summary>
     ''' The current background color of the button.
     ''' </summary>
     Private m_BackColor As Color
@@ -383,40 +372,6 @@ Public Class VB6CheckBox
     End Property
 
     ''' <summary>
-    ''' The button image shown when the button is actually pressed.
-    ''' </summary>
-    <VB6BinaryProperty(VB6BinaryFormat.ByteArray0, -1, -1)>
-    <Category("Appearance")>
-    <Localizable(True)>
-    <DefaultValue(GetType(Image), Nothing)>
-    Public Property DownPicture() As System.Drawing.Image
-        Get
-            Return m_DownPicture
-        End Get
-        Set(ByVal Value As System.Drawing.Image)
-            m_DownPicture = Value
-            SetControlImage()
-        End Set
-    End Property
-
-    ''' <summary>
-    ''' The button image shown when the button is disabled.
-    ''' </summary>
-    <VB6BinaryProperty(VB6BinaryFormat.ByteArray0, -1, -1)>
-    <Category("Appearance")>
-    <Localizable(True)>
-    <DefaultValue(GetType(Image), Nothing)>
-    Public Property DisabledPicture() As System.Drawing.Image
-        Get
-            Return m_DisabledPicture
-        End Get
-        Set(ByVal Value As System.Drawing.Image)
-            m_DisabledPicture = Value
-            SetControlImage()
-        End Set
-    End Property
-
-    ''' <summary>
     ''' The background color of the control.
     ''' </summary>
     Public Shadows Property BackColor() As Color
@@ -480,13 +435,7 @@ Public Class VB6CheckBox
             MyBase.ImageAlign = ContentAlignment.MiddleCenter
 
             ' Set the image on the button
-            If Not Me.Enabled AndAlso Not Me.DisabledPicture Is Nothing Then
-                MyBase.Image = Me.DisabledPicture
-            ElseIf Me.Checked AndAlso Not Me.DownPicture Is Nothing Then
-                MyBase.Image = Me.DownPicture
-            Else
-                MyBase.Image = Me.Picture
-            End If
+            MyBase.Image = Me.Picture
             
             ' The default ImageAlign is center, and the text should appear
             ' below the image if there is one.
@@ -516,12 +465,12 @@ Public Class VB6CheckBox
     End Sub
 
     ''' <summary>
-    ''' VB6 check boxes changed the available picture when disabled.
+    ''' A graphical check box is lightened only while enabled and checked.
     ''' </summary>
     Protected Overrides Sub OnEnabledChanged(ByVal e As System.EventArgs)
         MyBase.OnEnabledChanged(e)
         ' The refresh runs after the base handler so that Enabled is already updated when
-        ' DisabledPicture is chosen or the tint is applied.
+        ' the tint is applied.
         SetControlImage()
     End Sub
 
@@ -561,20 +510,6 @@ Public Class VB6CheckBox
             Me.SetControlImage()
         End Set
     End Property
-
-    ''' <summary>
-    ''' The SetTextAlignment method replaces the use of the TextAlign property
-    ''' to set the check box text alignment. If the Force parameter is True and
-    ''' the UseTextAlignment is False (default setting), the TextAlign property
-    ''' is set and UseTextAlignment is true in order to force the text align.
-    ''' </summary>
-    Public Sub SetTextAlignment(ByVal align As ContentAlignment, _
-                  Optional ByVal force As Boolean = True)
-        ' The UseTextAlignment setter reruns SetControlImage, which recomputes MyBase.TextAlign
-        ' from the stored TextAlign or from the VB6 rules.
-        MyBase.TextAlign = align
-        Me.UseTextAlignment = force
-    End Sub
 
     ''' <summary>
     ''' Do the default control heirarchy, then update the image controls.

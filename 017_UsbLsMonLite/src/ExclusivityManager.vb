@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Lets one program at a time serve the USB lock: it holds a lock on the first byte of a file in the
 ''' temp folder, and writes its process ID after it so a refused program can name the holder.

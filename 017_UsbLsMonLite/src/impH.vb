@@ -1,5 +1,3 @@
-Imports System.Threading
-
 Partial Public Class impH
     ''' <summary>
     ''' Writes a raw report to the device without waiting for it to go out; a write still under way

@@ -1,7 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Threading
-
 ''' <summary>
 ''' Bridges one usbsockHandler channel to a TCP connection, one thread each way. Built with a port,
 ''' it connects to LockServ on 127.0.0.1 and first sends the greeting LockServ expects of a USB relay

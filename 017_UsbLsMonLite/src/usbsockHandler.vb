@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' One of the two channels that usbSockMaster carries over the HID link: bytes from the unit wait
 ''' in rxQueue for Read, bytes for the unit wait in txQueue until usbSockMaster.sockPoll sends them.

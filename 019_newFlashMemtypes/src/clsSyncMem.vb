@@ -32,7 +32,7 @@ Friend Class clsSyncMem
     End Property
     Public _theLock As String = "----------------" ' // defined only for connInfo keyist
 
-    Public Property reqFastValue() As Integer
+    Public Property reqFastValue() As Integer Implements iClsSyncMem.reqFastValue
         Get
             Return _reqFastValue
         End Get
@@ -46,14 +46,14 @@ Friend Class clsSyncMem
     Public currBusy As Integer    ' //Reflect's the DUE bit in the SR register on lock.  0=slow
     '                       //Last Value sent to LFCPM
 
-    Public ReadOnly Property isDisposed As Boolean
+    Public ReadOnly Property isDisposed As Boolean Implements iClsSyncMem.isDisposed
         Get
             Return _isDisposed
         End Get
     End Property
     Private _isDisposed As Boolean
 
-    ReadOnly Property msMainCom As clsComm        '// com port for main command exchange
+    ReadOnly Property msMainCom As clsComm Implements iClsSyncMem.msMainCom        '// com port for main command exchange
         Get
             Return _msMainCom
         End Get

@@ -48,7 +48,7 @@ Public Class clsTcpConn
         Dim inputBufferSB As New StringBuilder
         Dim commandName As New clsQueue(Of clsServQueueInfo).reader(mainServQueue)
         Dim bothQuit As Boolean
-        Dim lastmsg As ctlLockConn.myStat = Nothing
+        Dim lastmsg As ctlNewLockConn.myStat = Nothing
         Dim lastst As String = Nothing
         Dim lastSentTime As DateTime
         Dim radar As Boolean

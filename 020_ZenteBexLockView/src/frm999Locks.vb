@@ -2,6 +2,12 @@ Imports DorteTia.LightODBC
 Imports DorteTia.VB6Library
 
 Partial Friend Class frm999Locks
+    ''' <summary>The "999 locks" settings this form sets: how many copies of the next described lock
+    ''' to create, their name prefix and SSN digits, and whether the mode is on.</summary>
+    Public Shared i999LockQtyToAdd As Short
+    Public Shared s999LockNamePrefix As String = ""
+    Public Shared s999SSNDigits As String = ""
+    Public Shared b999Locks As Boolean
 
     Shared Sub New()
         VisualBasic6_Support.EnsureVB6LibraryInitialization()

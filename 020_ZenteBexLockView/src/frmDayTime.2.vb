@@ -148,7 +148,7 @@ Partial Friend Class frmDayTime
                 Else
                     haveGroups = True
                     Do While Not rs.EOF
-                        lstGroups.Nodes.Add(Nothing, TreeRelationshipConstants.tvwNext, Nothing, rs.Fields("Groupname").Value)
+                        lstGroups.Nodes.Add(Nothing, MSComctlLib.TreeRelationshipConstants.tvwNext, Nothing, rs.Fields("Groupname").Value)
                         ' dx is set only when some group's ID equals PendingGroupID, so 0 never
                         ' matches unless a group has that ID.
                         If rs.Fields("GroupID").Value = LockUserForm.PendingGroupID Then

@@ -1,5 +1,7 @@
 Friend Class frmFindSN
     Inherits DorteTia.VB6Library.VB6Form
+    ''' <summary>The serial number (or part of it) to find; empty when closed without Find.</summary>
+    Public Shared sFindSN As String = ""
     Private Sub cmdFindNext_Click() Handles cmdFindNext.Click
 		'this will find the next record that has a
 		'partial match of the serial number

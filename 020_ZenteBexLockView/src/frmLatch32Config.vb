@@ -731,7 +731,7 @@ SetCheckedState:
         With _tooltip
             .Create(Me)
             .MaxTipWidth = 240
-            .Delay(ttDelayTimeConstants.ttDelayShow) = 20000
+            .DelayTime(ttDelayTimeConstants.ttDelayShow) = 20000
             .ToolText(txtOpenTime) = "Time in seconds that the lock should remain open after a valid credential has been shown. Enter zero for infinite open time."
             .ToolText(chkLockPassage) = "Check this to make this a Passage Mode lock, meaning the lock will toggle it's state (locked/unlocked)" & vbCrLf & _
                 "after a Passage Mode credential is shown." & vbCrLf & _

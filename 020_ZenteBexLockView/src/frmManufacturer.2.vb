@@ -32,9 +32,9 @@ Partial Friend Class frmManufacturer
     Private _fwVersion As String = ""
     Private _lastMfDbPath As String = "" ' cache manufdb path to see if it changes
     Private _view As ViewState = frmManufacturer.ViewState.Locks
-    Private NetType As String = "" 'full types list
-    Private sGotFocus As String = ""
-    Private RPFW As String = ""
+    Friend NetType As String = "" 'full types list
+    Friend sGotFocus As String = ""
+    Friend RPFW As String = ""
 
 
 #Region "GUI Refresh Code"
@@ -513,7 +513,7 @@ Partial Friend Class frmManufacturer
                     txtLockout.Text = CStr(rs.Fields("LockOut").Value)
                     ' Builds the date as MM/DD/YYYY with zero padding, e.g. month 3, day 7 gives
                     ' "03/07/".
-                    txtSD.Text = PadString(CStr(Month(Now)), 2, "0", 0) & "/" & PadString(CStr(Day(Now)), 2, "0", 0) & "/" & PadString(CStr(Year(Now)), 4,
+                    txtSD.Text = PadString(CStr(Month(Now)), 2, "0", 0) & "/" & PadString(CStr(DateAndTime.Day(Now)), 2, "0", 0) & "/" & PadString(CStr(Year(Now)), 4,
                                                                                                                                 "0", 0)
                     If VB6VariantMethods.IsNull6(rs.Fields("Customer").Value) Then
                         cmbCustomer.Text = ""

@@ -483,7 +483,7 @@ Partial Class frmManufacturer
             Dim ctls As New List(Of Control)
             ' Only first-tab controls whose names start with one of these prefixes are switched.
             ' The fixed overrides below then win over the loop.
-            For Each ctl As System.Windows.Forms.Control In Helpers.FormHelper.FindControlRecursive(ctls, SSTab1_TabPage1)
+            For Each ctl As System.Windows.Forms.Control In Helpers.FormHelper.FindControlRecursive(Of Control)(ctls, SSTab1_TabPage1)
                 ctlPrefix = Strings.Left(ctl.Name, 3)
                 If ctlPrefix = "cmd" Or
                         ctlPrefix = "txt" Or

@@ -70,7 +70,7 @@ Partial Friend Class frmManufacturer
             ' Ship date is always replaced with today, zero-padded. For example, the 7th of March
             ' becomes "03/07/" plus the four-digit year.
             txtSD.Text = PadString(Month(Now), 2, "0", AL.Left) & _
-                "/" & PadString(Day(Now), 2, "0", AL.Left) & _
+                "/" & PadString(DateAndTime.Day(Now), 2, "0", AL.Left) & _
                 "/" & PadString(Year(Now), 4, "0", AL.Left)
             ' Each call appends a column name to sql and its value to tSql, so the INSERT below
             ' pairs them in call order.

@@ -461,7 +461,7 @@ Partial Friend Class frmManufacturer
             cmbTime.Text = "sync time"
 
             'Initialize the SD control with today's Date in MM/DD/YYYY Format.
-            txtSD.Text = PadString(Month(Now), 2, "0", 0) & "/" & PadString(Day(Now), 2, "0", 0) & "/" & PadString(Year(Now), 4, "0", 0)
+            txtSD.Text = PadString(Month(Now), 2, "0", 0) & "/" & PadString(DateAndTime.Day(Now), 2, "0", 0) & "/" & PadString(Year(Now), 4, "0", 0)
 
             Combo4.Text = ""                        'Leave the Filter By <All Customers> field Blank.
             Combo1.Text = "Filter By"

@@ -518,4 +518,10 @@ Module modLockServ
         End If
     End Sub
 
+    ''' <summary>True when the lock product of this serial number is a Dylan (IxlaLix ILock.IsDylan).</summary>
+    Public Function IsDylan(ByVal lsn As String) As Boolean
+        Dim lk As IxlaLix.Product.ILock = IxlaLix.Helper.ProductHelper.GetByLsn(lsn)
+        Return lk IsNot Nothing AndAlso lk.IsDylan
+    End Function
+
 End Module

@@ -79,6 +79,8 @@ Public Enum NarcInventoryTransition
 	StillPresent = &H2
 	ToAbsent = &H3
 	ToPresent = &H4
+	NotTakenOut = &H5
+	Consumed = &H6
 End Enum
 
 Public Enum SlaveEventType

@@ -9,7 +9,7 @@ Imports IxlaLix.Prox
 Imports IxlaLix.Extension
 Imports System.Reflection
 
-Public Class clsUpdate
+Partial Public Class clsUpdate
 
 #Region "Decls/Init/ctor"
 

@@ -177,8 +177,8 @@ Partial Public Module modAuditProcessing
             If dic1.Count > 0 Then
                 ' Intersect compares key and value together, so the same LocalID with a
                 ' different transition still counts as a difference.
-                Dim intercepts = dic1.Intersect(Of KeyValuePair(Of String, NarcInventoryTransition))(dic2)
-                newDifferences = dic2.Except(Of KeyValuePair(Of String, NarcInventoryTransition))(intercepts)
+                Dim intercepts = dic1.Intersect(dic2)
+                newDifferences = dic2.Except(intercepts)
             Else
                 ' With no added drugs, every reported state counts as a difference.
                 newDifferences = dic2 'broad strokes - all drugs are different

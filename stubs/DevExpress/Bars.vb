@@ -1,20 +1,15 @@
 ' Stand-in for DevExpress.XtraBars, .Ribbon and .Navigation (DevExpress is not to be had): the
 ' ribbon shows its pages as tabs of buttons, bars and status bars show their items, tile bars show
 ' tiles as buttons, and a click raises ItemClick. NavigationFrame shows its selected page.
-Imports DevExpress.XtraBars.Ribbon
-
 Namespace DevExpress.XtraBars
     Public Enum BarItemVisibility
         Always
         Never
-        OnlyInCustomizing
         OnlyInRuntime
     End Enum
     Public Enum RibbonItemStyles
         [Default]
         Large
-        SmallWithText
-        SmallWithoutText
         All
     End Enum
 
@@ -41,7 +36,6 @@ Namespace DevExpress.XtraBars
         Public Property Tag As Object
         Public Property Hint As String
         Public Property Description As String
-        Public Property LargeGlyph As Image
         Public Property RibbonStyle As RibbonItemStyles
         Public Event ItemClick As ItemClickEventHandler
         Public Sub New()
@@ -98,7 +92,7 @@ Namespace DevExpress.XtraBars
         End Function
         Friend Sub Update(t As ToolStripItem)
             t.Text = Caption
-            t.Image = If(Glyph, LargeGlyph)
+            t.Image = Glyph
             t.Enabled = Enabled
             t.Visible = Visibility <> BarItemVisibility.Never
             t.ToolTipText = Hint
@@ -155,7 +149,6 @@ Namespace DevExpress.XtraBars
             Me.Item = item
         End Sub
         Public ReadOnly Property Item As BarItem
-        Public Property BeginGroup As Boolean
         Public ReadOnly Property Caption As String
             Get
                 Return Item.Caption
@@ -259,11 +252,8 @@ End Namespace
 Namespace DevExpress.XtraBars.Ribbon
     Public Enum RibbonControlStyle
         [Default]
-        Office2007
-        Office2010
         Office2013
         MacOffice
-        Office2019
         Office
     End Enum
     Public Enum RibbonQuickAccessToolbarLocation
@@ -275,9 +265,7 @@ Namespace DevExpress.XtraBars.Ribbon
 
     Public Enum RibbonPageGroupItemsLayout
         [Default]
-        OneRow
         TwoRows
-        ThreeRows
     End Enum
 
     Public Class RibbonPageGroup
@@ -286,7 +274,6 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Property Text As String = ""
         Public Property Name As String = ""
         Public Property ShowCaptionButton As Boolean = True
-        Public Property AllowTextClipping As Boolean = True
         Public Property Visible As Boolean = True
         Public Sub New()
         End Sub
@@ -455,14 +442,12 @@ Namespace DevExpress.XtraBars.Navigation
     Public Class NavigationPageBase
         Inherits Panel
         Public Property Caption As String = ""
-        Public Property PageText As String
         Public Property Image As Image
     End Class
 
     Public Class NavigationPage
         Inherits NavigationPageBase
         Public ReadOnly Property Properties As New Object
-        Public Property CustomHeaderButtons As Object
     End Class
 
     Public Class TransitionAnimationProperties
@@ -505,14 +490,6 @@ Namespace DevExpress.XtraBars.Navigation
                     p.Visible = p Is value
                 Next
                 RaiseEvent SelectedPageChanged(Me, New SelectedPageChangedEventArgs(old, value))
-            End Set
-        End Property
-        Public Property SelectedPageIndex As Integer
-            Get
-                Return Pages.IndexOf(_selected)
-            End Get
-            Set(value As Integer)
-                SelectedPage = If(value >= 0 AndAlso value < Pages.Count, Pages(value), Nothing)
             End Set
         End Property
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

@@ -143,7 +143,6 @@ Namespace DevExpress.Data.Linq
         Public Property QueryableSource As IQueryable
         Public Property KeyExpression As String
         Public Property Tag As Object
-        Public Property AreSourceRowsThreadSafe As Boolean
     End Class
 
     ''' <summary>Lists what GetQueryable hands over, then lets DismissQueryable free it.</summary>

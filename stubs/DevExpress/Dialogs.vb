@@ -1,8 +1,6 @@
 ' Stand-in for the DevExpress.XtraEditors message boxes, dialogs, error provider, tile items and
 ' barcode control (DevExpress is not to be had). Boxes and dialogs show real Windows Forms windows;
 ' the barcode control draws through ZXing.Net.
-Imports System.Text.RegularExpressions
-
 Namespace DevExpress.XtraEditors
     Public Class XtraMessageShowingArgs
         Inherits EventArgs
@@ -167,14 +165,7 @@ Namespace DevExpress.XtraEditors
     Public Enum TileControlScrollMode
         [Default]
         None
-        ScrollButtons
         ScrollBar
-    End Enum
-    Public Enum TileItemImageAlignment
-        [Default]
-        TopLeft
-        TopCenter
-        MiddleCenter
     End Enum
 
     Public Class TileItemAppearances
@@ -187,7 +178,6 @@ Namespace DevExpress.XtraEditors
     Public Class TileItemElementImageOptions
         Public Property Image As Image
         Public Property ImageAlignment As TileItemContentAlignment
-        Public Property ImageScaleMode As Integer
     End Class
 
     Public Class TileItemElement
@@ -220,20 +210,12 @@ Namespace DevExpress.XtraEditors
 End Namespace
 
 Namespace DevExpress.XtraEditors.TileItemViewInfos
-    Public Class TileItemViewInfo
-    End Class
 End Namespace
 
 Namespace DevExpress.XtraEditors.Popup
-    Public Class PopupLookUpEditForm
-        Inherits Form
-    End Class
 End Namespace
 
 Namespace DevExpress.XtraEditors.Container
-    Public Class EditorContainer
-        Inherits Control
-    End Class
 End Namespace
 
 Namespace DevExpress.XtraEditors.DXErrorProvider
@@ -247,11 +229,6 @@ Namespace DevExpress.XtraEditors.DXErrorProvider
         User2
         User3
         User4
-        User5
-        User6
-        User7
-        User8
-        User9
     End Enum
 
     Public Enum ConditionOperator
@@ -264,16 +241,12 @@ Namespace DevExpress.XtraEditors.DXErrorProvider
         Greater
         GreaterOrEqual
         LessOrEqual
-        BeginsWith
         EndsWith
         Contains
-        NotContains
         [Like]
-        NotLike
         IsBlank
         IsNotBlank
         AnyOf
-        NotAnyOf
     End Enum
     Public Enum ValidationMode
         [Default]
@@ -356,9 +329,6 @@ Namespace DevExpress.XtraEditors.DXErrorProvider
             provider.SetError(control, text)
             If String.IsNullOrEmpty(text) OrElse type = ErrorType.None Then errors.Remove(control) Else errors(control) = type
         End Sub
-        Public Function GetError(control As Control) As String
-            Return provider.GetError(control)
-        End Function
         Public Sub SetIconAlignment(control As Control, alignment As ErrorIconAlignment)
             provider.SetIconAlignment(control, alignment)
         End Sub

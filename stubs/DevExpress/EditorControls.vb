@@ -1,7 +1,5 @@
 ' Stand-in for the DevExpress.XtraEditors controls (DevExpress is not to be had): each editor is a
 ' Windows Forms control holding one inner control; EditValue is what that control holds.
-Imports DevExpress.LookAndFeel
-
 Namespace DevExpress.XtraEditors
     ''' <summary>Shows the ToolTip text that the controls are given.</summary>
     Friend Module ToolTips
@@ -16,7 +14,6 @@ Namespace DevExpress.XtraEditors
         Inherits Form
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public Property AllowFormSkin As Boolean = True
     End Class
 
     Public Class XtraUserControl
@@ -38,9 +35,7 @@ Namespace DevExpress.XtraEditors
             container.Add(Me)
         End Sub
         Public ReadOnly Property Appearance As New AppearanceObject Implements IStyleController.Appearance
-        Public ReadOnly Property AppearanceFocused As New AppearanceObject
         Public ReadOnly Property AppearanceDisabled As New AppearanceObject
-        Public ReadOnly Property AppearanceDropDown As New AppearanceObject
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public Property BorderStyle As BorderStyles
     End Class
@@ -54,7 +49,6 @@ Namespace DevExpress.XtraEditors
         Public Property ToolTipTitle As String
         Public Property ToolTipIconType As ToolTipIconType
         Public Property ToolTipAnchor As ToolTipAnchor
-        Public Property AllowFocus As Boolean = True
         Public Property ToolTip As String
             Get
                 Return _tip
@@ -92,7 +86,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
         Public Property Location As Integer
-        Public Property ImageToTextAlignment As Integer
     End Class
 
     Public Class SimpleButton
@@ -116,7 +109,6 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property Appearance As New AppearanceObject
         Public Property AllowHtmlString As Boolean
         Public Property AutoSizeInLayoutControl As Boolean = True
-        Public Property LineVisible As Boolean
         Private _autoSizeMode As LabelAutoSizeMode
         Public Property StyleController As IStyleController
         ''' <summary>Horizontal grows the label to its text; Vertical wraps the text within its width.</summary>
@@ -172,15 +164,7 @@ Namespace DevExpress.XtraEditors
         Public Shadows Property BorderStyle As BorderStyles
     End Class
 
-    Public Class GroupControl
-        Inherits GroupBox
-        Public ReadOnly Property AppearanceCaption As New AppearanceObject
-        Public Property ShowCaption As Boolean = True
-    End Class
 
-    Public Class XtraScrollableControl
-        Inherits ScrollableControl
-    End Class
 
     Public Class VScrollBar
         Inherits System.Windows.Forms.VScrollBar
@@ -194,9 +178,6 @@ Namespace DevExpress.XtraEditors
         Inherits ListBox
     End Class
 
-    Public Class SplitContainerControl
-        Inherits SplitContainer
-    End Class
 
     ''' <summary>Base of the editors: one inner Windows Forms control, EditValue and Properties.</summary>
     Public Class BaseEdit
@@ -207,15 +188,12 @@ Namespace DevExpress.XtraEditors
         Private _tip As String
         Protected Updating As Boolean
         Public Event EditValueChanged As EventHandler
-        Public Event EditValueChanging As ChangingEventHandler
         Public Event ParseEditValue As ConvertEditValueEventHandler
-        Public Event FormatEditValue As ConvertEditValueEventHandler
         Public Property StyleController As IStyleController
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public Property ToolTipTitle As String
         Public Property ToolTipIconType As ToolTipIconType
         Public Property ToolTipAnchor As ToolTipAnchor
-        Public Property InvalidValueBehavior As Integer
         Public Property ErrorText As String
         Public Property AutoSizeInLayoutControl As Boolean = True
         Public Property BorderStyle As BorderStyles
@@ -291,13 +269,7 @@ Namespace DevExpress.XtraEditors
         ''' <summary>Stores a new value; showIt puts it into the inner control (else the value came from it).</summary>
         Protected Sub SetEditValue(value As Object, showIt As Boolean)
             If Object.Equals(value, _value) Then Return
-            Dim e As New ChangingEventArgs(_value, value)
-            RaiseEvent EditValueChanging(Me, e)
-            If e.Cancel Then
-                If Not showIt Then ShowValue(_value)
-                Return
-            End If
-            _value = e.NewValue
+            _value = value
             If showIt Then
                 Updating = True
                 Try
@@ -323,9 +295,7 @@ Namespace DevExpress.XtraEditors
         End Sub
 
         Protected Overridable Sub ShowValue(value As Object)
-            Dim e As New ConvertEditValueEventArgs(value)
-            RaiseEvent FormatEditValue(Me, e)
-            Inner.Text = _props.GetDisplayText(e.Value)
+            Inner.Text = _props.GetDisplayText(value)
         End Sub
 
         Public Overrides Property Text As String
@@ -363,12 +333,6 @@ Namespace DevExpress.XtraEditors
             If tb IsNot Nothing Then tb.SelectAll()
         End Sub
 
-        Public Function DoValidate() As Boolean
-            Dim e As New CancelEventArgs()
-            OnValidating(e)
-            If Not e.Cancel Then OnValidated(EventArgs.Empty)
-            Return Not e.Cancel
-        End Function
 
         Public Overridable Sub Reset()
             EditValue = Nothing
@@ -404,7 +368,6 @@ Namespace DevExpress.XtraEditors
             tb.ReadOnly = Properties.ReadOnly OrElse (TypeOf Properties Is RepositoryItemButtonEdit AndAlso DirectCast(Properties, RepositoryItemButtonEdit).TextEditStyle <> TextEditStyles.Standard)
             tb.MaxLength = If(Properties.MaxLength > 0, Properties.MaxLength, 32767)
             tb.PasswordChar = Properties.PasswordChar
-            tb.UseSystemPasswordChar = Properties.UseSystemPasswordChar
             If Properties.BorderStyle = BorderStyles.NoBorder Then tb.BorderStyle = Windows.Forms.BorderStyle.None
         End Sub
         Public Property SelectionStart As Integer
@@ -509,7 +472,6 @@ Namespace DevExpress.XtraEditors
 
     Public Class HyperLinkEdit
         Inherits ButtonEdit
-        Public Event OpenLink As EventHandler
         Protected Overrides Function CreateRepositoryItem() As RepositoryItem
             Return New RepositoryItemHyperLinkEdit()
         End Function
@@ -518,10 +480,6 @@ Namespace DevExpress.XtraEditors
                 Return DirectCast(MyBase.Properties, RepositoryItemHyperLinkEdit)
             End Get
         End Property
-        Protected Overrides Sub OnDoubleClick(e As EventArgs)
-            MyBase.OnDoubleClick(e)
-            RaiseEvent OpenLink(Me, EventArgs.Empty)
-        End Sub
     End Class
 
     Public Class PopupBaseEdit
@@ -537,11 +495,6 @@ Namespace DevExpress.XtraEditors
             Dim cb = TryCast(Inner, ComboBox)
             If cb IsNot Nothing Then cb.DroppedDown = True
             RaiseEvent Popup(Me, EventArgs.Empty)
-        End Sub
-        Public Overridable Sub ClosePopup()
-            Dim cb = TryCast(Inner, ComboBox)
-            If cb IsNot Nothing Then cb.DroppedDown = False
-            RaiseEvent Closed(Me, EventArgs.Empty)
         End Sub
     End Class
 
@@ -614,9 +567,6 @@ Namespace DevExpress.XtraEditors
         End Property
     End Class
 
-    Public Class ImageComboBoxEdit
-        Inherits ComboBoxEdit
-    End Class
 
     ''' <summary>A drop-down list of the rows of Properties.DataSource; EditValue is the ValueMember of the chosen row.</summary>
     Public Class LookUpEditBase
@@ -681,9 +631,6 @@ Namespace DevExpress.XtraEditors
         Public Function GetSelectedDataRow() As Object
             Dim i = ItemIndex
             Return If(i >= 0 AndAlso i < rows.Count, rows(i), Nothing)
-        End Function
-        Public Function GetColumnValue(fieldName As String) As Object
-            Return Data.DataHelper.GetField(GetSelectedDataRow(), fieldName)
         End Function
         Public ReadOnly Property SelectedItem As Object
             Get
@@ -774,9 +721,6 @@ Namespace DevExpress.XtraEditors
         End Property
     End Class
 
-    Public Class TimeEdit
-        Inherits DateEdit
-    End Class
 
     ''' <summary>A NumericUpDown; Value and EditValue are its number.</summary>
     Public Class SpinEdit
@@ -892,17 +836,6 @@ Namespace DevExpress.XtraEditors
         End Property
     End Class
 
-    Public Class ToggleSwitch
-        Inherits CheckEdit
-        Public Property IsOn As Boolean
-            Get
-                Return Checked
-            End Get
-            Set(value As Boolean)
-                Checked = value
-            End Set
-        End Property
-    End Class
 
     ''' <summary>Radio buttons for Properties.Items; EditValue is the chosen item's Value.</summary>
     Public Class RadioGroup
@@ -1010,9 +943,6 @@ Namespace DevExpress.XtraEditors
         End Sub
     End Class
 
-    Public Class MarqueeProgressBarControl
-        Inherits ProgressBarControl
-    End Class
 
     ''' <summary>A PictureBox; EditValue is an Image or the bytes of one.</summary>
     Public Class PictureEdit
@@ -1139,9 +1069,6 @@ Namespace DevExpress.XtraEditors
         Public Sub SetItemChecked(index As Integer, value As Boolean)
             box.SetItemChecked(index, value)
         End Sub
-        Public Function GetItemValue(index As Integer) As Object
-            Return Items(index).Value
-        End Function
         Public ReadOnly Property CheckedItems As List(Of CheckedListBoxItem)
             Get
                 Return Items.Where(Function(i) i.Checked).ToList()
@@ -1155,16 +1082,6 @@ Namespace DevExpress.XtraEditors
                 box.SelectedIndex = value
             End Set
         End Property
-        Public Sub CheckAll()
-            For i = 0 To Items.Count - 1
-                box.SetItemChecked(i, True)
-            Next
-        End Sub
-        Public Sub UnCheckAll()
-            For i = 0 To Items.Count - 1
-                box.SetItemChecked(i, False)
-            Next
-        End Sub
         Public Function CalcBestSize() As Size
             Return New Size(Width, box.ItemHeight * Math.Max(1, Items.Count) + 6)
         End Function

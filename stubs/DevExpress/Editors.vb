@@ -20,8 +20,6 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property NullText As String = ""
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property AppearanceDisabled As New AppearanceObject
-        Public ReadOnly Property AppearanceFocused As New AppearanceObject
-        Public ReadOnly Property AppearanceReadOnly As New AppearanceObject
         Public ReadOnly Property DisplayFormat As New FormatInfo
         Public ReadOnly Property EditFormat As New FormatInfo
         Public Property BorderStyle As BorderStyles
@@ -69,7 +67,6 @@ Namespace DevExpress.XtraEditors.Repository
         Public ReadOnly Property Mask As New MaskProperties
         Public Property AllowNullInput As DefaultBoolean = DefaultBoolean.Default
         Public Property ValidateOnEnterKey As Boolean
-        Public Property CharacterCasing As CharacterCasing
         Public Property MaxLength As Integer
             Get
                 Return _maxLength
@@ -88,14 +85,12 @@ Namespace DevExpress.XtraEditors.Repository
                 Changed()
             End Set
         End Property
-        Public Property UseSystemPasswordChar As Boolean
     End Class
 
     Public Class RepositoryItemMemoEdit
         Inherits RepositoryItemTextEdit
         Public Property ScrollBars As ScrollBars = ScrollBars.Vertical
         Public Property WordWrap As Boolean = True
-        Public Property AcceptsReturn As Boolean = True
     End Class
 
     Public Class RepositoryItemButtonEdit
@@ -131,7 +126,6 @@ Namespace DevExpress.XtraEditors.Repository
     Public Class RepositoryItemPopupBase
         Inherits RepositoryItemButtonEdit
         Public Property PopupSizeable As Boolean = True
-        Public Property ShowPopupShadow As Boolean = True
         Public Sub New()
             Buttons(0).Kind = ButtonPredefines.Combo
         End Sub
@@ -159,7 +153,6 @@ Namespace DevExpress.XtraEditors.Repository
     Public Class RepositoryItemCheckedComboBoxEdit
         Inherits RepositoryItemPopupBase
         Public ReadOnly Property Items As New ComboBoxItemCollection
-        Public Property SeparatorChar As Char = ","c
         Public Property DataSource As Object
         Public Property DisplayMember As String
         Public Property ValueMember As String
@@ -170,9 +163,6 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property CalendarTimeProperties As New RepositoryItemTimeEdit
         Public Property MinValue As DateTime = DateTime.MinValue
         Public Property MaxValue As DateTime = DateTime.MaxValue
-        Public Property VistaDisplayMode As DefaultBoolean
-        Public Property VistaEditTime As DefaultBoolean
-        Public Property CalendarTimeEditing As DefaultBoolean
     End Class
 
     Public Class RepositoryItemTimeEdit
@@ -268,10 +258,6 @@ Namespace DevExpress.XtraEditors.Repository
             Next
             Return Nothing
         End Function
-        Public Function GetDisplayValueByKeyValue(value As Object) As Object
-            Dim r = GetRowByKeyValue(value)
-            Return If(r Is Nothing, Nothing, GetRowDisplay(r))
-        End Function
         Public Overrides Function GetDisplayText(value As Object) As String
             Dim r = GetRowByKeyValue(value)
             If r Is Nothing Then Return If(value Is Nothing OrElse TypeOf value Is DBNull, NullText, value.ToString())
@@ -282,7 +268,6 @@ Namespace DevExpress.XtraEditors.Repository
     Public Class RepositoryItemLookUpEdit
         Inherits RepositoryItemLookUpEditBase
         Public ReadOnly Property Columns As New LookUpColumnInfoCollection
-        Public Property ShowHeader As Boolean = True
         Public Property ShowFooter As Boolean = True
         Public Property SearchMode As Integer
         ''' <summary>One column for each field of the data source.</summary>
@@ -312,8 +297,6 @@ Namespace DevExpress.XtraEditors.Repository
         Inherits RepositoryItem
         Private _caption As String = ""
         Public Property GlyphAlignment As HorzAlignment
-        Public Property ValueChecked As Object = True
-        Public Property ValueUnchecked As Object = False
         Public Property Caption As String
             Get
                 Return _caption
@@ -350,7 +333,6 @@ Namespace DevExpress.XtraEditors.Repository
             _max = 100 : _step = 10
         End Sub
         Public Property PercentView As Boolean = True
-        Public Property ShowTitle As Boolean
         Public Property Minimum As Integer
             Get
                 Return _min
@@ -384,8 +366,6 @@ Namespace DevExpress.XtraEditors.Repository
         Inherits RepositoryItem
         Private _sizeMode As PictureSizeMode
         Public Property ShowCameraMenuItem As CameraMenuItemVisibility
-        Public Property ShowMenu As Boolean = True
-        Public Property PictureStoreMode As Integer
         Public Property SizeMode As PictureSizeMode
             Get
                 Return _sizeMode
@@ -397,20 +377,7 @@ Namespace DevExpress.XtraEditors.Repository
         End Property
     End Class
 
-    Public Class RepositoryItemImageComboBox
-        Inherits RepositoryItemComboBox
-    End Class
 
-    Public Class RepositoryItemMarqueeProgressBar
-        Inherits RepositoryItemProgressBar
-    End Class
 
-    Public Class PersistentRepository
-        Inherits Component
-        Public ReadOnly Property Items As New List(Of RepositoryItem)
-    End Class
 
-    Public Class RepositoryItemCollection
-        Inherits List(Of RepositoryItem)
-    End Class
 End Namespace

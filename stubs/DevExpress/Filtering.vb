@@ -504,13 +504,4 @@ Namespace DevExpress.Data.Filtering
 End Namespace
 
 Namespace DevExpress.Data.Filtering.Helpers
-    Public Class ExpressionEvaluator
-        Private ReadOnly crit As CriteriaOperator
-        Public Sub New(properties As PropertyDescriptorCollection, criteria As CriteriaOperator)
-            crit = criteria
-        End Sub
-        Public Function Fit(row As Object) As Boolean
-            Return CriteriaOperator.Fits(crit, Function(n) DataHelper.GetField(row, n))
-        End Function
-    End Class
 End Namespace

@@ -1,10 +1,6 @@
 ' Stand-in for DevExpress.XtraGrid (DevExpress is not to be had): GridControl shows its main view
 ' through a Windows Forms DataGridView in virtual mode. The view keeps the rows of the data source,
 ' filters and sorts them, and answers row handles (positions in the filtered, sorted order).
-Imports DevExpress.XtraGrid.Columns
-Imports DevExpress.XtraGrid.Views.Base
-Imports DevExpress.XtraGrid.Views.Grid
-
 Namespace DevExpress.XtraGrid
     Public Enum FormatConditionEnum
         None
@@ -102,7 +98,6 @@ Namespace DevExpress.XtraGrid
         Implements ISupportInitialize
         Public Const InvalidRowHandle As Integer = Integer.MinValue
         Public Const NewItemRowHandle As Integer = Integer.MinValue + 1
-        Public Const AutoFilterRowHandle As Integer = Integer.MinValue + 2
         Private _mainView As BaseView
         Private _dataSource As Object
         Private _dataMember As String = ""
@@ -110,10 +105,7 @@ Namespace DevExpress.XtraGrid
         Private updateCount As Integer
         Public ReadOnly Property ViewCollection As New ViewCollection
         Public ReadOnly Property LookAndFeel As New LookAndFeel.UserLookAndFeel
-        Public ReadOnly Property RepositoryItems As New RepositoryItemCollection
         Public Property UseEmbeddedNavigator As Boolean
-        Public Property ShowOnlyPredefinedDetails As Boolean
-        Public Property EmbeddedNavigator As Object
         Public Event DataSourceChanged As EventHandler
 
         Public Sub New()
@@ -143,11 +135,6 @@ Namespace DevExpress.XtraGrid
             End Get
         End Property
 
-        Public ReadOnly Property FocusedView As BaseView
-            Get
-                Return MainView
-            End Get
-        End Property
 
         Public ReadOnly Property Views As ViewCollection
             Get
@@ -223,15 +210,6 @@ Namespace DevExpress.XtraGrid
         Public Sub ExportToXls(filePath As String, options As XtraPrinting.XlsExportOptions)
             MainView.ExportToXls(filePath)
         End Sub
-        Public Sub ExportToXlsx(filePath As String)
-            MainView.ExportToXls(filePath)
-        End Sub
-        Public Sub ExportToCsv(filePath As String)
-            MainView.ExportToCsv(filePath)
-        End Sub
-        Public Sub ShowPrintPreview()
-            MainView.ShowPrintPreview()
-        End Sub
         Public Sub Print()
             MainView.Print()
         End Sub
@@ -241,19 +219,15 @@ End Namespace
 Namespace DevExpress.XtraGrid.Columns
     Public Class OptionsColumn
         Public Property AllowEdit As Boolean = True
-        Public Property AllowFocus As Boolean = True
         Public Property AllowGroup As DefaultBoolean = DefaultBoolean.Default
         Public Property AllowMove As Boolean = True
         Public Property AllowSize As Boolean = True
         Public Property AllowSort As DefaultBoolean = DefaultBoolean.Default
         Public Property [ReadOnly] As Boolean
         Public Property ShowInCustomizationForm As Boolean = True
-        Public Property ShowCaption As Boolean = True
-        Public Property FixedWidth As Boolean
     End Class
     Public Class OptionsColumnFilter
         Public Property AllowFilter As Boolean = True
-        Public Property AllowAutoFilter As Boolean = True
         Public Property FilterPopupMode As Integer
     End Class
     Public Class OptionsColumnEditForm
@@ -261,8 +235,6 @@ Namespace DevExpress.XtraGrid.Columns
         Public Property Visible As DefaultBoolean = DefaultBoolean.Default
         Public Property Caption As String
         Public Property ColumnSpan As Integer = 1
-        Public Property RowSpan As Integer = 1
-        Public Property UseEditorColRowSpan As Boolean = True
     End Class
 
     Public Class ColumnFilterInfo
@@ -292,12 +264,10 @@ Namespace DevExpress.XtraGrid.Columns
         Public Property Name As String = ""
         Public Property FieldName As String = ""
         Public Property UnboundType As Data.UnboundColumnType
-        Public Property UnboundExpression As String
         Public Property ColumnEdit As RepositoryItem
         Public Property Tag As Object
         Public Property SortIndex As Integer = -1
         Public Property SortOrder As Data.ColumnSortOrder
-        Public Property GroupIndex As Integer = -1
         Public Property MinWidth As Integer = 20
         Public Property MaxWidth As Integer
         Public Property ToolTip As String
@@ -371,11 +341,6 @@ Namespace DevExpress.XtraGrid.Columns
         Public Sub BestFit()
             If View IsNot Nothing Then View.BestFitColumn(Me)
         End Sub
-        Public ReadOnly Property AbsoluteIndex As Integer
-            Get
-                Return If(View Is Nothing, -1, View.Columns.IndexOf(Me))
-            End Get
-        End Property
         Private Sub Changed()
             If View IsNot Nothing Then View.LayoutColumns()
         End Sub
@@ -454,9 +419,6 @@ Namespace DevExpress.XtraGrid.Columns
         Public Function ColumnByFieldName(fieldName As String) As GridColumn
             Return Me.FirstOrDefault(Function(c) String.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase))
         End Function
-        Public Function ColumnByName(name As String) As GridColumn
-            Return Me.FirstOrDefault(Function(c) c.Name = name)
-        End Function
         Protected Overrides Sub InsertItem(index As Integer, item As GridColumn)
             item.View = view
             MyBase.InsertItem(index, item)
@@ -490,8 +452,6 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public Property DisplayText As String
         Public ReadOnly Property RowHandle As Integer
         Public ReadOnly Property ListSourceRowIndex As Integer
-        Public ReadOnly Property GroupRowHandle As Integer
-        Public ReadOnly Property IsForGroupRow As Boolean
     End Class
     Public Delegate Sub CustomColumnDisplayTextEventHandler(sender As Object, e As CustomColumnDisplayTextEventArgs)
 
@@ -505,11 +465,6 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public ReadOnly Property Row As Object
         Public Property Value As Object
         Public ReadOnly Property IsGetData As Boolean
-        Public ReadOnly Property IsSetData As Boolean
-            Get
-                Return Not IsGetData
-            End Get
-        End Property
     End Class
     Public Delegate Sub CustomColumnDataEventHandler(sender As Object, e As CustomColumnDataEventArgs)
 
@@ -546,26 +501,6 @@ Namespace DevExpress.XtraGrid.Views.Base
     End Class
     Public Delegate Sub InvalidRowExceptionEventHandler(sender As Object, e As InvalidRowExceptionEventArgs)
 
-    Public Class FocusedRowChangedEventArgs
-        Inherits EventArgs
-        Public Sub New(prevFocusedRowHandle As Integer, focusedRowHandle As Integer)
-            Me.PrevFocusedRowHandle = prevFocusedRowHandle : Me.FocusedRowHandle = focusedRowHandle
-        End Sub
-        Public ReadOnly Property PrevFocusedRowHandle As Integer
-        Public ReadOnly Property FocusedRowHandle As Integer
-    End Class
-    Public Delegate Sub FocusedRowChangedEventHandler(sender As Object, e As FocusedRowChangedEventArgs)
-
-    Public Class CellValueChangedEventArgs
-        Inherits EventArgs
-        Public Sub New(rowHandle As Integer, column As GridColumn, value As Object)
-            Me.RowHandle = rowHandle : Me.Column = column : Me.Value = value
-        End Sub
-        Public ReadOnly Property RowHandle As Integer
-        Public ReadOnly Property Column As GridColumn
-        Public ReadOnly Property Value As Object
-    End Class
-    Public Delegate Sub CellValueChangedEventHandler(sender As Object, e As CellValueChangedEventArgs)
 
     Public Class ColumnViewOptionsBehavior
         Public Property Editable As Boolean = True
@@ -574,8 +509,6 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public Property AllowDeleteRows As DefaultBoolean = DefaultBoolean.Default
         Public Property EditingMode As GridEditingMode
         Public Property AutoPopulateColumns As Boolean = True
-        Public Property AllowIncrementalSearch As Boolean
-        Public Property EditorShowMode As Integer
     End Class
     Public Class ColumnViewOptionsView
         Public Property ShowGroupPanel As Boolean = True
@@ -584,62 +517,45 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public Property ColumnAutoWidth As Boolean = True
         Public Property ShowFooter As Boolean
         Public Property ShowAutoFilterRow As Boolean
-        Public Property ShowHorizontalLines As DefaultBoolean = DefaultBoolean.Default
-        Public Property ShowVerticalLines As DefaultBoolean = DefaultBoolean.Default
         Public Property NewItemRowPosition As NewItemRowPosition
         Public Property ShowFilterPanelMode As ShowFilterPanelMode
-        Public Property EnableAppearanceEvenRow As Boolean
-        Public Property EnableAppearanceOddRow As Boolean
-        Public Property RowAutoHeight As Boolean
-        Public Property ShowDetailButtons As Boolean = True
     End Class
     Public Class ColumnViewOptionsSelection
         Public Property MultiSelect As Boolean
         Public Property MultiSelectMode As GridMultiSelectMode
         Public Property EnableAppearanceFocusedCell As Boolean = True
         Public Property EnableAppearanceFocusedRow As Boolean = True
-        Public Property EnableAppearanceHideSelection As Boolean = True
-        Public Property ShowCheckBoxSelectorInColumnHeader As DefaultBoolean
     End Class
     Public Class ColumnViewOptionsFilter
         Public Property AllowFilterEditor As Boolean = True
         Public Property AllowMRUFilterList As Boolean = True
-        Public Property AllowColumnMRUFilterList As Boolean = True
-        Public Property ShowAllTableValuesInFilterPopup As Boolean
     End Class
     Public Class ColumnViewOptionsFind
         Public Property AllowFindPanel As Boolean = True
         Public Property AlwaysVisible As Boolean
         Public Property FindDelay As Integer = 1000
-        Public Property ShowCloseButton As Boolean = True
     End Class
     Public Class GridOptionsCustomization
         Public Property AllowFilter As Boolean = True
         Public Property AllowSort As Boolean = True
         Public Property AllowGroup As Boolean = True
-        Public Property AllowColumnMoving As Boolean = True
-        Public Property AllowColumnResizing As Boolean = True
         Public Property AllowQuickHideColumns As Boolean = True
     End Class
     Public Class GridOptionsDetail
         Public Property EnableMasterViewMode As Boolean = True
-        Public Property ShowDetailTabs As Boolean = True
     End Class
     Public Class GridOptionsMenu
         Public Property EnableColumnMenu As Boolean = True
         Public Property EnableFooterMenu As Boolean = True
-        Public Property EnableGroupPanelMenu As Boolean = True
     End Class
     Public Class GridOptionsPrint
         Public Property PrintDetails As Boolean
-        Public Property PrintHeader As Boolean = True
         Public Property AutoWidth As Boolean = True
     End Class
     Public Class GridOptionsEditForm
         Public Property ActionOnModifiedRowChange As EditFormModifiedAction
         Public Property CustomEditFormLayout As Control
         Public Property FormCaptionFormat As String = ""
-        Public Property EditFormColumnCount As Integer = 3
     End Class
     Public Class ActiveFilter
         Private ReadOnly view As ColumnView
@@ -673,10 +589,6 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public ReadOnly Property FocusedRow As New AppearanceObject
         Public ReadOnly Property SelectedRow As New AppearanceObject
         Public ReadOnly Property HeaderPanel As New AppearanceObject
-        Public ReadOnly Property EvenRow As New AppearanceObject
-        Public ReadOnly Property OddRow As New AppearanceObject
-        Public ReadOnly Property FooterPanel As New AppearanceObject
-        Public ReadOnly Property GroupRow As New AppearanceObject
         Public ReadOnly Property Empty As New AppearanceObject
     End Class
 
@@ -693,13 +605,8 @@ Namespace DevExpress.XtraGrid.Views.Base
         Friend MustOverride ReadOnly Property Display As Control
         Friend MustOverride Sub Reload()
         Public MustOverride Sub ExportToXls(filePath As String)
-        Public MustOverride Sub ExportToCsv(filePath As String)
-        Public Sub ExportToXlsx(filePath As String)
-            ExportToXls(filePath)
-        End Sub
         Public MustOverride Sub SaveLayoutToStream(stream As IO.Stream)
         Public MustOverride Sub RestoreLayoutFromStream(stream As IO.Stream)
-        Public MustOverride Sub ShowPrintPreview()
         Public MustOverride Sub Print()
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub

@@ -1,10 +1,6 @@
 ' Stand-in for DevExpress.XtraGrid views (DevExpress is not to be had): ColumnView keeps the rows of
 ' its GridControl's data source, filters and sorts them, and shows them in a virtual-mode
 ' DataGridView. Row handles are positions in that filtered, sorted order.
-Imports DevExpress.XtraGrid.Columns
-Imports DevExpress.XtraGrid.Views.Base
-Imports DevExpress.XtraGrid.Views.Grid
-
 Namespace DevExpress.XtraGrid.Views.Base
     Public Class ColumnView
         Inherits BaseView
@@ -31,9 +27,6 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Public Event CustomColumnDisplayText As CustomColumnDisplayTextEventHandler
         Public Event CustomUnboundColumnData As CustomColumnDataEventHandler
-        Public Event FocusedRowChanged As FocusedRowChangedEventHandler
-        Public Event FocusedColumnChanged As EventHandler
-        Public Event CellValueChanged As CellValueChangedEventHandler
         Public Event ValidateRow As ValidateRowEventHandler
         Public Event InvalidRowException As InvalidRowExceptionEventHandler
         Public Event RowUpdated As RowObjectEventHandler
@@ -41,7 +34,6 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public Event RowDeleting As Data.RowDeletingEventHandler
         Public Event RowDeleted As Data.RowDeletedEventHandler
         Public Event SelectionChanged As EventHandler
-        Public Event ColumnFilterChanged As EventHandler
         Public Event KeyDown As KeyEventHandler
         Public Event KeyPress As KeyPressEventHandler
         Public Event Click As EventHandler
@@ -238,19 +230,11 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return If(IsValidRowHandle(rowHandle), dataRows(visibleRows(rowHandle)), Nothing)
         End Function
 
-        Public Function GetDataRow(rowHandle As Integer) As DataRow
-            Dim r = GetRow(rowHandle)
-            If TypeOf r Is DataRowView Then Return DirectCast(r, DataRowView).Row
-            Return TryCast(r, DataRow)
-        End Function
 
         Public Function GetFocusedRow() As Object
             Return GetRow(FocusedRowHandle)
         End Function
 
-        Public Function GetFocusedDataRow() As DataRow
-            Return GetDataRow(FocusedRowHandle)
-        End Function
 
         Private Function ColumnOf(column As Object) As GridColumn
             If TypeOf column Is GridColumn Then Return DirectCast(column, GridColumn)
@@ -298,14 +282,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return GetRowCellDisplayText(FocusedRowHandle, column)
         End Function
 
-        Public Property FocusedValue As Object
-            Get
-                Return If(FocusedColumn Is Nothing, Nothing, GetFocusedRowCellValue(FocusedColumn))
-            End Get
-            Set(value As Object)
-                If FocusedColumn IsNot Nothing Then SetRowCellValue(FocusedRowHandle, FocusedColumn, value)
-            End Set
-        End Property
 
         ''' <summary>Writes a cell into the data source (or the unbound column's store).</summary>
         Public Sub SetRowCellValue(rowHandle As Integer, column As Object, value As Object)
@@ -323,13 +299,9 @@ Namespace DevExpress.XtraGrid.Views.Base
             Finally
                 Pushing = False
             End Try
-            RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs(rowHandle, col, value))
             RefreshRow(rowHandle)
         End Sub
 
-        Public Sub SetFocusedRowCellValue(column As Object, value As Object)
-            SetRowCellValue(FocusedRowHandle, column, value)
-        End Sub
 
         Private Sub PushCell(rowHandle As Integer, col As GridColumn, value As Object)
             Dim row = GetRow(rowHandle)
@@ -376,10 +348,8 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Private Sub MoveFocus(handle As Integer)
             If handle = _focused Then Return
-            Dim prev = _focused
             _focused = handle
             ShowFocus()
-            RaiseEvent FocusedRowChanged(Me, New FocusedRowChangedEventArgs(prev, handle))
         End Sub
 
         Private Sub ShowFocus()
@@ -403,7 +373,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Get
             Set(value As GridColumn)
                 _focusedColumn = value
-                RaiseEvent FocusedColumnChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -415,9 +384,6 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Sub
         Public Sub MoveNext()
             FocusedRowHandle = FocusedRowHandle + 1
-        End Sub
-        Public Sub MovePrev()
-            FocusedRowHandle = FocusedRowHandle - 1
         End Sub
 
         Public Function GetSelectedRows() As Integer()
@@ -432,13 +398,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Get
         End Property
 
-        Public Sub SelectRow(rowHandle As Integer)
-            If IsValidRowHandle(rowHandle) Then grid.Rows(rowHandle).Selected = True
-        End Sub
 
-        Public Sub UnselectRow(rowHandle As Integer)
-            If IsValidRowHandle(rowHandle) Then grid.Rows(rowHandle).Selected = False
-        End Sub
 
         Public Sub ClearSelection()
             grid.ClearSelection()
@@ -470,24 +430,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             RaiseEvent RowDeleted(Me, New Data.RowDeletedEventArgs(rowHandle, row))
         End Sub
 
-        Public Sub DeleteSelectedRows()
-            For Each h In GetSelectedRows().OrderByDescending(Function(i) i)
-                DeleteRow(h)
-            Next
-        End Sub
 
-        ''' <summary>Adds a row to an IBindingList source and raises InitNewRow for it.</summary>
-        Public Sub AddNewRow()
-            Dim bl = TryCast(ListBindingHelper.GetList(GridControl.DataSource, GridControl.DataMember), IBindingList)
-            If bl Is Nothing OrElse Not bl.AllowNew Then Return
-            Pushing = True
-            Dim row = bl.AddNew()
-            Pushing = False
-            Reload()
-            Dim h = GetRowHandle(dataRows.IndexOf(row))
-            FocusedRowHandle = h
-            RaiseEvent InitNewRow(Me, New InitNewRowEventArgs(h))
-        End Sub
 
         Public Function LocateByValue(fieldName As String, value As Object, ParamArray args As Object()) As Integer
             For h = 0 To visibleRows.Count - 1
@@ -496,12 +439,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return GridControl.InvalidRowHandle
         End Function
 
-        Public Function LocateByDisplayText(startRowHandle As Integer, column As GridColumn, text As String) As Integer
-            For h = Math.Max(0, startRowHandle) To visibleRows.Count - 1
-                If GetRowCellDisplayText(h, column) = text Then Return h
-            Next
-            Return GridControl.InvalidRowHandle
-        End Function
 
         ''' <summary>The column filters and NonColumnFilter joined by And.</summary>
         Public Property ActiveFilterCriteria As CriteriaOperator
@@ -519,7 +456,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             Set(value As CriteriaOperator)
                 _filterCriteria = value
                 RefreshData()
-                RaiseEvent ColumnFilterChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -610,25 +546,13 @@ Namespace DevExpress.XtraGrid.Views.Base
             grid.EndEdit()
         End Sub
 
-        Public Function PostEditor() As Boolean
-            Return grid.EndEdit()
-        End Function
 
-        Public Function UpdateCurrentRow() As Boolean
-            Return grid.EndEdit()
-        End Function
 
         Public Sub ShowEditor()
             grid.BeginEdit(True)
         End Sub
 
-        Public Sub HideEditor()
-            grid.CancelEdit()
-        End Sub
 
-        Public Sub LayoutChanged()
-            LayoutColumns()
-        End Sub
 
         Public Sub Invalidate()
             grid.Invalidate()
@@ -639,10 +563,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             XtraPrinting.SheetWriter.WriteXls(filePath, ExportTable())
         End Sub
 
-        Public Overrides Sub ExportToCsv(filePath As String)
-            Dim t = ExportTable()
-            IO.File.WriteAllLines(filePath, t.Select(Function(r) String.Join(",", r.Select(Function(c) """" & c.Replace("""", """""") & """"))))
-        End Sub
 
         ''' <summary>Header and display texts of the visible columns, row by row.</summary>
         Friend Function ExportTable() As List(Of String())
@@ -656,9 +576,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return t
         End Function
 
-        Public Overrides Sub ShowPrintPreview()
-            XtraPrinting.TablePrinter.Preview(ExportTable(), ViewCaption)
-        End Sub
 
         Public Overrides Sub Print()
             XtraPrinting.TablePrinter.Print(ExportTable(), ViewCaption)
@@ -669,14 +586,11 @@ End Namespace
 Namespace DevExpress.XtraGrid.Views.Grid
     Public Enum GridMultiSelectMode
         RowSelect
-        CellSelect
         CheckBoxRowSelect
     End Enum
     Public Enum DrawFocusRectStyle
         None
-        CellFocus
         RowFocus
-        RowFullFocus
     End Enum
     Public Enum NewItemRowPosition
         None
@@ -688,7 +602,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Inplace
         EditForm
         EditFormInplace
-        EditFormInplaceHideCurrentRow
     End Enum
     Public Enum EditFormModifiedAction
         [Default]
@@ -698,7 +611,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
     End Enum
     Public Enum ShowFilterPanelMode
         [Default]
-        ShowAlways
         Never
     End Enum
     Public Enum GridMenuType
@@ -832,7 +744,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Property Column As GridColumn
         Public Property ComboBox As RepositoryItemComboBox = New RepositoryItemComboBox()
     End Class
-    Public Delegate Sub FilterPopupListBoxEventHandler(sender As Object, e As FilterPopupListBoxEventArgs)
     Public Class FilterPopupDateEventArgs
         Inherits EventArgs
         Public Property Column As GridColumn
@@ -845,9 +756,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Inherits ColumnView
         Public Property FocusRectStyle As DrawFocusRectStyle
         Public Property VertScrollVisibility As ScrollVisibility = ScrollVisibility.Auto
-        Public Property HorzScrollVisibility As ScrollVisibility = ScrollVisibility.Auto
         Public Property RowHeight As Integer = -1
-        Public Property GroupPanelText As String = ""
         Public ReadOnly Property GroupSummary As New GridGroupSummaryItemCollection
         Public ReadOnly Property OptionsCustomization As New GridOptionsCustomization
         Public ReadOnly Property OptionsDetail As New GridOptionsDetail
@@ -863,7 +772,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Event MasterRowGetRelationName As MasterRowGetRelationNameEventHandler
         Public Event MasterRowGetRelationCount As MasterRowGetRelationCountEventHandler
         Public Event MasterRowExpanded As CustomMasterRowEventHandler
-        Public Event ShowFilterPopupListBox As FilterPopupListBoxEventHandler
         Public Event ShowFilterPopupDate As FilterPopupDateEventHandler
 
         Public Sub New()
@@ -946,12 +854,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
         End Sub
         Public Sub CollapseAllDetails()
         End Sub
-        Public Sub ExpandAllGroups()
-        End Sub
-        Public Sub CollapseAllGroups()
-        End Sub
-        Public Sub ShowCustomization()
-        End Sub
         Public Sub HideCustomization()
         End Sub
         ''' <summary>Edits the focused row in OptionsEditForm.CustomEditFormLayout, shown as a dialog
@@ -973,11 +875,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Next
             RaiseRowUpdated(h)
         End Sub
-        Public Sub HideEditForm()
-            CloseEditor()
-        End Sub
-        Public Sub ShowFindPanel()
-        End Sub
     End Class
 End Namespace
 
@@ -985,16 +882,6 @@ Namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
     Public Class GridHitInfo
         Public Property RowHandle As Integer = GridControl.InvalidRowHandle
         Public Property Column As GridColumn
-        Public ReadOnly Property InRow As Boolean
-            Get
-                Return RowHandle >= 0
-            End Get
-        End Property
-        Public ReadOnly Property InRowCell As Boolean
-            Get
-                Return RowHandle >= 0
-            End Get
-        End Property
     End Class
 End Namespace
 
@@ -1002,7 +889,6 @@ Namespace DevExpress.XtraGrid.Views.Tile
     Public Enum TileViewLayoutMode
         [Default]
         List
-        Kanban
     End Enum
     Public Class TileViewItemElement
         Inherits XtraEditors.TileItemElement
@@ -1011,8 +897,6 @@ Namespace DevExpress.XtraGrid.Views.Tile
     End Class
     Public Class TileViewColumns
         Public Property CheckedColumn As GridColumn
-        Public Property GroupColumn As GridColumn
-        Public Property BackgroundImageColumn As GridColumn
     End Class
     Public Class TileViewOptionsTiles
         Public Property AllowItemHover As Boolean
@@ -1050,16 +934,6 @@ Namespace DevExpress.XtraGrid.Views.Tile
         Public Sub New(grid As GridControl)
             GridControl = grid
         End Sub
-        ''' <summary>The elements of a row's tile, after ItemCustomize.</summary>
-        Public Function GetTileItem(rowHandle As Integer) As TileViewItem
-            Dim it As New TileViewItem()
-            For Each t In TileTemplate
-                it.Elements.Add(New XtraEditors.TileItemElement With {.Text = If(t.Column Is Nothing, t.Text, GetRowCellDisplayText(rowHandle, t.Column)), .TextAlignment = t.TextAlignment})
-            Next
-            If ColumnSet.CheckedColumn IsNot Nothing Then it.Checked = CBool(If(GetRowCellValue(rowHandle, ColumnSet.CheckedColumn), False))
-            RaiseEvent ItemCustomize(Me, New TileViewItemCustomizeEventArgs(rowHandle, it))
-            Return it
-        End Function
     End Class
 End Namespace
 
@@ -1181,7 +1055,4 @@ Namespace DevExpress.XtraGrid.Localization
 End Namespace
 
 Namespace DevExpress.XtraGrid.Controls
-    Public Class FindControl
-        Inherits Control
-    End Class
 End Namespace

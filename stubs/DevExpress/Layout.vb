@@ -2,13 +2,10 @@
 ' controls of its items. Items with a designer size keep their place in their group; items added in
 ' code are stacked top-down (or side by side for Flow, or in the cells of a Table group). Captions are
 ' drawn left of (or above) their control.
-Imports DevExpress.XtraLayout.Utils
-
 Namespace DevExpress.XtraLayout.Utils
     Public Enum LayoutVisibility
         Always
         Never
-        OnlyInCustomization
         OnlyInRuntime
     End Enum
     Public Enum InsertType
@@ -36,13 +33,7 @@ End Namespace
 Namespace DevExpress.XtraLayout
     Public Enum SizeConstraintsType
         [Default]
-        SupportHorzAlignment
         Custom
-    End Enum
-    Public Enum TextAlignModeItem
-        UseParentOptions
-        AutoSize
-        CustomSize
     End Enum
 
     Public Class ColumnDefinition
@@ -74,12 +65,10 @@ Namespace DevExpress.XtraLayout
     Public Class OptionsTableLayoutItem
         Public Property RowIndex As Integer
         Public Property ColumnIndex As Integer
-        Public Property RowSpan As Integer = 1
         Public Property ColumnSpan As Integer = 1
     End Class
     Public Class OptionsCustomizationForm
         Public Property DesignTimeCustomizationFormPositionAndSize As Rectangle?
-        Public Property ShowPropertyGrid As Boolean
     End Class
 
     Public Class BaseLayoutItem
@@ -97,7 +86,6 @@ Namespace DevExpress.XtraLayout
         Public Property TextSize As Size
         Public Property TextVisible As Boolean = True
         Public Property TextLocation As Locations
-        Public Property TextAlignMode As TextAlignModeItem
         Public Property AllowHotTrack As Boolean = True
         Public Property ShowInCustomizationForm As Boolean = True
         Public Property Padding As Utils.Padding = New Utils.Padding(5)
@@ -142,11 +130,6 @@ Namespace DevExpress.XtraLayout
                 Size = New Size(Size.Width, value)
             End Set
         End Property
-        Public Overridable ReadOnly Property IsGroup As Boolean
-            Get
-                Return False
-            End Get
-        End Property
         Public ReadOnly Property IsHidden As Boolean
             Get
                 Return _visibility = LayoutVisibility.Never
@@ -180,7 +163,6 @@ Namespace DevExpress.XtraLayout
         Public Property ControlAlignment As ContentAlignment = ContentAlignment.TopLeft
         Public Property ContentVisible As Boolean = True
         Friend FillsItem As Boolean
-        Public Property FillControlToClientArea As Boolean = True
         Public Property Enabled As Boolean
             Get
                 Return Control Is Nothing OrElse Control.Enabled
@@ -219,9 +201,6 @@ Namespace DevExpress.XtraLayout
         End Sub
     End Class
 
-    Public Class SimpleSeparator
-        Inherits BaseLayoutItem
-    End Class
 
     Public Class LayoutItemCollection
         Inherits List(Of BaseLayoutItem)
@@ -255,11 +234,6 @@ Namespace DevExpress.XtraLayout
         Public Sub New()
             Items = New LayoutItemCollection(Me)
         End Sub
-        Public Overrides ReadOnly Property IsGroup As Boolean
-            Get
-                Return True
-            End Get
-        End Property
         Public Function AddItem() As LayoutControlItem
             Return AddItem("", Nothing)
         End Function

@@ -84,10 +84,4 @@ Namespace DevExpress.XtraCharts
 End Namespace
 
 Namespace DevExpress.XtraTab
-    Public Class XtraTabControl
-        Inherits TabControl
-    End Class
-    Public Class XtraTabPage
-        Inherits TabPage
-    End Class
 End Namespace

@@ -1,14 +1,9 @@
 ' Stand-in for DevExpress.XtraPrinting, DevExpress.XtraPrintingLinks, the barcode generators and
 ' BarCodeControl (DevExpress is not to be had). Tables print through System.Drawing.Printing,
 ' spreadsheets are written by NPOI, barcodes are drawn by ZXing.Net.
-Imports System.Drawing.Printing
-
 Namespace DevExpress.XtraPrinting
     Public Enum ExportOptionKind
         PdfImageQuality
-        PdfCompressed
-        XlsSheetName
-        XlsShowGridLines
     End Enum
     Public Enum PdfJpegImageQuality
         Lowest
@@ -18,15 +13,12 @@ Namespace DevExpress.XtraPrinting
         Highest
     End Enum
     Public Enum HtmlExportMode
-        SingleFile
         SingleFilePageByPage
-        DifferentFiles
     End Enum
 
     Public Class XlsExportOptions
         Public Property SheetName As String = "Sheet"
         Public Property ShowGridLines As Boolean
-        Public Property TextExportMode As Integer
     End Class
     Public Class PrintPreviewOptions
         Public Property DefaultFileName As String = "Document"
@@ -34,7 +26,6 @@ Namespace DevExpress.XtraPrinting
     Public Class PdfDocumentOptions
         Public Property Application As String
         Public Property Title As String
-        Public Property Author As String
     End Class
     Public Class PdfExportOptions
         Public ReadOnly Property DocumentOptions As New PdfDocumentOptions
@@ -55,9 +46,6 @@ Namespace DevExpress.XtraPrinting
         Public Sub SetOptionVisibility(kind As ExportOptionKind, visible As Boolean)
             If visible Then hidden.Remove(kind) Else hidden.Add(kind)
         End Sub
-        Public Function GetOptionVisibility(kind As ExportOptionKind) As Boolean
-            Return Not hidden.Contains(kind)
-        End Function
     End Class
 
     Public Class LinkBase
@@ -67,17 +55,6 @@ Namespace DevExpress.XtraPrinting
         Friend Overridable Function Table() As List(Of String())
             Return New List(Of String())
         End Function
-        Public Sub CreateDocument()
-        End Sub
-        Public Sub CreateDocument(ps As PrintingSystem)
-            PrintingSystem = ps
-        End Sub
-        Public Sub ShowPreview()
-            TablePrinter.Preview(Table(), "")
-        End Sub
-        Public Sub ShowPreviewDialog()
-            TablePrinter.Preview(Table(), "")
-        End Sub
         Public Sub Print()
             TablePrinter.Print(Table(), "")
         End Sub
@@ -94,28 +71,11 @@ Namespace DevExpress.XtraPrinting
         Private Function AllRows() As List(Of String())
             Return Links.SelectMany(Function(l) l.Table()).ToList()
         End Function
-        Public Sub PreviewFormEx()
-            TablePrinter.Preview(AllRows(), ExportOptions.PrintPreview.DefaultFileName)
-        End Sub
         Public Sub Print()
             TablePrinter.Print(AllRows(), ExportOptions.PrintPreview.DefaultFileName)
         End Sub
         Public Sub ExportToXls(filePath As String)
             SheetWriter.WriteXls(filePath, AllRows(), ExportOptions.Xls.SheetName)
-        End Sub
-        Public Sub ExportToCsv(filePath As String)
-            IO.File.WriteAllLines(filePath, AllRows().Select(Function(r) String.Join(",", r)))
-        End Sub
-        Public Sub ExportToHtml(filePath As String)
-            Dim sb As New StringBuilder("<html><body><table border=1>")
-            For Each r In AllRows()
-                sb.Append("<tr>")
-                For Each c In r
-                    sb.Append("<td>").Append(Net.WebUtility.HtmlEncode(c)).Append("</td>")
-                Next
-                sb.Append("</tr>")
-            Next
-            IO.File.WriteAllText(filePath, sb.Append("</table></body></html>").ToString())
         End Sub
     End Class
 
@@ -163,11 +123,6 @@ Namespace DevExpress.XtraPrinting
                                       End Sub
             Return doc
         End Function
-        Friend Sub Preview(rows As List(Of String()), title As String)
-            Using dlg As New PrintPreviewDialog With {.Document = Document(rows, title)}
-                dlg.ShowDialog()
-            End Using
-        End Sub
         Friend Sub Print(rows As List(Of String()), title As String)
             Document(rows, title).Print()
         End Sub
@@ -175,9 +130,6 @@ Namespace DevExpress.XtraPrinting
 End Namespace
 
 Namespace DevExpress.XtraPrinting.Native
-    Public Class PrintingSystemBase
-        Inherits XtraPrinting.PrintingSystem
-    End Class
 End Namespace
 
 Namespace DevExpress.XtraPrintingLinks
@@ -215,8 +167,6 @@ End Namespace
 Namespace DevExpress.XtraPrinting.BarCode
     Public MustInherit Class BarCodeGeneratorBase
         Friend MustOverride ReadOnly Property Format As ZXing.BarcodeFormat
-        Friend Overridable Sub SetOptions(o As ZXing.Common.EncodingOptions)
-        End Sub
         Friend Overridable Function NewOptions() As ZXing.Common.EncodingOptions
             Return New ZXing.Common.EncodingOptions()
         End Function
@@ -229,7 +179,6 @@ Namespace DevExpress.XtraPrinting.BarCode
         Public Property YToXRatio As Single = 3
         Public Property Columns As Integer = 1
         Public Property Rows As Integer = 3
-        Public Property ErrorCorrectionLevel As Integer = 2
         Friend Overrides ReadOnly Property Format As ZXing.BarcodeFormat
             Get
                 Return ZXing.BarcodeFormat.PDF_417
@@ -262,7 +211,6 @@ Namespace DevExpress.XtraEditors
         Public Property ShowText As Boolean = True
         Public Property [Module] As Double = 2
         Public Property HorizontalAlignment As HorzAlignment
-        Public Property VerticalAlignment As VertAlignment
         Public Sub New()
             SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint, True)
             BackColor = Color.White

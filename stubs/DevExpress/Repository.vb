@@ -10,7 +10,6 @@ Namespace DevExpress.XtraEditors.Mask
         RegEx
         Numeric
         DateTime
-        DateTimeAdvancingCaret
         Custom
     End Enum
     Public Class MaskProperties
@@ -19,7 +18,6 @@ Namespace DevExpress.XtraEditors.Mask
         Public Property UseMaskAsDisplayFormat As Boolean
         Public Property IgnoreMaskBlank As Boolean = True
         Public Property SaveLiteral As Boolean = True
-        Public Property ShowPlaceHolders As Boolean = True
         Public Property PlaceHolder As Char = "_"c
     End Class
 End Namespace
@@ -36,7 +34,6 @@ Namespace DevExpress.XtraEditors.Controls
         Plus
         Minus
         Undo
-        Redo
         Search
         Clear
         Separator
@@ -44,17 +41,12 @@ Namespace DevExpress.XtraEditors.Controls
         DropDown
         Ellipsis
         Combo
-        SpinUp
-        SpinDown
-        SpinRight
-        SpinLeft
     End Enum
     Public Enum BorderStyles
         [Default]
         NoBorder
         Simple
         Flat
-        HotFlat
         UltraFlat
         Style3D
         Office2003
@@ -74,8 +66,6 @@ Namespace DevExpress.XtraEditors.Controls
     End Enum
     Public Enum ExceptionMode
         DisplayError
-        ThrowException
-        NoAction
         Ignore
     End Enum
     Public Enum CameraMenuItemVisibility
@@ -86,7 +76,6 @@ Namespace DevExpress.XtraEditors.Controls
     Public Enum BestFitMode
         None
         BestFit
-        BestFitResizePopup
     End Enum
 
     Public Class EditorButtonImageOptions
@@ -102,7 +91,6 @@ Namespace DevExpress.XtraEditors.Controls
         Public Property Tag As Object
         Public Property ToolTip As String
         Public Property Width As Integer = -1
-        Public Property IsDefaultButton As Boolean
         Public Property Appearance As New SerializableAppearanceObject
         Public ReadOnly Property ImageOptions As New EditorButtonImageOptions
         Public Event Click As EventHandler
@@ -191,15 +179,6 @@ Namespace DevExpress.XtraEditors.Controls
         End Sub
     End Class
 
-    Public Class ComboBoxItem
-        Public Property Value As Object
-        Public Sub New(value As Object)
-            Me.Value = value
-        End Sub
-        Public Overrides Function ToString() As String
-            Return If(Value, "").ToString()
-        End Function
-    End Class
 
     Public Class ListBoxItem
         Public Property Value As Object
@@ -338,15 +317,5 @@ Namespace DevExpress.XtraEditors.Controls
         Public Property Handled As Boolean
     End Class
     Public Delegate Sub ConvertEditValueEventHandler(sender As Object, e As ConvertEditValueEventArgs)
-
-    Public Class ChangingEventArgs
-        Inherits CancelEventArgs
-        Public Sub New(oldValue As Object, newValue As Object)
-            Me.OldValue = oldValue : Me.NewValue = newValue
-        End Sub
-        Public ReadOnly Property OldValue As Object
-        Public Property NewValue As Object
-    End Class
-    Public Delegate Sub ChangingEventHandler(sender As Object, e As ChangingEventArgs)
 End Namespace
 

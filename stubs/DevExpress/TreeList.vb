@@ -1,17 +1,12 @@
 ' Stand-in for DevExpress.XtraTreeList (DevExpress is not to be had): a TreeList shows its nodes in a
 ' Windows Forms ListView (children indented), filters them by criteria (set in code or picked from a
 ' column's value list by clicking its header) and keeps the focused node.
-Imports DevExpress.XtraTreeList.Columns
-Imports DevExpress.XtraTreeList.Nodes
-
 Namespace DevExpress.XtraTreeList
     Public Enum FilterMode
         [Default]
         Standard
         Smart
         Extended
-        EntireBranch
-        ParentBranch
         Matches
     End Enum
     Public Enum FilterPopupMode
@@ -35,11 +30,8 @@ Namespace DevExpress.XtraTreeList
         Remove
         Expanded
         Collapsed
-        CheckedState
         HasChildren
         ImageIndex
-        SelectImageIndex
-        StateImageIndex
         Tag
         User1
         User2
@@ -123,7 +115,6 @@ Namespace DevExpress.XtraTreeList
         Public ReadOnly Property FocusedRow As New AppearanceObject
         Public ReadOnly Property SelectedRow As New AppearanceObject
         Public ReadOnly Property Row As New AppearanceObject
-        Public ReadOnly Property FocusedCell As New AppearanceObject
     End Class
 
     Public Class TreeListFilterInfo
@@ -305,9 +296,6 @@ Namespace DevExpress.XtraTreeList
             Return AllNodes(Nodes).FirstOrDefault(Function(n) n.Id = nodeId)
         End Function
 
-        Public Function GetDataRecordByNode(node As TreeListNode) As Object
-            Return node?.Tag
-        End Function
 
         Friend Shared Iterator Function AllNodes(list As TreeListNodes) As IEnumerable(Of TreeListNode)
             For Each n In list
@@ -491,19 +479,7 @@ Namespace DevExpress.XtraTreeList
             End Get
         End Property
 
-        Public Sub ExpandAll()
-            For Each n In AllNodes(Nodes)
-                n.Expanded = True
-            Next
-            RefreshView()
-        End Sub
 
-        Public Sub CollapseAll()
-            For Each n In AllNodes(Nodes)
-                n.Expanded = False
-            Next
-            RefreshView()
-        End Sub
     End Class
 End Namespace
 
@@ -718,11 +694,6 @@ Namespace DevExpress.XtraTreeList.Columns
                 If value = Visible Then Return
                 VisibleIndex = If(value, If(Tree Is Nothing, 0, Tree.Columns.Where(Function(c) c.Visible).Count()), -1)
             End Set
-        End Property
-        Public ReadOnly Property AbsoluteIndex As Integer
-            Get
-                Return If(Tree Is Nothing, -1, Tree.Columns.IndexOf(Me))
-            End Get
         End Property
         Public Sub ClearFilter()
             FilterInfo = Nothing

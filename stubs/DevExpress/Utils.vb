@@ -88,7 +88,6 @@ Namespace DevExpress.Utils
         Public Property BorderColor As Color
         Public Property Font As Font
         Public Property FontStyleDelta As FontStyle
-        Public Property FontSizeDelta As Integer
         Public Property GradientMode As Drawing2D.LinearGradientMode
         Public Property Image As Image
         Public ReadOnly Property Options As New AppearanceOptions
@@ -105,9 +104,6 @@ Namespace DevExpress.Utils
         Inherits AppearanceObject
     End Class
 
-    Public Class AppearanceObjectEx
-        Inherits AppearanceObject
-    End Class
 
     Public Class KeyShortcut
         Public ReadOnly Property Key As Keys
@@ -230,7 +226,6 @@ Namespace DevExpress.Utils.Menu
         Public Property Caption As String
         Public Property Tag As Object
         Public Property Enabled As Boolean = True
-        Public Property BeginGroup As Boolean
         Public Property Visible As Boolean = True
         Public Event Click As EventHandler
         Public Sub New()
@@ -266,27 +261,13 @@ Namespace DevExpress.LookAndFeel
     Public Class UserLookAndFeel
         Public Property Style As LookAndFeelStyle = LookAndFeelStyle.Skin
         Public Property UseDefaultLookAndFeel As Boolean = True
-        Public Property SkinName As String = ""
-        Public Property UseWindowsXPTheme As Boolean
         Public Shared ReadOnly Property [Default] As New UserLookAndFeel
         Public Sub SetFlatStyle()
             Style = LookAndFeelStyle.Flat
             UseDefaultLookAndFeel = False
         End Sub
-        Public Sub SetSkinStyle(skin As String)
-            SkinName = skin
-            Style = LookAndFeelStyle.Skin
-        End Sub
-    End Class
-    Public Class DefaultLookAndFeel
-        Inherits Component
-        Public ReadOnly Property LookAndFeel As UserLookAndFeel = UserLookAndFeel.Default
     End Class
 End Namespace
 
 Namespace DevExpress.Skins
-    Public Class SkinManager
-        Public Shared Sub EnableFormSkins()
-        End Sub
-    End Class
 End Namespace

@@ -17,33 +17,14 @@ Public Class FTDI
         FT_DEVICE_NOT_OPENED
         FT_IO_ERROR
         FT_INSUFFICIENT_RESOURCES
-        FT_INVALID_PARAMETER
-        FT_INVALID_BAUD_RATE
-        FT_DEVICE_NOT_OPENED_FOR_ERASE
-        FT_DEVICE_NOT_OPENED_FOR_WRITE
-        FT_FAILED_TO_WRITE_DEVICE
-        FT_EEPROM_READ_FAILED
-        FT_EEPROM_WRITE_FAILED
-        FT_EEPROM_ERASE_FAILED
-        FT_EEPROM_NOT_PRESENT
-        FT_EEPROM_NOT_PROGRAMMED
-        FT_INVALID_ARGS
-        FT_OTHER_ERROR
     End Enum
 
     Public Enum FT_DEVICE
-        FT_DEVICE_BM = 0
-        FT_DEVICE_AM
-        FT_DEVICE_100AX
-        FT_DEVICE_UNKNOWN
-        FT_DEVICE_2232
-        FT_DEVICE_232R
+        FT_DEVICE_UNKNOWN = 3
     End Enum
 
     Public Class FT_EVENTS
         Public Const FT_EVENT_RXCHAR As UInteger = 1
-        Public Const FT_EVENT_MODEM_STATUS As UInteger = 2
-        Public Const FT_EVENT_LINE_STATUS As UInteger = 4
     End Class
 
     Public Class FT_DEVICE_INFO_NODE

@@ -1,5 +1,3 @@
-Imports ZenteBex.TALBarCd
-
 ''' <summary>011 VB6TALBarCd as frmManufacturer prints its labels: the Picture of a Message reads back
 ''' as the same message.</summary>
 Public Class BarcodeTests

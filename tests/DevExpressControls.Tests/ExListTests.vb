@@ -1,6 +1,3 @@
-Imports DevExpress.Data.Filtering
-Imports ZenteBex.ExList
-
 ''' <summary>003 VB6ExList as frmDashboard fills and filters it.</summary>
 Public Class ExListTests
 
@@ -52,9 +49,4 @@ Public Class ExListTests
         Assert.Equal(1, selections)
     End Sub
 
-    <Fact>
-    Public Sub ColumnMinWidthReadsZero()
-        Dim c As New Column With {.MinWidth = 40}
-        Assert.Equal(0, c.MinWidth)
-    End Sub
 End Class

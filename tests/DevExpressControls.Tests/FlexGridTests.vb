@@ -1,5 +1,3 @@
-Imports ZenteBex.MSHFlexGrid
-
 ''' <summary>006 VB6MSHFlexGrid as frmEntryLog and frmManufacturer use it: rows and columns of a bound
 ''' table, read and written through TextMatrix (row 0 is the header).</summary>
 Public Class FlexGridTests

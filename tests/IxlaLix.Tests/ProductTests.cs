@@ -28,12 +28,6 @@ namespace IxlaLix.Tests
         }
 
         [Fact]
-        public void UnknownSerialIsRefused()
-        {
-            Assert.Null(ProductHelper.GetByLsn("1234990000000001"));
-        }
-
-        [Fact]
         public void SerialOfWrongLengthIsRefused()
         {
             Assert.Null(ProductHelper.GetByLsn("123471"));

@@ -90,9 +90,7 @@ Public Class jCollectionTests
     <Fact>
     Public Sub DiffKeepsWhatTheOtherLacksOrHoldsOtherwise()
         Dim a = Sample(1, 2, 3)
-        Dim b As New jCollection
-        b.AddInt("x", 1)
-        b.AddInt("y", 5)
+        Dim b = Sample(1, 5)
 
         Dim d = New zzjcGlobals().diff(a, b, 0)
 
@@ -103,11 +101,7 @@ Public Class jCollectionTests
 
     <Fact>
     Public Sub DiffTypeOneDropsEveryKeyTheOtherHas()
-        Dim b As New jCollection
-        b.AddInt("x", 1)
-        b.AddInt("y", 5)
-
-        Dim d = New zzjcGlobals().diff(Sample(1, 2, 3), b, 1)
+        Dim d = New zzjcGlobals().diff(Sample(1, 2, 3), Sample(1, 5), 1)
 
         Assert.Equal(1, d.Count())
         Assert.Equal(3, d("z").i)
@@ -115,11 +109,7 @@ Public Class jCollectionTests
 
     <Fact>
     Public Sub DiffTypeTwoKeepsOnlyChangedValues()
-        Dim b As New jCollection
-        b.AddInt("x", 1)
-        b.AddInt("y", 5)
-
-        Dim d = New zzjcGlobals().diff(Sample(1, 2, 3), b, 2)
+        Dim d = New zzjcGlobals().diff(Sample(1, 2, 3), Sample(1, 5), 2)
 
         Assert.Equal(1, d.Count())
         Assert.Equal(2, d("y").i)
@@ -132,11 +122,12 @@ Public Class jCollectionTests
         Assert.Null(New zzjcGlobals().diff(a, a.clone(), 0))
     End Sub
 
-    Private Shared Function Sample(x As Integer, y As Integer, z As Integer) As jCollection
+    ''' <summary>Values under the keys x, y, z in that order.</summary>
+    Private Shared Function Sample(ParamArray values() As Integer) As jCollection
         Dim jc As New jCollection
-        jc.AddInt("x", x)
-        jc.AddInt("y", y)
-        jc.AddInt("z", z)
+        For i = 0 To values.Length - 1
+            jc.AddInt("xyz"(i), values(i))
+        Next
         Return jc
     End Function
 End Class

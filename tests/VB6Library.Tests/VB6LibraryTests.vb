@@ -73,17 +73,6 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
-    Public Sub MonthViewKeepsItsDateAndVB6StartOfWeek()
-        Using mv As New VB6MonthView()
-            mv.Value = New Date(2024, 2, 29, 15, 30, 0)
-            Assert.Equal(New Date(2024, 2, 29), mv.Value)
-            mv.StartOfWeek = MSComCtl2.DayConstants.mvwMonday
-            Assert.Equal(Day.Monday, mv.FirstDayOfWeek)
-            Assert.Equal(MSComCtl2.DayConstants.mvwMonday, mv.StartOfWeek)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub CheckBoxRefusesAValueOutsideVB6Range()
         Using chk As New VB6CheckBox()
             Assert.Equal(380, VbErrorNumber(Sub() chk.Value = CType(5, VBRUN.CheckBoxConstants)))

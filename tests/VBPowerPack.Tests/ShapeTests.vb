@@ -34,6 +34,22 @@ Public Class ShapeTests
     End Sub
 
     <Fact>
+    Public Sub LineOnVB6FormTakesTwips()
+        Dim frm As New VB6Form()
+        Dim container As New ShapeContainer With {.Location = New Point(0, 0), .Size = New Size(200, 200)}
+        Dim line As New VB6LinePP()
+        container.Shapes.Add(line)
+        frm.Controls.Add(container)
+        Using frm
+            frm.Show()
+            line.X1 = 1500 : line.Y2 = 750
+            Assert.Same(frm, line.Parent)
+            Assert.Equal(CInt(frm.ScaleX(1500, VBRUN.ScaleModeConstants.vbTwips, VBRUN.ScaleModeConstants.vbPixels)), line.X1_)
+            Assert.Equal(CInt(frm.ScaleY(750, VBRUN.ScaleModeConstants.vbTwips, VBRUN.ScaleModeConstants.vbPixels)), line.Y2_)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ShapeFillsWithItsFillStyle()
         Dim shp As New VB6ShapePP With {.FillColor = Color.Blue, .BorderColor = Color.Black}
         shp.FillStyle = VBRUN.FillStyleConstants.vbFSSolid

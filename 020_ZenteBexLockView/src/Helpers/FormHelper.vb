@@ -63,6 +63,7 @@ Public Module FormHelper
     ''' <param name="frm">The form object</param>
     ''' <returns>List(Of Control)</returns>
     ''' <remarks></remarks>
+    <Extension()>
     Public Function AllControlsByType(Of T)(ByRef frm As Form) As List(Of Control)
 
         Dim ctrls As New List(Of Control)

@@ -155,7 +155,7 @@ Public Class ScanParamsForm
 
     Public Overrides Sub SetupLayout()
         View.Layouts.TopDownFillGroupLayout.Init(Lc, _groups, Nothing, False)
-        View.Layouts.TopDownFillGroupLayout.AssignButtons(Of Windows.Forms.DialogResult)(Lc, {Windows.Forms.DialogResult.Cancel, Windows.Forms.DialogResult.OK})
+        View.Layouts.TopDownFillGroupLayout.AssignButtons(Lc, {Windows.Forms.DialogResult.Cancel, Windows.Forms.DialogResult.OK})
         Controls.Add(Lc)
         _pg.CommandsVisibleIfAvailable = True
         _pg.Text = "Impinj"

@@ -49,7 +49,7 @@ Public Class LockOptionsForm
 
     Public Overrides Sub SetupLayout()
         TopDownFillGroupLayout.Init(Lc, _groups, Nothing, True)
-        Lc.AssignButtons(New DialogResult() {DialogResult.Cancel, DialogResult.OK})
+        TopDownFillGroupLayout.AssignButtons(Lc, New DialogResult() {DialogResult.Cancel, DialogResult.OK})
         MyBase.Controls.Add(Lc)
         ' TypeOf also fails for Nothing, and AndAlso skips HasDisplay in that case.
         Lc.GetItemByControl(_hasMenuScreen).Enabled = TypeOf _product Is IxlaLix.Product.ILock AndAlso _product.HasDisplay

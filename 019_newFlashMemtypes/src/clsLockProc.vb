@@ -1,0 +1,88 @@
+Imports System.Threading
+
+''' <summary>
+''' Serves one classic lock link: clsSyncMem takes a slot in clsLockConnInfo for it, and one
+''' thread runs the classic sync (NewSyncForClassicLock) again and again while the link lives.
+''' Its progress is curStat, which clsTcpConn sends to the client that holds the lock as "%I:".
+''' </summary>
+Friend Class clsLockProc
+    Implements iClsLockProc
+
+    ''' <summary>Set by a client's "P0" (and cleared by "P1"): the lock threads hold off.</summary>
+    Public Shared masterDisable As Boolean
+
+    Public mySyncMem As clsSyncMem
+    Public pendingCommand As String
+    Public statMsg As String
+    Private _curStat As ctlNewLockConn.myStat
+    Private myThread As Thread
+
+    Public ReadOnly Property curStat As ctlNewLockConn.myStat Implements iClsLockProc.curStat
+        Get
+            Return _curStat
+        End Get
+    End Property
+
+    ''' <summary>Takes a classic lock link and starts its thread.</summary>
+    Public Shared Sub StartMonitoredConnection(theComm As clsComm)
+        If theComm Is Nothing Then Return
+        Dim p As New clsLockProc
+        p.mySyncMem = New clsSyncMem(p, theComm)
+        p.myThread = New Thread(AddressOf p.run)
+        p.myThread.IsBackground = True
+        p.myThread.Name = "LockProc " & theComm.commType
+        p.myThread.Start()
+    End Sub
+
+    Private Sub run()
+        ThreadName = "Lock:" & mySyncMem.msMainCom.commType
+        Try
+            Dim nextCallIn As Integer
+            While sysAlive AndAlso mySyncMem.msMainCom.commAlive
+                If masterDisable Then
+                    updateValues("DISABLED")
+                    Thread.Sleep(1000)
+                    Continue While
+                End If
+                nextCallIn = 0
+                doClassicSync(Me, False, nextCallIn)
+                Thread.Sleep(Math.Max(nextCallIn, 1000))
+            End While
+        Catch ex As Exception
+            showErrMsg("Lock thread ended: " & ex.ToString)
+        Finally
+            mySyncMem.Dispose()
+        End Try
+    End Sub
+
+    Public Sub updateMessage(msg As String, frac As Integer, total As Integer)
+        _curStat = New ctlNewLockConn.myStat(msg, frac, total)
+    End Sub
+
+    Public Sub updateMessage(frac As Integer, total As Integer)
+        updateMessage(If(_curStat Is Nothing, "", _curStat.st), frac, total)
+    End Sub
+
+    Public Sub updateValues(msg As String)
+        updateMessage(msg, 0, 0)
+    End Sub
+
+    ''' <summary>A bare ping packet (command 0, length 4) and its answer keep the link awake.</summary>
+    Public Sub doBoringPing()
+        Dim ping As Byte() = {0, 0, 0, 4}
+        mySyncMem.msMainCom.sendPacket(ping, 0)
+        mySyncMem.msMainCom.tryGetPacket()
+    End Sub
+
+    ''' <summary>The firmware family of a ROM version string: its part before the first ".".</summary>
+    Public Function firmwareType(st As String) As String
+        If st Is Nothing Then Return ""
+        Dim dot As Integer = st.IndexOf("."c)
+        Return If(dot < 0, st, st.Substring(0, dot))
+    End Function
+
+    ''' <summary>Shows a lock image in a flash viewer on the main form's thread.</summary>
+    Public Sub ReqViewMemLock(theLock As clsMemLock, viewName As String)
+        frmStart.theFrmStart.BeginInvoke(New MethodInvoker(Sub() theLock.showMemLock(viewName)))
+    End Sub
+End Class
