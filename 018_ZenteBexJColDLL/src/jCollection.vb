@@ -81,7 +81,7 @@ Public Class jCollection
         End Set
     End Property
 
-    Public Function ii(ByVal i As Integer) As Integer
+    Public Function ii(Optional ByVal i As Integer = 0) As Integer
         Return jjc_ValOrDefault(value, i, LongName)
     End Function
 

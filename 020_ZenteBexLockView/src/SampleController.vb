@@ -3,7 +3,7 @@ Imports ZenteBex.lvupdate.Models.ContextSQL
 ' Best Practice Class + sub
 Public Class SampleController
     Public Function SaveSample(ByVal sSample As String) As Integer
-        Dim t As New zTmpAR With {
+        Dim t As New lvupdate.zTmpAR With {
             .UserID = "1230",
             .LatchID = "1231",
             .LockSN = "1232"

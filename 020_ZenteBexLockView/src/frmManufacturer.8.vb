@@ -185,7 +185,7 @@ Partial Friend Class frmManufacturer
             Dim _ml As Integer
             _jcol.importString(grdManuf.TextMatrix(row, 8), Nothing)
             _ml = _jcol.qi("LockIndex").ii(ElockDefaultArylockIndex)
-            Return locks.Item(_ml).Description
+            Return locks(_ml).Description
 
         Catch ex As Exception
             Return "Other"
@@ -318,7 +318,7 @@ Partial Friend Class frmManufacturer
 
                 End If
 
-                li = locks.Item(lockIndex)                       'Return back the lockIndex.
+                li = locks(lockIndex)                       'Return back the lockIndex.
                 cnt1.Close()
 
             Catch ex As Exception

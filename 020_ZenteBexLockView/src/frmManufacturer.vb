@@ -28,6 +28,10 @@ Partial Friend Class frmManufacturer
 	Private Const PatternTestLabel As String = "Aa a+ a_c a_c+ d be G a_m f F n1 n2 n3"
 	Private Const SetupDatabase As String = "PLEASE SETUP DATABASE"
 	Private Const Unknown As String = "Unknown"
+    ''' <summary>
+    ''' Both constants are also column widths in MakeRowString, so changing them changes the printed
+    ''' and saved layouts.
+    ''' </summary>
     Private Const ElockDefaultArylockIndex As Integer = 13
     ''' <summary>
     ''' Page limits for landscape output. At 140 characters by 60 rows, one page holds at most 8400
