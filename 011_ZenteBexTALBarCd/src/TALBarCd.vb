@@ -283,5 +283,6 @@ Public Enum BarcodeType
     ''' Renumbering them would remap existing forms.
     ''' </summary>
     bcPDF417 = 15
+    PDF417 = bcPDF417 ' the other name LockView's designer uses
     bcDataMatrix = 17
 End Enum

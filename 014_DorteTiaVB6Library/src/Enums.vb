@@ -346,6 +346,9 @@ End Enum
 Public Enum VB6AppearanceConstants
     Flat
     ThreeD
+    ' other names that the designers use
+    vbFlat = Flat : ccFlat = Flat : Vb2D = Flat : Flat2D = Flat : vb6Flat = Flat : VB6_FLAT = Flat : vb6appearanceFlat = Flat : vb0Flat = Flat : VB6_0_Flat = Flat
+    vb3D = ThreeD : VB6_3D = ThreeD : vb6appearance3D = ThreeD : VB6_1_3D = ThreeD : vb1ThreeD = ThreeD
 End Enum
 ''' <summary>
 ''' Transparent = 0 and Opaque = 1, by declaration order.
@@ -353,6 +356,9 @@ End Enum
 Public Enum VB6BackStyleConstants
     Transparent
     Opaque
+    ' other names that the designers use
+    vbTransparent = Transparent : vb6BKTransparent = Transparent : VB6_TRANSPARENT = Transparent : VB6TransparentConst = Transparent
+    vbOpaque = Opaque
 End Enum
 ''' <summary>
 ''' None = 0 and FixedSingle = 1, by declaration order.
@@ -360,6 +366,16 @@ End Enum
 Public Enum VB6BorderStyleConstants
     None
     FixedSingle
+    ' other names that the designers use
+    vbBSNone = None : vb6NoBorder = None : vb6None = None : ccNone = None : VB6_NONE = None
+    vbFixedSingle = FixedSingle : VB6_FIXED_SINGLE = FixedSingle : vb6FixedSingle = FixedSingle : vb6borderStyleFixedSingle = FixedSingle
+End Enum
+''' <summary>
+''' The VBRUN.ScaleModeConstants values under the name that LockView's printing code uses.
+''' </summary>
+Public Enum VB6ScaleMode
+    vbPixels = VBRUN.ScaleModeConstants.vbPixels
+    vbInches = VBRUN.ScaleModeConstants.vbInches
 End Enum
 Public Enum VB6ResFormat
     ''' <summary>

@@ -23,6 +23,9 @@ Public Module VB6Methods
     ''' </summary>
     Public Const VBObjectError6 As Integer = &H80040000
 
+    ''' <summary>VB6 globals that the forms use bare: Show's modal flag and Printer.Orientation.</summary>
+    Public Const vbModeless As Integer = 0, vbModal As Integer = 1, vbPRORLandscape As Integer = VBRUN.PrinterObjectConstants.vbPRORLandscape
+
     ''' <summary>
     ''' Per thread, so Dir6 enumerations on different threads keep separate pending entries. It is
     ''' Nothing on each thread until Dir6(pattern) runs there.

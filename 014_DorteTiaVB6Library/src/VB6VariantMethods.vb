@@ -1161,6 +1161,11 @@ Public Module VB6VariantMethods
         Return var.IsNull
     End Function
 
+    ''' <summary>VB6's IsNull under its own name, as the forms call it.</summary>
+    Public Function IsNull(ByVal obj As Object) As Boolean
+        Return IsNull6(obj)
+    End Function
+
 #End Region
 
 #Region "IsEmpty6 overloaded method"

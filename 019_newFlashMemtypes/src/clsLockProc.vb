@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' Serves one classic lock link: clsSyncMem takes a slot in clsLockConnInfo for it, and one
 ''' thread runs the classic sync (NewSyncForClassicLock) again and again while the link lives.
@@ -15,7 +13,7 @@ Friend Class clsLockProc
     Public pendingCommand As String
     Public statMsg As String
     Private _curStat As ctlNewLockConn.myStat
-    Private myThread As Thread
+    Private myThread As Threading.Thread
 
     Public ReadOnly Property curStat As ctlNewLockConn.myStat Implements iClsLockProc.curStat
         Get
@@ -28,7 +26,7 @@ Friend Class clsLockProc
         If theComm Is Nothing Then Return
         Dim p As New clsLockProc
         p.mySyncMem = New clsSyncMem(p, theComm)
-        p.myThread = New Thread(AddressOf p.run)
+        p.myThread = New Threading.Thread(AddressOf p.run)
         p.myThread.IsBackground = True
         p.myThread.Name = "LockProc " & theComm.commType
         p.myThread.Start()
@@ -41,12 +39,12 @@ Friend Class clsLockProc
             While sysAlive AndAlso mySyncMem.msMainCom.commAlive
                 If masterDisable Then
                     updateValues("DISABLED")
-                    Thread.Sleep(1000)
+                    Threading.Thread.Sleep(1000)
                     Continue While
                 End If
                 nextCallIn = 0
                 doClassicSync(Me, False, nextCallIn)
-                Thread.Sleep(Math.Max(nextCallIn, 1000))
+                Threading.Thread.Sleep(Math.Max(nextCallIn, 1000))
             End While
         Catch ex As Exception
             showErrMsg("Lock thread ended: " & ex.ToString)

@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' Serves one new-style (flash) lock link: one thread per link runs the full update cycle
 ''' (NewUpdateForNewLocks) again and again while the link lives; its state shows in myControl and,
@@ -35,7 +33,7 @@ Friend Class clsNewLockProc
 
     Public myControl As New ctlNewLockConn
     Public myConnection As clsNewFlashConnection
-    Private myThread As Thread
+    Private myThread As Threading.Thread
 
     Public ReadOnly Property curStat As ctlNewLockConn.myStat Implements iClsLockProc.curStat
         Get
@@ -48,7 +46,7 @@ Friend Class clsNewLockProc
         If theComm Is Nothing Then Return
         Dim p As New clsNewLockProc
         p.myConnection = New clsNewFlashConnection(p, theComm)
-        p.myThread = New Thread(AddressOf p.run)
+        p.myThread = New Threading.Thread(AddressOf p.run)
         p.myThread.IsBackground = True
         p.myThread.Name = "NewLockProc " & theComm.commType
         p.myThread.Start()
@@ -61,12 +59,12 @@ Friend Class clsNewLockProc
             While sysAlive AndAlso myConnection.theComm.commAlive
                 If masterDisable Then
                     myControl.setStat(New ctlNewLockConn.myStat("DISABLED", 0, 0))
-                    Thread.Sleep(1000)
+                    Threading.Thread.Sleep(1000)
                     Continue While
                 End If
                 nextCallIn = 0
                 NewFullUpdateCycle(Me, myConnection, New updateCycleActType, nextCallIn)
-                Thread.Sleep(Math.Max(nextCallIn, 1000))
+                Threading.Thread.Sleep(Math.Max(nextCallIn, 1000))
             End While
         Catch ex As Exception
             showErrMsg("New lock thread ended: " & ex.ToString)

@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' The lock server's start form: opens the TCP server (port 4308, or -P&lt;port&gt; on the command
 ''' line) and the serial ports named by -C&lt;port&gt;, shows the server's messages, starts the USB
@@ -39,7 +37,7 @@ Public Class frmStart
     ''' <summary>Opens the server on tcpPort and polls it on a background thread until the server stops.</summary>
     Public Sub startServer()
         tcpServer.runServer(tcpPort)
-        Dim th As New Thread(Sub()
+        Dim th As New Threading.Thread(Sub()
                                  ThreadName = "TCP server"
                                  While sysAlive
                                      tcpServer.pollServer()
@@ -112,6 +110,16 @@ Public Class frmStart
         quitRequested = True
         sysAlive = False
         If relayProcess IsNot Nothing AndAlso Not relayProcess.HasExited Then relayProcess.Kill()
+    End Sub
+
+    ''' <summary>Shows a new lock's image as the database holds it, in the flash querier.</summary>
+    Private Sub mnuLockImage_Click(sender As Object, e As EventArgs) Handles mnuLockImage.Click
+        Dim sn As String = InputBox("Lock serial number (16 hex digits)", "Lock image")
+        If sn.Length <> 16 Then Return
+        Dim lk As New clsNewFlash With {.lockSN = HexToArr(sn)}
+        If lk.loadFromDatabase(0) Then
+            Call New frmNewFlashQuerier With {.theLock = lk}.Show()
+        End If
     End Sub
 
     Private Sub mnuExit_Click(sender As Object, e As EventArgs) Handles mnuExit.Click

@@ -27,14 +27,25 @@ Friend Class jCol
         End Get
     End Property
 
-    Public ReadOnly Property needsCleaning As Boolean
+    Private dirty As Boolean
+    ''' <summary>Set after children were removed; checkClean then drops the emptied ones.</summary>
+    Public Property needsCleaning As Boolean
         Get
-            Return pendingImport IsNot Nothing
+            Return pendingImport IsNot Nothing OrElse dirty
         End Get
+        Set(value As Boolean)
+            dirty = value
+        End Set
     End Property
 
     ''' <summary>Parses an imported text that has not been read yet.</summary>
     Public Sub checkClean()
+        If dirty Then
+            dirty = False
+            For Each k As String In children.Where(Function(kv) kv.Value.myType = typeEmpty).Select(Function(kv) kv.Key).ToList
+                children.Remove(k)
+            Next
+        End If
         If pendingImport Is Nothing Then Return
         Dim st As String = pendingImport
         pendingImport = Nothing

@@ -22,11 +22,23 @@ Public Class jDataDevice
         ' The bound is the upper index, so this makes numBlocks slots.
         ReDim datablocks(numBlocks - 1)
         Me.blockSize = blockSize
-        Me.blockCount = blockCount
+        Me.blockCount = numBlocks
         For i As Integer = 0 To numBlocks - 1
             ReDim datablocks(i)(blockSize - 1)
         Next
     End Sub
+
+    Public ReadOnly Property numBlocks As Integer
+        Get
+            Return blockCount
+        End Get
+    End Property
+
+    Public ReadOnly Property blockLength As Integer
+        Get
+            Return blockSize
+        End Get
+    End Property
 
     Class jdEventArgs
         Inherits EventArgs

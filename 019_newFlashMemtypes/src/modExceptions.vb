@@ -38,6 +38,9 @@ Public Module modExceptions
         Public Sub New(msg As String)
             MyBase.New(msg)
         End Sub
+        Public Sub New(msg As String, inner As Exception)
+            MyBase.New(msg, inner)
+        End Sub
     End Class
 
     ''' <summary>The lock or the server is busy with something else.</summary>
@@ -46,6 +49,9 @@ Public Module modExceptions
         Public Sub New(msg As String)
             MyBase.New(msg)
         End Sub
+        Public Sub New(msg As String, inner As Exception)
+            MyBase.New(msg, inner)
+        End Sub
     End Class
 
     ''' <summary>The lock is in a state between two others.</summary>
@@ -53,6 +59,9 @@ Public Module modExceptions
         Inherits jxErr
         Public Sub New(msg As String)
             MyBase.New(msg)
+        End Sub
+        Public Sub New(msg As String, inner As Exception)
+            MyBase.New(msg, inner)
         End Sub
     End Class
 End Module

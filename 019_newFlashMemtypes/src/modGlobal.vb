@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' The lock server's shared state: its message outlets (shown in frmStart and written to the
 ''' LockServ log), the queue that carries lock traffic to the TCP clients, and the database string.
@@ -26,18 +24,17 @@ Public Module modGlobal
         Set(value As String)
             _threadName = value
             Try
-                If Thread.CurrentThread.Name Is Nothing Then Thread.CurrentThread.Name = value
+                If Threading.Thread.CurrentThread.Name Is Nothing Then Threading.Thread.CurrentThread.Name = value
             Catch ex As InvalidOperationException
             End Try
         End Set
     End Property
 
-    ''' <summary>SqlClient connection string of the program's database, from the DSN settings.</summary>
+    ''' <summary>SqlClient connection string of the program's database, from the settings of the DSN that Config.ini names.</summary>
     Public ReadOnly Property ConnectString2 As String
         Get
-            Dim dsn As String = clsSysParamUtil.GetIni(clsSysParamUtil.RegDsn, "LockView")
-            Return String.Format("Server={0};Database={1};uid={2};pwd={3}", clsSysParamUtil.GetDatabaseServer(dsn),
-                                 clsSysParamUtil.GetDatabaseName(dsn), clsSysParamUtil.GetDatabaseUser(dsn), clsSysParamUtil.GetDatabasePassword(dsn))
+            Return String.Format("Server={0};Database={1};uid={2};pwd={3}", clsSysParamUtil.GetDatabaseServer(),
+                                 clsSysParamUtil.GetDatabaseName(), clsSysParamUtil.GetDatabaseUser(), clsSysParamUtil.GetDatabasePassword())
         End Get
     End Property
 

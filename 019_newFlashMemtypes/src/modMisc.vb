@@ -17,15 +17,19 @@ Friend Module modMisc
 
     Public Function hexArr(arr() As Byte) As String
         If arr Is Nothing Then Return ""
-        Return misc.hexArr(arr, 0, arr.Length)
+        Return hexArr(arr, 0, arr.Length)
     End Function
 
     Public Function hexArr(arr() As Byte, ofs As Integer, n As Integer) As String
-        Return misc.hexArr(arr, ofs, n)
+        Return BitConverter.ToString(arr, ofs, n).Replace("-", "")
     End Function
 
     Public Function HexToArr(st As String) As Byte()
-        Return misc.hexToArr(st)
+        Dim arr(st.Length \ 2 - 1) As Byte
+        For k As Integer = 0 To arr.Length - 1
+            arr(k) = Byte.Parse(st.Substring(k * 2, 2), Globalization.NumberStyles.HexNumber)
+        Next
+        Return arr
     End Function
 
     Public Function hex2(n As Integer) As String
@@ -35,6 +39,10 @@ Friend Module modMisc
     ''' <summary>The low 8 bits as a byte.</summary>
     Public Function byt(n As Integer) As Byte
         Return CByte(n And &HFF)
+    End Function
+
+    Public Function byt(c As Char) As Byte
+        Return CByte(AscW(c) And &HFF)
     End Function
 
     Public Function getUI(dat() As Byte, ofs As Integer) As Integer
@@ -107,10 +115,19 @@ Friend Module modMisc
     Public Class datRO
         Public ReadOnly dat As Byte()
         Public ptr As Integer
+        Private ReadOnly baseOfs As Integer
+
+        '' <summary>The byte i places after the position this reader started at.</summary>
+        Default Public ReadOnly Property Item(i As Integer) As Byte
+            Get
+                Return dat(baseOfs + i)
+            End Get
+        End Property
 
         Public Sub New(dat As Byte(), Optional ofs As Integer = 0)
             Me.dat = dat
             ptr = ofs
+            baseOfs = ofs
         End Sub
 
         Public Sub Seek(ofs As Integer)

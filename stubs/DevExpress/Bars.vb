@@ -149,10 +149,14 @@ Namespace DevExpress.XtraBars
             Me.Item = item
         End Sub
         Public ReadOnly Property Item As BarItem
-        Public ReadOnly Property Caption As String
+        ''' <summary>The linked item's caption; setting it shows the new text wherever the item is.</summary>
+        Public Property Caption As String
             Get
                 Return Item.Caption
             End Get
+            Set(value As String)
+                Item.Caption = value
+            End Set
         End Property
     End Class
 
@@ -409,6 +413,15 @@ Namespace DevExpress.XtraBars.Ribbon
         Inherits XtraEditors.XtraForm
         Public Property Ribbon As RibbonControl
         Public Property StatusBar As RibbonStatusBar
+        ''' <summary>In an MDI parent, the title shows the active child's caption after the form's own.</summary>
+        Public Property ShowMdiChildCaptionInParentTitle As Boolean
+        Private _title As String
+        Protected Overrides Sub OnMdiChildActivate(e As EventArgs)
+            MyBase.OnMdiChildActivate(e)
+            If Not ShowMdiChildCaptionInParentTitle Then Return
+            If _title Is Nothing Then _title = Text
+            Text = If(ActiveMdiChild Is Nothing, _title, _title & " - [" & ActiveMdiChild.Text & "]")
+        End Sub
     End Class
 End Namespace
 

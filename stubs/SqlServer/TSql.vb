@@ -108,6 +108,8 @@ Public Module TSql
         s = Calls(s, "DATEPART", Function(a) "EXTRACT(" & Unit(a(0)) & " FROM " & a(1) & ")")
         s = Calls(s, "CONVERT", Function(a) If(a.Count > 2 AndAlso (a(2).Trim() = "0" OrElse a(2).Trim() = "100"),
                                                "CONCAT(DATE_FORMAT(" & a(1) & ",'%b '),LPAD(DAY(" & a(1) & "),2,' '),DATE_FORMAT(" & a(1) & ",' %Y '),LPAD(DATE_FORMAT(" & a(1) & ",'%l'),2,' '),DATE_FORMAT(" & a(1) & ",':%i%p'))", "CAST(" & a(1) & " AS " & CastType(a(0)) & ")"))
+        ' EF's typed NULLs (the UNION ALL of Include): a bare NULL takes the type of the other branches in MariaDB.
+        s = Regex.Replace(s, "\bCAST\s*\(\s*NULL\s+AS\s+[\w`]+\s*(\([^()]*\))?\s*\)", "NULL", RO)
         If bitColumns IsNot Nothing Then
             For Each m As Match In Regex.Matches(s, "\bAS\s+bit\s*\).*?\bAS\s+`([^`]+)`", RO)
                 bitColumns.Add(m.Groups(1).Value)

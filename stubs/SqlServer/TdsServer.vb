@@ -262,9 +262,9 @@ Public Class TdsSession
             End If
             If computed AndAlso bitColumns.Contains(c.Name) Then t = GetType(Boolean)
             Select Case True
-                Case t Is GetType(Boolean) : c.Tds = &H68 : c.Size = 1
+                Case t Is GetType(Boolean), t Is GetType(SByte) : c.Tds = &H68 : c.Size = 1   ' signed tinyint: a bit column through UNION or CASE
                 Case t Is GetType(Byte) : c.Tds = &H26 : c.Size = 1
-                Case t Is GetType(SByte), t Is GetType(Short) : c.Tds = &H26 : c.Size = 2
+                Case t Is GetType(Short) : c.Tds = &H26 : c.Size = 2
                 Case t Is GetType(Integer), t Is GetType(UShort) : c.Tds = &H26 : c.Size = 4
                 Case t Is GetType(Long), t Is GetType(UInteger), t Is GetType(ULong) : c.Tds = &H26 : c.Size = 8
                 Case t Is GetType(Double) : c.Tds = &H6D : c.Size = 8

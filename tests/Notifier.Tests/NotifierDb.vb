@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Points the Notifier at the SQL Server stand-in the way LockView's settings do: Config.ini holds
-''' the DSN and its encoded password, the DSN's ODBC registry key its user and database. The schema
-''' comes from 022's EF model; the connection is opened by the Notifier's own ConnectToDSN.
+''' the DSN and its encoded password, the DSN's ODBC registry key its user and database (the schema
+''' is the one stubs/SqlServer/setup.sh applies); the connection is opened by the Notifier's own ConnectToDSN.
 ''' </summary>
 Public Class NotifierDb : Implements IDisposable
     Public Const Dsn As String = "LockView5-Main"
@@ -24,13 +24,6 @@ Public Class NotifierDb : Implements IDisposable
         Using k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources")
             k.SetValue(Dsn, "SQL Server")
         End Using
-
-        OrmGlobal.IsTesting = True
-        OrmGlobal.ConnectionString = "Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview"
-        Using ctx As New ContextSql()
-            ctx.Database.Initialize(True)
-        End Using
-        OrmGlobal.IsTesting = False
 
         ADOConfig.LibraryKind = ADOLibraryKind.Microsoft
         modMain.TIMER_INTERVAL_MILLISECONDS = 5000

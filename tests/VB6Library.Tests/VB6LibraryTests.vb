@@ -202,4 +202,37 @@ Public Class VB6LibraryTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AutoRedrawPictureBoxKeepsWhatLineDrawsUntilCls()
+        Using f As New VB6Form()
+            Dim pic As New VB6PictureBox()
+            f.Controls.Add(pic)
+            pic.ScaleMode = VBRUN.ScaleModeConstants.vbPixels
+            pic.ClientSize = New Size(100, 60)
+            pic.BackColor = Color.White
+            pic.AutoRedraw = True
+            pic.DrawWidth = 3
+            ' OLE colors: &HFF is red, &HFF0000 blue
+            pic.Line(VBRUN.GraphicsOptions.vbGraphicsDefault, 0, 30, pic.ScaleWidth, 30, &HFF)
+            pic.Line(VBRUN.GraphicsOptions.vbBoxFilled, 10, 5, 20, 15, &HFF0000)
+            Assert.Equal(&HFF, pic.Point(50, 31))
+            Assert.Equal(&HFF0000, pic.Point(15, 10))
+            Assert.Equal(&HFFFFFF, pic.Point(50, 20))
+            Assert.Equal(-1, pic.Point(pic.ScaleWidth, 10))
+            Using bmp As New Bitmap(pic.Size.Width, pic.Size.Height)
+                pic.DrawToBitmap(bmp, New Rectangle(Point.Empty, pic.Size))
+                Dim red As Integer = 0
+                For x = 0 To bmp.Width - 1
+                    For y = 0 To bmp.Height - 1
+                        If bmp.GetPixel(x, y).ToArgb() = Color.Red.ToArgb() Then red += 1
+                    Next
+                Next
+                ' a line 100 pixels long and 3 wide is on the screen
+                Assert.InRange(red, 250, 320)
+            End Using
+            pic.Cls()
+            Assert.Equal(&HFFFFFF, pic.Point(50, 30))
+        End Using
+    End Sub
+
 End Class

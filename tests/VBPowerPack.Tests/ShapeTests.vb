@@ -41,7 +41,6 @@ Public Class ShapeTests
         container.Shapes.Add(line)
         frm.Controls.Add(container)
         Using frm
-            frm.Show()
             line.X1 = 1500 : line.Y2 = 750
             Assert.Same(frm, line.Parent)
             Assert.Equal(CInt(frm.ScaleX(1500, VBRUN.ScaleModeConstants.vbTwips, VBRUN.ScaleModeConstants.vbPixels)), line.X1_)

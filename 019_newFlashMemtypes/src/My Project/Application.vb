@@ -1,3 +1,5 @@
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("LockServ.Tests")>
+
 Namespace My
     ' The lock server starts through My.Application with frmStart as its start form.
     Partial Friend Class MyApplication
@@ -16,4 +18,13 @@ Namespace My.Resources
             End Get
         End Property
     End Module
+End Namespace
+
+Namespace My
+    Partial Friend Class MyApplication
+        ''' <summary>Writes one line to the LockServ log.</summary>
+        Public Sub LogString(st As String)
+            showEvtMsg(st)
+        End Sub
+    End Class
 End Namespace
