@@ -17,7 +17,7 @@ End Interface
 ''' its comm channel and the fast-mode request.
 ''' </summary>
 Friend Interface iClsSyncMem
-    Property theLock As String
+    ReadOnly Property theLock As String
     ReadOnly Property isDisposed As Boolean
     ReadOnly Property msMainCom As clsComm
     Property reqFastValue As Integer

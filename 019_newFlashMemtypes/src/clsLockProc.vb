@@ -72,11 +72,9 @@ Friend Class clsLockProc
         mySyncMem.msMainCom.tryGetPacket()
     End Sub
 
-    ''' <summary>The firmware family of a ROM version string: its part before the first ".".</summary>
+    ''' <summary>The firmware type that a lock's ROM version names (the version itself).</summary>
     Public Function firmwareType(st As String) As String
-        If st Is Nothing Then Return ""
-        Dim dot As Integer = st.IndexOf("."c)
-        Return If(dot < 0, st, st.Substring(0, dot))
+        Return st
     End Function
 
     ''' <summary>Shows a lock image in a flash viewer on the main form's thread.</summary>

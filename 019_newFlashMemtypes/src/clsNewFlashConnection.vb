@@ -40,12 +40,10 @@ Friend Class clsNewFlashConnection
         End Get
     End Property
 
-    Public Property lockSNForSlot As String Implements iClsSyncMem.theLock
+    Public ReadOnly Property lockSNForSlot As String Implements iClsSyncMem.theLock
         Get
             Return lockSN
         End Get
-        Set(value As String)
-        End Set
     End Property
 
     Public ReadOnly Property lockDescString As String

@@ -74,9 +74,11 @@ Friend Class clsNewLockProc
         End Try
     End Sub
 
-    ''' <summary>Brings the lock's event log into the database, as jcLock does for the classic locks.</summary>
+    ''' <summary>
+    ''' Would bring the lock's event log into the database, as jcLock.importMemLogs does for the
+    ''' classic locks; the new locks' log records are in none of the files.
+    ''' </summary>
     Public Shared Sub importMemLogs(theLock As clsNewFlash, pingProc As MethodInvoker)
-        showMsg("Log import for " & theLock.lockDescString)
-        If pingProc IsNot Nothing Then pingProc()
+        Throw New jxDataErr("Log format of the new locks is not in the files (" & theLock.lockDescString & ")")
     End Sub
 End Class

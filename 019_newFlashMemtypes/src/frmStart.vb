@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The lock server's start form: opens the TCP server (port 4308, or -P&lt;port&gt; on the command
-''' line) and the serial ports named by -C&lt;port&gt;, shows the server's messages, starts the USB
-''' relay when a client asks for USB, and closes on #BYE.
+''' line), shows the server's messages, starts the USB relay when a client asks for USB, and
+''' closes on #BYE.
 ''' </summary>
 Public Class frmStart
     Public Shared theFrmStart As frmStart
@@ -17,11 +17,10 @@ Public Class frmStart
     Public theTalsanix As New clsTalsanix
     Public theTalsanixOk As Boolean = True
     Public tcpPort As Integer = 4308
-    Public serialPorts As New List(Of String)
 
     Private tcpServer As New clsTcpServer
     Private showRequested As Boolean
-    Private relayProcess As Process
+    Private relayProcesses As New Dictionary(Of String, Process)
 
     Public Sub New()
         InitializeComponent()
@@ -29,8 +28,6 @@ Public Class frmStart
         For Each arg As String In My.Application.CommandLineArgs
             Dim p As Integer
             If arg.StartsWith("-P", StringComparison.OrdinalIgnoreCase) AndAlso Integer.TryParse(arg.Substring(2), p) Then tcpPort = p
-            If arg.StartsWith("-C", StringComparison.OrdinalIgnoreCase) Then serialPorts.Add(arg.Substring(2))
-            If arg.Equals("-Q", StringComparison.OrdinalIgnoreCase) Then mnuBackground.Checked = True
         Next
     End Sub
 
@@ -46,15 +43,11 @@ Public Class frmStart
         th.IsBackground = True
         th.Start()
         showEvtMsg("LockServ listening on port " & tcpPort)
-        For Each port As String In serialPorts
-            clsLockProc.StartMonitoredConnection(clsSerComm.newSerComm(port))
-        Next
     End Sub
 
     Private Sub frmStart_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Text = "LockServ " & My.Resources.Version
         startServer()
-        If mnuBackground.Checked Then BeginInvoke(New MethodInvoker(AddressOf Hide))
     End Sub
 
     Public Sub requestQuit()
@@ -71,24 +64,30 @@ Public Class frmStart
     End Sub
 
     ''' <summary>
-    ''' Shows whether USB is wanted; while a client wants it the relay (usbLockServ.exe beside this
-    ''' program) runs with a fresh token, and it is stopped when nobody wants it.
+    ''' Shows whether USB is wanted; while a client wants it the relays beside this program (the
+    ''' FTDI relay usbLockServ.exe, and the HID relay a client named with #USBHIDLSMON) run, each
+    ''' with a fresh token, and they are stopped when nobody wants it.
     ''' </summary>
     Public Sub updateIcons()
         Dim wanted As Boolean = usbTurnOnRequests > 0 AndAlso Not disableUSB
-        If wanted AndAlso (relayProcess Is Nothing OrElse relayProcess.HasExited) AndAlso AdjNow() >= usbHoldoffUntil Then
-            Dim relay As String = IO.Path.Combine(Application.StartupPath, "usbLockServ.exe")
-            If IO.File.Exists(relay) Then
-                Dim token As String = Convert.ToBase64String(Guid.NewGuid.ToByteArray)
-                SyncLock expectedUsbTokens
-                    expectedUsbTokens(token) = AdjNow()
-                End SyncLock
-                relayProcess = Process.Start(relay, String.Format("-EXT -T{0} -P{1}", token, tcpPort))
+        For Each name As String In {"usbLockServ.exe", usbHidLsmonName}
+            If String.IsNullOrEmpty(name) Then Continue For
+            Dim p As Process = Nothing
+            relayProcesses.TryGetValue(name, p)
+            If wanted AndAlso (p Is Nothing OrElse p.HasExited) AndAlso AdjNow() >= usbHoldoffUntil Then
+                Dim relay As String = IO.Path.Combine(Application.StartupPath, name)
+                If IO.File.Exists(relay) Then
+                    Dim token As String = Convert.ToBase64String(Guid.NewGuid.ToByteArray)
+                    SyncLock expectedUsbTokens
+                        expectedUsbTokens(token) = AdjNow()
+                    End SyncLock
+                    relayProcesses(name) = Process.Start(relay, String.Format("-EXT -T{0} -P{1}", token, tcpPort))
+                End If
+            ElseIf Not wanted AndAlso p IsNot Nothing AndAlso Not p.HasExited Then
+                p.Kill()
+                relayProcesses.Remove(name)
             End If
-        ElseIf Not wanted AndAlso relayProcess IsNot Nothing AndAlso Not relayProcess.HasExited Then
-            relayProcess.Kill()
-            relayProcess = Nothing
-        End If
+        Next
     End Sub
 
     Private Sub tmrMain_Tick(sender As Object, e As EventArgs) Handles tmrMain.Tick
@@ -109,7 +108,9 @@ Public Class frmStart
     Private Sub frmStart_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
         quitRequested = True
         sysAlive = False
-        If relayProcess IsNot Nothing AndAlso Not relayProcess.HasExited Then relayProcess.Kill()
+        For Each p As Process In relayProcesses.Values
+            If Not p.HasExited Then p.Kill()
+        Next
     End Sub
 
     ''' <summary>Shows a new lock's image as the database holds it, in the flash querier.</summary>

@@ -16,19 +16,8 @@ Public Module modGlobal
     Public sysAlive As Boolean = True
     Public quitRequested As Boolean
 
-    <ThreadStatic> Private _threadName As String
-    Public Property ThreadName As String
-        Get
-            Return _threadName
-        End Get
-        Set(value As String)
-            _threadName = value
-            Try
-                If Threading.Thread.CurrentThread.Name Is Nothing Then Threading.Thread.CurrentThread.Name = value
-            Catch ex As InvalidOperationException
-            End Try
-        End Set
-    End Property
+    ''' <summary>What the present thread serves, for the messages it writes.</summary>
+    <ThreadStatic> Public ThreadName As String
 
     ''' <summary>SqlClient connection string of the program's database, from the settings of the DSN that Config.ini names.</summary>
     Public ReadOnly Property ConnectString2 As String

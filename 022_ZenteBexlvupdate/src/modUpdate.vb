@@ -466,7 +466,6 @@ Public Module modUpdate
 
         Catch ex As Exception
             modErrorLogging.LogThisIDE_LVU(ex)
-        Finally
             DropDbLockLVU(owner, target)
         End Try
         Return False

@@ -37,10 +37,10 @@ Public Module TSql
         ' 020 PatchDB drops a column's default constraint through sys.default_constraints.
         sql = Regex.Replace(sql, "^\s*DECLARE\s+@tableName\s+VARCHAR\(MAX\)\s*=\s*'([^']*)';\s*DECLARE\s+@columnName\s+VARCHAR\(MAX\)\s*=\s*'([^']*)';.*SYS\.DEFAULT_CONSTRAINTS.*$",
                             "ALTER TABLE `$1` ALTER COLUMN `$2` DROP DEFAULT", RO)
-        ' Mask string literals so that nothing below touches their text. Dates written the way the
+        ' Mask string and binary (0x...) literals so that nothing below touches their text. Dates written the way the
         ' program writes them for SQL Server (yyyyMMdd HH:mm:ss) get the form MariaDB reads.
         Dim lits As New List(Of String)
-        Dim s = Regex.Replace(sql, "(?:(?<![\w@])N)?('(?:[^']|'')*')", Function(m)
+        Dim s = Regex.Replace(sql, "(?:(?<![\w@])N)?('(?:[^']|'')*'|\b0x[0-9A-Fa-f]+)", Function(m)
                                                                       lits.Add(Regex.Replace(m.Groups(1).Value, "^'(\d{4})(\d\d)(\d\d)( \d\d:\d\d(:\d\d(\.\d+)?)?)'$", "'$1-$2-$3$4'"))
                                                                       Return ChrW(1) & (lits.Count - 1) & ChrW(2)
                                                                   End Function)
@@ -97,7 +97,6 @@ Public Module TSql
         s = Regex.Replace(s, "\bSYSDATETIME\s*\(\s*\)", "NOW(6)", RO)
         s = Regex.Replace(s, "@@IDENTITY\b|\bSCOPE_IDENTITY\s*\(\s*\)", "LAST_INSERT_ID()", RO)
         s = Regex.Replace(s, "@@ROWCOUNT\b", "ROW_COUNT()", RO)
-        s = Regex.Replace(s, "@@TRANCOUNT\b", "0", RO)
         s = Regex.Replace(s, "\bISNULL\s*\(", "IFNULL(", RO)
         s = Regex.Replace(s, "\bCHARINDEX\s*\(", "LOCATE(", RO)
         s = Regex.Replace(s, "\bIIF\s*\(", "IF(", RO)

@@ -467,7 +467,7 @@ Public Class TdsSession
     ''' <summary>SqlBulkCopy asks for @@trancount, the table's columns and their collations.</summary>
     Private Sub BulkMetadata(text As String)
         Dim table = Regex.Match(text, "select \* from (.+?) SET FMTONLY OFF", RegexOptions.IgnoreCase Or RegexOptions.Singleline).Groups(1).Value
-        Dim ok = Execute("SELECT 0", Nothing, False) AndAlso Execute("SELECT * FROM " & table & " WHERE 1=0", Nothing, False)
+        Dim ok = Execute("SELECT " & If(inTran, 1, 0), Nothing, False) AndAlso Execute("SELECT * FROM " & table & " WHERE 1=0", Nothing, False)
         If Not ok Then Return
         Dim names As New List(Of String)
         Using cmd As New MySqlCommand("SELECT * FROM " & TSql.Rewrite(table) & " WHERE 1=0", db), r = cmd.ExecuteReader()
