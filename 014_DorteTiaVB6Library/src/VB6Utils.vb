@@ -446,7 +446,8 @@ Public Module VB6Utils
         Dim shift As Short = VB6Shift(Control.ModifierKeys)
         Dim x, y As Single
         MouseCoordinates(ctrl, e.X, e.Y, x, y)
-        Events.VB6MouseEventDispatcher.Raise(CType(ctrl, IVB6Component), eventName, button, shift, x, y)
+        ' a form is no IVB6Component: hand the sender on as it is
+        DispatchEvent(ctrl, eventName, button, shift, x, y)
     End Sub
 
     ''' <summary>The current mouse state relative to a control, with X, Y in the given ScaleMode.</summary>
@@ -476,7 +477,10 @@ Public Module VB6Utils
     Public Sub DispatchKeyEvent(ByVal ctrl As Object, ByVal eventName As String, ByVal e As KeyEventArgs)
         Dim keyCode As Short = CShort(e.KeyCode)
         Dim shift As Short = VB6Shift(e.Modifiers)
-        Events.VB6KeyEventDispatcher.Raise(CType(ctrl, IVB6Component), eventName, keyCode, shift)
+        ' as for the mouse, ctrl may be a form; the handler's KeyCode comes back through args
+        Dim args As Object() = {keyCode, shift}
+        DispatchEvent(ctrl, eventName, args)
+        keyCode = CShort(args(0))
         If keyCode = 0 Then
             e.Handled = True
         End If
@@ -486,7 +490,9 @@ Public Module VB6Utils
     Public Sub DispatchKeyPressEvent(ByVal ctrl As Object, ByVal e As KeyPressEventArgs)
         Dim keyAscii As Short = CShort(AscW(e.KeyChar))
         Dim original As Short = keyAscii
-        Events.VB6KeyPressEventDispatcher.Raise(CType(ctrl, IVB6Component), "KeyPress", keyAscii)
+        Dim args As Object() = {keyAscii}
+        DispatchEvent(ctrl, "KeyPress", args)
+        keyAscii = CShort(args(0))
         If keyAscii = 0 Then
             e.Handled = True
         ElseIf keyAscii <> original Then

@@ -615,7 +615,7 @@ Partial Friend Class frmWiz
                 If Not VB6VariantMethods.IsNull6(.Fields("PINType").Value) Then
                     ' FirstOrDefault yields Nothing when no access type has this PINType value,
                     ' and in that case the text box is left as it is.
-                    Dim at As IxlaLix.Helper.AccessType = IxlaLix.Helper.ProductHelper.AccessTypes.FirstOrDefault(Function(e) e.Value = CInt(.Fields("PINType").Value))
+                    Dim at As IxlaLix.Helper.AccessType = IxlaLix.Helper.ProductHelper.AccessTypes.FirstOrDefault(Function(e) e.Code = CStr(.Fields("PINType").Value))
                     If at IsNot Nothing Then txtCredType.Text = at.Description
                 End If
 

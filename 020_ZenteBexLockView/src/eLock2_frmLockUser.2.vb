@@ -255,7 +255,7 @@ Partial Friend Class eLock2_frmLockUser
     Private Sub ConfigMyVoltageOptionsFrame()
         ' Bit 32 of LockType is passed as a flag, together with the type tests on the serial
         ' number in txtLockSN.
-        ConfigOptions(Me, chkTempLock.Checked, bfrmLUAddEdit, (LockType And 32) <> 0, IsMetro(txtLockSN.Text), IsDaltry(txtLockSN.Text), IsNarc(txtLockSN.Text))
+        ConfigOptions(Me, chkTempLock.Checked, bfrmLUAddEdit, (LockType And 32) <> 0, IsMetro(txtLockSN.Text), IsPelnoren(txtLockSN.Text), IsNarc(txtLockSN.Text))
     End Sub
 
 #Region "Groups: Print, Add/Edit/Remove and SaveGroup subroutines"

@@ -727,6 +727,25 @@ SetCheckedState:
 
 
     End Sub
+    ''' <summary>MyLock and Product from the lock the calling form shows: the manufacturer screen's
+    ''' lock to be programmed, else the lock editor's lock.</summary>
+    Private Sub InitLockTypeVariables()
+        MyLock.Init()
+        If IsManufOpen Then
+            Product = frmManufacturer.Product
+            MyLock.LockType = frmManufacturer.LockToBeProgrammed.byLT()
+        Else
+            MyLock.LSN = eLock2_frmLockUser.txtLockSN.Text
+            Product = IxlaLix.Helper.ProductHelper.GetByLsn(MyLock.LSN)
+            MyLock.LockType = eLock2_frmLockUser.LockType
+        End If
+        If Product IsNot Nothing Then
+            MyLock.isMetro = Product.IsMetro
+            MyLock.isServo = Product.IsServo
+            MyLock.isMultiServo = Product.IsMultiServo
+        End If
+    End Sub
+
     Private Sub FormLoad() Handles MyBase.Load
         With _tooltip
             .Create(Me)

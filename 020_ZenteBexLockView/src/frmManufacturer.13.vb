@@ -89,6 +89,7 @@ Partial Friend Class frmManufacturer
         Locks = 0
         OneConfig = 1
         AllConfigs = 2
+        View_Config = AllConfigs
     End Enum
 
 End Class

@@ -11,4 +11,23 @@ Partial Friend Class frmManufacturer
         Dortatro = 2
         Locker = 3
     End Enum
+
+    ''' <summary>The eLock2 family column of older presets (el2Family; 0 none), see FixEl2Fam.</summary>
+    Private Enum EnumEl2LockFamily As Short
+        Galletec = 1
+        StdLogic = 2
+        MMI = 3
+        eLock3 = 4
+        eLockPro = 5
+    End Enum
+
+    ''' <summary>The wait GetExclusiveMode gives a lock on the programmer's USB (as ReadFwMetaData's twin passes 4).</summary>
+    Private Enum ProgrammerType As Short
+        Usb = 4
+    End Enum
+
+    ''' <summary>The wireless modules of 021's WifiModuleType, in its order (the RadioType index).</summary>
+    Private NotInheritable Class WiFiModuleHelper
+        Public Shared ReadOnly WifiModules = [Enum].GetNames(GetType(IxlaLix.Helper.WifiModuleType)).Select(Function(n) New With {.Label = n}).ToArray()
+    End Class
 End Class

@@ -94,7 +94,7 @@ Partial Friend Class frmMoreWindows
         End If
 
         ' The password is saved in encoded form under the MWP key, not as typed.
-        SetDbKeyValue("MWP", encodeString(S))
+        ZenteBex.lvupdate.Helpers.SettingsHelper.DbSet("MWP", encodeString(S))
 
     End Sub
 

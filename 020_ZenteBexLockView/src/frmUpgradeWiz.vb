@@ -52,7 +52,7 @@ Public Class frmUpgradeWiz
         lblLV5DSN.Text = lv5DSN
         db4 = New ADOConnection
         ShowDbMsg("Prepare for Upgrade...")
-        Dim scrhost As String = DbGet("ServerLive", "False")
+        Dim scrhost As String = SettingsHelper.DbGet("ServerLive", "False")
         Dim allDSNs As List(Of String) = GetOdbcDsnNames()
         For Each dsnName As String In allDSNs
             ' Only DSNs containing LOCKVIEW4- in any case are listed. Each is shown without its
@@ -63,7 +63,7 @@ Public Class frmUpgradeWiz
             End If
         Next
         ShowDbMsg("Databases are NOT READY...")
-        Dim lastDSN As String = DbGet("UpgradeFromDSN", "")
+        Dim lastDSN As String = SettingsHelper.DbGet("UpgradeFromDSN", "")
         If lastDSN <> "" Then
             ' Setting EditValue raises EditValueChanged, which sets lv4DSN before VerifyDbs reads
             ' it.
@@ -71,7 +71,7 @@ Public Class frmUpgradeWiz
             If VerifyDbs() Then
                 Dim loadedUpgState As UPGRPROG
                 ' A stored state that does not parse restarts the wizard at Loaded.
-                If [Enum].TryParse(DbGet("UpgradeState", UPGRPROG.Loaded.ToString), loadedUpgState) Then
+                If [Enum].TryParse(SettingsHelper.DbGet("UpgradeState", UPGRPROG.Loaded.ToString), loadedUpgState) Then
                     ChangeUpgradeState(loadedUpgState)
                 Else
                     ChangeUpgradeState(UPGRPROG.Loaded)
@@ -114,7 +114,7 @@ Public Class frmUpgradeWiz
                     EnableFrameNum(0)
                     writeToReg = False
             End Select
-            If writeToReg Then DbSet("UpgradeState", newState.ToString)
+            If writeToReg Then SettingsHelper.DbSet("UpgradeState", newState.ToString)
         Catch ex As Exception
             LogThisIDE(ex.ToString, "", True, "ERROR")
         End Try
@@ -338,7 +338,7 @@ Public Class frmUpgradeWiz
             Me.Cursor = Cursors.WaitCursor
             ChangeUpgradeState(UPGRPROG.InProcess)
             If VerifyDbs() Then
-                DbSet("UpgradeFromDSN", cmbLV4DSNs.EditValue.ToString)
+                SettingsHelper.DbSet("UpgradeFromDSN", cmbLV4DSNs.EditValue.ToString)
                 ' System parameters are reorganised and the Access copy repaired before the lock
                 ' step is enabled.
                 ReOrganizeSystemParams(db4)
@@ -374,7 +374,7 @@ Public Class frmUpgradeWiz
             sql = String.Format("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = '{0}'", dbkey)
             Using rsDbKey As ADORecordset = db4.ExecuteQuery(sql)
                 If Not rsDbKey.EOF Then
-                    DbSet(dbkey, rsDbKey.Fields("DbKeyValue").Value)
+                    SettingsHelper.DbSet(dbkey, rsDbKey.Fields("DbKeyValue").Value)
                 End If
             End Using
         Next
@@ -1010,6 +1010,26 @@ Public Class frmUpgradeWiz
                         End If
                     End With
                 End Using
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Access source, SQL Server target: the target rows are deleted, then the source table, read
+    ''' through the source DSN, is bulk-copied in by column name as DirectCopySQL2SQL does.
+    ''' </summary>
+    Private Sub DirectCopyAccess2SQL(table As String)
+        db.ExecuteSqlNonQuery("DELETE FROM " & table)
+        ShowDbMsg("Copy table: " & table & "...")
+        Using src As New System.Data.Odbc.OdbcConnection("DSN=" & lv4DSN & ";PWD=" & GetPassword), bulkCopy As New SqlBulkCopy(GetSqlConnString(lv5DSN), SqlBulkCopyOptions.KeepIdentity)
+            src.Open()
+            Using reader = New System.Data.Odbc.OdbcCommand("SELECT * FROM " & table, src).ExecuteReader()
+                bulkCopy.BulkCopyTimeout = 0
+                bulkCopy.DestinationTableName = table
+                For icol As Integer = 0 To reader.FieldCount - 1
+                    bulkCopy.ColumnMappings.Add(reader.GetName(icol), reader.GetName(icol))
+                Next
+                bulkCopy.WriteToServer(reader)
             End Using
         End Using
     End Sub

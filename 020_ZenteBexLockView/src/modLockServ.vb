@@ -402,6 +402,11 @@ Module modLockServ
         SettingsHelper.DbDel("FreshUsbConn")
     End Sub
 
+    ''' <summary>What a lock is asked for, as the wait (in tries) that UpdateLockSn gives it.</summary>
+    Public Enum LockRequestToSend As Short
+        SendLogs = 9
+    End Enum
+
     'don't cache lock name/SN - lock sn better always be current
     'NOTE: TCP may return "" if ipLock set to self
     Public Function UpdateLockSn(ByVal lsn As String, Optional ByVal wait As Integer = 9, Optional ByVal ignoreLsErrors As Boolean = False) As Boolean

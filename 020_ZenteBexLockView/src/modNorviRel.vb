@@ -525,7 +525,7 @@ SendEmpty:
             If TypeOf ProductHelper.GetByLsn(lsn) Is IxlaLix.Product.DortaTro Then
                 jcol = GetLockObjectIs(lsn)
             Else
-                jcol = GetLockObject(lsn, )
+                jcol = GetLockObject(lsn, "WAS")
             End If
 
             GetFeatureByte = CByte(jcol.qi("FeatureByte").ii(bP5))

@@ -21,6 +21,12 @@ Module modWiz
     Public Const HEXKEY As Short = 4
     Public Const BARKEY As Short = 8
     Public Const NAMEKEY As Short = 16
+    ''' <summary>The names LOCKVIEW_WIZ gives the key types above.</summary>
+    Public Const ValidKeyTypeNum As Short = NUMKEY, ValidKeyTypeAlpha As Short = CHARKEY, ValidKeyTypeHex As Short = HEXKEY, ValidKeyTypeBC As Short = BARKEY, ValidKeyTypeName As Short = NAMEKEY
+    Public Const SEC_PER_MIN As Short = 60, SEC_PER_HOUR As Short = 3600
+    ''' <summary>Defaults SaveLock falls back on: the bad-credential lockout as frmBadCred shows it (3 tries,
+    ''' 300 s base time and penalty), the open time of eLock2_frmLockUser (5 s), the loudest volume (9).</summary>
+    Public Const COUNT_MIN As Short = 3, BASETIME_MIN As Short = 300, PENALTY_MIN As Short = 300, LKOPEN_DEFAULT As Short = 5, AUDVOL_MAX As Short = 9
 
     ''' <summary>
     ''' Event flags are bits that are ORed together per panel and stored in Panel.Events, which is a

@@ -1,7 +1,5 @@
 ' Stand-in for EntityFramework.Utilities' EFBatchOperation (not served): For(...).Where(...).Delete(),
 ' done over EF6 by loading the matching rows, marking them deleted and saving at once.
-Imports System.Data.Entity
-Imports System.Linq.Expressions
 
 Namespace EntityFramework.Utilities
 
@@ -14,7 +12,7 @@ Namespace EntityFramework.Utilities
         End Function
     End Class
 
-    Public Class EFBatchOperation(Of TContext As DbContext, T As Class)
+    Partial Public Class EFBatchOperation(Of TContext As DbContext, T As Class)
         Private ReadOnly _context As TContext
         Private ReadOnly _set As IDbSet(Of T)
         Private _predicate As Expression(Of Func(Of T, Boolean))

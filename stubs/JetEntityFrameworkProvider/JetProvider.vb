@@ -1,11 +1,6 @@
 ' Plain stand-in for JetEntityFrameworkProvider (JetConnection, JetProviderServices), 022's Access
 ' branch. JetConnection hands on to the OLE DB Jet provider, which only a Windows machine with
 ' Access installed has; JetProviderServices has no Jet SQL generator and says so.
-Imports System.Data
-Imports System.Data.Common
-Imports System.Data.Entity.Core.Common
-Imports System.Data.Entity.Core.Common.CommandTrees
-Imports System.Data.OleDb
 
 Namespace JetEntityFrameworkProvider
 

@@ -362,9 +362,11 @@ Public Class TdsSession
         Dim info As New MemoryStream(), saved = outBuf
         outBuf = info
         For i = 0 To schema.Rows.Count - 1
-            Dim row = schema.Rows(i), baseName = row("BaseColumnName").ToString()
-            Dim tableNum = tables.IndexOf(row("BaseTableName").ToString()) + 1
-            Dim status = If(tableNum = 0, 4, 0) Or If(row("IsKey") IsNot DBNull.Value AndAlso CBool(row("IsKey")), 8, 0) Or If(baseName <> "", &H20, 0)
+            ' FreeTDS reports the base name as the column's name: a column under an alias counts as an expression,
+            ' and the others give their name as the query spells it (MariaDB compares column names without case).
+            Dim row = schema.Rows(i), baseName = row("ColumnName").ToString()
+            Dim tableNum = If(String.Equals(row("BaseColumnName").ToString(), baseName, StringComparison.OrdinalIgnoreCase), tables.IndexOf(row("BaseTableName").ToString()) + 1, 0)
+            Dim status = If(tableNum = 0, 4, &H20) Or If(row("IsKey") IsNot DBNull.Value AndAlso CBool(row("IsKey")), 8, 0)
             W(CByte(i + 1), CByte(tableNum), CByte(status))
             If (status And &H20) <> 0 Then WBVar(baseName)
         Next
@@ -546,6 +548,8 @@ Public Class TdsSession
                 Dim ps As New List(Of MySqlParameter)
                 For i = first To Math.Max(values.Count, first + If(metaOnly, declNames.Count, 0)) - 1
                     Dim n = If(i < names.Count AndAlso names(i) <> "", names(i), If(i - first < declNames.Count, declNames(i - first), "@P" & (i - first + 1)))
+                    ' Parameters named @@name (019's SQL): MariaDB reads @@name as a system variable.
+                    If n.StartsWith("@@") Then stmt = Regex.Replace(stmt, Regex.Escape(n) & "\b", "@" & n.Substring(2), RegexOptions.IgnoreCase) : n = "@" & n.Substring(2)
                     ps.Add(New MySqlParameter(n, If(i < values.Count, values(i), DBNull.Value)))
                 Next
                 ok = Execute(stmt, ps, True, metaOnly)

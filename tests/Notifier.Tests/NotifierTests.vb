@@ -8,9 +8,10 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
         db = fixture
         For Each t In {"Notifications", "NotificationsArchive", "NotifiedRecipDevice", "RecipDevice", "Recipients", "LockRecip",
                        "LockStatus", "LockStatusArchive", "EntryLog", "EntryLogHistory", "ServiceProviders", "ReportDef",
-                       "ReportDestination", "Destination", "ReportLock", "Locks", "DbKeys"}
+                       "ReportDestination", "Destination", "ReportLock", "Locks"}
             NotifierDb.Exec("DELETE FROM " & t)
         Next
+        NotifierDb.Exec("DELETE FROM DbKeys WHERE DbKeyName IN ('NotifierPing', 'NBDUE', 'LSBDUE', 'NXDUE', 'EFI_Init', 'EFI_ImportFolder', 'EFI_LogFolder', 'DoingEFI')")
         Dim jc As New ZenteBex.JColDLL.jCollection
         jc.qi("Alerts").qi("Global").i = 0
         jc.qi("Alerts").qi("BreakIn").i = 1
@@ -30,7 +31,7 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
     ''' <summary>A responder available all week for alert type B, with one device.</summary>
     Private Shared Sub AddResponder(deviceType As String, deviceNumber As String)
         NotifierDb.Exec("INSERT INTO Recipients (RecipName, Availability, AvailableNow, Notes, Deleted, [Global], NotifyLevel, NotifyOf) VALUES ('Ann', ?, 0, '', 0, 1, 1, 'B')",
-                        "xx" & String.Concat(Enumerable.Repeat("00001440xx", 7)))
+                        "xx" & String.Concat(Enumerable.Repeat("00001440xx", 6)) & "00001440")
         NotifierDb.Exec("INSERT INTO RecipDevice (RecipID, DeviceType, DeviceNumber, DeviceActive) VALUES (?, ?, ?, 1)",
                         CInt(NotifierDb.Scalar("SELECT MAX(RecipID) FROM Recipients")), deviceType, deviceNumber)
     End Sub

@@ -235,4 +235,19 @@ Public Class VB6LibraryTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FormMouseAndKeyEventsReachItsHandlers()
+        Using f As New VB6Form()
+            f.ScaleMode = VBRUN.ScaleModeConstants.vbPixels
+            Dim seen As PointF = PointF.Empty
+            AddHandler f.MouseMove, Sub(ByRef b As Short, ByRef s As Short, ByRef x As Single, ByRef y As Single) seen = New PointF(x, y)
+            VB6Utils.DispatchMouseEvent(f, New MouseEventArgs(MouseButtons.None, 0, 30, 20, 0), "MouseMove")
+            Assert.Equal(New PointF(30, 20), seen)
+            AddHandler f.KeyPress, Sub(ByRef k As Short) k = 0
+            Dim key As New KeyPressEventArgs("a"c)
+            VB6Utils.DispatchKeyPressEvent(f, key)
+            Assert.True(key.Handled)
+        End Using
+    End Sub
+
 End Class

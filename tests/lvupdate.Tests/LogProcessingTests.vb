@@ -1,0 +1,54 @@
+Public Class LogProcessingTests
+    Private ReadOnly upd As clsUpdate
+    Private ReadOnly crypt As New clsCrypt()
+    Private Const Lsn As String = "LVU0310000000002" ' a 150 Series lock
+
+    Public Sub New()
+        LvuDb.Setup()
+        upd = New clsUpdate()
+        For Each t In {"EntryLog", "EntryLogHistory", "lsLog", "lsLockLogInfo", "AccessRights", "Latch", "Locks", "UserDef", "lsLocks"}
+            LvuDb.Exec("DELETE FROM " & t)
+        Next
+        LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, PollTime, UpdateTime) VALUES (1, ?, '*', GETDATE(), GETDATE(), GETDATE())", Lsn)
+        LvuDb.Exec("INSERT INTO Locks (LockSN, JCObject, LockName, LockType, DrawerAlarm, LatchConfig, AudioVolume, TiltSensitivity, Voltage, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (?, '*', 'Back Door', 'U', 0, 0, 50, 50, 0, 1, 0, 0, 0, 0)", Lsn)
+        LvuDb.Exec("INSERT INTO UserDef (DTRID, UserName, PIN, PINType, FullName, Company, PassageMode, SuperLevel, PINbased, DualPIN, CreateDateTime, CreateUser, Deleted) " &
+                   "VALUES (0, 'ann', ?, 'EA', 'Ann', 'Acme', 0, 1, 1, '', GETDATE(), 'test', 0)", crypt.EncryptCredType("1111", "EA"))
+    End Sub
+
+    Private Sub AddLog(id As Integer, what As String, actor As String, more As String)
+        LvuDb.Exec("INSERT INTO lsLog (lockSN, changeSeed, eventID, eventWhen, eventWhat, eventActor, eventTarget, eventMore, Ready) VALUES (?, 7, ?, DATEADD(mi, ?, GETDATE()), ?, ?, '', ?, 1)",
+                   Lsn, id, id - 10, what, actor, more)
+    End Sub
+
+    <Fact>
+    Public Sub LockLogsBecomeEntryLogRows()
+        AddLog(1, "0A", "", "")
+        AddLog(2, "90", crypt.EncryptCredType("1111", "EA"), "")
+        Assert.Equal(0, upd.UpdateFromAllLocks())
+        Assert.Equal("Connection made.", LvuDb.Scalar("SELECT Status FROM EntryLog WHERE LockSN = ? AND Status LIKE 'Connection%'", Lsn))
+        Assert.Equal("ann", LvuDb.Scalar("SELECT UserName FROM EntryLog WHERE LockSN = ? AND Status = 'Access granted.'", Lsn))
+        Assert.Equal(0, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM lsLog")))
+    End Sub
+
+    <Fact>
+    Public Sub TemperatureReadingsBecomeATempLogRow()
+        LvuDb.Exec("DELETE FROM TempLog")
+        ' Time byte 00, period 3C (60 / 4 = 15 minutes), then two readings.
+        AddLog(1, "08", "", "003CD007D107")
+        Assert.Equal(0, upd.ProcessLogs())
+        Assert.Equal(15, CInt(LvuDb.Scalar("SELECT RdgPeriod FROM TempLog WHERE LockSN = ?", Lsn)))
+        Assert.Equal("D007D107", LvuDb.Scalar("SELECT Readings FROM TempLog WHERE LockSN = ?", Lsn))
+    End Sub
+
+    <Fact>
+    Public Sub OldEntriesAreArchivedOnRequest()
+        LvuDb.Exec("DELETE FROM EntryLogArchive")
+        LvuDb.Exec("DELETE FROM DbKeys WHERE DbKeyName = 'AANow'")
+        LvuDb.Exec("INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('AANow', '1', GETDATE())")
+        LvuDb.Exec("INSERT INTO EntryLog (SessionID, LockSN, UserName, TypeofAccess, AccessCodeUsed, Status, StatusCode, ExtraData, DateOfEntry, TimeOfEntry) VALUES ('', ?, 'ann', 'Pushbutton', '', 'Access granted.', '90', '', DATEADD(d, -400, GETDATE()), DATEADD(d, -400, GETDATE()))", Lsn)
+        LvuDb.Exec("INSERT INTO EntryLog (SessionID, LockSN, UserName, TypeofAccess, AccessCodeUsed, Status, StatusCode, ExtraData, DateOfEntry, TimeOfEntry) VALUES ('', ?, 'ann', 'Pushbutton', '', 'Access granted.', '90', '', GETDATE(), GETDATE())", Lsn)
+        Assert.Equal(0, upd.ProcessLogs())
+        Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM EntryLogArchive WHERE LockSN = ?", Lsn)))
+        Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM EntryLog WHERE LockSN = ?", Lsn)))
+    End Sub
+End Class
