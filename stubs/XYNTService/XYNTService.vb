@@ -5,7 +5,9 @@
 ' process N. Their IDs are kept in XYNTService.pids beside the ini. The account lines of the ini
 ' (UserName/Domain/Password) are not used: processes run as the caller.
 Module XYNTService
-    Private ReadOnly folder As String = AppDomain.CurrentDomain.BaseDirectory
+    ' Started by a path written with backslashes (023: "<folder>\LockService\XYNTService.exe"), Mono
+    ' takes the whole tail for the file name; the folder is read from the program's own path.
+    Private ReadOnly folder As String = Path.GetDirectoryName(Reflection.Assembly.GetEntryAssembly().Location.Replace("\"c, Path.DirectorySeparatorChar))
     Private ReadOnly pidFile As String = Path.Combine(folder, "XYNTService.pids")
 
     Function Main(args() As String) As Integer

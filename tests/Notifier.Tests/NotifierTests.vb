@@ -11,7 +11,7 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
                        "ReportDestination", "Destination", "ReportLock", "Locks"}
             NotifierDb.Exec("DELETE FROM " & t)
         Next
-        NotifierDb.Exec("DELETE FROM DbKeys WHERE DbKeyName IN ('NotifierPing', 'NBDUE', 'LSBDUE', 'NXDUE', 'EFI_Init', 'EFI_ImportFolder', 'EFI_LogFolder', 'DoingEFI')")
+        NotifierDb.Exec("DELETE FROM DbKeys WHERE DbKeyName IN ('NotifierPing', 'NBDUE', 'LSBDUE', 'NXDUE', 'EFI_Init', 'EFI_ImportFolder', 'EFI_LogFolder', 'DoingEFI', 'LastLSB')")
         Dim jc As New ZenteBex.JColDLL.jCollection
         jc.qi("Alerts").qi("Global").i = 0
         jc.qi("Alerts").qi("BreakIn").i = 1
@@ -179,6 +179,24 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
         Assert.Equal("654321", Text("SELECT PIN FROM UserDef WHERE Username='asmith'"))
         Assert.Empty(Directory.GetFiles(import))
         Assert.Single(Directory.GetFiles(Path.Combine(import, "ImportArchive")))
+    End Sub
+
+    <Fact>
+    Public Sub DueLockServiceBounceGoesThroughTheServiceHost()
+        Dim host = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LockService")
+        Dim mark = Path.Combine(db.Folder, "restarted")
+        Directory.CreateDirectory(host)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "XYNTService.exe"), Path.Combine(host, "XYNTService.exe"), True)
+        File.WriteAllLines(Path.Combine(host, "XYNTService.ini"), {"[Settings]", "ProcCount=1", "[Process0]", "CommandLine=/usr/bin/touch " & mark})
+        modMain.SetDbKeyDate("LSBDUE", Date.Now.AddMinutes(-1))
+        Assert.True(modMain.DoYourThing())
+        Dim deadline = Date.Now.AddSeconds(20)
+        Do Until File.Exists(mark) OrElse Date.Now > deadline
+            Thread.Sleep(500)
+        Loop
+        Assert.True(File.Exists(mark))
+        Assert.True(CDate(NotifierDb.Scalar("SELECT DbKeyDate FROM DbKeys WHERE DbKeyName='LSBDUE'")) > Date.Now)
+        Assert.Equal(1, CInt(NotifierDb.Scalar("SELECT COUNT(*) FROM DbKeys WHERE DbKeyName='LastLSB'")))
     End Sub
 
     <Theory>

@@ -40,6 +40,47 @@ Public Class LogProcessingTests
         Assert.Equal("D007D107", LvuDb.Scalar("SELECT Readings FROM TempLog WHERE LockSN = ?", Lsn))
     End Sub
 
+    Private Sub AddNarcLog(id As Integer, more As String)
+        LvuDb.Exec("INSERT INTO lsLog (lockSN, changeSeed, eventID, eventWhen, eventWhat, eventActor, eventTarget, eventMore, Ready) VALUES (?, 7, ?, DATEADD(s, ?, GETDATE()), 'SV1B', ?, '', ?, 1)",
+                   Lsn, id, id, crypt.EncryptCredType("1111", "EA"), more)
+    End Sub
+
+    ''' <summary>Sub type 01 (drug added to the safe): LocalID, then the tag's EPC.</summary>
+    Private Function NarcAdded(localId As String, uuidHex As String) As String
+        LvuDb.Exec("DELETE FROM DrugTypes")
+        LvuDb.Exec("INSERT INTO DrugTypes (NarcName, NarcName6, Deleted) VALUES ('Morphine', 'MORPHN', 0)")
+        Return "0100" & localId & "C0DEA1AB" & New ZenteBex.TagIdManager.TagIdManager().EncodeNarcName6("MORPHN") & uuidHex
+    End Function
+
+    <Fact>
+    Public Sub NarcAddedToTheSafeBecomesDrugInventoryAndDrugLog()
+        For Each t In {"DrugLogs", "Inventories", "Drugs"}
+            LvuDb.Exec("DELETE FROM " & t)
+        Next
+        AddNarcLog(1, NarcAdded("0001", "030004D2"))
+        Assert.Equal(0, upd.ProcessLogs())
+        Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM Drugs WHERE TagNumber = 'Morphine-3-1234' AND Active = 1")))
+        Assert.Equal("0001", LvuDb.Scalar("SELECT LocalID FROM Inventories WHERE LockSN = ? AND TagNumber = 'Morphine-3-1234'", Lsn))
+        Assert.Equal("ann", LvuDb.Scalar("SELECT Username FROM DrugLogs WHERE LockSN = ? AND TagNumber = 'Morphine-3-1234'", Lsn))
+    End Sub
+
+    <Fact>
+    Public Sub NarcFatesGiveLockStatusOrIncident()
+        For Each t In {"DrugLogs", "Inventories", "Drugs", "LockStatus", "Incidents", "Fates"}
+            LvuDb.Exec("DELETE FROM " & t)
+        Next
+        LvuDb.Exec("INSERT INTO Fates (Code, Description, Active, Deleted) VALUES ('0002', 'Broken', 1, 0), ('696E', 'Incident', 1, 0)")
+        AddNarcLog(1, NarcAdded("0001", "030004D2"))
+        AddNarcLog(2, NarcAdded("0002", "030004D3"))
+        ' Sub type 04 (fate): LocalID, fate code; the mechanical fate 696E carries an incident number in hex.
+        AddNarcLog(3, "04000001" & "0002")
+        AddNarcLog(4, "04000002" & "696E" & "00" & "494E433432")
+        Assert.Equal(0, upd.ProcessLogs())
+        Assert.Equal("Broken", LvuDb.Scalar("SELECT Flags FROM LockStatus WHERE LockSN = ? AND Status = 'NARC'", Lsn))
+        Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM Incidents WHERE IncidentNumber = 'INC42'")))
+        Assert.Equal(0, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM Drugs WHERE Active = 1")))
+    End Sub
+
     <Fact>
     Public Sub OldEntriesAreArchivedOnRequest()
         LvuDb.Exec("DELETE FROM EntryLogArchive")

@@ -4,7 +4,7 @@
 ''' Points 022 at the SQL Server stand-in (stubs/SqlServer on 127.0.0.1:14330) the way LockView's
 ''' settings do: Config.ini holds the DSN and its encoded password, the DSN's ODBC registry key the
 ''' user and database (LvUpdateTest, made here from the program's schema script).
-''' Each test works on lock serial numbers of its own.
+''' Each test class empties the tables it fills before it runs; the tests run one at a time.
 ''' </summary>
 Public Class LvuDb
     Public Const Dsn As String = "LockView5-Main"

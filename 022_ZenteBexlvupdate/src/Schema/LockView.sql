@@ -572,5 +572,8 @@ INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('ScriptLevel', '55
 GO
 INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('DbLevel', '566', getdate())
 GO
+-- The database's clock function, which 020 modGlobal.UpdateSystemForNewDb reads (NOW() would mean Access).
+INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('TimeFunction', 'GETDATE()', getdate())
+GO
 INSERT INTO Fates (Code, Description, Active, Deleted) VALUES ('7472', 'Transfer', 1, 0)
 GO
