@@ -100,6 +100,29 @@ Public Class LockServTests
         Return far
     End Function
 
+    ''' <summary>The DSN setting points at the SQL Server stand-in of this machine (stubs/SqlServer, port 14330, database LockView).</summary>
+    Private Shared Sub PointAtTestDatabase()
+        Using k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\LockServTests")
+            k.SetValue("Server", "127.0.0.1,14330")
+            k.SetValue("Database", "LockView")
+            k.SetValue("LastUser", "lockview")
+        End Using
+        ZenteBex.lvSysParamUtil.clsSysParamUtil.SetIni("DSN", "LockServTests")
+        ZenteBex.lvSysParamUtil.clsSysParamUtil.SetIni("LockServTests", "lockview")
+    End Sub
+
+    ''' <summary>Runs sql through 019's jsql with @@sn and the values as @@p1, @@p2, ...</summary>
+    Private Shared Sub DoSql(sql As String, sn As String, ParamArray vals() As Object)
+        Using db As jsql = newJSQL(ConnectString2)
+            db.startCommand(sql)
+            db.addParam("@@sn", sn)
+            For i As Integer = 0 To vals.Length - 1
+                db.addParam("@@p" & (i + 1).ToString, vals(i))
+            Next
+            db.doCmd()
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ClientIsGreetedAndLogsIn()
         Dim q As New clsQueue(Of clsServQueueInfo).reader(mainServQueue)
@@ -229,13 +252,7 @@ Public Class LockServTests
     ''' </summary>
     <Fact>
     Public Sub LockImageFromTheDatabaseShowsInTheQuerier()
-        Using k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\LockServTests")
-            k.SetValue("Server", "127.0.0.1,14330")
-            k.SetValue("Database", "LockView")
-            k.SetValue("LastUser", "lockview")
-        End Using
-        ZenteBex.lvSysParamUtil.clsSysParamUtil.SetIni("DSN", "LockServTests")
-        ZenteBex.lvSysParamUtil.clsSysParamUtil.SetIni("LockServTests", "lockview")
+        PointAtTestDatabase()
         Dim sn As String = "00112233445566" & Guid.NewGuid.ToString("N").Substring(0, 2).ToUpper
         Dim pg As New clsNewFlash.memPage
         pg.setDat(Enumerable.Range(0, 64).Select(Function(i) CByte(i * 3 And 255)).ToArray)
@@ -260,6 +277,52 @@ Public Class LockServTests
                 db.addParam("@@sn", sn)
                 db.doCmd()
             End Using
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A classic lock's log zone, as read from the lock, goes into lsLog through jcLock.importMemLogs
+    ''' (SqlBulkCopy on the jsql's connection): events the database already has (eventID up to
+    ''' lsLockLogInfo's lastLogId) are skipped, later rows are replaced, and lsLockLogInfo is moved on.
+    ''' </summary>
+    <Fact>
+    Public Sub ClassicLockLogsGoIntoTheDatabase()
+        PointAtTestDatabase()
+        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
+        Dim sn As String = hexArr(snb)
+        Dim lk As New clsMemLock(New UShort() {3, 4, 64, 80, 0, 1, 1, 1, 2, 1, 3, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0}, snb, New Byte(9) {})
+        lk.changeSeed = 77
+        ' Page 0 of the log: events 5 (time 1000000 s), 7 (+30 s, one more byte) and 9 (+258 s).
+        Dim log As Byte() = {0, 0, 0, 0, 6, &H61, &H40, &H42, &HF, 0, 4, &H2, 30, &HAB, 4, &H25, 2, 1}
+        Array.Copy(log, lk.pages(3).dat, log.Length)
+        lk.pages(3).blockType = &H40
+        lk.pages(3).iparam = CUShort(log.Length)
+        DoSql("INSERT INTO lsLockLogInfo (lockSN, changeSeed, changeSeedCount, baseLogId, lastLogId) VALUES (@@sn, @@p1, 2, 0, 5)", sn, 77)
+        DoSql("INSERT INTO lsLog (lockSN, changeSeed, eventID, eventWhen, eventWhat, eventActor, eventTarget, eventMore) VALUES (@@sn, @@p1, 9, @@p2, 'OLD', '', '', '')", sn, 77, DateTime.Now)
+        Try
+            jcLock.importMemLogs(lk, Sub()
+                                     End Sub)
+            Dim rows As New List(Of String)
+            Using db As jsql = newJSQL(ConnectString2)
+                db.startCommand("SELECT changeSeed, eventID, eventWhen, eventWhat, eventMore FROM lsLog WHERE lockSN=@@sn ORDER BY eventID")
+                db.addParam("@@sn", sn)
+                Using r As IDataReader = db.doReader()
+                    While r.Read()
+                        rows.Add(String.Join(" ", r(0), r(1), CDate(r(2)).ToString("s"), r(3), r(4)))
+                    End While
+                End Using
+                Assert.Equal({"77 7 2000-01-12T13:47:10 SV02 AB", "77 9 2000-01-12T13:51:28 SV05 "}, rows)
+                db.startCommand("SELECT changeSeed, changeSeedCount, baseLogId, lastLogId FROM lsLockLogInfo WHERE lockSN=@@sn")
+                db.addParam("@@sn", sn)
+                Using r As IDataReader = db.doReader()
+                    Assert.True(r.Read())
+                    Assert.Equal("77 2 0 9", String.Join(" ", r(0), r(1), r(2), r(3)))
+                    Assert.False(r.Read())
+                End Using
+            End Using
+        Finally
+            DoSql("DELETE FROM lsLog WHERE lockSN=@@sn", sn)
+            DoSql("DELETE FROM lsLockLogInfo WHERE lockSN=@@sn", sn)
         End Try
     End Sub
 End Class
