@@ -7,7 +7,7 @@
 <VB6Object("VB.PictureBox", DefaultMember:="Picture")>
 Public Class VB6PictureBox
     Inherits VB6FrameNoBorder
-    Implements IVB6ControlContainer
+    Implements IVB6ControlContainer, ISupportInitialize
 
     Private m_Picture As Image
     Private m_hDCGraphics As Graphics
@@ -185,6 +185,13 @@ Public Class VB6PictureBox
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         If AutoRedraw Then VB6Utils.RefreshLightweightControls(Me, e.Graphics) Else MyBase.OnPaint(e)
+    End Sub
+
+    ''' <summary>The designers bracket the box's settings with these, as for a PictureBox; nothing waits for EndInit.</summary>
+    Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+    End Sub
+
+    Public Sub EndInit() Implements ISupportInitialize.EndInit
     End Sub
 
     Public Shared Widening Operator CType(ByVal var As VB6Variant) As VB6PictureBox

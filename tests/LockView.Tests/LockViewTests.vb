@@ -42,7 +42,7 @@ Public Class LockViewTests
     Private Sub WithModalsClosed(job As Action)
         Using t As New Timer With {.Interval = 300}
             AddHandler t.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal OrElse TypeOf x Is Form AndAlso x.GetType().Name = "MessageBoxForm").ToList()
                                        _closed.Add(f.Text & "|" & String.Join("|", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
                                        f.Close()
                                    Next

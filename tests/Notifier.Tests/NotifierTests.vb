@@ -171,14 +171,27 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
         NotifierDb.Exec("DELETE FROM UserGroup")
         NotifierDb.Exec("DELETE FROM UserDef")
         File.WriteAllLines(Path.Combine(import, "staff.csv"), {
-            "Username,Full Name,Company,CREDENTIAL**,PIN Type,Passage,Super,PIN Based,Dual PIN,Notes,Deleted",
-            "jdoe,John Doe,Acme,123456,0,0,0,1,,,0",
-            "asmith,Ann Smith,Acme,654321,0,0,0,1,,,0"})
+            "User Name,Full Name,Company,CREDENTIAL**,Credential Type,Facility Code,Card Number,Card Format,Supervisor,Passage,2nd PIN",
+            "jdoe,John Doe,Acme,123456,PIN,,,,N,N,",
+            "asmith,Ann Smith,Acme,654321,PIN,,,,Y,N,"})
         modEFI.DoEFI()
         Assert.Equal(2, CInt(NotifierDb.Scalar("SELECT COUNT(*) FROM UserDef WHERE ModifyUser='EF Import' AND Deleted=0")))
-        Assert.Equal("654321", Text("SELECT PIN FROM UserDef WHERE Username='asmith'"))
+        Assert.Equal(crypt.EncryptCredType("654321", "EA"), Text("SELECT PIN FROM UserDef WHERE Username='asmith'"))
+        Assert.Equal(9, CInt(NotifierDb.Scalar("SELECT SuperLevel FROM UserDef WHERE Username='asmith'")))
         Assert.Empty(Directory.GetFiles(import))
         Assert.Single(Directory.GetFiles(Path.Combine(import, "ImportArchive")))
+    End Sub
+
+    <Fact>
+    Public Sub FileThatIsNotAnImportFileIsSetAsideWithAnAlert()
+        Dim import = Path.Combine(db.Folder, "import")
+        Directory.CreateDirectory(import)
+        modMain.SetDbKeyValue("EFI_ImportFolder", import)
+        File.WriteAllLines(Path.Combine(import, "notes.csv"), {"Name,PIN", "jdoe,123456"})
+        modEFI.DoEFI()
+        Assert.Single(Directory.GetFiles(Path.Combine(import, "ImportError")))
+        Assert.Contains("file format is incorrect", Text("SELECT Body FROM Notifications WHERE StatusID=?", modMain.SPECIAL_ID.EFI))
+        Assert.Equal("False", modMain.GetDbKeyValue("DoingEFI"))
     End Sub
 
     <Fact>

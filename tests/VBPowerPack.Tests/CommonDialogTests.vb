@@ -26,7 +26,10 @@ Public Class CommonDialogTests
 
     <Fact>
     Public Sub ShowOpenReturnsFileNameTitleAndExtensionFlag()
-        Dim file = Path.Combine(Path.GetTempPath(), "cdlg_" & Guid.NewGuid().ToString("N") & ".csv")
+        ' A folder of its own: the dialog lists the file's folder, and listing the large shared temp
+        ' folder, Mono's file view under Xvfb at times fails to paint (X BadAlloc) and closes the dialog.
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "cdlg_" & Guid.NewGuid().ToString("N"))).FullName
+        Dim file = Path.Combine(dir, "a.csv")
         IO.File.WriteAllText(file, "a")
         Dim dlg As New VB6CommonDialogPP With {.FileName = file, .Filter = "CSV|*.csv|All", .DefaultExt = "csv"}
         Using Press("Open", "&Open")
@@ -40,7 +43,7 @@ Public Class CommonDialogTests
             dlg.ShowOpen()
         End Using
         Assert.Equal(1024, dlg.Flags And 1024)
-        IO.File.Delete(file)
+        Directory.Delete(dir, True)
     End Sub
 
     <Fact>
