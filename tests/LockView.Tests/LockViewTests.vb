@@ -13,6 +13,9 @@ Public Class LockViewTests
     Private ReadOnly _closed As New List(Of String)
 
     Shared Sub New()
+        ' As started with -k: no LockServ on this machine, none is started or connected to.
+        Constant.LsDisabled = True
+        Constant.LsNoConnect = True
         Using k = Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources")
             k.SetValue(DsnName, "SQL Server")
         End Using
@@ -38,17 +41,22 @@ Public Class LockViewTests
         End Using
     End Sub
 
-    ''' <summary>Runs the job while a timer closes each modal window it opens, noting its texts.</summary>
+    ''' <summary>Runs the job in a message loop, as the program runs (a form's Show returns at
+    ''' once), while a timer closes each modal window it opens, noting its texts.</summary>
     Private Sub WithModalsClosed(job As Action)
-        Using t As New Timer With {.Interval = 300}
+        Using t As New Timer With {.Interval = 300}, host As New Form With {.ShowInTaskbar = False}
             AddHandler t.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal OrElse TypeOf x Is Form AndAlso x.GetType().Name = "MessageBoxForm").ToList()
+                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal OrElse x.GetType().Name = "MessageBoxForm").ToList()
                                        _closed.Add(f.Text & "|" & String.Join("|", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
                                        f.Close()
                                    Next
                                End Sub
-            t.Start()
-            job()
+            AddHandler host.Shown, Sub()
+                                       t.Start()
+                                       job()
+                                       host.Close()
+                                   End Sub
+            Application.Run(host)
         End Using
     End Sub
 
