@@ -514,7 +514,7 @@ Partial Friend Class frmMain
 
             If mnuShowBackground.Checked = True Then
                 Dim path As String = clsSysParamUtil.GetRegistry("Background Path", GetAppPath() & "\Images\background.bmp")
-                BackgroundImage = New Bitmap(path)
+                BackgroundImage = New Bitmap(IO.File.OpenRead(path))
             End If
 
             imgUSBng.Visible = True
@@ -714,7 +714,7 @@ Partial Friend Class frmMain
         clsSysParamUtil.SetRegistry("Background Path", GetAppPath() & "\Images\background.bmp")
         mnuShowBackground.Checked = True
         Dim path As String = clsSysParamUtil.GetRegistry("Background Path", GetAppPath() & "\Images\background.bmp")
-        BackgroundImage = New Bitmap(path)
+        BackgroundImage = New Bitmap(IO.File.OpenRead(path))
     End Sub
 
     Public Sub MnuExit_Click() Handles mnuExit.Click
@@ -809,7 +809,7 @@ KillCommasError:
             mnuShowBackground.Checked = True
             clsSysParamUtil.SetRegistry("Show Background", "True")
             path = clsSysParamUtil.GetRegistry("Background Path", GetAppPath() & "\Images\background.bmp")
-            BackgroundImage = New Bitmap(path)
+            BackgroundImage = New Bitmap(IO.File.OpenRead(path))
         Catch ex As Exception
             FormHelper.ModalMsgError(ex)
         End Try
@@ -822,12 +822,12 @@ KillCommasError:
             If mnuShowBackground.Checked = True Then
                 mnuShowBackground.Checked = False
                 clsSysParamUtil.SetRegistry("Show Background", "False")
-                BackgroundImage = New Bitmap(GetAppPath() & "\Images\blank.jpg")
+                BackgroundImage = New Bitmap(IO.File.OpenRead(GetAppPath() & "\Images\blank.jpg"))
             Else
                 mnuShowBackground.Checked = True
                 clsSysParamUtil.SetRegistry("Show Background", "True")
                 path = clsSysParamUtil.GetRegistry("Background Path", GetAppPath() & "\Images\background.bmp")
-                BackgroundImage = New Bitmap(path)
+                BackgroundImage = New Bitmap(IO.File.OpenRead(path))
             End If
         Catch ex As Exception
             FormHelper.ModalMsgError(ex)

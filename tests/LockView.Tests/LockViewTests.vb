@@ -11,6 +11,8 @@ Public Class LockViewTests
 
     ''' <summary>The texts of the modal windows that were shown and closed while a test ran.</summary>
     Private ReadOnly _closed As New List(Of String)
+    ''' <summary>frmMain as it showed: visible, its File/Window/Lock-User menus, its shortcut bar.</summary>
+    Private _mainShown As Boolean()
 
     Shared Sub New()
         ' As started with -k: no LockServ on this machine, none is started or connected to.
@@ -50,6 +52,12 @@ Public Class LockViewTests
                                        _closed.Add(f.Text & "|" & String.Join("|", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
                                        f.Close()
                                    Next
+                                   ' Under Mono, frmMain's Show runs a message loop of its own until
+                                   ' the form closes: it is noted as it shows, then closed.
+                                   For Each m In Application.OpenForms.OfType(Of frmMain)().Where(Function(x) x.Visible).ToList()
+                                       _mainShown = {m.Visible, m.mnuFile.Visible, m.mnuWindow.Visible, m.mnuLockUserEditor.Visible, m.Picture1.Visible, m.ImgLockUser.Visible}
+                                       m.BeginInvoke(New Action(AddressOf m.Close))
+                                   Next
                                End Sub
             AddHandler host.Shown, Sub()
                                        t.Start()
@@ -70,7 +78,12 @@ Public Class LockViewTests
     <Fact>
     Public Sub LaunchStopsAtTheLicenceCheck()
         Dim ok As Boolean = True
-        WithModalsClosed(Sub() ok = AppLaunch.AppLaunchOk())
+        ' The licence dialog (frmRegister, modal) is closed as an operator would close it.
+        Using t As New Timer With {.Interval = 300}
+            AddHandler t.Tick, Sub() Application.OpenForms.OfType(Of frmRegister)().ToList().ForEach(Sub(f) f.Close())
+            t.Start()
+            ok = AppLaunch.AppLaunchOk()
+        End Using
         Assert.False(ok)
         Assert.Contains("LockView is not registered; launch aborted.", File.ReadAllText(Path.Combine(ZenteBex.clsAppLogging.GetLoggingPath(), "Lockview.log")))
     End Sub
@@ -84,11 +97,7 @@ Public Class LockViewTests
         WithModalsClosed(Sub() ClickOk(Global.ZenteBex.LockView.My.MyProject.Forms.frmLogin, OperatorUser, OperatorPassword))
 
         Assert.Equal(OperatorUser, OperatorName)
-        Dim main = Global.ZenteBex.LockView.My.MyProject.Forms.frmMain
-        Assert.True(main.Visible)
-        Assert.True(main.mnuFile.Visible AndAlso main.mnuWindow.Visible AndAlso main.mnuLockUserEditor.Visible)
-        Assert.True(main.Picture1.Visible)
-        Assert.True(main.ImgLockUser.Visible)
+        Assert.Equal({True, True, True, True, True, True}, _mainShown)
     End Sub
 
     <Fact>
