@@ -1858,7 +1858,7 @@ Public Class VB6Form
         Set(ByVal Value As Boolean)
             ' Without a message loop, making the form visible goes through Show, which starts the
             ' loop and blocks until the form closes.
-            If Value AndAlso Not Application.MessageLoop Then
+            If Value AndAlso Not MessageLoopRuns() Then
                 Show(0, Nothing)
             Else
                 MyBase.Visible = Value
@@ -2347,6 +2347,14 @@ Public Class VB6Form
             Me.ShowDialog()
         End If
     End Sub
+
+    ''' <summary>
+    ''' A message loop runs on this thread. Mono's Application.MessageLoop stays False inside
+    ''' Application.Run, so another open form of this thread counts too (the first Show runs the loop).
+    ''' </summary>
+    Private Function MessageLoopRuns() As Boolean
+        Return Application.MessageLoop OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f IsNot Me AndAlso Not f.InvokeRequired)
+    End Function
 
     Protected Overrides Sub OnFormClosed(ByVal e As System.Windows.Forms.FormClosedEventArgs)
         'always remove from owner in the OnFormClosed event

@@ -250,4 +250,18 @@ Public Class VB6LibraryTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FormShownInsideARunningLoopReturnsAtOnce()
+        Dim outer As New VB6Form(), inner As New VB6Form()
+        Dim returned As Boolean
+        AddHandler outer.Shown, Sub()
+                                    inner.Show()
+                                    returned = inner.Visible
+                                    inner.Close()
+                                    outer.Close()
+                                End Sub
+        Application.Run(outer)
+        Assert.True(returned)
+    End Sub
+
 End Class
