@@ -2338,7 +2338,7 @@ Public Class VB6Form
 
         ' When no message loop is running, Application.Run makes this form the main form and
         ' blocks until it closes. Splash screens and MDI children never start the loop.
-        If Not Application.MessageLoop AndAlso Not IsMdiChild AndAlso Not IsSplashScreen Then
+        If Not MessageLoopRuns() AndAlso Not IsMdiChild AndAlso Not IsSplashScreen Then
             'no message loop is running yet: this form becomes the main form
             Application.Run(Me)
         ElseIf modal = 0 OrElse Me.Modal Then
