@@ -52,17 +52,12 @@ Public Class LockViewTests
                                        _closed.Add(f.Text & "|" & String.Join("|", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
                                        f.Close()
                                    Next
-                                   ' Under Mono, frmMain's Show runs a message loop of its own until
-                                   ' the form closes: it is noted as it shows, then closed.
-                                   For Each m In Application.OpenForms.OfType(Of frmMain)().Where(Function(x) x.Visible).ToList()
-                                       _mainShown = {m.Visible, m.mnuFile.Visible, m.mnuWindow.Visible, m.mnuLockUserEditor.Visible, m.Picture1.Visible, m.ImgLockUser.Visible}
-                                       m.BeginInvoke(New Action(AddressOf m.Close))
-                                   Next
                                End Sub
             AddHandler host.Shown, Sub()
                                        t.Start()
                                        job()
-                                       host.Close()
+                                       ' Closing frmMain ends LockView (Application.Exit), which closes this form too.
+                                       If Not host.IsDisposed Then host.Close()
                                    End Sub
             Application.Run(host)
         End Using
@@ -88,19 +83,25 @@ Public Class LockViewTests
         Assert.Contains("LockView is not registered; launch aborted.", File.ReadAllText(Path.Combine(ZenteBex.clsAppLogging.GetLoggingPath(), "Lockview.log")))
     End Sub
 
-    <Fact(Skip:="Under Mono frmLogin.cmdOK_Click does not return: 014 VB6Form.Show runs Application.Run(frmMain) (Application.MessageLoop is False here), and that loop did not end when the test closed frmMain")>
+    <Fact>
     Public Sub OperatorOfTheDatabaseLogsInToTheMainForm()
         ' AppLaunchOk's steps behind the licence check: no BCP key, the DSN is no Access file.
         Assert.Equal("", clsSysParamUtil.GetRegistry("BCPUnlock", ""))
         Assert.Equal("", clsSysParamUtil.GetDsnRegValue(clsSysParamUtil.GetIni("DSN", ""), "DBQ"))
 
-        WithModalsClosed(Sub() ClickOk(Global.ZenteBex.LockView.My.MyProject.Forms.frmLogin, OperatorUser, OperatorPassword))
+        WithModalsClosed(Sub()
+                             ClickOk(Global.ZenteBex.LockView.My.MyProject.Forms.frmLogin, OperatorUser, OperatorPassword)
+                             ' frmMain as it shows; then the operator closes it (the exit question is answered).
+                             Dim m = Application.OpenForms.OfType(Of frmMain)().Single()
+                             _mainShown = {m.Visible, m.mnuFile.Visible, m.mnuWindow.Visible, m.mnuLockUserEditor.Visible, m.Picture1.Visible, m.ImgLockUser.Visible}
+                             m.Close()
+                         End Sub)
 
         Assert.Equal(OperatorUser, OperatorName)
         Assert.Equal({True, True, True, True, True, True}, _mainShown)
     End Sub
 
-    <Fact(Skip:="Under Mono frmLogin.cmdOK_Click does not return: 014 VB6Form.Show runs Application.Run(frmMain) (Application.MessageLoop is False here), and that loop did not end when the test closed frmMain")>
+    <Fact>
     Public Sub WrongPasswordIsRefused()
         Dim login As New frmLogin
         WithModalsClosed(Sub() ClickOk(login, OperatorUser, "wrong-password"))
