@@ -1,0 +1,72 @@
+''' <summary>
+''' What LockView's tests share: the DSN LockView5-Main registered as setup registers it (the SQL
+''' Server stand-in on 127.0.0.1,14330, login lockview), a database holding an operator made with the
+''' program's own NewCrypt, and a message loop whose modal windows are closed as an operator closes them.
+''' </summary>
+Friend Module LockViewSession
+    Friend Const DsnName As String = "LockView5-Main"
+    Friend Const OperatorUser As String = "lvtest-operator"
+    Friend Const OperatorPassword As String = "Secret-17"
+    Private _prepared As Boolean
+
+    Friend Sub Prepare()
+        If _prepared Then Return
+        _prepared = True
+        ' As started with -k: no LockServ on this machine, none is started or connected to.
+        Constant.LsDisabled = True
+        Constant.LsNoConnect = True
+        Using k = Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources")
+            k.SetValue(DsnName, "SQL Server")
+        End Using
+        Using k = Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\" & DsnName)
+            k.SetValue("Server", "127.0.0.1,14330")
+            k.SetValue("Database", "LockView")
+            k.SetValue("LastUser", "lockview")
+            k.SetValue("Trusted_Connection", "No")
+        End Using
+        clsSysParamUtil.SetIni("DSN", DsnName)
+        clsSysParamUtil.SetDatabasePassword(DsnName, encodeString("lockview"))
+        Using cn As New SqlClient.SqlConnection("Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview")
+            cn.Open()
+            ' The time function a SQL Server database of the program names (the install's row).
+            Using cmd As New SqlClient.SqlCommand("DELETE FROM DbKeys WHERE DbKeyName = 'TimeFunction'; INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('TimeFunction', 'GETDATE()', GETDATE())", cn)
+                cmd.ExecuteNonQuery()
+            End Using
+            Using cmd As New SqlClient.SqlCommand("DELETE FROM InterfaceUsers WHERE Username = @u; INSERT INTO InterfaceUsers (Username, Password, Acl) VALUES (@u, @p, 0)", cn)
+                cmd.Parameters.AddWithValue("@u", OperatorUser)
+                cmd.Parameters.AddWithValue("@p", NewCrypt(OperatorPassword))
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>Runs the job in a message loop, as the program runs (a form's Show returns at
+    ''' once), while a timer closes each modal window it opens; returns their texts.</summary>
+    Friend Function WithModalsClosed(job As Action) As List(Of String)
+        Dim closed As New List(Of String)
+        Using t As New Timer With {.Interval = 300}, host As New Form With {.ShowInTaskbar = False}
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal OrElse x.GetType().Name = "MessageBoxForm").ToList()
+                                       closed.Add(f.Text & "|" & String.Join("|", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
+                                       f.Close()
+                                   Next
+                               End Sub
+            AddHandler host.Shown, Sub()
+                                       t.Start()
+                                       job()
+                                       ' Closing frmMain ends LockView (Application.Exit), which closes this form too.
+                                       If Not host.IsDisposed Then host.Close()
+                                   End Sub
+            Application.Run(host)
+        End Using
+        Return closed
+    End Function
+
+    ''' <summary>Types the user and password into the login and clicks OK.</summary>
+    Friend Sub ClickOk(login As frmLogin, user As String, password As String)
+        Dsn = DsnName
+        login.txtUserName.Text = user
+        login.txtPassword.Text = password
+        GetType(frmLogin).GetMethod("cmdOK_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(login, Nothing)
+    End Sub
+End Module
