@@ -41,12 +41,14 @@ Friend Module LockViewSession
     End Sub
 
     ''' <summary>Runs the job in a message loop, as the program runs (a form's Show returns at
-    ''' once), while a timer closes each modal window it opens; returns their texts.</summary>
-    Friend Function WithModalsClosed(job As Action) As List(Of String)
+    ''' once), while a timer closes each modal window it opens; returns their texts. A modal window
+    ''' for which onModal returns True is left open (the test works in it).</summary>
+    Friend Function WithModalsClosed(job As Action, Optional onModal As Func(Of Form, Boolean) = Nothing) As List(Of String)
         Dim closed As New List(Of String)
         Using t As New Timer With {.Interval = 300}, host As New Form With {.ShowInTaskbar = False}
             AddHandler t.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal OrElse x.GetType().Name = "MessageBoxForm").ToList()
+                                       If onModal IsNot Nothing AndAlso onModal(f) Then Continue For
                                        closed.Add(f.Text & "|" & String.Join("|", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
                                        f.Close()
                                    Next
@@ -60,6 +62,12 @@ Friend Module LockViewSession
             Application.Run(host)
         End Using
         Return closed
+    End Function
+
+    ''' <summary>Logs the database's operator in through the login window; returns frmMain as it shows.</summary>
+    Friend Function LogIn() As frmMain
+        ClickOk(Global.ZenteBex.LockView.My.MyProject.Forms.frmLogin, OperatorUser, OperatorPassword)
+        Return Application.OpenForms.OfType(Of frmMain)().Single()
     End Function
 
     ''' <summary>Types the user and password into the login and clicks OK.</summary>

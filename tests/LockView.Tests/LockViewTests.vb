@@ -30,9 +30,8 @@ Public Class LockViewTests
         Assert.Equal("", clsSysParamUtil.GetDsnRegValue(clsSysParamUtil.GetIni("DSN", ""), "DBQ"))
 
         LockViewSession.WithModalsClosed(Sub()
-                             ClickOk(Global.ZenteBex.LockView.My.MyProject.Forms.frmLogin, OperatorUser, OperatorPassword)
                              ' frmMain as it shows; then the operator closes it (the exit question is answered).
-                             Dim m = Application.OpenForms.OfType(Of frmMain)().Single()
+                             Dim m = LogIn()
                              _mainShown = {m.Visible, m.mnuFile.Visible, m.mnuWindow.Visible, m.mnuLockUserEditor.Visible, m.Picture1.Visible, m.ImgLockUser.Visible}
                              m.Close()
                          End Sub)
