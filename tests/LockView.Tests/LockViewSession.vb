@@ -64,9 +64,14 @@ Friend Module LockViewSession
         Return closed
     End Function
 
-    ''' <summary>Logs the database's operator in through the login window; returns frmMain as it shows.</summary>
+    ''' <summary>Logs the database's operator in through the login window; returns frmMain once
+    ''' its Shown handler has opened it for work (IsMainOpen).</summary>
     Friend Function LogIn() As frmMain
         ClickOk(Global.ZenteBex.LockView.My.MyProject.Forms.frmLogin, OperatorUser, OperatorPassword)
+        Dim until = Now.AddSeconds(20)
+        While Not IsMainOpen AndAlso Now < until
+            Application.DoEvents()
+        End While
         Return Application.OpenForms.OfType(Of frmMain)().Single()
     End Function
 

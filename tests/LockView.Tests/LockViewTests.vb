@@ -3,7 +3,7 @@
 ''' refuses). The login tests begin behind that check (see LockViewSession).
 ''' </summary>
 Public Class LockViewTests
-    ''' <summary>frmMain as it showed: visible, its File/Window/Lock-User menus, its shortcut bar.</summary>
+    ''' <summary>frmMain as it showed: open for work, visible, its File/Window/Lock-User menus, its shortcut bar.</summary>
     Private _mainShown As Boolean()
 
     Shared Sub New()
@@ -32,12 +32,12 @@ Public Class LockViewTests
         LockViewSession.WithModalsClosed(Sub()
                              ' frmMain as it shows; then the operator closes it (the exit question is answered).
                              Dim m = LogIn()
-                             _mainShown = {m.Visible, m.mnuFile.Visible, m.mnuWindow.Visible, m.mnuLockUserEditor.Visible, m.Picture1.Visible, m.ImgLockUser.Visible}
+                             _mainShown = {IsMainOpen, m.Visible, m.mnuFile.Visible, m.mnuWindow.Visible, m.mnuLockUserEditor.Visible, m.Picture1.Visible, m.ImgLockUser.Visible}
                              m.Close()
                          End Sub)
 
         Assert.Equal(OperatorUser, OperatorName)
-        Assert.Equal({True, True, True, True, True, True}, _mainShown)
+        Assert.Equal({True, True, True, True, True, True, True}, _mainShown)
     End Sub
 
     <Fact>
