@@ -108,9 +108,11 @@ Partial Class eLock2_frmLockUser
         Me.lbl10_000 = New DorteTia.VB6Library.VB6Label()
         Me.lbl10_004 = New DorteTia.VB6Library.VB6Label()
         Me.fraNugentOrSRVSpecific = New DorteTia.VB6Library.VB6Frame()
+        Me.fraIxreraOrSRVSpecific = Me.fraNugentOrSRVSpecific
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.txtNugentOrSRVRelockWarning = New DorteTia.VB6Library.VB6TextBox()
+        Me.txtIxreraOrSRVRelockWarning = Me.txtNugentOrSRVRelockWarning
         Me.cmdDoorSwitch = New DorteTia.VB6Library.VB6CommandButton()
         Me.fraCombo = New DorteTia.VB6Library.VB6FrameNoBorder()
         Me.cmbBeepVolume = New DorteTia.VB6Library.VB6ComboBox()
