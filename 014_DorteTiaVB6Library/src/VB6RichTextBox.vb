@@ -561,7 +561,7 @@ Public Class VB6RichTextBox
         Set(value As String)
             ' A value starting with a null character raises the out-of-memory error before any
             ' text changes.
-            If value IsNot Nothing AndAlso value.StartsWith(ControlChars.NullChar) Then
+            If value IsNot Nothing AndAlso value.StartsWith(ControlChars.NullChar, StringComparison.Ordinal) Then
                 VB6Errors.OutOfMemory(Nothing)
             End If
             value = Functions.FixNullString(value)
@@ -840,7 +840,7 @@ Public Class VB6RichTextBox
             Return MyBase.Text
         End Get
         Set(value As String)
-            If value IsNot Nothing AndAlso value.StartsWith(ControlChars.NullChar) Then
+            If value IsNot Nothing AndAlso value.StartsWith(ControlChars.NullChar, StringComparison.Ordinal) Then
                 VB6Errors.OutOfMemory(Nothing)
             End If
             value = Functions.FixNullString(value)
