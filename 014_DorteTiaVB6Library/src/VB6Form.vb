@@ -129,6 +129,20 @@ Public Class VB6Form
         HasBeenActivated = False
     End Sub
 
+    ''' <summary>
+    ''' Mono's Application.UseWaitCursor = True sets every open form's Cursor to WaitCursor, and
+    ''' False never sets it back. As on .NET, that set leaves the form's own Cursor as it was.
+    ''' </summary>
+    Public Overrides Property Cursor As Cursor
+        Get
+            Return MyBase.Cursor
+        End Get
+        Set(value As Cursor)
+            If value Is Cursors.WaitCursor AndAlso Application.UseWaitCursor Then Return
+            MyBase.Cursor = value
+        End Set
+    End Property
+
     'True while the form is being initialized
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)> _
     Public Property ObjectIsInitializing() As Boolean
