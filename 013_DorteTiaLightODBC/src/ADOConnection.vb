@@ -1034,6 +1034,18 @@ Public Function OpenSchema(ByVal colName As String,
 
     Catch ex As ArgumentException When ex.Message.StartsWith("The requested collection")
         ADOException.ProviderUnableToPerformOperation()
+    Catch ex As ArgumentNullException When colName = "Tables" AndAlso TypeOf Connection Is Data.Odbc.OdbcConnection
+        ' Mono's System.Data.Odbc lacks the metadata its GetSchema reads: the server's
+        ' INFORMATION_SCHEMA.TABLES gives the Tables collection (catalog, schema, name).
+        Using cmd = CreateEnrollCommand("SELECT TABLE_CATALOG AS TABLE_CAT, TABLE_SCHEMA AS TABLE_SCHEM, TABLE_NAME, TABLE_TYPE, NULL AS REMARKS FROM INFORMATION_SCHEMA.TABLES WHERE (? = '' OR TABLE_CATALOG = ?) AND (? = '' OR TABLE_SCHEMA = ?) AND (? = '' OR TABLE_NAME = ?)")
+            For k As Integer = 0 To 5
+                cmd.Parameters.Add(New Data.Odbc.OdbcParameter With {.Value = If(restrArray IsNot Nothing AndAlso k \ 2 < restrArray.Length AndAlso restrArray(k \ 2) IsNot Nothing, restrArray(k \ 2), "")})
+            Next
+            rs.DataTable = New Data.DataTable(colName)
+            Using r = cmd.ExecuteReader()
+                rs.DataTable.Load(r)
+            End Using
+        End Using
     End Try
     Return rs
 End Function
