@@ -50,10 +50,6 @@ Public Class LockUserEditorTests
     ''' <summary>Logs in, opens the editor from frmMain's menu, runs the work in it, closes both.
     ''' Returns the texts of the modal windows and message boxes closed on the way.</summary>
     Private Shared Function InEditor(work As Action(Of eLock2_frmLockUser), Optional onModal As Func(Of Form, Boolean) = Nothing) As List(Of String)
-        ' As a fresh LockView process has them (an earlier test's frmMain unload let go of the latch objects).
-        IsMainOpen = False
-        LatchIs = New ZenteBex.JColDLL.jCollection
-        LatchToBe = New ZenteBex.JColDLL.jCollection
         Return LockViewSession.WithModalsClosed(Sub()
                                                     Dim m = LogIn()
                                                     m.mnuLockUserEditor.PerformClick()

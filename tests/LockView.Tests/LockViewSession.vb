@@ -3,6 +3,8 @@
 ''' Server stand-in on 127.0.0.1,14330, login lockview), a database holding an operator made with the
 ''' program's own NewCrypt, and a message loop whose modal windows are closed as an operator closes them.
 ''' </summary>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Friend Module LockViewSession
     Friend Const DsnName As String = "LockView5-Main"
     Friend Const OperatorUser As String = "lvtest-operator"
@@ -15,6 +17,9 @@ Friend Module LockViewSession
         ' As started with -k: no LockServ on this machine, none is started or connected to.
         Constant.LsDisabled = True
         Constant.LsNoConnect = True
+        ' What AppLaunchOk sets before its licence check: connections through SqlClient.
+        DorteTia.LightODBC.ADOConfig.LibraryKind = DorteTia.LightODBC.ADOLibraryKind.SqlClient
+        DorteTia.LightODBC.ADOConfig.ODBCForceCursorClient = True
         Using k = Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources")
             k.SetValue(DsnName, "SQL Server")
         End Using
@@ -67,6 +72,10 @@ Friend Module LockViewSession
     ''' <summary>Logs the database's operator in through the login window; returns frmMain once
     ''' its Shown handler has opened it for work (IsMainOpen).</summary>
     Friend Function LogIn() As frmMain
+        ' As in a new LockView process (an earlier test's frmMain unloaded and dropped the latches).
+        IsMainOpen = False
+        LatchIs = New ZenteBex.JColDLL.jCollection
+        LatchToBe = New ZenteBex.JColDLL.jCollection
         ClickOk(Global.ZenteBex.LockView.My.MyProject.Forms.frmLogin, OperatorUser, OperatorPassword)
         Dim until = Now.AddSeconds(20)
         While Not IsMainOpen AndAlso Now < until
