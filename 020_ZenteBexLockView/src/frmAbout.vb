@@ -56,7 +56,7 @@ Partial Class frmAbout
         ' Starts collapsed, so the first click expands the license text.
         bLic = False
         ' The Bitmap constructor throws if this file is missing from the application folder.
-        Picture1.Picture = New Bitmap(GetAppPath() & "\Images\about.bmp")
+        Picture1.Picture = New Bitmap(IO.File.OpenRead(GetAppPath() & "\Images\about.bmp"))
         Caption = "LockView " & EnvHelper.GetBuildVersion(False) & "   build: " & EnvHelper.GetBuildDate()
         Me.Height = 4550.0
 
