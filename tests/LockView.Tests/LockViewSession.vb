@@ -76,6 +76,8 @@ Friend Module LockViewSession
         IsMainOpen = False
         LatchIs = New ZenteBex.JColDLL.jCollection
         LatchToBe = New ZenteBex.JColDLL.jCollection
+        ' ... and no ApplicationExit6 (an earlier test's end of LockView) under way.
+        GetType(DorteTia.VB6Library.VB6Methods).GetField("ApplicationIsExiting", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, False)
         ClickOk(Global.ZenteBex.LockView.My.MyProject.Forms.frmLogin, OperatorUser, OperatorPassword)
         Dim until = Now.AddSeconds(20)
         While Not IsMainOpen AndAlso Now < until

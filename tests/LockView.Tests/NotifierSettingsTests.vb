@@ -10,14 +10,6 @@ Public Class NotifierSettingsTests
         LockViewSession.Prepare()
     End Sub
 
-    ''' <summary>Closing frmMain ends LockView (its unload drops the latch objects and nothing resets
-    ''' IsMainOpen), so each test starts as a new launch.</summary>
-    Public Sub New()
-        IsMainOpen = False
-        LatchIs = New ZenteBex.JColDLL.jCollection
-        LatchToBe = New ZenteBex.JColDLL.jCollection
-    End Sub
-
     ''' <summary>Xvfb has no window manager, so no window is ever activated: the first time a test
     ''' meets a modal window it activates it as the window manager would (its Activate handler runs).</summary>
     Private Function Activated(f As Form) As Boolean
