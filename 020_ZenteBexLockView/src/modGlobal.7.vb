@@ -425,7 +425,10 @@ Partial Public Module modGlobal
                     ' Lists only the subkey names. The result is empty if any key level is
                     ' missing. A 32-bit process on 64-bit Windows is redirected to the WOW6432Node
                     ' view.
-                    lst.AddRange(regsubkey.GetSubKeyNames())
+                    ' Mono's registry gives key names in lower case; each is listed as its ODBC Data
+                    ' Sources entry spells it, as Windows gives it.
+                    Dim listed = regsubkey.OpenSubKey("ODBC Data Sources")?.GetValueNames()
+                    lst.AddRange(regsubkey.GetSubKeyNames().Select(Function(k) If(listed?.FirstOrDefault(Function(v) String.Equals(v, k, StringComparison.OrdinalIgnoreCase)), k)))
                 End If
             End If
         End If
