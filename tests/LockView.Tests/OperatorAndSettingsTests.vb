@@ -1,0 +1,192 @@
+''' <summary>
+''' LockView's Operator Editor (Window > Operator Editor) and Settings (Window > Settings), driven
+''' from frmMain after login as an operator drives them.
+''' </summary>
+Public Class OperatorAndSettingsTests
+    Private Const Cs As String = "Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview"
+
+    Shared Sub New()
+        LockViewSession.Prepare()
+    End Sub
+
+    Private Shared Function Sql(text As String, ParamArray values As Object()) As Object
+        Using cn As New SqlClient.SqlConnection(Cs), cmd As New SqlClient.SqlCommand(text, cn)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            cn.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>LogIn as after a new start of LockView: the program ends when frmMain closes, so
+    ''' a test that follows another in this process first sets back what frmMain's close left
+    ''' (the open flag, the latch collections its unload drops).</summary>
+    Private Shared Function StartAndLogIn() As frmMain
+        IsMainOpen = False
+        LatchIs = New ZenteBex.JColDLL.jCollection
+        LatchToBe = New ZenteBex.JColDLL.jCollection
+        Return LogIn()
+    End Function
+
+    ''' <summary>Logs in, opens the Operator Editor from the menu, adds an operator through Add
+    ''' Operator / OK; returns the texts of the messages shown.</summary>
+    Private Shared Function AddOperator(name As String, password1 As String, password2 As String, acl As Integer) As List(Of String)
+        Return LockViewSession.WithModalsClosed(Sub()
+                                                    Dim m = StartAndLogIn()
+                                                    m.mnuInterfaceUserEditor.PerformClick()
+                                                    Dim ed = Application.OpenForms.OfType(Of frmInterfaceUser)().Single()
+                                                    ed.cmdAddUser.PerformClick()
+                                                    ed.txtUserName.Text = name
+                                                    ed.txtPassword1.Text = password1
+                                                    ed.txtPassword2.Text = password2
+                                                    ed.LookUpEdit1.EditValue = acl
+                                                    ed.cmdOK.PerformClick()
+                                                    ed.cmdClose.PerformClick()
+                                                    m.Close()
+                                                End Sub)
+    End Function
+
+    <Fact>
+    Public Sub OperatorAddsAnOperatorWhosePasswordTheLoginAccepts()
+        Const name = "H-ops-new"
+        Sql("DELETE FROM InterfaceUsers WHERE Username = @p0", name)
+
+        Dim closed = AddOperator(name, "Pass-H1", "Pass-H1", ZenteBex.LockView.View.Forms.OperatorEditorForm.Acl.NarcId)
+
+        Assert.DoesNotContain(closed, Function(s) s.Contains("Error"))
+        Assert.True(CheckCrypt("Pass-H1", CStr(Sql("SELECT Password FROM InterfaceUsers WHERE Username = @p0", name))))
+        Assert.Equal(2, CInt(Sql("SELECT Acl FROM InterfaceUsers WHERE Username = @p0", name)))
+        Assert.Equal(OperatorUser, CStr(Sql("SELECT ModifyUser FROM InterfaceUsers WHERE Username = @p0", name)))
+    End Sub
+
+    <Fact>
+    Public Sub NameInUseIsRefusedAndTheOperatorKeepsHisPassword()
+        Const name = "H-ops-dup"
+        Sql("DELETE FROM InterfaceUsers WHERE Username = @p0; INSERT INTO InterfaceUsers (Username, Password, Acl) VALUES (@p0, @p1, 0)", name, NewCrypt("Dup-pw1"))
+
+        Dim closed = AddOperator(name, "Other-pw", "Other-pw", 0)
+
+        Assert.Contains(closed, Function(s) s.Contains("That username is already in use."))
+        Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM InterfaceUsers WHERE Username = @p0", name)))
+        Assert.True(CheckCrypt("Dup-pw1", CStr(Sql("SELECT Password FROM InterfaceUsers WHERE Username = @p0", name))))
+    End Sub
+
+    <Fact>
+    Public Sub BlankPasswordIsRefused()
+        Const name = "H-ops-blank"
+        Sql("DELETE FROM InterfaceUsers WHERE Username = @p0", name)
+
+        Dim closed = AddOperator(name, "", "", 0)
+
+        Assert.Contains(closed, Function(s) s.Contains("Password must be at least 4 characters."))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM InterfaceUsers WHERE Username = @p0", name)))
+    End Sub
+
+    <Fact>
+    Public Sub EditingTheAccessLeavesThePasswordAlone()
+        Const name = "H-ops-edit"
+        Sql("DELETE FROM InterfaceUsers WHERE Username = @p0; INSERT INTO InterfaceUsers (Username, Password, Acl) VALUES (@p0, @p1, 0)", name, NewCrypt("Edit-pw1"))
+
+        Dim closed = LockViewSession.WithModalsClosed(Sub()
+                                                          Dim m = StartAndLogIn()
+                                                          m.mnuInterfaceUserEditor.PerformClick()
+                                                          Dim ed = Application.OpenForms.OfType(Of frmInterfaceUser)().Single()
+                                                          ed.lstUsers.ListIndex = Enumerable.Range(0, ed.lstUsers.ListCount).First(Function(i) Trim(ed.lstUsers.List(CShort(i))) = name)
+                                                          ed.cmdEditUser.PerformClick()
+                                                          ed.LookUpEdit1.EditValue = ZenteBex.LockView.View.Forms.OperatorEditorForm.Acl.Notifier
+                                                          ed.cmdOK.PerformClick()
+                                                          ed.cmdClose.PerformClick()
+                                                          m.Close()
+                                                      End Sub)
+
+        Assert.DoesNotContain(closed, Function(s) s.Contains("Error"))
+        Assert.Equal(1, CInt(Sql("SELECT Acl FROM InterfaceUsers WHERE Username = @p0", name)))
+        Assert.True(CheckCrypt("Edit-pw1", CStr(Sql("SELECT Password FROM InterfaceUsers WHERE Username = @p0", name))))
+    End Sub
+
+    ''' <summary>Logs in on the server install (the machine LockServ runs on: Config.ini's
+    ''' InstalledAs=SERVER, which login reads into IsInstalledAsServer; set here in this process only,
+    ''' as the file is shared), opens Settings from the menu and hands the window to work (once);
+    ''' other modal windows go to other. Returns the texts of the messages shown.</summary>
+    Private Shared Function InSettings(work As Action(Of frmOptions), Optional other As Func(Of Form, Boolean) = Nothing) As List(Of String)
+        Dim done As Boolean
+        Return LockViewSession.WithModalsClosed(Sub()
+                                                    Dim m = StartAndLogIn()
+                                                    IsInstalledAsServer = True
+                                                    m.mnuLogTrails.PerformClick()
+                                                    m.Close()
+                                                End Sub,
+                                                Function(f)
+                                                    If Not TypeOf f Is frmOptions Then Return other IsNot Nothing AndAlso other(f)
+                                                    If Not done Then
+                                                        done = True
+                                                        ' After this tick: ticks do not run inside one, and work may open modal windows.
+                                                        f.BeginInvoke(Sub() work(DirectCast(f, frmOptions)))
+                                                    End If
+                                                    Return Not f.IsDisposed AndAlso f.Visible
+                                                End Function)
+    End Function
+
+    <Fact>
+    Public Sub MaxConnectionsSavedByOkShowWhenSettingsOpenAgain()
+        Dim was = CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'MaxConn'"))
+        Dim shown As String = Nothing, dsn As String = Nothing
+        Try
+            Dim closed = InSettings(Sub(o)
+                                        o.txtMaxConn.Text = "17"
+                                        o.cmdOK.PerformClick()
+                                    End Sub)
+            closed.AddRange(InSettings(Sub(o)
+                                           shown = o.txtMaxConn.Text
+                                           dsn = o.cmbDSNs.Text
+                                           o.Close()
+                                       End Sub))
+
+            Assert.DoesNotContain(closed, Function(s) s.Contains("Error"))
+            Assert.Equal("17", CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'MaxConn'")))
+            Assert.Equal("17", shown)
+            ' The DSN list names this machine's DSN without its "LockView5-" and selects it.
+            Assert.Equal("Main", dsn)
+        Finally
+            Sql("UPDATE DbKeys SET DbKeyValue = @p0 WHERE DbKeyName = 'MaxConn'", If(was, "5"))
+        End Try
+    End Sub
+
+    ''' <summary>Clicks the button of a message or input box that shows this text.</summary>
+    Private Shared Sub Click(f As Form, text As String)
+        f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ReservedPortIsAskedAgainAndTheNextPortIsStored()
+        Dim was = CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'TcpPort'"))
+        Dim entries As New Queue(Of String)({"9999", "5310"})
+        Dim caption As String = Nothing
+        Try
+            Dim closed = InSettings(Sub(o)
+                                        o.cmdPortSet.PerformClick()
+                                        caption = o.lblPort.Caption
+                                        o.Close()
+                                    End Sub,
+                                    Function(f)
+                                        If f.Text = "Are You Sure?" Then
+                                            Click(f, "Yes")
+                                        ElseIf f.Text = "Port Edit" AndAlso entries.Count > 0 Then
+                                            f.Controls.OfType(Of TextBox)().Single().Text = entries.Dequeue()
+                                            Click(f, "OK")
+                                        Else
+                                            Return False
+                                        End If
+                                        Return True
+                                    End Function)
+
+            Assert.Contains(closed, Function(s) s.Contains("The TCP/IP Port you selected is reserved."))
+            Assert.Equal("5310", CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'TcpPort'")))
+            Assert.Equal("LockServ Server Port: 5310", caption)
+        Finally
+            LsPort = ""
+            Sql("UPDATE DbKeys SET DbKeyValue = @p0 WHERE DbKeyName = 'TcpPort'", If(was, "4308"))
+        End Try
+    End Sub
+End Class
