@@ -269,6 +269,10 @@ Namespace DevExpress.XtraLayout
         End Function
         Public Function AddGroup(group As LayoutGroup) As LayoutGroup
             Items.Add(group)
+            ' The controls of a group's items go to the layout control that the group joins.
+            For Each ci In LayoutControl.AllItems(group).OfType(Of LayoutControlItem)()
+                ci.Control = ci.Control
+            Next
             Owner?.PerformLayout()
             Return group
         End Function
@@ -355,7 +359,7 @@ Namespace DevExpress.XtraLayout
                 Return AllItems(Root).ToList()
             End Get
         End Property
-        Private Shared Iterator Function AllItems(g As LayoutGroup) As IEnumerable(Of BaseLayoutItem)
+        Friend Shared Iterator Function AllItems(g As LayoutGroup) As IEnumerable(Of BaseLayoutItem)
             If g Is Nothing Then Return
             For Each it In g.Items
                 Yield it
