@@ -78,6 +78,12 @@ Namespace DevExpress.Data
             Return Nothing
         End Function
 
+        Public Function HasField(row As Object, field As String) As Boolean
+            If TypeOf row Is DataRowView Then Return DirectCast(row, DataRowView).Row.Table.Columns.Contains(field)
+            If TypeOf row Is DataRow Then Return DirectCast(row, DataRow).Table.Columns.Contains(field)
+            Return row IsNot Nothing AndAlso TypeDescriptor.GetProperties(row).Find(field, True) IsNot Nothing
+        End Function
+
         Public Sub SetField(row As Object, field As String, value As Object)
             If row Is Nothing OrElse String.IsNullOrEmpty(field) Then Return
             If TypeOf row Is DataRowView Then

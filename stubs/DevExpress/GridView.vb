@@ -244,7 +244,8 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Friend Function GetListSourceRowCellValue(listIndex As Integer, col As GridColumn) As Object
             If listIndex < 0 OrElse listIndex >= dataRows.Count Then Return Nothing
-            If col.UnboundType <> Data.UnboundColumnType.Bound Then
+            ' A column marked unbound whose field the row holds shows that field.
+            If col.UnboundType <> Data.UnboundColumnType.Bound AndAlso Not Data.DataHelper.HasField(dataRows(listIndex), col.FieldName) Then
                 Dim key = Tuple.Create(listIndex, col)
                 Dim stored As Object = Nothing
                 unboundValues.TryGetValue(key, stored)
@@ -290,7 +291,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             Dim listIndex = visibleRows(rowHandle)
             Pushing = True
             Try
-                If col.UnboundType <> Data.UnboundColumnType.Bound OrElse String.IsNullOrEmpty(col.FieldName) Then
+                If (col.UnboundType <> Data.UnboundColumnType.Bound AndAlso Not Data.DataHelper.HasField(dataRows(listIndex), col.FieldName)) OrElse String.IsNullOrEmpty(col.FieldName) Then
                     unboundValues(Tuple.Create(listIndex, col)) = value
                     RaiseEvent CustomUnboundColumnData(Me, New CustomColumnDataEventArgs(col, listIndex, dataRows(listIndex), value, False))
                 Else
