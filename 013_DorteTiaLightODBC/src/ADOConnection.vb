@@ -402,7 +402,7 @@ Public Property ConnectionString As String
         m_IsOdbcConnection = Nothing
         m_IsAccessConnection = Nothing
         m_IsOracleConnection = Nothing
-        ExtractConnectionStringAttributes(value)
+        ExtractConnectionStringAttributes(m_ConnectionString)
         ' Mode is reset on every assignment, so set Mode after ConnectionString, not before.
         m_Mode = ADOConnectModeEnum.adModeUnknown
     End Set

@@ -13,12 +13,16 @@ Public Class LockViewTests
     <Fact>
     Public Sub LaunchStopsAtTheLicenceCheck()
         Dim ok As Boolean = True
+        Dim kind = DorteTia.LightODBC.ADOConfig.LibraryKind
         ' The licence dialog (frmRegister, modal) is closed as an operator would close it.
         Using t As New Timer With {.Interval = 300}
             AddHandler t.Tick, Sub() Application.OpenForms.OfType(Of frmRegister)().ToList().ForEach(Sub(f) f.Close())
             t.Start()
             ok = AppLaunch.AppLaunchOk()
         End Using
+        ' The connection kind it set is put back for the tests after it: in LockView it is set before
+        ' Utility's clsUpdate (first used on the login's path) sets ODBC, once a process.
+        DorteTia.LightODBC.ADOConfig.LibraryKind = kind
         Assert.False(ok)
         Assert.Contains("LockView is not registered; launch aborted.", File.ReadAllText(Path.Combine(ZenteBex.clsAppLogging.GetLoggingPath(), "Lockview.log")))
     End Sub

@@ -1,8 +1,5 @@
 Imports System.Data.SqlClient
 
-' LockView's windows, default instances and global flags are one per process: its test classes run one after another.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Narc iD (frmMain's Narc iD menu, frmNarcId): a drug added on the drug tag page, the offline pages,
 ''' the refusals the code makes. The drug type the tests tag drugs with is H-narc's own (Hnarc...).
@@ -36,8 +33,6 @@ Public Class NarcIdTests
     ''' <summary>Logs in and opens Narc iD from frmMain's menu; runs work in it, then closes LockView.</summary>
     Private Shared Function InNarcId(work As Action(Of frmNarcId)) As List(Of String)
         Return LockViewSession.WithModalsClosed(Sub()
-                                                    ' As in a new LockView process: closing frmMain ends LockView and leaves the flag set.
-                                                    IsMainOpen = False
                                                     Dim m = LogIn()
                                                     m.mnuNarcID.PerformClick()
                                                     Pump(3)

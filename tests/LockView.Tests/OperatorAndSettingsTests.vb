@@ -19,21 +19,11 @@ Public Class OperatorAndSettingsTests
         End Using
     End Function
 
-    ''' <summary>LogIn as after a new start of LockView: the program ends when frmMain closes, so
-    ''' a test that follows another in this process first sets back what frmMain's close left
-    ''' (the open flag, the latch collections its unload drops).</summary>
-    Private Shared Function StartAndLogIn() As frmMain
-        IsMainOpen = False
-        LatchIs = New ZenteBex.JColDLL.jCollection
-        LatchToBe = New ZenteBex.JColDLL.jCollection
-        Return LogIn()
-    End Function
-
     ''' <summary>Logs in, opens the Operator Editor from the menu, adds an operator through Add
     ''' Operator / OK; returns the texts of the messages shown.</summary>
     Private Shared Function AddOperator(name As String, password1 As String, password2 As String, acl As Integer) As List(Of String)
         Return LockViewSession.WithModalsClosed(Sub()
-                                                    Dim m = StartAndLogIn()
+                                                    Dim m = LogIn()
                                                     m.mnuInterfaceUserEditor.PerformClick()
                                                     Dim ed = Application.OpenForms.OfType(Of frmInterfaceUser)().Single()
                                                     ed.cmdAddUser.PerformClick()
@@ -89,7 +79,7 @@ Public Class OperatorAndSettingsTests
         Sql("DELETE FROM InterfaceUsers WHERE Username = @p0; INSERT INTO InterfaceUsers (Username, Password, Acl) VALUES (@p0, @p1, 0)", name, NewCrypt("Edit-pw1"))
 
         Dim closed = LockViewSession.WithModalsClosed(Sub()
-                                                          Dim m = StartAndLogIn()
+                                                          Dim m = LogIn()
                                                           m.mnuInterfaceUserEditor.PerformClick()
                                                           Dim ed = Application.OpenForms.OfType(Of frmInterfaceUser)().Single()
                                                           ed.lstUsers.ListIndex = Enumerable.Range(0, ed.lstUsers.ListCount).First(Function(i) Trim(ed.lstUsers.List(CShort(i))) = name)
@@ -112,7 +102,7 @@ Public Class OperatorAndSettingsTests
     Private Shared Function InSettings(work As Action(Of frmOptions), Optional other As Func(Of Form, Boolean) = Nothing) As List(Of String)
         Dim done As Boolean
         Return LockViewSession.WithModalsClosed(Sub()
-                                                    Dim m = StartAndLogIn()
+                                                    Dim m = LogIn()
                                                     IsInstalledAsServer = True
                                                     m.mnuLogTrails.PerformClick()
                                                     m.Close()
