@@ -345,6 +345,8 @@ Public Module VB6Utils
     ''' </summary>
     Public Sub DispatchEvent(ByVal sender As Object, ByVal eventName As String, ByVal ParamArray args() As Object)
         If sender Is Nothing Then Return
+        ' no control events while it is on no form yet (being built), or its form is initializing, unloaded or closed by Application.Exit
+        If (TypeOf sender Is Control AndAlso CType(sender, Control).FindForm() Is Nothing) OrElse GetControlParent(sender)?.EventsAreDisabled() Then Return
         Dim sourceType As Type = EventSourceType
         EventSourceType = Nothing
         If args Is Nothing Then args = New Object() {}
