@@ -41,7 +41,12 @@ Public Class clsCrypt
     End Function
 
     Public Function decrypt_password(encoded As String) As String
-        Return Text.Encoding.UTF8.GetString(Convert.FromBase64String(encoded))
+        ' a string this pair did not encode (a default such as MoreWindowsCode's "Sorry") reads as ""
+        Try
+            Return Text.Encoding.UTF8.GetString(Convert.FromBase64String(encoded))
+        Catch ex As FormatException
+            Return ""
+        End Try
     End Function
 
     ''' <summary>Two hex digits a character (upper case, " " to "_"); other characters become "3F"
