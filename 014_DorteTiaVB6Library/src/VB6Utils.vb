@@ -373,8 +373,6 @@ Public Module VB6Utils
         Dim handler = If(field Is Nothing, Nothing, TryCast(field.GetValue(sender), [Delegate]))
         If handler IsNot Nothing Then
             For Each d As [Delegate] In handler.GetInvocationList()
-                ' a form's handlers do not run while its InitializeComponent sets the design-time values
-                If TypeOf d.Target Is VB6Form AndAlso DirectCast(d.Target, VB6Form).ObjectIsInitializing Then Continue For
                 If dispatcher IsNot Nothing Then
                     dispatcher.Dispatch(d, -1, args)
                 Else

@@ -28,18 +28,6 @@ Public Class WizardsAndMoreTests
         Next
     End Sub
 
-    ''' <summary>Logs in as LockView does after a new start: LockView ends when frmMain closes,
-    ''' leaving IsMainOpen set and the latch collections released, so a later test in the same
-    ''' process gives them the values a new start has. A main form whose exit was refused (log
-    ''' processing of this machine's database could not be halted) goes with the old start.</summary>
-    Private Shared Function StartAndLogIn() As frmMain
-        Application.OpenForms.OfType(Of frmMain)().ToList().ForEach(Sub(old) old.Dispose())
-        IsMainOpen = False
-        LatchIs = New ZenteBex.JColDLL.jCollection
-        LatchToBe = New ZenteBex.JColDLL.jCollection
-        Return LogIn()
-    End Function
-
     ''' <summary>Xvfb runs no window manager, so no window is ever activated: the test hands the
     ''' wizard the activation a window manager gives it (its Activate starts the wizard).</summary>
     Private Shared Sub Activated(f As Form)
@@ -54,7 +42,7 @@ Public Class WizardsAndMoreTests
         Dim nextClicked As Boolean
         Return LockViewSession.WithModalsClosed(
             Sub()
-                Dim m = StartAndLogIn()
+                Dim m = LogIn()
                 m.mnuWizards.PerformClick()
                 m.Close()
             End Sub,
@@ -115,7 +103,7 @@ Public Class WizardsAndMoreTests
         Dim docsOpen As Boolean
         LockViewSession.WithModalsClosed(
             Sub()
-                Dim m = StartAndLogIn()
+                Dim m = LogIn()
                 m.mnuMore.PerformClick()
                 docsOpen = Application.OpenForms.OfType(Of Global.ZenteBex.LockView.View.Forms.DocsForm)().Any()
                 m.Close()
@@ -149,7 +137,7 @@ Public Class WizardsAndMoreTests
         Dim after As Integer
         LockViewSession.WithModalsClosed(
             Sub()
-                Dim m = StartAndLogIn()
+                Dim m = LogIn()
                 before = Application.OpenForms.Count
                 m.mnuMore.PerformClick()
                 after = Application.OpenForms.Count
@@ -168,7 +156,7 @@ Public Class WizardsAndMoreTests
         Dim listed As New List(Of String)
         LockViewSession.WithModalsClosed(
             Sub()
-                Dim m = StartAndLogIn()
+                Dim m = LogIn()
                 m.mnuReadWriteLock.PerformClick()
                 Dim rw = Application.OpenForms.OfType(Of eLock2_frmReadWrite)().Single()
                 rw.SSTab1.Tab = 2                                        ' the Audit Trail page
