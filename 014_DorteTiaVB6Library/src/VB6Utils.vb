@@ -345,8 +345,8 @@ Public Module VB6Utils
     ''' </summary>
     Public Sub DispatchEvent(ByVal sender As Object, ByVal eventName As String, ByVal ParamArray args() As Object)
         If sender Is Nothing Then Return
-        ' no control events while it is on no form yet (being built), or its form is initializing, unloaded or closed by Application.Exit
-        If (TypeOf sender Is Control AndAlso CType(sender, Control).FindForm() Is Nothing) OrElse GetControlParent(sender)?.EventsAreDisabled() Then Return
+        ' no control events while its form is initializing, unloaded or closed by Application.Exit
+        If GetControlParent(sender)?.EventsAreDisabled() Then Return
         Dim sourceType As Type = EventSourceType
         EventSourceType = Nothing
         If args Is Nothing Then args = New Object() {}
@@ -373,6 +373,8 @@ Public Module VB6Utils
         Dim handler = If(field Is Nothing, Nothing, TryCast(field.GetValue(sender), [Delegate]))
         If handler IsNot Nothing Then
             For Each d As [Delegate] In handler.GetInvocationList()
+                ' a form's handlers do not run while its InitializeComponent sets the design-time values
+                If TypeOf d.Target Is VB6Form AndAlso DirectCast(d.Target, VB6Form).ObjectIsInitializing Then Continue For
                 If dispatcher IsNot Nothing Then
                     dispatcher.Dispatch(d, -1, args)
                 Else

@@ -60,23 +60,6 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
-    Public Sub ControlRaisesNoEventsUntilItIsOnAForm()
-        ' as a form's designer code checks an option button before the button is placed on its form
-        Dim clicks As Integer
-        Dim opt As New VB6OptionButton()
-        AddHandler opt.Click, Sub() clicks += 1
-        opt.Value = True
-        Assert.Equal(0, clicks)
-        Using f As New VB6Form()
-            Dim other As New VB6OptionButton()
-            f.Controls.AddRange(New Control() {opt, other})
-            other.Value = True
-            opt.Value = True
-            Assert.Equal(1, clicks)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub RichTextBoxTakesTextAndRefusesALeadingNullChar()
         Using rtb As New VB6RichTextBox()
             rtb.Text = "Door 1"
