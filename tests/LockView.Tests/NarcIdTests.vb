@@ -69,7 +69,7 @@ Public Class NarcIdTests
         Assert.Equal($"{DrugName}|H-narc Pharma|L-42|{OperatorUser}|C0DEA1AB", saved)
     End Sub
 
-    <Fact(Skip:="Under Mono, LockView's exit with Narc iD open is at times refused without a message (not yet mended), which leaves LockView open for the tests after it. Passes when run alone.")>
+    <Fact>
     Public Sub ConsumptionReportListsTheRecordedWaste()
         Dim tag = $"{DrugName}-9-{Now.Ticks Mod 16000000 + 1}"
         Sql("INSERT INTO DrugWastes (TagNumber, Details, AddBy, AddDate, Deleted) VALUES (@n, 'H-narc: 2 mL wasted', 'H-narc', GETDATE(), 0)", tag)
