@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' Narc iD (frmMain's Narc iD menu, frmNarcId): a drug added on the drug tag page, the offline pages,
 ''' the refusals the code makes. The drug type the tests tag drugs with is H-narc's own (Hnarc...).
@@ -14,7 +12,7 @@ Public Class NarcIdTests
     End Sub
 
     Private Shared Function Sql(text As String, Optional p As String = "") As Object
-        Using cn As New SqlConnection(Cs), cmd As New SqlCommand(text, cn)
+        Using cn As New SqlClient.SqlConnection(Cs), cmd As New SqlClient.SqlCommand(text, cn)
             cn.Open()
             cmd.Parameters.AddWithValue("@n", p)
             Return cmd.ExecuteScalar()
