@@ -12,18 +12,6 @@ Public Class LockUserEditorTests
         LockViewSession.Prepare()
     End Sub
 
-    Private Shared Function Sql(text As String, ParamArray args() As Object) As Object
-        Using cn As New SqlClient.SqlConnection("Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview")
-            cn.Open()
-            Using cmd As New SqlClient.SqlCommand(text, cn)
-                For i = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, args(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     ''' <summary>Removes a user of these tests with its group membership and access rights.</summary>
     Private Shared Sub DropUser(name As String)
         Sql("DELETE FROM AccessRights WHERE UserID IN (SELECT UserID FROM UserDef WHERE UserName = @p0)", name)
@@ -166,7 +154,7 @@ Public Class LockUserEditorTests
                      If a Is Nothing Then Return False
                      If Not assigned Then
                          ' Xvfb has no window manager to make the window active, as showing it on a desktop does.
-                         GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(a, {EventArgs.Empty})
+                         Activate(a)
                          a.lstGroups.Text = group
                          ' A click on the user: it alone is selected (the list selects its first row on filling).
                          For Each i In a.lvNoAccess.ListItems.Cast(Of DorteTia.VB6Library.VB6ListItem)()

@@ -9,6 +9,8 @@ Friend Module LockViewSession
     Friend Const DsnName As String = "LockView5-Main"
     Friend Const OperatorUser As String = "lvtest-operator"
     Friend Const OperatorPassword As String = "Secret-17"
+    ''' <summary>The database the DSN names, as the tests reach it directly.</summary>
+    Friend Const ConnectionString As String = "Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview"
     Private _prepared As Boolean
 
     Friend Sub Prepare()
@@ -31,18 +33,9 @@ Friend Module LockViewSession
         End Using
         clsSysParamUtil.SetIni("DSN", DsnName)
         clsSysParamUtil.SetDatabasePassword(DsnName, encodeString("lockview"))
-        Using cn As New SqlClient.SqlConnection("Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview")
-            cn.Open()
-            ' The time function a SQL Server database of the program names (the install's row).
-            Using cmd As New SqlClient.SqlCommand("DELETE FROM DbKeys WHERE DbKeyName = 'TimeFunction'; INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('TimeFunction', 'GETDATE()', GETDATE())", cn)
-                cmd.ExecuteNonQuery()
-            End Using
-            Using cmd As New SqlClient.SqlCommand("DELETE FROM InterfaceUsers WHERE Username = @u; INSERT INTO InterfaceUsers (Username, Password, Acl) VALUES (@u, @p, 0)", cn)
-                cmd.Parameters.AddWithValue("@u", OperatorUser)
-                cmd.Parameters.AddWithValue("@p", NewCrypt(OperatorPassword))
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        ' The time function a SQL Server database of the program names (the install's row).
+        Sql("DELETE FROM DbKeys WHERE DbKeyName = 'TimeFunction'; INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('TimeFunction', 'GETDATE()', GETDATE())")
+        Sql("DELETE FROM InterfaceUsers WHERE Username = @p0; INSERT INTO InterfaceUsers (Username, Password, Acl) VALUES (@p0, @p1, 0)", OperatorUser, NewCrypt(OperatorPassword))
     End Sub
 
     ''' <summary>Runs the job in a message loop, as the program runs (a form's Show returns at
@@ -85,6 +78,23 @@ Friend Module LockViewSession
         End While
         Return Application.OpenForms.OfType(Of frmMain)().Single()
     End Function
+
+    ''' <summary>Runs SQL with values as @p0, @p1, ...; returns the first column of the first row.</summary>
+    Friend Function Sql(text As String, ParamArray values() As Object) As Object
+        Using cn As New SqlClient.SqlConnection(ConnectionString), cmd As New SqlClient.SqlCommand(text, cn)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            cn.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>Xvfb runs no window manager, so no window is ever activated: a test hands a
+    ''' window the activation a window manager gives it (its Activate handler runs).</summary>
+    Friend Sub Activate(f As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
+    End Sub
 
     ''' <summary>Types the user and password into the login and clicks OK.</summary>
     Friend Sub ClickOk(login As frmLogin, user As String, password As String)

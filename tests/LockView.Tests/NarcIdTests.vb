@@ -3,21 +3,12 @@
 ''' the refusals the code makes. The drug type the tests tag drugs with is H-narc's own (Hnarc...).
 ''' </summary>
 Public Class NarcIdTests
-    Private Const Cs As String = "Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview"
     Private Const DrugName As String = "HnarcMorph"
 
     Shared Sub New()
         LockViewSession.Prepare()
-        If CInt(Sql("SELECT COUNT(*) FROM DrugTypes WHERE NarcName = @n", DrugName)) = 0 Then Sql("INSERT INTO DrugTypes (NarcName, NarcName6, Deleted) VALUES (@n, 'HNMORP', 0)", DrugName)
+        If CInt(Sql("SELECT COUNT(*) FROM DrugTypes WHERE NarcName = @p0", DrugName)) = 0 Then Sql("INSERT INTO DrugTypes (NarcName, NarcName6, Deleted) VALUES (@p0, 'HNMORP', 0)", DrugName)
     End Sub
-
-    Private Shared Function Sql(text As String, Optional p As String = "") As Object
-        Using cn As New SqlClient.SqlConnection(Cs), cmd As New SqlClient.SqlCommand(text, cn)
-            cn.Open()
-            cmd.Parameters.AddWithValue("@n", p)
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     ''' <summary>Lets the window's loads (async, through the message loop) run.</summary>
     Private Shared Sub Pump(seconds As Double)
@@ -60,8 +51,8 @@ Public Class NarcIdTests
                                   shown = {f.gvDrugTagEditor.LocateByValue("TagNumber", tag) >= 0, f.gcDrugTagEditor.Enabled}
                               End Sub)
 
-        Dim saved = Sql("SELECT t.NarcName + '|' + d.Manufacturer + '|' + d.Lot + '|' + d.AddBy + '|' + LEFT(d.EPC, 8) FROM Drugs d JOIN DrugTypes t ON t.ID = d.DrugTypeID WHERE d.TagNumber = @n", tag)
-        Sql("DELETE FROM Drugs WHERE TagNumber = @n; DELETE FROM DrugWastes WHERE TagNumber = @n", tag)
+        Dim saved = Sql("SELECT t.NarcName + '|' + d.Manufacturer + '|' + d.Lot + '|' + d.AddBy + '|' + LEFT(d.EPC, 8) FROM Drugs d JOIN DrugTypes t ON t.ID = d.DrugTypeID WHERE d.TagNumber = @p0", tag)
+        Sql("DELETE FROM Drugs WHERE TagNumber = @p0; DELETE FROM DrugWastes WHERE TagNumber = @p0", tag)
         Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
         Assert.Equal({True, True}, shown)
         Assert.Equal($"{DrugName}|H-narc Pharma|L-42|{OperatorUser}|C0DEA1AB", saved)
@@ -70,7 +61,7 @@ Public Class NarcIdTests
     <Fact>
     Public Sub ConsumptionReportListsTheRecordedWaste()
         Dim tag = $"{DrugName}-9-{Now.Ticks Mod 16000000 + 1}"
-        Sql("INSERT INTO DrugWastes (TagNumber, Details, AddBy, AddDate, Deleted) VALUES (@n, 'H-narc: 2 mL wasted', 'H-narc', GETDATE(), 0)", tag)
+        Sql("INSERT INTO DrugWastes (TagNumber, Details, AddBy, AddDate, Deleted) VALUES (@p0, 'H-narc: 2 mL wasted', 'H-narc', GETDATE(), 0)", tag)
         Dim row As String = Nothing
         Dim closed = InNarcId(Sub(f)
                                   f.tbiConsumedReport.OnItemClick()
@@ -79,7 +70,7 @@ Public Class NarcIdTests
                                   Dim h = gv.LocateByValue("TagNumber", tag)
                                   row = $"{f.navFrame.SelectedPage.GetType().Name}|{h >= 0}|{gv.GetRowCellValue(h, "Details")}|{gv.GetRowCellValue(h, "AddBy")}"
                               End Sub)
-        Sql("DELETE FROM DrugWastes WHERE TagNumber = @n", tag)
+        Sql("DELETE FROM DrugWastes WHERE TagNumber = @p0", tag)
 
         Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
         Assert.Equal("ConsumptionReportNavigationPage|True|H-narc: 2 mL wasted|H-narc", row)
@@ -98,7 +89,7 @@ Public Class NarcIdTests
 
         Assert.Contains(closed, Function(s) s.Contains("Invalid Id in TagIdManager instantiation: " & tag))
         Assert.Equal({False, False, False}, state)
-        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Drugs WHERE TagNumber = @n", tag)))
+        Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Drugs WHERE TagNumber = @p0", tag)))
     End Sub
 
     Private Shared Iterator Function FindAll(c As Control) As IEnumerable(Of Control)

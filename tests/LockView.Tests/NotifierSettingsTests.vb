@@ -14,7 +14,7 @@ Public Class NotifierSettingsTests
     ''' meets a modal window it activates it as the window manager would (its Activate handler runs).</summary>
     Private Function Activated(f As Form) As Boolean
         If Not _activated.Add(f) Then Return False
-        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
+        Activate(f)
         Return True
     End Function
 
@@ -208,7 +208,7 @@ Public Class NotifierSettingsTests
 
     ''' <summary>Runs SQL with @n as the one value; returns the rows as "a=b;c=d".</summary>
     Private Shared Function Sql(text As String, n As String) As String
-        Using cn As New SqlClient.SqlConnection("Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview"),
+        Using cn As New SqlClient.SqlConnection(ConnectionString),
               cmd As New SqlClient.SqlCommand(text, cn)
             cn.Open()
             cmd.Parameters.AddWithValue("@n", n)

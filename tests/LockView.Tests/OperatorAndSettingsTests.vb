@@ -3,21 +3,10 @@
 ''' from frmMain after login as an operator drives them.
 ''' </summary>
 Public Class OperatorAndSettingsTests
-    Private Const Cs As String = "Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview"
 
     Shared Sub New()
         LockViewSession.Prepare()
     End Sub
-
-    Private Shared Function Sql(text As String, ParamArray values As Object()) As Object
-        Using cn As New SqlClient.SqlConnection(Cs), cmd As New SqlClient.SqlCommand(text, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     ''' <summary>Logs in, opens the Operator Editor from the menu, adds an operator through Add
     ''' Operator / OK; returns the texts of the messages shown.</summary>

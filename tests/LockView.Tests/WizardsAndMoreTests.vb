@@ -3,22 +3,11 @@
 ''' drives them from the main form. Rows these tests write carry the tag H-wiz.
 ''' </summary>
 Public Class WizardsAndMoreTests
-    Private Const Cs As String = "Server=127.0.0.1,14330;Database=LockView;User ID=lockview;Password=lockview"
     Private Const WizUser As String = "H-wiz-user"
 
     Shared Sub New()
         LockViewSession.Prepare()
     End Sub
-
-    Private Shared Function Sql(text As String, ParamArray values() As Object) As Object
-        Using cn As New SqlClient.SqlConnection(Cs), cmd As New SqlClient.SqlCommand(text, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     ''' <summary>Clicks the button of a window whose caption is text (as "&amp;Yes" shows "Yes").</summary>
     Private Shared Sub ClickButton(f As Control, text As String)
@@ -26,12 +15,6 @@ Public Class WizardsAndMoreTests
             If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = text Then CType(c, Button).PerformClick() : Return
             ClickButton(c, text)
         Next
-    End Sub
-
-    ''' <summary>Xvfb runs no window manager, so no window is ever activated: the test hands the
-    ''' wizard the activation a window manager gives it (its Activate starts the wizard).</summary>
-    Private Shared Sub Activated(f As Form)
-        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
     End Sub
 
     ''' <summary>Walks the User wizard from the Wizards window as an operator does: a new user
@@ -60,7 +43,7 @@ Public Class WizardsAndMoreTests
                 End If
                 Dim w = TryCast(f, frmWiz)
                 If w Is Nothing Then Return False
-                If sCurrPanelName = "" Then Activated(w) : Return True
+                If sCurrPanelName = "" Then Activate(w) : Return True
                 ' a message box over the wizard is answered first
                 If Application.OpenForms.Cast(Of Form).Any(Function(x) x.GetType().Name = "MessageBoxForm") Then Return True
                 ' The buttons are clicked after this tick, so that a message box they open is closed.
