@@ -343,7 +343,7 @@ Public Class VB6ShapePP
     '''   with existing VB6 code
     ''' </summary>
     <System.Obsolete("DrawMode property is partially supported and only works with the Line method")>
-    <VB6AnnotationAttribute(WarningID:=VB6WarningID.DrawMode)>
+    <VB6AnnotationAttribute(WarningID:=VB6WarningID.PartialImplementation)>
     <System.ComponentModel.Browsable(False)>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public Shadows Property DrawMode As VBRUN.DrawModeConstants
@@ -788,7 +788,7 @@ Public Class VB6ShapeOvalPP
     '''   with existing VB6 code
     ''' </summary>
     <System.Obsolete("DrawMode property is partially supported and only works with the Line method")>
-    <VB6AnnotationAttribute(WarningID:=VB6WarningID.DrawMode)>
+    <VB6AnnotationAttribute(WarningID:=VB6WarningID.PartialImplementation)>
     <System.ComponentModel.Browsable(False)>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public Shadows Property DrawMode As VBRUN.DrawModeConstants

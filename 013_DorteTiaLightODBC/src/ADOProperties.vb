@@ -59,9 +59,6 @@ Public Class ADOProperties
         List.Clear()
     End Sub
 
-    Public Sub Refresh()
-    End Sub
-
     Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
         EnsureLoaded()
         Return List.GetEnumerator()

@@ -322,6 +322,7 @@ Public Enum VB6WarningID
     UserDocument_ObsoleteProperties = &H2328
     UserDocument_ViewportProperties = &H2334
     SSOption_DblClick = &H3008
+    PartialImplementation = &H3018
 End Enum
 ''' <summary>
 ''' No explicit values, so members count from 0 in order: None = 0 through RequiresDump = 10.

@@ -19,7 +19,7 @@ Public Module TSql
     Public Function Rewrite(sql As String, Optional bitColumns As HashSet(Of String) = Nothing, Optional isBit As Func(Of String, Boolean) = Nothing) As String
         ' A batch of statements on lines of their own without ';' (022's access rights): each is rewritten alone.
         Dim stmts = Regex.Split(sql, "\r?\n(?=[ \t]*(?:INSERT|UPDATE|DELETE)\b)", RegexOptions.IgnoreCase)
-        If stmts.Length > 1 AndAlso Not Regex.IsMatch(sql, "^\s*IF\b", RO) Then Return String.Join(";" & vbLf, stmts.Select(Function(x) Rewrite(x.TrimEnd().TrimEnd(";"c), bitColumns, isBit)))
+        If stmts.Length > 1 AndAlso Not Regex.IsMatch(sql, "^\s*IF\b", RO) Then Return String.Join(";" & vbLf, stmts.Where(Function(x) x.Trim() <> "").Select(Function(x) Rewrite(x.TrimEnd().TrimEnd(";"c), bitColumns, isBit)))
         ' sp_rename of a column (the program's patch and EF migrations) becomes RENAME COLUMN.
         sql = Regex.Replace(sql, "EXEC(UTE)?\s+sp_rename\s+(@objname\s*=\s*)?N?'(\[?dbo\]?\.)?\[?(\w+)\]?\.\[?(\w+)\]?'\s*,\s*(@newname\s*=\s*)?N?'(\w+)'\s*,\s*(@objtype\s*=\s*)?N?'COLUMN'",
                             "ALTER TABLE `$4` RENAME COLUMN `$5` TO `$7`", RO)

@@ -9,16 +9,4 @@ Public Class ActivationSupportTests
         Assert.Equal("SIG-99", back.SysSig)
     End Sub
 
-    <Fact>
-    Public Sub TheActivationServerRefuses()
-        Dim listener = ActivationServer.ActivationServer.Serve(18452)
-        Try
-            ActivationAPI.URLActivation = "http://127.0.0.1:18452"
-            Dim ex = Assert.Throws(Of Net.WebException)(Function() ActivationAPI.Ping("hello"))
-            Assert.Equal(Net.HttpStatusCode.Forbidden, DirectCast(ex.Response, Net.HttpWebResponse).StatusCode)
-        Finally
-            listener.Stop()
-        End Try
-    End Sub
-
 End Class

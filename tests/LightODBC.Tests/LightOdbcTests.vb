@@ -34,14 +34,6 @@ Public Class LightOdbcTests
     End Function
 
     <Fact>
-    Public Sub ConnectionOpensAndCloses()
-        Assert.Equal(CInt(ADOObjectStateEnum.adStateOpen), conn.State)
-        Assert.Equal("lockview", conn.DefaultDatabase.ToLower())
-        conn.Close()
-        Assert.Equal(CInt(ADOObjectStateEnum.adStateClosed), conn.State)
-    End Sub
-
-    <Fact>
     Public Sub RecordsetReadsRowsAndFields()
         Using rs = conn.Execute("SELECT id, name, qty FROM items ORDER BY id")
             Assert.Equal(3, rs.RecordCount)

@@ -4,17 +4,25 @@ using Xunit;
 
 namespace ZenteBex.TagIdManager.Tests
 {
-    // Runs against MariaDB through the ODBC driver (database lightodbc_test, made by .ci/run);
-    // LIGHTODBC_TEST_CS overrides the connection string.
+    // Runs through the ODBC DSN LockView5-Main (the SQL Server stand-in that .ci/run starts), as the
+    // program reaches its database, in a database of its own (TagIdManagerTest): the test replaces
+    // the DrugTypes table. LIGHTODBC_TEST_CS overrides the connection string.
     public class TagIdManagerTests : IDisposable
     {
+        private const string Dsn = "DSN=LockView5-Main;UID=lockview;PWD=lockview";
         private static readonly string ConnStr = Environment.GetEnvironmentVariable("LIGHTODBC_TEST_CS")
-            ?? "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Database=lightodbc_test;Uid=lightodbc;Pwd=lightodbc;";
+            ?? Dsn + ";Database=TagIdManagerTest";
 
         private ADOConnection db = new ADOConnection(ADOLibraryKind.Odbc);
 
         public TagIdManagerTests()
         {
+            using (var server = new ADOConnection(ADOLibraryKind.Odbc))
+            {
+                object affected = null;
+                server.Open(Dsn);
+                server.Execute("CREATE DATABASE IF NOT EXISTS TagIdManagerTest", ref affected);
+            }
             db.Open(ConnStr);
             Execute("DROP TABLE IF EXISTS DrugTypes");
             Execute("CREATE TABLE DrugTypes (ID INT NOT NULL PRIMARY KEY, NarcName VARCHAR(50) NOT NULL, NarcName6 VARCHAR(6) NOT NULL)");
