@@ -878,9 +878,20 @@ Public Module VB6Utils
         Return ColorTranslator.ToOle(color)
     End Function
 
+    ''' <summary>A VB6 OLE color as a .NET color; &amp;H800000nn is system color nn (vbButtonFace
+    ''' &amp;H8000000F, ...), which Mono's ColorTranslator.FromOle would read as a plain RGB value.</summary>
     Public Function FromOleColor(ByVal oleColor As Integer) As Color
+        If (oleColor And &HFF000000) = &H80000000 AndAlso (oleColor And &HFF) < OleSystemColors.Length Then Return Color.FromKnownColor(OleSystemColors(oleColor And &HFF))
         Return ColorTranslator.FromOle(oleColor)
     End Function
+
+    ''' <summary>The system colors by their Windows index (vbScrollBars 0 to vbInfoBackground 24).</summary>
+    Private ReadOnly OleSystemColors As KnownColor() = {KnownColor.ScrollBar, KnownColor.Desktop, KnownColor.ActiveCaption,
+        KnownColor.InactiveCaption, KnownColor.Menu, KnownColor.Window, KnownColor.WindowFrame, KnownColor.MenuText,
+        KnownColor.WindowText, KnownColor.ActiveCaptionText, KnownColor.ActiveBorder, KnownColor.InactiveBorder,
+        KnownColor.AppWorkspace, KnownColor.Highlight, KnownColor.HighlightText, KnownColor.Control, KnownColor.ControlDark,
+        KnownColor.GrayText, KnownColor.ControlText, KnownColor.InactiveCaptionText, KnownColor.ControlLightLight,
+        KnownColor.ControlDarkDark, KnownColor.ControlLight, KnownColor.InfoText, KnownColor.Info}
 
 #End Region
 

@@ -223,8 +223,19 @@ Namespace DevExpress.XtraEditors
             AddHandler Inner.TextChanged, Sub(s, e) OnTextChanged(e)
             AddHandler Inner.LostFocus, Sub(s, e) OnLostFocus(e)
             AddHandler Inner.GotFocus, Sub(s, e) OnGotFocus(e)
+            ' The editors may stand on a transparent background (a radio group on its panel).
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
+            AddHandler DataBindings.CollectionChanged, Sub(s, e) If e.Action = CollectionChangeAction.Add Then AddHandler DirectCast(e.Element, Binding).Parse, AddressOf ParseEmptyValue
             Size = New Size(100, 20)
             ApplyProperties()
+        End Sub
+
+        ''' <summary>An empty editor writes null to a bound property of a reference or Nullable
+        ''' type (as .NET's binding takes an empty EditValue); Mono's binding would hand it DBNull,
+        ''' which such a property refuses, and so cancel the editor's Validating.</summary>
+        Private Shared Sub ParseEmptyValue(sender As Object, e As ConvertEventArgs)
+            If (e.Value Is Nothing OrElse TypeOf e.Value Is DBNull) AndAlso e.DesiredType IsNot Nothing AndAlso
+               (Not e.DesiredType.IsValueType OrElse Nullable.GetUnderlyingType(e.DesiredType) IsNot Nothing) Then e.Value = Nothing
         End Sub
 
         Protected Overridable Function CreateRepositoryItem() As RepositoryItem
@@ -507,6 +518,8 @@ Namespace DevExpress.XtraEditors
             Dim cb = DirectCast(Inner, ComboBox)
             AddHandler cb.SelectedIndexChanged, Sub()
                                                     If Not Updating Then UserValue(cb.SelectedItem)
+                                                    ' A pick changes the editor's text; a drop-down list raises no TextChanged of its own.
+                                                    If cb.DropDownStyle = ComboBoxStyle.DropDownList Then OnTextChanged(EventArgs.Empty)
                                                     RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
                                                     RaiseEvent SelectedValueChanged(Me, EventArgs.Empty)
                                                 End Sub
@@ -711,6 +724,17 @@ Namespace DevExpress.XtraEditors
                 dp.Checked = False
             End If
         End Sub
+        ''' <summary>The date shown, empty when there is none; a date's text (in any form the
+        ''' culture reads) sets the date, other text empties it.</summary>
+        Public Overrides Property Text As String
+            Get
+                Return If(TypeOf EditValue Is DateTime, Inner.Text, "")
+            End Get
+            Set(value As String)
+                Dim d As DateTime
+                EditValue = If(DateTime.TryParse(value, d), CObj(d), Nothing)
+            End Set
+        End Property
         Public Property DateTime As DateTime
             Get
                 Return If(TypeOf EditValue Is DateTime, DirectCast(EditValue, DateTime), DateTime.MinValue)
