@@ -98,7 +98,10 @@ Namespace DevExpress.Data
                 Return
             End If
             Dim pd = TypeDescriptor.GetProperties(row).Find(field, True)
-            If pd IsNot Nothing AndAlso Not pd.IsReadOnly Then pd.SetValue(row, ConvertTo(value, pd.PropertyType))
+            If pd Is Nothing OrElse pd.IsReadOnly Then Return
+            ' An object's property takes no DBNull: empty is Nothing there.
+            Dim v = ConvertTo(value, pd.PropertyType)
+            pd.SetValue(row, If(TypeOf v Is DBNull, Nothing, v))
         End Sub
 
         Friend Function ConvertTo(value As Object, t As Type) As Object

@@ -14,6 +14,15 @@ Namespace DevExpress.XtraEditors
         Inherits Form
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public ReadOnly Property Appearance As New AppearanceObject
+        ''' <summary>An MDI child whose control holds the focus counts as focused: when its parent is
+        ''' activated, Mono hands the focus back by making the child the parent's active control
+        ''' again, which then validates that control anew (a refusing Validating looped on its own
+        ''' message box); on .NET the activation validates nothing.</summary>
+        Public Overrides ReadOnly Property Focused As Boolean
+            Get
+                Return MyBase.Focused OrElse (IsMdiChild AndAlso ContainsFocus)
+            End Get
+        End Property
     End Class
 
     Public Class XtraUserControl
@@ -512,14 +521,17 @@ Namespace DevExpress.XtraEditors
     ''' <summary>A ComboBox listing Properties.Items.</summary>
     Public Class ComboBoxEdit
         Inherits PopupBaseEdit
+        Private textChangedByPick As Boolean
         Public Event SelectedIndexChanged As EventHandler
         Public Event SelectedValueChanged As EventHandler
         Public Sub New()
             Dim cb = DirectCast(Inner, ComboBox)
             AddHandler cb.SelectedIndexChanged, Sub()
                                                     If Not Updating Then UserValue(cb.SelectedItem)
-                                                    ' A pick changes the editor's text; a drop-down list raises no TextChanged of its own.
-                                                    If cb.DropDownStyle = ComboBoxStyle.DropDownList Then OnTextChanged(EventArgs.Empty)
+                                                    ' A pick raises TextChanged, also where the inner combo raised none (a
+                                                    ' drop-down list, or the pick of the item already shown).
+                                                    If Not textChangedByPick Then MyBase.OnTextChanged(EventArgs.Empty)
+                                                    textChangedByPick = False
                                                     RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
                                                     RaiseEvent SelectedValueChanged(Me, EventArgs.Empty)
                                                 End Sub
@@ -561,6 +573,10 @@ Namespace DevExpress.XtraEditors
             Else
                 cb.Text = If(value, "").ToString()
             End If
+        End Sub
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            textChangedByPick = True
+            MyBase.OnTextChanged(e)
         End Sub
         Public Property SelectedIndex As Integer
             Get

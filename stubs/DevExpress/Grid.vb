@@ -108,8 +108,13 @@ Namespace DevExpress.XtraGrid
         Public Property UseEmbeddedNavigator As Boolean
         Public Event DataSourceChanged As EventHandler
 
+        ''' <summary>The new item row of a view that lets rows be added: a click adds one.</summary>
+        Friend ReadOnly NewItemRow As New Button With {.Text = "Click here to add a new row", .Dock = DockStyle.Top, .Visible = False, .TextAlign = ContentAlignment.MiddleLeft, .FlatStyle = FlatStyle.Flat}
+
         Public Sub New()
             Size = New Size(400, 200)
+            Controls.Add(NewItemRow)
+            AddHandler NewItemRow.Click, Sub() MainView.NewItemRowClick()
         End Sub
 
         Public Property MainView As BaseView
@@ -125,6 +130,7 @@ Namespace DevExpress.XtraGrid
                 value.GridControl = Me
                 value.Display.Dock = DockStyle.Fill
                 Controls.Add(value.Display)
+                value.Display.BringToFront()
                 value.Reload()
             End Set
         End Property
@@ -604,6 +610,8 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public Property ViewCaption As String = ""
         Friend MustOverride ReadOnly Property Display As Control
         Friend MustOverride Sub Reload()
+        Friend Overridable Sub NewItemRowClick()
+        End Sub
         Public MustOverride Sub ExportToXls(filePath As String)
         Public MustOverride Sub SaveLayoutToStream(stream As IO.Stream)
         Public MustOverride Sub RestoreLayoutFromStream(stream As IO.Stream)

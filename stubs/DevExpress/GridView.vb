@@ -11,6 +11,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private shownColumns As New List(Of GridColumn)
         Private ReadOnly unboundValues As New Dictionary(Of Tuple(Of Integer, GridColumn), Object)
         Private _focused As Integer = GridControl.InvalidRowHandle
+        Private newRow As Object
         Private _focusedColumn As GridColumn
         Private _filterCriteria As CriteriaOperator
         Private layingOut As Boolean
@@ -172,6 +173,11 @@ Namespace DevExpress.XtraGrid.Views.Base
             grid.MultiSelect = OptionsSelection.MultiSelect
             grid.AutoSizeColumnsMode = If(OptionsView.ColumnAutoWidth, DataGridViewAutoSizeColumnsMode.Fill, DataGridViewAutoSizeColumnsMode.None)
             grid.RowCount = visibleRows.Count
+            If GridControl IsNot Nothing Then
+                GridControl.NewItemRow.Visible = OptionsView.NewItemRowPosition <> NewItemRowPosition.None AndAlso OptionsBehavior.AllowAddRows <> DefaultBoolean.False AndAlso OptionsBehavior.Editable AndAlso Not OptionsBehavior.ReadOnly
+                GridControl.NewItemRow.Dock = If(OptionsView.NewItemRowPosition = NewItemRowPosition.Bottom, DockStyle.Bottom, DockStyle.Top)
+                If NewItemRowText <> "" Then GridControl.NewItemRow.Text = NewItemRowText
+            End If
             layingOut = False
             If _focusedColumn IsNot Nothing AndAlso Not Columns.Contains(_focusedColumn) Then _focusedColumn = Nothing
         End Sub
@@ -202,7 +208,13 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Property
 
         Public Function IsValidRowHandle(rowHandle As Integer) As Boolean
-            Return rowHandle >= 0 AndAlso rowHandle < visibleRows.Count
+            Return ListIndexOf(rowHandle) >= 0
+        End Function
+
+        ''' <summary>The data source index of a row handle (also of the new item row while it is edited), else -1.</summary>
+        Private Function ListIndexOf(rowHandle As Integer) As Integer
+            If rowHandle = GridControl.NewItemRowHandle AndAlso newRow IsNot Nothing Then Return dataRows.IndexOf(newRow)
+            Return If(rowHandle >= 0 AndAlso rowHandle < visibleRows.Count, visibleRows(rowHandle), -1)
         End Function
 
         Public Function IsGroupRow(rowHandle As Integer) As Boolean
@@ -218,7 +230,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Function
 
         Public Function GetDataSourceRowIndex(rowHandle As Integer) As Integer
-            Return If(IsValidRowHandle(rowHandle), visibleRows(rowHandle), -1)
+            Return ListIndexOf(rowHandle)
         End Function
 
         Public Function GetRowHandle(dataSourceIndex As Integer) As Integer
@@ -227,7 +239,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Function
 
         Public Function GetRow(rowHandle As Integer) As Object
-            Return If(IsValidRowHandle(rowHandle), dataRows(visibleRows(rowHandle)), Nothing)
+            Return If(IsValidRowHandle(rowHandle), dataRows(ListIndexOf(rowHandle)), Nothing)
         End Function
 
 
@@ -258,7 +270,7 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Public Function GetRowCellValue(rowHandle As Integer, column As Object) As Object
             If Not IsValidRowHandle(rowHandle) Then Return Nothing
-            Return GetListSourceRowCellValue(visibleRows(rowHandle), ColumnOf(column))
+            Return GetListSourceRowCellValue(ListIndexOf(rowHandle), ColumnOf(column))
         End Function
 
         Public Function GetListSourceRowCellValue(listSourceRowIndex As Integer, column As Object) As Object
@@ -270,7 +282,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             If Not IsValidRowHandle(rowHandle) OrElse col Is Nothing Then Return ""
             Dim v = GetRowCellValue(rowHandle, col)
             Dim text = If(col.ColumnEdit IsNot Nothing AndAlso col.DisplayFormat.FormatString = "", col.ColumnEdit.GetDisplayText(v), col.DisplayFormat.GetDisplayText(v))
-            Dim e As New CustomColumnDisplayTextEventArgs(col, v, text, rowHandle, visibleRows(rowHandle))
+            Dim e As New CustomColumnDisplayTextEventArgs(col, v, text, rowHandle, ListIndexOf(rowHandle))
             RaiseEvent CustomColumnDisplayText(Me, e)
             Return e.DisplayText
         End Function
@@ -288,7 +300,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public Sub SetRowCellValue(rowHandle As Integer, column As Object, value As Object)
             If Not IsValidRowHandle(rowHandle) Then Return
             Dim col = ColumnOf(column)
-            Dim listIndex = visibleRows(rowHandle)
+            Dim listIndex = ListIndexOf(rowHandle)
             Pushing = True
             Try
                 If (col.UnboundType <> Data.UnboundColumnType.Bound AndAlso Not Data.DataHelper.HasField(dataRows(listIndex), col.FieldName)) OrElse String.IsNullOrEmpty(col.FieldName) Then
@@ -351,10 +363,16 @@ Namespace DevExpress.XtraGrid.Views.Base
             If handle = _focused Then Return
             _focused = handle
             ShowFocus()
+            ' The focused row is the current one of the data source, for the form's other bindings to it.
+            Dim gc = GridControl
+            Dim i = ListIndexOf(handle)
+            If gc Is Nothing OrElse gc.DataSource Is Nothing OrElse gc.BindingContext Is Nothing OrElse i < 0 Then Return
+            Dim cm = gc.BindingContext(gc.DataSource, gc.DataMember)
+            If i < cm.Count AndAlso cm.Position <> i Then cm.Position = i
         End Sub
 
         Private Sub ShowFocus()
-            If layingOut OrElse Not IsValidRowHandle(_focused) OrElse grid.ColumnCount = 0 OrElse grid.RowCount <= _focused Then Return
+            If layingOut OrElse _focused < 0 OrElse Not IsValidRowHandle(_focused) OrElse grid.ColumnCount = 0 OrElse grid.RowCount <= _focused Then Return
             layingOut = True
             Try
                 If grid.CurrentCell Is Nothing OrElse grid.CurrentCell.RowIndex <> _focused Then
@@ -432,6 +450,39 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Sub
 
 
+
+        ''' <summary>Starts a row in the data source, focused as the new item row, and raises InitNewRow.</summary>
+        Public Sub AddNewRow()
+            Dim list = TryCast(ListBindingHelper.GetList(GridControl.DataSource, GridControl.DataMember), IBindingList)
+            If list Is Nothing OrElse Not list.AllowNew Then Return
+            Pushing = True
+            Try
+                newRow = list.AddNew()
+            Finally
+                Pushing = False
+            End Try
+            FocusedRowHandle = GridControl.NewItemRowHandle
+            RaiseEvent InitNewRow(Me, New InitNewRowEventArgs(GridControl.NewItemRowHandle))
+        End Sub
+
+        ''' <summary>Ends the new item row: keep adds it to the rows (focused), else it is dropped.</summary>
+        Protected Sub EndNewRow(keep As Boolean)
+            Dim list = ListBindingHelper.GetList(GridControl.DataSource, GridControl.DataMember)
+            Dim row = newRow
+            newRow = Nothing
+            Pushing = True
+            Try
+                If TypeOf list Is ICancelAddNew Then
+                    If keep Then DirectCast(list, ICancelAddNew).EndNew(dataRows.IndexOf(row)) Else DirectCast(list, ICancelAddNew).CancelNew(dataRows.IndexOf(row))
+                ElseIf Not keep Then
+                    DirectCast(list, IList).Remove(row)
+                End If
+            Finally
+                Pushing = False
+            End Try
+            Reload()
+            FocusedRowHandle = GetRowHandle(dataRows.IndexOf(row))
+        End Sub
 
         Public Function LocateByValue(fieldName As String, value As Object, ParamArray args As Object()) As Integer
             For h = 0 To visibleRows.Count - 1
@@ -646,6 +697,12 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Dim p = Prop(control)
             Return If(p Is Nothing, Nothing, p.GetValue(control))
         End Function
+        ''' <summary>Raises the form's Validating, as the edit form's Update does; False when a handler cancels it.</summary>
+        Friend Function ValidateEdit() As Boolean
+            Dim e As New CancelEventArgs()
+            OnValidating(e)
+            Return Not e.Cancel
+        End Function
     End Class
 
     Public Class InitNewRowEventArgs
@@ -858,7 +915,8 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Sub HideCustomization()
         End Sub
         ''' <summary>Edits the focused row in OptionsEditForm.CustomEditFormLayout, shown as a dialog
-        ''' (or in place when there is none); OK writes the bound controls back into the row.</summary>
+        ''' (or in place when there is none); OK, once the form's Validating passes, writes the bound
+        ''' controls back into the row (a new item row then joins the rows, Cancel drops it).</summary>
         Public Sub ShowEditForm()
             Dim form = TryCast(OptionsEditForm.CustomEditFormLayout, EditFormUserControl)
             Dim h = FocusedRowHandle
@@ -870,11 +928,26 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 form.SetBoundValue(kv.Key, GetRowCellValue(h, kv.Value))
             Next
             Dim caption = If(OptionsEditForm.FormCaptionFormat <> "", OptionsEditForm.FormCaptionFormat, ViewCaption)
-            If XtraEditors.XtraDialog.Show(New XtraEditors.XtraDialogArgs With {.Content = form, .Caption = caption}) <> DialogResult.OK Then Return
-            For Each kv In form.BoundFields
-                SetRowCellValue(h, kv.Value, form.GetBoundValue(kv.Key))
-            Next
-            RaiseRowUpdated(h)
+            Dim args As New XtraEditors.XtraDialogArgs With {.Content = form, .Caption = caption}
+            AddHandler args.Showing, Sub(s, e) AddHandler e.Form.FormClosing, Sub(f, c) If e.Form.DialogResult = DialogResult.OK AndAlso Not form.ValidateEdit() Then c.Cancel = True
+            Dim ok = XtraEditors.XtraDialog.Show(args) = DialogResult.OK
+            If ok Then
+                For Each kv In form.BoundFields
+                    SetRowCellValue(h, kv.Value, form.GetBoundValue(kv.Key))
+                Next
+            End If
+            If IsNewItemRow(h) Then
+                EndNewRow(ok)
+                h = FocusedRowHandle
+            End If
+            If ok Then RaiseRowUpdated(h)
+        End Sub
+
+        ''' <summary>A click on the new item row adds a row; in the edit form modes the edit form opens on it.</summary>
+        Friend Overrides Sub NewItemRowClick()
+            AddNewRow()
+            If Not IsNewItemRow(FocusedRowHandle) Then Return
+            If OptionsBehavior.EditingMode = GridEditingMode.EditForm OrElse OptionsBehavior.EditingMode = GridEditingMode.EditFormInplace Then ShowEditForm()
         End Sub
     End Class
 End Namespace

@@ -1,17 +1,43 @@
 ''' <summary>
-''' Narc iD (frmMain's Narc iD menu, frmNarcId): a drug added on the drug tag page, the offline pages,
-''' the refusals the code makes. The drug type the tests tag drugs with is H-narc's own (Hnarc...).
+''' Narc iD (frmMain's Narc iD menu, frmNarcId): a drug added on the drug tag page, the refusals the
+''' code makes, the batch edit, a tag's last known location and the pages of its tiles, on drugs,
+''' logs, wastes and a cabinet the tests put in. The drug type the tests tag drugs with is H-narc's
+''' own (Hnarc...); the rows they put in carry H-nid.
 ''' </summary>
 Public Class NarcIdTests
     Private Const DrugName As String = "HnarcMorph"
+    Private Const TagA As String = DrugName & "-7-9001"
+    Private Const TagB As String = DrugName & "-7-9002"
+    Private Const Cabinet As String = "00007100H2A1"
+    ''' <summary>LockView was closed when the test asked it to exit.</summary>
+    Private _exited As Boolean
 
     Shared Sub New()
         LockViewSession.Prepare()
         If CInt(Sql("SELECT COUNT(*) FROM DrugTypes WHERE NarcName = @p0", DrugName)) = 0 Then Sql("INSERT INTO DrugTypes (NarcName, NarcName6, Deleted) VALUES (@p0, 'HNMORP', 0)", DrugName)
     End Sub
 
+    ''' <summary>Two drugs of the H-narc type, each with a log at a Narc-iD cabinet (also in its
+    ''' inventory) and a recorded waste.</summary>
+    Friend Shared Sub PutInDrugs()
+        TakeOutDrugs()
+        Dim typeId = CInt(Sql("SELECT ID FROM DrugTypes WHERE NarcName = @p0", DrugName))
+        For Each t In {TagA, TagB}
+            Sql("INSERT INTO Drugs (TagNumber, DrugTypeID, Manufacturer, Lot, AddDate, AddBy, Deleted, Active) VALUES (@p0, @p1, 'H-nid Pharma', 'L-1', GETDATE(), 'H-nid', 0, 1)", t, typeId)
+            Sql("INSERT INTO DrugLogs (TagNumber, LockSN, Username, TypeOfAccess, Status, EventDate, InsertDate, LockName) VALUES (@p0, @p1, 'H-nid nurse', 'PIN', 'Removed', GETDATE(), GETDATE(), 'H-nid cabinet')", t, Cabinet)
+            Sql("INSERT INTO Inventories (TagNumber, LockSN, LocalID, Tamper, Limbo, NotifyIfAbsent, LastSeenDate) VALUES (@p0, @p1, @p2, 0, 0, 0, GETDATE())", t, Cabinet, Right(t, 2))
+            Sql("INSERT INTO DrugWastes (TagNumber, Details, AddBy, AddDate, Deleted) VALUES (@p0, @p1, 'H-nid', GETDATE(), 0)", t, "H-nid: 1 mL of " & t)
+        Next
+        Sql("INSERT INTO lsLocks (RecordType, LockSN, PollTime, LockIs, WasTime, UpdateTime) VALUES (1, @p0, GETDATE(), '', GETDATE(), GETDATE())", Cabinet)
+        Sql("INSERT INTO Locks (LockSN, LockName, LockLocation, DrawerAlarm, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (@p0, 'H-nid cabinet', 'Ward 7', 0, 0, 0, 0, 0, 0)", Cabinet)
+    End Sub
+
+    Friend Shared Sub TakeOutDrugs()
+        Sql("DELETE FROM Drugs WHERE TagNumber IN (@p0, @p1); DELETE FROM DrugLogs WHERE TagNumber IN (@p0, @p1); DELETE FROM DrugWastes WHERE TagNumber IN (@p0, @p1); DELETE FROM Inventories WHERE LockSN = @p2; DELETE FROM Locks WHERE LockSN = @p2; DELETE FROM lsLocks WHERE LockSN = @p2", TagA, TagB, Cabinet)
+    End Sub
+
     ''' <summary>Lets the window's loads (async, through the message loop) run.</summary>
-    Private Shared Sub Pump(seconds As Double)
+    Friend Shared Sub Pump(seconds As Double)
         Dim until = Now.AddSeconds(seconds)
         While Now < until
             Application.DoEvents()
@@ -19,26 +45,34 @@ Public Class NarcIdTests
         End While
     End Sub
 
-    ''' <summary>Logs in and opens Narc iD from frmMain's menu; runs work in it, then closes LockView.</summary>
-    Private Shared Function InNarcId(work As Action(Of frmNarcId)) As List(Of String)
+    ''' <summary>Logs in and opens Narc iD from frmMain's menu; runs work in it, then exits LockView.</summary>
+    Private Function InNarcId(work As Action(Of frmNarcId), Optional onModal As Func(Of Form, Boolean) = Nothing) As List(Of String)
         Return LockViewSession.WithModalsClosed(Sub()
                                                     Dim m = LogIn()
                                                     m.mnuNarcID.PerformClick()
                                                     Pump(3)
                                                     work(Application.OpenForms.OfType(Of frmNarcId)().Single())
                                                     m.Close()
-                                                End Sub)
+                                                    _exited = Not Application.OpenForms.OfType(Of frmMain)().Any()
+                                                End Sub, onModal)
     End Function
 
     ''' <summary>Types into the tag box and presses Tab there, as the scanner or the operator does.</summary>
     Private Shared Sub EnterTag(f As frmNarcId, tag As String)
+        f.txtTagNumber.Focus()
         f.txtTagNumber.Text = tag
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.txtTagNumber, {New KeyEventArgs(Keys.Tab)})
         Pump(0.5)
     End Sub
 
-    <Fact(Skip:="Under Mono, LockView's exit after a drug was added in Narc iD is refused without a message (Narc iD's bound editors fail validation on close; not yet mended), so LockView stays open for the tests after it. Passes when run alone.")>
-    Public Sub OperatorAddsADrug()
+    ''' <summary>The display texts of a grid's rows, one "a|b|c" a row.</summary>
+    Friend Shared Function Rows(gc As DevExpress.XtraGrid.GridControl) As List(Of String)
+        Dim gv = CType(gc.MainView, DevExpress.XtraGrid.Views.Base.ColumnView)
+        Return Enumerable.Range(0, gv.RowCount).Select(Function(h) String.Join("|", gv.Columns.Where(Function(c) c.Visible).Select(Function(c) gv.GetRowCellDisplayText(h, c)))).ToList()
+    End Function
+
+    <Fact>
+    Public Sub OperatorAddsADrugAndLockViewExits()
         Dim tag = $"{DrugName}-7-{Now.Ticks Mod 16000000 + 1}"
         Dim shown As Object() = Nothing
         Dim closed = InNarcId(Sub(f)
@@ -51,48 +85,238 @@ Public Class NarcIdTests
                                   shown = {f.gvDrugTagEditor.LocateByValue("TagNumber", tag) >= 0, f.gcDrugTagEditor.Enabled}
                               End Sub)
 
-        Dim saved = Sql("SELECT t.NarcName + '|' + d.Manufacturer + '|' + d.Lot + '|' + d.AddBy + '|' + LEFT(d.EPC, 8) FROM Drugs d JOIN DrugTypes t ON t.ID = d.DrugTypeID WHERE d.TagNumber = @p0", tag)
+        Dim saved = Sql("SELECT t.NarcName + '|' + d.Manufacturer + '|' + d.Lot + '|' + d.AddBy + '|' + LEFT(d.EPC, 8) FROM Drugs d JOIN DrugTypes t ON t.ID = d.DrugTypeID WHERE d.TagNumber = @p0 AND d.ExpirationDate IS NULL", tag)
         Sql("DELETE FROM Drugs WHERE TagNumber = @p0; DELETE FROM DrugWastes WHERE TagNumber = @p0", tag)
         Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
         Assert.Equal({True, True}, shown)
         Assert.Equal($"{DrugName}|H-narc Pharma|L-42|{OperatorUser}|C0DEA1AB", saved)
+        Assert.True(_exited)
     End Sub
 
+    ''' <summary>The refusal shows once, also when LockView's main window is activated again after
+    ''' the message (as the window manager does); the operator cancels and exits.</summary>
     <Fact>
-    Public Sub ConsumptionReportListsTheRecordedWaste()
-        Dim tag = $"{DrugName}-9-{Now.Ticks Mod 16000000 + 1}"
-        Sql("INSERT INTO DrugWastes (TagNumber, Details, AddBy, AddDate, Deleted) VALUES (@p0, 'H-narc: 2 mL wasted', 'H-narc', GETDATE(), 0)", tag)
-        Dim row As String = Nothing
-        Dim closed = InNarcId(Sub(f)
-                                  f.tbiConsumedReport.OnItemClick()
-                                  Pump(1)
-                                  Dim gv = CType(FindAll(f.navFrame.SelectedPage).OfType(Of DevExpress.XtraGrid.GridControl)().Single().MainView, DevExpress.XtraGrid.Views.Grid.GridView)
-                                  Dim h = gv.LocateByValue("TagNumber", tag)
-                                  row = $"{f.navFrame.SelectedPage.GetType().Name}|{h >= 0}|{gv.GetRowCellValue(h, "Details")}|{gv.GetRowCellValue(h, "AddBy")}"
-                              End Sub)
-        Sql("DELETE FROM DrugWastes WHERE TagNumber = @p0", tag)
-
-        Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
-        Assert.Equal("ConsumptionReportNavigationPage|True|H-narc: 2 mL wasted|H-narc", row)
-    End Sub
-
-    <Fact(Skip:="Under Mono, LockView's exit with Narc iD in its add state is refused without a message (not yet mended), which leaves LockView open for the tests after it; in a full run this test has once seen its tag accepted. Passes when run alone.")>
-    Public Sub TagOfADrugWithoutANameIsRefused()
+    Public Sub TagOfADrugWithoutANameIsRefusedOnce()
         Dim tag = "Hnarcnoname-7-5"
         Dim state As Object() = Nothing
         Dim closed = InNarcId(Sub(f)
                                   f.tbiAdd.OnItemClick()
                                   EnterTag(f, tag)
-                                  Pump(1)
                                   state = {f.txtTagNumber.ReadOnly, f.btnSaveTag.Enabled, f.txtManufacturer.Enabled}
+                                  For i = 1 To 2
+                                      Dim args As Object() = {Message.Create(f.MdiParent.Handle, &H6, New IntPtr(1), IntPtr.Zero)}   ' WM_ACTIVATE, WA_ACTIVE
+                                      GetType(Form).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.MdiParent, args)
+                                      Pump(0.5)
+                                  Next
+                                  f.btnCancelTag.PerformClick()
                               End Sub)
 
-        Assert.Contains(closed, Function(s) s.Contains("Invalid Id in TagIdManager instantiation: " & tag))
+        Assert.Single(closed, Function(s) s.Contains("Invalid Id in TagIdManager instantiation: " & tag))
         Assert.Equal({False, False, False}, state)
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM Drugs WHERE TagNumber = @p0", tag)))
+        Assert.True(_exited)
     End Sub
 
-    Private Shared Iterator Function FindAll(c As Control) As IEnumerable(Of Control)
+    ''' <summary>The Audit Trail, Quick AT (the selected drug's logs), Inventory and Consumption tiles
+    ''' each show their page with the rows put in.</summary>
+    <Fact>
+    Public Sub TilesShowTheirPagesWithTheirRows()
+        PutInDrugs()
+        Dim pages As New List(Of List(Of String))
+        Try
+            Dim closed = InNarcId(Sub(f)
+                                      f.gvDrugTagEditor.FocusedRowHandle = f.gvDrugTagEditor.LocateByValue("TagNumber", TagB)
+                                      For Each tile In {f.tbiDrugTagAT, f.tbiQuickAT, f.tbiNarcBoxInventory, f.tbiConsumedReport}
+                                          tile.OnItemClick()
+                                          Pump(1.5)
+                                          pages.Add(FindAll(f.navFrame.SelectedPage).OfType(Of DevExpress.XtraGrid.GridControl)().SelectMany(Function(g) Rows(g)).ToList())
+                                      Next
+                                  End Sub)
+            Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
+        Finally
+            TakeOutDrugs()
+        End Try
+        Assert.Equal(2, pages(0).Where(Function(r) r.Contains("H-nid nurse|Removed")).Count())
+        Assert.Equal({TagB}, pages(1).Select(Function(r) r.Split("|"c)(0)))
+        Assert.Contains(pages(2), Function(r) r.StartsWith(DrugName & "|2"))
+        Assert.Contains(pages(2), Function(r) r.StartsWith("H-nid cabinet|2|"))
+        Assert.Equal(2, pages(3).Where(Function(r) r.Contains("H-nid: 1 mL of " & DrugName)).Count())
+    End Sub
+
+    ''' <summary>Batch Edit: the operator selects both drugs, types a manufacturer and answers the
+    ''' change questions; both drugs are saved with it.</summary>
+    <Fact>
+    Public Sub BatchEditChangesTheSelectedDrugs()
+        PutInDrugs()
+        Dim listed As List(Of String) = Nothing, ticks = 0
+        Try
+            Dim closed = InNarcId(Sub(f)
+                                      f.btnBatchEdit.PerformClick()
+                                      Pump(1)
+                                  End Sub,
+                                  Function(x)
+                                      Dim b = TryCast(x, frmNarcIdDrugBatchEdit)
+                                      If b Is Nothing Then Return False
+                                      ticks += 1
+                                      If ticks > 20 Then b.Close()
+                                      If listed IsNot Nothing OrElse b.gvDrugs.LocateByValue("TagNumber", TagB) < 0 Then Return True
+                                      listed = Rows(b.gcDrugs)
+                                      Dim grid = FindAll(b.gcDrugs).OfType(Of DataGridView)().Single()
+                                      grid.ClearSelection()
+                                      For Each t In {TagA, TagB}
+                                          grid.Rows(b.gvDrugs.LocateByValue("TagNumber", t)).Selected = True
+                                      Next
+                                      b.ctrlManuf.EditValue = "H-nid Batch"
+                                      b.BeginInvoke(Sub() b.btnOk.PerformClick())
+                                      Return True
+                                  End Function)
+            Assert.Equal(2, closed.Where(Function(s) s.Contains("Do you want to change 'manufacturer'")).Count())
+            Assert.Contains(closed, Function(s) s.Contains("2 record(s) have been changed."))
+            Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM Drugs WHERE TagNumber IN (@p0, @p1) AND Manufacturer = 'H-nid Batch'", TagA, TagB)))
+        Finally
+            TakeOutDrugs()
+        End Try
+        Assert.Contains(listed, Function(r) r.Contains(TagA))
+    End Sub
+
+    ''' <summary>The Last Known Location link lists the selected drug's logs with the cabinet's place.</summary>
+    <Fact>
+    Public Sub LastKnownLocationListsTheDrugsLogs()
+        PutInDrugs()
+        Dim listed As List(Of String) = Nothing, ticks = 0
+        Try
+            InNarcId(Sub(f)
+                         f.gvDrugTagEditor.FocusedRowHandle = f.gvDrugTagEditor.LocateByValue("TagNumber", TagA)
+                         Pump(0.5)
+                         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f.lnkLastKnownLocation, {EventArgs.Empty})
+                     End Sub,
+                     Function(x)
+                         If x.GetType().Name <> "TagLastKnowLocationForm" Then Return False
+                         listed = FindAll(x).OfType(Of DevExpress.XtraGrid.GridControl)().SelectMany(Function(g) Rows(g)).ToList()
+                         ticks += 1
+                         If listed.Count > 0 OrElse ticks > 20 Then x.Close()
+                         Return True
+                     End Function)
+        Finally
+            TakeOutDrugs()
+        End Try
+        Assert.Equal({TagA}, listed.Select(Function(r) r.Split("|"c)(0)))
+        Assert.Contains("|Removed|", listed(0))
+        Assert.EndsWith("|" & Cabinet & "|H-nid cabinet|Ward 7", listed(0))
+    End Sub
+
+    ''' <summary>Clicks the ribbon button of Narc iD's ribbon window; returns the rows of the grids
+    ''' the page it shows holds.</summary>
+    Private Shared Function RibbonPage(f As Form, caption As String) As List(Of String)
+        FindAll(f).OfType(Of ToolStrip)().SelectMany(Function(t) t.Items.Cast(Of ToolStripItem)()).First(Function(i) i.Text = caption).PerformClick()
+        Pump(1.5)
+        Return FindAll(f).OfType(Of DevExpress.XtraGrid.GridControl)().Where(Function(g) g.Visible).SelectMany(Function(g) Rows(g)).ToList()
+    End Function
+
+    Private Shared Function NarcNav() As Form
+        Return Application.OpenForms.OfType(Of Global.ZenteBex.LockView.View.Forms.NarcIdRibbonForm)().Single()
+    End Function
+
+    ''' <summary>Narc iD's ribbon window (More Windows code NARCNAV) opens without errors; its Audit
+    ''' Trail, Consumption Report and Tags pages list the rows put in.</summary>
+    <Fact>
+    Public Sub RibbonPagesListTheirRows()
+        PutInDrugs()
+        Dim pages As New List(Of List(Of String))
+        Dim closed As List(Of String)
+        Try
+            closed = ToolWindowsTests.MoreWindows("narcnav", Sub()
+                                                                 For Each caption In {"Audit Trail", "Consumption Report", "Tags"}
+                                                                     pages.Add(RibbonPage(NarcNav(), caption))
+                                                                 Next
+                                                             End Sub)
+        Finally
+            TakeOutDrugs()
+        End Try
+        Assert.DoesNotContain(closed, Function(s) s.Contains("rror") OrElse s.Contains("not recognized"))
+        Assert.Equal(2, pages(0).Where(Function(r) r.Contains("|H-nid nurse|Removed|")).Count())
+        Assert.Equal(2, pages(1).Where(Function(r) r.Contains("H-nid: 1 mL of " & DrugName)).Count())
+        Assert.Equal(2, pages(2).Where(Function(r) r.Contains("|H-nid Pharma|L-1|")).Count())
+    End Sub
+
+    ''' <summary>On the ribbon's Incidents page the operator adds an incident through the new item
+    ''' row's edit form; a second one without a number is refused (the form stays open) and cancelled.</summary>
+    <Fact>
+    Public Sub RibbonIncidentIsAddedAndOneWithoutANumberRefused()
+        Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'H-nid%'")
+        Dim listed As List(Of String) = Nothing
+        Dim forms As New List(Of Form), refusedStayedOpen As Boolean
+        Dim closed = ToolWindowsTests.MoreWindows("narcnav",
+            Sub()
+                RibbonPage(NarcNav(), "Incidents")
+                Dim addRow = FindAll(NarcNav()).OfType(Of Button)().Single(Function(b) b.Visible AndAlso b.Text = "Click here to add a new row")
+                addRow.PerformClick()
+                addRow.PerformClick()
+                listed = FindAll(NarcNav()).OfType(Of DevExpress.XtraGrid.GridControl)().Where(Function(g) g.Visible).SelectMany(Function(g) Rows(g)).ToList()
+            End Sub,
+            Function(f)
+                If Not f.Text.EndsWith(": Edit Row") Then Return False
+                Dim ed = FindAll(f).OfType(Of DevExpress.XtraGrid.Views.Grid.EditFormUserControl)().Single()
+                Dim field = Function(n As String) CType(ed.GetType().GetField(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(ed), DevExpress.XtraEditors.BaseEdit)
+                Dim ok = FindAll(f).OfType(Of Button)().Single(Function(b) b.Text = "OK")
+                If forms.Contains(f) Then
+                    ' the refused form is still open: the operator cancels it
+                    refusedStayedOpen = True
+                    f.BeginInvoke(Sub() FindAll(f).OfType(Of Button)().Single(Function(b) b.Text = "Cancel").PerformClick())
+                    Return True
+                End If
+                forms.Add(f)
+                field("_editInc").EditValue = If(forms.Count = 1, "H-nid-2", "")
+                field("_editIncidentDate").EditValue = Now.AddHours(-1)
+                field("_editDesc").EditValue = "H-nid " & forms.Count
+                f.BeginInvoke(Sub() ok.PerformClick())
+                Return True
+            End Function)
+        Dim saved = Sql("SELECT Details + '|' + AddBy FROM Incidents WHERE IncidentNumber = 'H-nid-2' AND Deleted = 0")
+        Dim others = CInt(Sql("SELECT COUNT(*) FROM Incidents WHERE Details = 'H-nid 2'"))
+        Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'H-nid%'")
+        Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
+        Assert.Equal("H-nid 1|" & OperatorUser, saved)
+        Assert.True(refusedStayedOpen)
+        Assert.Equal(0, others)
+        Assert.Contains(listed, Function(r) r.StartsWith("H-nid-2|"))
+    End Sub
+
+    ''' <summary>The ribbon's Box Inventory page lists the cabinet and its tags' type; Print/Export
+    ''' exports the page to the Excel file the operator names.</summary>
+    <Fact>
+    Public Sub RibbonBoxInventoryListsTheCabinetAndExportsIt()
+        PutInDrugs()
+        Dim file = Path.Combine(Path.GetTempPath(), "H-nid inventory.xls")
+        IO.File.Delete(file)
+        Dim listed As List(Of String) = Nothing
+        Dim closed As List(Of String)
+        Try
+            closed = ToolWindowsTests.MoreWindows("narcnav",
+                Sub()
+                    listed = RibbonPage(NarcNav(), "Box Inventory")
+                    FindAll(NarcNav()).OfType(Of Button)().Single(Function(b) b.Visible AndAlso b.Text = "Print/Export").PerformClick()
+                    Dim export = Application.OpenForms.OfType(Of PrintingExportingForm)().Single()
+                    FindAll(export).OfType(Of Button)().Single(Function(b) b.Text.StartsWith("Export")).PerformClick()
+                    export.Close()
+                End Sub,
+                Function(f)
+                    If f.Text <> "Save As" Then Return False
+                    Dim name = FindAll(f).OfType(Of ComboBox)().Single(Function(c) c.Location.Y = FindAll(f).OfType(Of Label)().Single(Function(l) l.Text = "File name:").Location.Y)
+                    name.Text = file
+                    FindAll(f).OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
+                    Return True
+                End Function)
+        Finally
+            TakeOutDrugs()
+        End Try
+        Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
+        Assert.Contains(listed, Function(r) r.StartsWith(DrugName & "|2"))
+        Assert.Contains(listed, Function(r) r.StartsWith("H-nid cabinet|2|"))
+        Assert.Contains("H-nid cabinet", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(file)))
+    End Sub
+
+    Friend Shared Iterator Function FindAll(c As Control) As IEnumerable(Of Control)
         For Each x As Control In c.Controls
             Yield x
             For Each y In FindAll(x)
