@@ -218,17 +218,22 @@ Public Class NarcIdTests
     End Function
 
     ''' <summary>Narc iD's ribbon window (More Windows code NARCNAV) opens without errors; its Audit
-    ''' Trail, Consumption Report and Tags pages list the rows put in.</summary>
+    ''' Trail, Consumption Report and Tags pages list the rows put in; Export Page shows the page's
+    ''' print and export window.</summary>
     <Fact>
     Public Sub RibbonPagesListTheirRows()
         PutInDrugs()
         Dim pages As New List(Of List(Of String))
-        Dim closed As List(Of String)
+        Dim closed As List(Of String), exported As String = Nothing
         Try
             closed = ToolWindowsTests.MoreWindows("narcnav", Sub()
                                                                  For Each caption In {"Audit Trail", "Consumption Report", "Tags"}
                                                                      pages.Add(RibbonPage(NarcNav(), caption))
                                                                  Next
+                                                                 RibbonPage(NarcNav(), "Export Page")
+                                                                 Dim export = Application.OpenForms.OfType(Of PrintingExportingForm)().Single()
+                                                                 exported = export.Text
+                                                                 export.Close()
                                                              End Sub)
         Finally
             TakeOutDrugs()
@@ -237,6 +242,7 @@ Public Class NarcIdTests
         Assert.Equal(2, pages(0).Where(Function(r) r.Contains("|H-nid nurse|Removed|")).Count())
         Assert.Equal(2, pages(1).Where(Function(r) r.Contains("H-nid: 1 mL of " & DrugName)).Count())
         Assert.Equal(2, pages(2).Where(Function(r) r.Contains("|H-nid Pharma|L-1|")).Count())
+        Assert.Equal("", exported)
     End Sub
 
     ''' <summary>On the ribbon's Incidents page the operator adds an incident through the new item
