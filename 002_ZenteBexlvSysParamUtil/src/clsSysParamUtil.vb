@@ -180,6 +180,12 @@ Public Class clsSysParamUtil
     End Sub
 
     ''' <summary>
+    ''' Mono's registry loses the values of a key opened twice once either opening is closed, so
+    ''' one thread at a time opens, reads or writes, and closes a key here.
+    ''' </summary>
+    Private Shared ReadOnly RegLock As New Object
+
+    ''' <summary>
     ''' key is a root handle such as Hklm or Hkcu, name is the subkey path, val is the value name,
     ''' and type is RegSz or RegDword. Any other type returns the default without reading.
     ''' </summary>
@@ -188,72 +194,74 @@ Public Class clsSysParamUtil
         Dim handle = New Integer
         Dim result = [default]
         Dim sizeWins = handle
-        Try
-            'Open the open key (cannot WRITE to HKEY_LOCAL_MACHINE - may not have admin rights)
-            rc = RegOpenKeyEx(key, name, 0, KeyRead, handle)
-            ' The key is absent or cannot be opened for reading.
-            If rc <> 0 Then Return result
+        SyncLock RegLock
+            Try
+                'Open the open key (cannot WRITE to HKEY_LOCAL_MACHINE - may not have admin rights)
+                rc = RegOpenKeyEx(key, name, 0, KeyRead, handle)
+                ' The key is absent or cannot be opened for reading.
+                If rc <> 0 Then Return result
 
-            Select Case type
-                Case RegSz '1024-character strings
-                    Const maxBuffSize As Integer = 1024
-                    sizeWins = maxBuffSize
-                    result = Space(maxBuffSize)
-                    ' sizeWins goes in as the buffer size in bytes and comes back as the bytes
-                    ' written, terminator included.
-                    Dim retCode = RegQueryValueEx(handle, val, 0, RegSz, result, sizeWins)
+                Select Case type
+                    Case RegSz '1024-character strings
+                        Const maxBuffSize As Integer = 1024
+                        sizeWins = maxBuffSize
+                        result = Space(maxBuffSize)
+                        ' sizeWins goes in as the buffer size in bytes and comes back as the bytes
+                        ' written, terminator included.
+                        Dim retCode = RegQueryValueEx(handle, val, 0, RegSz, result, sizeWins)
 
-                    If retCode = 0 Then
-                        ' retCode = 0 means last call to regQueryValueExString was successful, 
-                        ' so sizeWins now contains actual string length. Trim string and return.
-                        If sizeWins > 0 Then
-                            ' Data stored with its terminator ends in a null. For example, "abc"
-                            ' gives sizeWins = 4 and Left(result, 3) = "abc". Data stored without
-                            ' a terminator is cut to sizeWins and written back with one.
-                            If Not Asc(Mid(result, sizeWins, 1)) = 0 Then  'sanity check for un-terminated string
-                                result = Left(result, sizeWins)
-                                NewLogThis($"Registry entry was not null terminated. Fixing: {name}\{val} = {result}", "SysParam")
-                                SetRegistryValue(key, name, val, RegSz, result)
+                        If retCode = 0 Then
+                            ' retCode = 0 means last call to regQueryValueExString was successful, 
+                            ' so sizeWins now contains actual string length. Trim string and return.
+                            If sizeWins > 0 Then
+                                ' Data stored with its terminator ends in a null. For example, "abc"
+                                ' gives sizeWins = 4 and Left(result, 3) = "abc". Data stored without
+                                ' a terminator is cut to sizeWins and written back with one.
+                                If Not Asc(Mid(result, sizeWins, 1)) = 0 Then  'sanity check for un-terminated string
+                                    result = Left(result, sizeWins)
+                                    NewLogThis($"Registry entry was not null terminated. Fixing: {name}\{val} = {result}", "SysParam")
+                                    SetRegistryValue(key, name, val, RegSz, result)
+                                Else
+                                    Return Left(result, sizeWins - 1)
+                                End If
+                                Return result 'Windows maintians null string at the end, trim it out before returning to calling proc
                             Else
-                                Return Left(result, sizeWins - 1)
+                                Return ""
                             End If
-                            Return result 'Windows maintians null string at the end, trim it out before returning to calling proc
+
+                        ElseIf retCode = ErrorKeyNotFound Then
+                            ' The value name does not exist under the key.
+                            Return [default]
                         Else
-                            Return ""
+                            ' Other errors throw and are logged below. This includes a value longer
+                            ' than the 1024-byte buffer.
+                            Throw New Exception($"Failed to RegQueryValueEx on {name}\{val}")
                         End If
+                    Case RegDword '4
+                        ' rc is reused as the 4-byte output buffer.
+                        Dim errLong = RegQueryValueEx(handle, val, 0, RegDword, rc, 4)
+                        If errLong = 0 Then
+                            NewLogThis("REG_DWORD errLong = 0 (good)", "SysParam")
+                            ' The DWORD comes back as a decimal string.
+                            Return CStr(rc)
+                        ElseIf [default] = "" Then
+                            ' On failure, an empty default becomes "0". A non-empty default falls
+                            ' through and is returned as it is.
+                            NewLogThis("REG_DWORD errLong <> 0 (bad)", "SysParam")
+                            Return "0"
+                        End If
+                    Case Else
+                End Select
 
-                    ElseIf retCode = ErrorKeyNotFound Then
-                        ' The value name does not exist under the key.
-                        Return [default]
-                    Else
-                        ' Other errors throw and are logged below. This includes a value longer
-                        ' than the 1024-byte buffer.
-                        Throw New Exception($"Failed to RegQueryValueEx on {name}\{val}")
-                    End If
-                Case RegDword '4
-                    ' rc is reused as the 4-byte output buffer.
-                    Dim errLong = RegQueryValueEx(handle, val, 0, RegDword, rc, 4)
-                    If errLong = 0 Then
-                        NewLogThis("REG_DWORD errLong = 0 (good)", "SysParam")
-                        ' The DWORD comes back as a decimal string.
-                        Return CStr(rc)
-                    ElseIf [default] = "" Then
-                        ' On failure, an empty default becomes "0". A non-empty default falls
-                        ' through and is returned as it is.
-                        NewLogThis("REG_DWORD errLong <> 0 (bad)", "SysParam")
-                        Return "0"
-                    End If
-                Case Else
-            End Select
-
-        Catch ex As Exception
-            NewLogThis(ex.ToString, "SysParam")
-        Finally
-            ' The handle stays 0 when the open fails, so only an opened key is closed.
-            If handle <> 0 Then
-                RegCloseKey(handle)
-            End If
-        End Try
+            Catch ex As Exception
+                NewLogThis(ex.ToString, "SysParam")
+            Finally
+                ' The handle stays 0 when the open fails, so only an opened key is closed.
+                If handle <> 0 Then
+                    RegCloseKey(handle)
+                End If
+            End Try
+        End SyncLock
         Return result
     End Function
 
@@ -266,39 +274,41 @@ Public Class clsSysParamUtil
         Dim oKey As Integer
         Dim sKey = ""
 
-        Try
-            retVal = RegOpenKeyEx(key, name, 0, KeyWrite, oKey)
-            If retVal <> ErrorSuccess Then
-                If retVal = ErrorKeyNotFound Then
-                    CreateRegistryKey(key, name)
+        SyncLock RegLock
+            Try
+                retVal = RegOpenKeyEx(key, name, 0, KeyWrite, oKey)
+                If retVal <> ErrorSuccess Then
+                    If retVal = ErrorKeyNotFound Then
+                        CreateRegistryKey(key, name)
 
-                    retVal = RegOpenKeyEx(key, name, 0, KeyWrite, oKey)
-                    If retVal <> ErrorSuccess Then Exit Sub
-                Else
-                    Exit Sub
+                        retVal = RegOpenKeyEx(key, name, 0, KeyWrite, oKey)
+                        If retVal <> ErrorSuccess Then Exit Sub
+                    Else
+                        Exit Sub
+                    End If
                 End If
-            End If
 
-            Select Case type
-                Case RegSz
-                    ' The terminator is stored as part of the data, which is why GetRegistryValue
-                    ' expects a null last byte. Length counts the terminator too.
-                    sKey = (val + vbNullChar)
-                    '1024-character strings
-                    RegSetValueEx(oKey, keyVal, 0, type, sKey, sKey.Length)
-                Case RegDword
-                    ' A non-numeric val makes CInt throw. The error is logged and nothing is
-                    ' written.
-                    Dim lKey = CInt(val)
-                    RegSetValueEx(oKey, keyVal, 0, type, lKey, 4)
-                Case Else
-                    Throw New Exception("Unsupported value type")
-            End Select
-        Catch ex As Exception
-            NewLogThis(ex.ToString, "SysParam")
-        Finally
-            RegCloseKey(oKey)
-        End Try
+                Select Case type
+                    Case RegSz
+                        ' The terminator is stored as part of the data, which is why GetRegistryValue
+                        ' expects a null last byte. Length counts the terminator too.
+                        sKey = (val + vbNullChar)
+                        '1024-character strings
+                        RegSetValueEx(oKey, keyVal, 0, type, sKey, sKey.Length)
+                    Case RegDword
+                        ' A non-numeric val makes CInt throw. The error is logged and nothing is
+                        ' written.
+                        Dim lKey = CInt(val)
+                        RegSetValueEx(oKey, keyVal, 0, type, lKey, 4)
+                    Case Else
+                        Throw New Exception("Unsupported value type")
+                End Select
+            Catch ex As Exception
+                NewLogThis(ex.ToString, "SysParam")
+            Finally
+                RegCloseKey(oKey)
+            End Try
+        End SyncLock
     End Sub
 
     ''' <summary>
