@@ -67,6 +67,7 @@ End Class
 
     Const MaxFileSize As Integer = 300000                   ' Max log file size before it is archived (300K)
     Const LogExtension As String = ".log"                   ' Default extension to use for log file
+    Private ReadOnly writeLock As New Object                ' Held while a thread checks, archives and appends
 
     ''' <summary>
     ''' Archives the passed log file when it exceeds the maximum size.
@@ -108,16 +109,19 @@ End Class
         ' assign a target for logging
         Dim logTarget = Path.Combine(GetLogPath(company, productName), logName & LogExtension)
 
-        ' Check on size
-        Dim arc = ArchiveBigLog(logTarget)
-        ' Any archive note or error is appended to this entry, so it lands in the fresh log rather
-        ' than being lost.
-        If arc <> "" Then volatileMsg &= vbCrLf & arc
+        ' One writer at a time: the file is opened unshared, so threads of this process take turns.
+        SyncLock writeLock
+            ' Check on size
+            Dim arc = ArchiveBigLog(logTarget)
+            ' Any archive note or error is appended to this entry, so it lands in the fresh log rather
+            ' than being lost.
+            If arc <> "" Then volatileMsg &= vbCrLf & arc
 
-        ' Append the entry
-        Using os = New StreamWriter(File.Open(logTarget, FileMode.Append))
-            os.WriteLine(volatileMsg)
-        End Using
+            ' Append the entry
+            Using os = New StreamWriter(File.Open(logTarget, FileMode.Append))
+                os.WriteLine(volatileMsg)
+            End Using
+        End SyncLock
 
     End Sub
 
@@ -131,14 +135,16 @@ End Class
         ' assign a target for logging
         Dim logTarget = Path.Combine(GetLogPath(), log & LogExtension)
 
-        ' Check on size
-        Dim arc = ArchiveBigLog(logTarget)
-        If arc <> "" Then volatileMsg &= vbCrLf & arc
+        SyncLock writeLock
+            ' Check on size
+            Dim arc = ArchiveBigLog(logTarget)
+            If arc <> "" Then volatileMsg &= vbCrLf & arc
 
-        ' Append the entry
-        Using os = New StreamWriter(File.Open(logTarget, FileMode.Append))
-            os.WriteLine(volatileMsg)
-        End Using
+            ' Append the entry
+            Using os = New StreamWriter(File.Open(logTarget, FileMode.Append))
+                os.WriteLine(volatileMsg)
+            End Using
+        End SyncLock
 
     End Sub
 

@@ -22,9 +22,21 @@ End Module
 
 ''' <summary>The firmware code that a classic lock's manual upload sends.</summary>
 Friend Module firmwareStore
-    ''' <summary>The stored code of a firmware type; where it is stored is in none of the files.</summary>
+    ''' <summary>
+    ''' The newest code (the whole .cxf text) of a hardware type that LockView's firmware manager
+    ''' stored for all locks in lsFirmware, and its RevDate; Nothing when there is none. Rows
+    ''' aimed at one lock or halted are passed over, as the firmware manager reads them.
+    ''' </summary>
     Public Function get_cxf_from_database(fwType As String, source As String, ByRef timeStamp As DateTime) As String
-        Throw New jxDataErr("Firmware store for " & fwType & " (" & source & ") is not in the files")
+        Using db As jsql = newJSQL(ConnectString2)
+            db.startCommand("SELECT TOP 1 Code, RevDate FROM lsFirmware WHERE ApplyTo='' AND Hardware=@@Hardware ORDER BY RevDate DESC")
+            db.addParam("@@Hardware", fwType)
+            Using r As IDataReader = db.doReader()
+                If Not r.Read() Then Return Nothing
+                timeStamp = CDate(r(1))
+                Return CStr(r(0))
+            End Using
+        End Using
     End Function
 
     Public Function load_cxf_file(code As String) As Byte()

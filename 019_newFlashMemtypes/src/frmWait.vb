@@ -98,14 +98,22 @@ Public Class frmWait
         Timer1.Enabled = True 'then have the timer tick and set things in motion
     End Sub
 
+    ''' <summary>
+    ''' This thread's target. The field's initializer runs on the first thread only, so any other
+    ''' thread (a lock's, a TCP client's) starts with the dummy here.
+    ''' </summary>
+    Private Shared Function threadTarget() As iUpdateMsg
+        If myFrmWait Is Nothing Then myFrmWait = New dummyFrmWait()
+        Return myFrmWait
+    End Function
     Public Shared Sub updateMsg(frac As Integer, total As Integer)
-        myFrmWait.updateMessage(frac, total)
+        threadTarget.updateMessage(frac, total)
     End Sub
     Public Shared Sub updateMsg(newText As String, frac As Integer, total As Integer)
-        myFrmWait.updateMessage(newText, frac, total)
+        threadTarget.updateMessage(newText, frac, total)
     End Sub
     Public Shared Sub updateMsg(newText As String)
-        myFrmWait.updateMessage(newText, 0, 0)
+        threadTarget.updateMessage(newText, 0, 0)
     End Sub
 
     Private Sub frmWait_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load

@@ -19,11 +19,11 @@ Public Module modGlobal
     ''' <summary>What the present thread serves, for the messages it writes.</summary>
     <ThreadStatic> Public ThreadName As String
 
-    ''' <summary>SqlClient connection string of the program's database, from the settings of the DSN that Config.ini names.</summary>
+    ''' <summary>SqlClient connection string of the program's database, from the settings of the DSN that Config.ini names; its password is stored encoded, as 022 reads it.</summary>
     Public ReadOnly Property ConnectString2 As String
         Get
             Return String.Format("Server={0};Database={1};uid={2};pwd={3}", clsSysParamUtil.GetDatabaseServer(),
-                                 clsSysParamUtil.GetDatabaseName(), clsSysParamUtil.GetDatabaseUser(), clsSysParamUtil.GetDatabasePassword())
+                                 clsSysParamUtil.GetDatabaseName(), clsSysParamUtil.GetDatabaseUser(), ZenteBex.lvupdate.LvuUtility.decodeString(clsSysParamUtil.GetDatabasePassword()))
         End Get
     End Property
 
