@@ -235,8 +235,9 @@ Friend Module modMisc
             putI(CInt((v >> 16) And &HFFFF))
         End Sub
 
+        ''' <summary>n bytes of src; with no src (the default user's credential) the n bytes are passed over.</summary>
         Public Sub putBA(src As Byte(), ofs As Integer, n As Integer)
-            Array.Copy(src, ofs, dat, ptr, n)
+            If src IsNot Nothing Then Array.Copy(src, ofs, dat, ptr, n)
             ptr += n
         End Sub
 

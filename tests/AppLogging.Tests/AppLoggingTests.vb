@@ -30,4 +30,26 @@ Public Class AppLoggingTests
         Assert.Equal(300001, New FileInfo(archived(0)).Length)
     End Sub
 
+    <Fact>
+    Public Sub ThreadsWritingAtOnceEachGetTheirLineIn()
+        Dim tag = Guid.NewGuid().ToString()
+        Dim logFile = Path.Combine(clsAppLogging.GetLoggingPath(), "ThreadsTest.log")
+        File.Delete(logFile)
+        Dim failures As New Concurrent.ConcurrentBag(Of Exception)
+        Dim threads = Enumerable.Range(0, 8).Select(Function(t) New Threading.Thread(
+            Sub()
+                For i = 0 To 49
+                    Try
+                        clsAppLogging.LogToFile(tag & " " & t & "/" & i, "ThreadsTest")
+                    Catch ex As Exception
+                        failures.Add(ex)
+                    End Try
+                Next
+            End Sub)).ToList()
+        threads.ForEach(Sub(th) th.Start())
+        threads.ForEach(Sub(th) th.Join())
+        Assert.Empty(failures)
+        Assert.Equal(400, File.ReadAllLines(logFile).Count(Function(l) l.StartsWith(tag)))
+    End Sub
+
 End Class

@@ -1,6 +1,8 @@
 ''' <summary>
-''' One LockServ TCP server (clsTcpServer) on a free port of 127.0.0.1 for all the tests, with
-''' the start form's shared state, as LockServ.exe sets them going.
+''' LockServ's start form on a thread of its own with its message loop, as LockServ.exe runs it: its
+''' Load opens the TCP server (clsTcpServer) on a free port of 127.0.0.1 for all the tests, and the
+''' viewers that a sync opens come up on its thread. Its timer stays off: the quit it acts on would
+''' end the server that the tests share (ByeFromThisMachineQuitsTheServer reads the flag instead).
 ''' </summary>
 Public Class ServerFixture
     Public ReadOnly Port As Integer
@@ -10,23 +12,17 @@ Public Class ServerFixture
         probe.Start()
         Port = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
-        If frmStart.theFrmStart Is Nothing Then
-            Dim t As New Thread(Sub()
-                                    Dim f As New frmStart()
-                                End Sub)
-            t.SetApartmentState(ApartmentState.STA)
-            t.Start()
-            t.Join()
-        End If
-        Dim server As New clsTcpServer
-        server.runServer(Port)
-        Dim th As New Thread(Sub()
-                                 While True
-                                     server.pollServer()
-                                 End While
-                             End Sub)
-        th.IsBackground = True
-        th.Start()
+        Dim shown As New ManualResetEventSlim
+        Dim t As New Thread(Sub()
+                                Dim f As New frmStart() With {.tcpPort = Port}
+                                f.tmrMain.Enabled = False
+                                AddHandler f.Shown, Sub() shown.Set()
+                                Application.Run(f)
+                            End Sub)
+        t.IsBackground = True
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        Assert.True(shown.Wait(30000), "LockServ's start form did not come up")
     End Sub
 End Class
 
@@ -100,15 +96,23 @@ Public Class LockServTests
         Return far
     End Function
 
-    ''' <summary>The DSN setting points at the SQL Server stand-in of this machine (stubs/SqlServer, port 14330, database LockView).</summary>
+    ''' <summary>
+    ''' The DSN LockView5-Main as setup registers it (stubs/SqlServer/setup.sh with unixODBC, the SQL
+    ''' Server stand-in on 127.0.0.1,14330, database LockView) and as LockView keeps it: its details in
+    ''' the registry, its name and encoded password in Config.ini. 022's update reaches it through ODBC.
+    ''' </summary>
     Private Shared Sub PointAtTestDatabase()
-        Using k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\LockServTests")
+        Using k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources")
+            k.SetValue("LockView5-Main", "SQL Server")
+        End Using
+        Using k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\LockView5-Main")
             k.SetValue("Server", "127.0.0.1,14330")
             k.SetValue("Database", "LockView")
             k.SetValue("LastUser", "lockview")
+            k.SetValue("Trusted_Connection", "No")
         End Using
-        ZenteBex.lvSysParamUtil.clsSysParamUtil.SetIni("DSN", "LockServTests")
-        ZenteBex.lvSysParamUtil.clsSysParamUtil.SetIni("LockServTests", "lockview")
+        ZenteBex.lvSysParamUtil.clsSysParamUtil.SetIni("DSN", "LockView5-Main")
+        ZenteBex.lvSysParamUtil.clsSysParamUtil.SetDatabasePassword("LockView5-Main", New ZenteBex.lvCred.clsCrypt().encrypt_password("lockview"))
     End Sub
 
     ''' <summary>Runs sql through 019's jsql with @@sn and the values as @@p1, @@p2, ...</summary>
@@ -324,5 +328,164 @@ Public Class LockServTests
             DoSql("DELETE FROM lsLog WHERE lockSN=@@sn", sn)
             DoSql("DELETE FROM lsLockLogInfo WHERE lockSN=@@sn", sn)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' #SALFUB scans the new locks' stored pages in the database (through the DSN's password as
+    ''' LockView stores it) and counts a lock's unsealed pages: first byte not 0, 65025 at offset 2.
+    ''' </summary>
+    <Fact>
+    Public Sub SalfubScansTheStoredLocks()
+        PointAtTestDatabase()
+        Dim sn As String = "00AA1133445566" & Guid.NewGuid.ToString("N").Substring(0, 2).ToUpper
+        Try
+            For Each page In {&H20000, &H20001, &H20002}
+                Dim dat(15) As Byte
+                dat(0) = If(page = &H20002, CByte(0), CByte(1))
+                putUI(dat, 2, 65025)
+                Dim pg As New clsNewFlash.memPage
+                pg.setDat(dat)
+                DoSql("INSERT INTO lsLockBin (LockSN, subID, Page, ChangeCount, Data) VALUES (@@sn, 0, @@p1, 1, @@p2)", sn, page, pg.datSt)
+            Next
+            Using c As New LsClient(port)
+                c.Login()
+                c.Send("#SALFUB" & vbCr)
+                Assert.Contains(sn & " result: 2 unsealed; 1 sealed pages (3)", c.WaitFor("#SALFUB: ALL DONE!"))
+            End Using
+        Finally
+            DoSql("DELETE FROM lsLockBin WHERE LockSN=@@sn", sn)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A classic lock's firmware is the newest code that the firmware manager stored for all locks
+    ''' of its hardware in lsFirmware; code for one lock or halted code is passed over.
+    ''' </summary>
+    <Fact>
+    Public Sub FirmwareIsTheNewestStoredForAllLocks()
+        PointAtTestDatabase()
+        Dim hw As String = "T" & Guid.NewGuid.ToString("N").Substring(0, 10)
+        Dim rows = {(#1/1/2020#, "code 2020", ""), (#6/1/2021#, "code 2021", ""), (#1/1/2022#, "code for one lock", "0011223344556677"), (#1/1/2023#, "halted code", "Halted")}
+        Try
+            For Each r In rows
+                DoSql("INSERT INTO lsFirmware (codeID, Hardware, RevString, RevDate, OK, Code, ApplyTo) VALUES (@@p1, @@sn, @@p2, @@p3, 1, @@p4, @@p5)",
+                      hw, Guid.NewGuid.ToString, r.Item1.ToString("MMddyy"), r.Item1, r.Item2, r.Item3)
+            Next
+            Dim revDate As DateTime
+            Assert.Equal("code 2021", get_cxf_from_database(hw, "MANUAL", revDate))
+            Assert.Equal(#6/1/2021#, revDate)
+            Assert.Null(get_cxf_from_database(hw & "x", "MANUAL", revDate))
+        Finally
+            DoSql("DELETE FROM lsFirmware WHERE Hardware=@@sn", hw)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A classic lock (ClassicLock) on a pseudo-terminal behind the FTDI relay 005, started as
+    ''' LockServ starts it (a token of expectedUsbTokens), is synced: its password, memory image,
+    ''' status and logs reach the database, LockView's update takes it in as a new lock (Locks) and
+    ''' goes back into it, and the viewer the sync opens ("As read from lock") shows what was read.
+    ''' </summary>
+    <Fact>
+    Public Sub ClassicLockBehindTheUsbRelayIsSynced()
+        PointAtTestDatabase()
+        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
+        snb(2) = &H31 ' a 150 cabinet lock
+        Dim sn As String = hexArr(snb)
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "lock" & sn)
+        IO.Directory.CreateDirectory(dir)
+        Dim msgs As New clsQueue(Of String).reader(msgQueue)
+        Dim seen As New StringBuilder
+        Dim socat As Process = Process.Start(New ProcessStartInfo("socat", String.Format("pty,raw,echo=0,link={0}/lock pty,raw,echo=0,link={0}/dev", dir)) With {.UseShellExecute = False})
+        Dim relay As Process = Nothing
+        Try
+            Dim until As DateTime = DateTime.Now.AddSeconds(5)
+            While Not (IO.File.Exists(dir & "/lock") AndAlso IO.File.Exists(dir & "/dev")) AndAlso DateTime.Now < until
+                Thread.Sleep(50)
+            End While
+            Using lk As New ClassicLock(dir & "/lock", snb)
+                Dim token As String = Convert.ToBase64String(Guid.NewGuid.ToByteArray)
+                SyncLock frmStart.expectedUsbTokens
+                    frmStart.expectedUsbTokens(token) = DateTime.Now
+                End SyncLock
+                Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
+                Dim psi As New ProcessStartInfo("mono", String.Format("{0} -P{1} -EXT -T{2}", IO.Path.Combine(bin, "usbLockServ.exe"), port, token)) With {.UseShellExecute = False}
+                psi.EnvironmentVariables("LD_PRELOAD") = IO.Path.Combine(bin, "libptytiocm.so")
+                psi.EnvironmentVariables("FTD2XX_DEVICES") = "1C411004:" & dir & "/dev:FT7A:Classic lock"
+                relay = Process.Start(psi)
+                ' Until the sync's update has gone back into the lock and LockView's update has taken the lock in.
+                until = DateTime.Now.AddSeconds(240)
+                While (ViewerLines("After write").Count = 0 OrElse CInt(Scalar("SELECT COUNT(*) FROM Locks WHERE LockSN=@@sn", sn)) = 0) AndAlso DateTime.Now < until
+                    Thread.Sleep(500)
+                    While msgs.anyData()
+                        seen.AppendLine(msgs.read())
+                    End While
+                End While
+                Dim shown As List(Of String) = ViewerLines("As read from lock")
+                Assert.True(shown.Contains("verInfo/romVersion = " & ClassicLock.Version), "Viewer: " & String.Join("|", shown) & vbCrLf & "LockServ: " & seen.ToString)
+                Assert.Contains("Time/TimeZone = 1", shown)
+                Assert.Contains("AudVolume = 7", shown)
+                Dim user As String = jcLock.CredToString(New Byte() {&H12, &H34, &H56, &H78, &H9A, &HBC, &HDE, &HF0}, Enumerable.Repeat(CByte(&HFF), 16).ToArray)
+                Assert.Contains("Users/" & user & "/AccessLevel = 2", shown)
+                Assert.Contains("Users/" & user & "/CanOpen/L1 = 1", shown)
+                Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Locks WHERE LockSN=@@sn", sn)))
+                Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM lsPasscodes WHERE LockSN=@@sn", sn)))
+                Assert.Equal(ClassicLock.Version, Scalar("SELECT Data FROM lsLockBin WHERE LockSN=@@sn AND subID=1 AND Page=-1", sn))
+                Assert.Equal("True 21 18 25 3 ac", Rows("SELECT BreakIn, CurrTemp, MinTemp, MaxTemp, BatteryState, Flags FROM LockStatus WHERE LockSN=@@sn", sn).First)
+                Assert.Equal({"4660 5 2000-01-12T13:46:40 SV01 ", "4660 7 2000-01-12T13:47:10 SV02 AB", "4660 9 2000-01-12T13:51:28 SV05 "},
+                             Rows("SELECT changeSeed, eventID, eventWhen, eventWhat, eventMore FROM lsLog WHERE lockSN=@@sn ORDER BY eventID", sn))
+                ' The update went back into the lock: the LAN setup table's head, and the lock's write count moved on.
+                Assert.Equal(41, CInt(lk.Pages(64)(512)))
+                Assert.True(lk.Revision > 7UI)
+            End Using
+        Finally
+            If relay IsNot Nothing AndAlso Not relay.HasExited Then relay.Kill()
+            If Not socat.HasExited Then socat.Kill()
+            For Each table In {"lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "Locks", "lsLocks"}
+                DoSql("DELETE FROM " & table & " WHERE LockSN=@@sn", sn)
+            Next
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    Private Shared Function Scalar(sql As String, sn As String) As Object
+        Using db As jsql = newJSQL(ConnectString2)
+            db.startCommand(sql)
+            db.addParam("@@sn", sn)
+            Return db.doObjScalar()
+        End Using
+    End Function
+
+    Private Shared Function Rows(sql As String, sn As String) As List(Of String)
+        Dim all As New List(Of String)
+        Using db As jsql = newJSQL(ConnectString2)
+            db.startCommand(sql)
+            db.addParam("@@sn", sn)
+            Using r As IDataReader = db.doReader()
+                While r.Read()
+                    all.Add(String.Join(" ", Enumerable.Range(0, r.FieldCount).Select(Function(i) If(TypeOf r(i) Is DateTime, CDate(r(i)).ToString("s"), r(i).ToString))))
+                End While
+            End Using
+        End Using
+        Return all
+    End Function
+
+    ''' <summary>The lines of the open viewers (frmColView) of a title, as "path/name = value".</summary>
+    Private Shared Function ViewerLines(title As String) As List(Of String)
+        Dim lines As New List(Of String)
+        frmStart.theFrmStart.Invoke(New MethodInvoker(
+            Sub()
+                For Each v In Application.OpenForms.OfType(Of frmColView)().Where(Function(f) f.Text = title)
+                    addLines(lines, "", v.Controls.OfType(Of TreeView)().First().Nodes)
+                Next
+            End Sub))
+        Return lines
+    End Function
+
+    Private Shared Sub addLines(lines As List(Of String), path As String, nodes As TreeNodeCollection)
+        For Each n As TreeNode In nodes
+            lines.Add(path & n.Text)
+            addLines(lines, path & n.Text & "/", n.Nodes)
+        Next
     End Sub
 End Class
