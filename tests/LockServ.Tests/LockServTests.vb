@@ -441,7 +441,7 @@ Public Class LockServTests
         Finally
             If relay IsNot Nothing AndAlso Not relay.HasExited Then relay.Kill()
             If Not socat.HasExited Then socat.Kill()
-            For Each table In {"lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "Locks", "lsLocks"}
+            For Each table In {"lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "AccessRights", "Latch", "Locks", "lsLocks"}
                 DoSql("DELETE FROM " & table & " WHERE LockSN=@@sn", sn)
             Next
             IO.Directory.Delete(dir, True)
