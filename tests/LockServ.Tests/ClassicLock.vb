@@ -35,9 +35,9 @@ Friend Class ClassicLock
         Pages(2) = MakePage(2, 5, 0, {1, &H8D, 3, 11, 3, 0, 1, 0, 5, 0, 3, 0, 1, 0, 5, 0, 3, 0, 1, 0, 5, 0, 7, 3, 0, 0, 5, 0, 0, 0, 0, 0, 0, 0})
         Pages(3) = MakePage(2, 5, 1, {1})
         Pages(4) = MakePage(2, 5, 2, {1, 3, 3, 0, 0, 0, 0, 0, 0, 0, 0, 0, 16, 14, 0, 0, 44, 1, 0, 0, 192, 168, 0, 0})
-        Pages(5) = MakePage(2, 5, 3, {33, 0, 33, 0})
+        Pages(5) = MakePage(2, 5, 3, Nothing)
         Pages(6) = MakePage(2, 5, 4, Nothing)
-        ' The default user (slot 0) and a keypad user in slot 1 with access level 2 who may open latch 1.
+        ' The default user (slot 0), and in slot 1 a user with access level 2 who may open latch 1.
         Pages(32) = MakePage(3, 5, 0, {&HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, 1})
         Pages(33) = MakePage(3, 5, 0, {&H12, &H34, &H56, &H78, &H9A, &HBC, &HDE, &HF0, 1, 2, 0, 0, 1, 0, 0, 0})
         ' The log: events 5 (1,000,000 s after 2000), 7 (30 s later) and 9 (258 s later); the end of the log; 320 pages for the sync's transaction records.
@@ -84,7 +84,7 @@ Friend Class ClassicLock
                     poll_data()
                 End While
             Loop
-        Catch ex As IO.IOException
+        Catch ex As Exception ' the pseudo-terminal closed or went away
         End Try
     End Sub
 
