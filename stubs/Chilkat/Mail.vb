@@ -50,6 +50,10 @@ Public Class MailMan
     End Function
 
     Public Function SendEmail(email As Email) As Boolean
+        If email.ToList.Count = 0 Then
+            LastErrorText = "SendEmail: the email has no recipients. " & email.LastErrorText
+            Return False
+        End If
         Try
             Using msg As New MailMessage()
                 msg.From = New MailAddress(email.FromAddress, email.FromName)

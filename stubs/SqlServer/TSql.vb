@@ -95,8 +95,8 @@ Public Module TSql
             End If
         End If
         ' Functions and variables.
-        s = Regex.Replace(s, "\bGETDATE\s*\(\s*\)(\s*([+-])\s*(\d+)\b)?", Function(m) If(m.Groups(1).Success, "(NOW() " & m.Groups(2).Value & " INTERVAL " & m.Groups(3).Value & " DAY)", "NOW()"), RO)
-        s = Regex.Replace(s, "\bGETUTCDATE\s*\(\s*\)", "UTC_TIMESTAMP()", RO)
+        s = Regex.Replace(s, "\bGETDATE\s*\(\s*\)(\s*([+-])\s*(\d+)\b)?", Function(m) If(m.Groups(1).Success, "(NOW(3) " & m.Groups(2).Value & " INTERVAL " & m.Groups(3).Value & " DAY)", "NOW(3)"), RO)
+        s = Regex.Replace(s, "\bGETUTCDATE\s*\(\s*\)", "UTC_TIMESTAMP(3)", RO)
         s = Regex.Replace(s, "\bSYSDATETIME\s*\(\s*\)", "NOW(6)", RO)
         s = Regex.Replace(s, "@@IDENTITY\b|\bSCOPE_IDENTITY\s*\(\s*\)", "LAST_INSERT_ID()", RO)
         s = Regex.Replace(s, "@@ROWCOUNT\b", "ROW_COUNT()", RO)

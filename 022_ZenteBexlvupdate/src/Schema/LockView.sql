@@ -437,7 +437,7 @@ GO
 CREATE TABLE Recipients (
     RecipID int IDENTITY(1,1) NOT NULL,
     RecipName varchar(30) NOT NULL,
-    Availability varchar(70) NULL,
+    Availability varchar(70) NOT NULL DEFAULT '',
     AvailableNow bit NOT NULL DEFAULT 0,
     Notes varchar(100) NULL,
     Deleted bit NOT NULL DEFAULT 0,
@@ -576,4 +576,10 @@ GO
 INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('TimeFunction', 'GETDATE()', getdate())
 GO
 INSERT INTO Fates (Code, Description, Active, Deleted) VALUES ('7472', 'Transfer', 1, 0)
+GO
+-- The message providers that 020 frmMsgServiceConfig saves and turns off by name (022 NotifierController),
+-- not yet set up (the SMTP settings as the form writes its defaults).
+INSERT INTO ServiceProviders (ProviderName, ProviderType, LoginName, LoginPW, MiscObj, URL) VALUES ('TeleMessage', 'SMS', '', '', '', '')
+GO
+INSERT INTO ServiceProviders (ProviderName, ProviderType, LoginName, LoginPW, MiscObj, URL) VALUES ('SMTP Server', 'SMTP', '', '', '26{AuthMethod=$Autodetect}21{EncryptType=$None}17{FromAddress=$}14{FromName=$}14{SmtpHost=$}14{SmtpPort=$}15{TimeOut=%30}', '')
 GO
