@@ -91,6 +91,47 @@ Public Class NotifierSettingsTests
     End Sub
 
     <Fact>
+    Public Sub SmtpServerIsSavedWithoutAnSmsProvider()
+        ' The providers as an installed database holds them: the rows of the program's schema script.
+        Sql("DELETE FROM ServiceProviders", "")
+        For Each row In File.ReadLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "022_ZenteBexlvupdate", "src", "Schema", "LockView.sql")).Where(Function(l) l.StartsWith("INSERT INTO ServiceProviders"))
+            Sql(row, "")
+        Next
+        Dim stage = 0
+        Dim closed = LockViewSession.WithModalsClosed(
+            Sub()
+                Dim m = LogIn()
+                m.mnuAlert.PerformClick()
+                m.Close()
+            End Sub,
+            Function(f)
+                Dim cfg = TryCast(f, frmMsgServiceConfig)
+                If cfg Is Nothing Then Return False
+                If Activated(cfg) Then Return True
+                ' Technical Setup, Edit, the SMTP server's settings with no SMS login, Save, Exit.
+                If stage = 0 Then
+                    stage = 1 : cfg.SSTab1.Tab = 2 : ClickLater(cfg, cfg.cmdEditTech)
+                ElseIf stage = 1 Then
+                    stage = 2
+                    cfg.optEmailSvc(1).Value = True
+                    cfg.txtSmtpHost.Text = "127.0.0.1"
+                    cfg.txtSmtpPort.Text = "2525"
+                    cfg.txtFromAddress.Text = "notifier@example.com"
+                    cfg.txtFromName.Text = "H-notify"
+                    ClickLater(cfg, cfg.cmdSave)
+                ElseIf stage = 2 AndAlso Not MessageOpen() Then
+                    stage = 3 : ClickLater(cfg, cfg.cmdExit)
+                End If
+                Return True
+            End Function)
+
+        Assert.Equal(3, stage)
+        Assert.DoesNotContain(BeforeExit(closed), Function(s) s.Contains("Value cannot be null") OrElse s.Contains("Error"))
+        Assert.Equal("SMTP Server=SMTP;TeleMessage OFF=SMS", Sql("SELECT ProviderName, ProviderType FROM ServiceProviders ORDER BY ProviderName", ""))
+        Assert.Contains("127.0.0.1", Sql("SELECT MiscObj FROM ServiceProviders WHERE ProviderName = 'SMTP Server'", ""))
+    End Sub
+
+    <Fact>
     Public Sub ActiveAlertIsSquelchedFromTheNotifierSettings()
         Sql("DELETE FROM Notifications WHERE Subject LIKE @n", "%H-notify alert")
         Dim id = CInt(Sql("INSERT INTO Notifications (StatusID, FirstSent, Subject, Body, RepeatTime, Status) VALUES (0, GETDATE(), 'H-notify alert', @n, GETDATE(), 'REPEATL1T1M5'); SELECT @@IDENTITY", "H-notify: door ajar"))

@@ -12,11 +12,13 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
             NotifierDb.Exec("DELETE FROM " & t)
         Next
         NotifierDb.Exec("DELETE FROM DbKeys WHERE DbKeyName IN ('NotifierPing', 'NBDUE', 'LSBDUE', 'NXDUE', 'EFI_Init', 'EFI_ImportFolder', 'EFI_LogFolder', 'DoingEFI', 'LastLSB')")
+        ' The responder that 020 frmMsgServiceConfig adds when the Notifier settings first open.
+        NotifierDb.Exec("INSERT INTO Recipients (RecipName, Notes, NotifyOf, Deleted) Values('LockView App','This *responder* can display popups in LockView if alerts occur while the application is open', 'OYTABX(05)UM', 1)")
         Dim jc As New ZenteBex.JColDLL.jCollection
         jc.qi("Alerts").qi("Global").i = 0
         jc.qi("Alerts").qi("BreakIn").i = 1
         For lvl = 1 To 3
-            jc.qi("Alerts").qi("AlertRepeats").qi("TimesLevel" & lvl).i = If(lvl = 1, 1, 0)
+            jc.qi("Alerts").qi("AlertRepeats").qi("TimesLevel" & lvl).i = If(lvl = 1, 2, 0)
             jc.qi("Alerts").qi("AlertRepeats").qi("MinsLevel" & lvl).i = 5
         Next
         NotifierDb.Exec("INSERT INTO Locks (LockSN, LockName, JCObject, DrawerAlarm, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA, LatchConfig) VALUES (?, 'Front Cabinet', ?, 0, 0, 0, 0, 0, 0, 0)", Lsn, jc.dumpString())
@@ -123,6 +125,46 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
     End Sub
 
     <Fact>
+    Public Sub ClearedBreakInSendsTheTerminatedMessageByMailAndSms()
+        Using smtp As New SmtpSink, sms As New HttpSink("<TELEMESSAGE><RESPONSE><MESSAGE_ID>M8</MESSAGE_ID><MESSAGE_KEY>K8</MESSAGE_KEY><RESPONSE_STATUS>100</RESPONSE_STATUS><RESPONSE_STATUS_DESC>OK</RESPONSE_STATUS_DESC></RESPONSE></TELEMESSAGE>")
+            AddSmtpProvider(smtp.Port)
+            NotifierDb.Exec("INSERT INTO ServiceProviders (ProviderName, ProviderType, LoginName, LoginPW, MiscObj, URL) VALUES ('TeleMessage', 'SMS', 'acct', ?, '', ?)",
+                            crypt.encrypt_password("secret"), sms.Url)
+            AddResponder("Email", "ann@example.com")
+            NotifierDb.Exec("INSERT INTO RecipDevice (RecipID, DeviceType, DeviceNumber, DeviceActive) VALUES (?, 'SMS', '5551234', 1)", CInt(NotifierDb.Scalar("SELECT MAX(RecipID) FROM Recipients")))
+            AddStatus("NEW", "fj")
+            Assert.True(modMain.DoYourThing())
+            AddStatus("NEW", "")
+            Assert.True(modMain.DoYourThing())
+            Dim mails As New List(Of String), posts As New List(Of String), item As String = Nothing
+            While smtp.Messages.TryTake(item, 5000)
+                mails.Add(item)
+            End While
+            While sms.Bodies.TryTake(item, 1000)
+                posts.Add(item)
+            End While
+            Assert.Equal({"LockView Alert: Unauthorized Entry", "Unauthorized Entry Alert TERMINATED"},
+                         mails.Select(Function(m) m.Split(ChrW(10)).Single(Function(l) l.StartsWith("Subject: ")).Substring(9).TrimEnd(ChrW(13))))
+            Assert.Equal({"LockView Alert: Unauthorized Entry", "Unauthorized Entry Alert TERMINATED"},
+                         posts.Select(Function(p) XDocument.Parse(p).Descendants("SUBJECT").Single().Value))
+        End Using
+        Assert.Equal("SQUELCH", Text("SELECT Status FROM NotificationsArchive"))
+    End Sub
+
+    <Fact>
+    Public Sub ResponderWithoutAnAddressIsRecordedAsFailed()
+        Using smtp As New SmtpSink
+            AddSmtpProvider(smtp.Port)
+            AddResponder("Email", "")
+            AddDueAlert("REPEATL1T2M5L2T0M0L3T0M0")
+            Assert.True(modMain.DoYourThing())
+            Assert.False(smtp.Messages.TryTake(Nothing, 2000))
+        End Using
+        Assert.Equal("0", Text("SELECT Msg_Response_STATUS FROM NotifiedRecipDevice"))
+        Assert.Contains("no recipients", Text("SELECT Msg_Response_DESC FROM NotifiedRecipDevice"))
+    End Sub
+
+    <Fact>
     Public Sub UnreachableSmtpServerIsRecordedAndTheAlertRetried()
         Dim closed As New TcpListener(IPAddress.Loopback, 0)
         closed.Start()
@@ -192,6 +234,41 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
         Assert.Single(Directory.GetFiles(Path.Combine(import, "ImportError")))
         Assert.Contains("file format is incorrect", Text("SELECT Body FROM Notifications WHERE StatusID=?", modMain.SPECIAL_ID.EFI))
         Assert.Equal("False", modMain.GetDbKeyValue("DoingEFI"))
+    End Sub
+
+    <Fact>
+    Public Sub LogPassTurnsLockLogsIntoEntryLogRows()
+        Const logLsn As String = "LVU0310000000009" ' a 150 Series lock
+        Dim pin = crypt.EncryptCredType("1111", "EA")
+        Dim logFile = Path.Combine(Path.GetDirectoryName(GetIniFilePath()), "lvUpdate.log")
+        Dim logStart = If(File.Exists(logFile), New FileInfo(logFile).Length, 0)
+        NotifierDb.Exec("DELETE FROM lsLog")
+        NotifierDb.Exec("DELETE FROM lsLocks WHERE LockSN = ? OR RecordType = 79", logLsn)
+        NotifierDb.Exec("DELETE FROM UserDef WHERE UserName = 'ann'")
+        NotifierDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, PollTime, UpdateTime) VALUES (1, ?, '*', GETDATE(), GETDATE(), GETDATE())", logLsn)
+        NotifierDb.Exec("INSERT INTO Locks (LockSN, JCObject, LockName, LockType, DrawerAlarm, LatchConfig, AudioVolume, TiltSensitivity, Voltage, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (?, '*', 'Back Door', 'U', 0, 0, 50, 50, 0, 1, 0, 0, 0, 0)", logLsn)
+        NotifierDb.Exec("INSERT INTO UserDef (DTRID, UserName, PIN, PINType, FullName, Company, PassageMode, SuperLevel, PINbased, DualPIN, CreateDateTime, CreateUser, Deleted) " &
+                        "VALUES (0, 'ann', ?, 'EA', 'Ann', 'Acme', 0, 1, 1, '', GETDATE(), 'test', 0)", pin)
+        NotifierDb.Exec("INSERT INTO lsLog (lockSN, changeSeed, eventID, eventWhen, eventWhat, eventActor, eventTarget, eventMore, Ready) VALUES (?, 7, 1, DATEADD(mi, -9, GETDATE()), '0A', '', '', '', 1)", logLsn)
+        NotifierDb.Exec("INSERT INTO lsLog (lockSN, changeSeed, eventID, eventWhen, eventWhat, eventActor, eventTarget, eventMore, Ready) VALUES (?, 7, 2, DATEADD(mi, -8, GETDATE()), '90', ?, '', '', 1)", logLsn, pin)
+        ' Two ticks in a row: the second tick's work runs while the first tick's log thread is at work.
+        Assert.True(modMain.DoYourThing())
+        Assert.True(modMain.DoYourThing())
+        Dim deadline = Date.Now.AddSeconds(60)
+        Do Until CInt(NotifierDb.Scalar("SELECT COUNT(*) FROM lsLog")) + CInt(NotifierDb.Scalar("SELECT COUNT(*) FROM lsLocks WHERE RecordType = 79")) = 0 OrElse Date.Now > deadline
+            Thread.Sleep(500)
+        Loop
+        Thread.Sleep(1000)
+        Assert.Equal("Connection made.", Text("SELECT Status FROM EntryLog WHERE LockSN = ? AND Status LIKE 'Connection%'", logLsn))
+        Assert.Equal("ann", Text("SELECT UserName FROM EntryLog WHERE LockSN = ? AND Status = 'Access granted.'", logLsn))
+        Dim logged As String
+        Using s As New FileStream(logFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), r As New StreamReader(s)
+            s.Seek(logStart, SeekOrigin.Begin)
+            logged = r.ReadToEnd()
+        End Using
+        Assert.DoesNotContain("No database selected", logged)
+        Assert.DoesNotContain("Unable to connect", logged)
+        Assert.DoesNotContain("Unsupported database", logged)
     End Sub
 
     <Fact>

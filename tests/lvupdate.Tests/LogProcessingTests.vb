@@ -86,7 +86,9 @@ Public Class LogProcessingTests
         LvuDb.Exec("DELETE FROM EntryLogArchive")
         LvuDb.Exec("DELETE FROM DbKeys WHERE DbKeyName = 'AANow'")
         LvuDb.Exec("INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('AANow', '1', GETDATE())")
-        LvuDb.Exec("INSERT INTO EntryLog (SessionID, LockSN, UserName, TypeofAccess, AccessCodeUsed, Status, StatusCode, ExtraData, DateOfEntry, TimeOfEntry) VALUES ('', ?, 'ann', 'Pushbutton', '', 'Access granted.', '90', '', DATEADD(d, -400, GETDATE()), DATEADD(d, -400, GETDATE()))", Lsn)
+        ' A lock's event time, in whole seconds.
+        Dim old = Date.Today.AddDays(-400).AddHours(10)
+        LvuDb.Exec("INSERT INTO EntryLog (SessionID, LockSN, UserName, TypeofAccess, AccessCodeUsed, Status, StatusCode, ExtraData, DateOfEntry, TimeOfEntry) VALUES ('', ?, 'ann', 'Pushbutton', '', 'Access granted.', '90', '', ?, ?)", Lsn, old, old)
         LvuDb.Exec("INSERT INTO EntryLog (SessionID, LockSN, UserName, TypeofAccess, AccessCodeUsed, Status, StatusCode, ExtraData, DateOfEntry, TimeOfEntry) VALUES ('', ?, 'ann', 'Pushbutton', '', 'Access granted.', '90', '', GETDATE(), GETDATE())", Lsn)
         Assert.Equal(0, upd.ProcessLogs())
         Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM EntryLogArchive WHERE LockSN = ?", Lsn)))
