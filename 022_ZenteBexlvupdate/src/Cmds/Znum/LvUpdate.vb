@@ -196,11 +196,13 @@ Namespace Controllers
             Using db = New Models.ContextSQL.ContextSql
                 Dim box = db.ServiceProviders.FirstOrDefault(Function(e) e.ProviderName = str)
                 If box Is Nothing Then
+                    ' A provider turned off before stays off.
+                    Dim offName = $"{str} OFF"
+                    If db.ServiceProviders.Any(Function(e) e.ProviderName = offName) Then Return
                     Throw New ArgumentNullException
                 End If
-                ' The " OFF" suffix means a later lookup by the original name finds nothing. A
-                ' second call therefore throws, and ServiceProviderUpsert with that name adds a
-                ' new row.
+                ' The " OFF" suffix means a later lookup by the original name finds nothing, and
+                ' ServiceProviderUpsert with that name adds a new row.
                 box.ProviderName = $"{str} OFF"
                 db.SaveChanges()
             End Using
