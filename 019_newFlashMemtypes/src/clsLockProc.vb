@@ -14,6 +14,8 @@ Friend Class clsLockProc
     Public statMsg As String
     Private _curStat As ctlNewLockConn.myStat
     Private myThread As Threading.Thread
+    ''' <summary>What the clients ask of the locks: "*M0" and "*M2" from the client that holds this lock.</summary>
+    Private ReadOnly requests As New clsQueue(Of clsServQueueInfo).reader(mainServQueue)
 
     Public ReadOnly Property curStat As ctlNewLockConn.myStat Implements iClsLockProc.curStat
         Get
@@ -43,7 +45,16 @@ Friend Class clsLockProc
                     Continue While
                 End If
                 nextCallIn = 0
+                Dim asked As String = Nothing
+                While requests.anyData()
+                    Dim q As clsServQueueInfo = requests.read()
+                    If q.messageType = enumServQueueMsg.toLocks AndAlso q.theLock = mySyncMem.theLock AndAlso (q.msg = "*M0" OrElse q.msg = "*M2") Then asked = q.msg
+                End While
                 doClassicSync(Me, False, nextCallIn)
+                ' A client waits for the answer to its mode request (LockView's SendModeRequest): M2 (update
+                ' now) is answered once this sync has run, and the lock is back in mode 0.
+                If asked = "*M2" Then mainServQueue.write(New clsServQueueInfo(enumServQueueMsg.fromLocks, mySyncMem.theLock, "%M:2"))
+                If asked IsNot Nothing Then mainServQueue.write(New clsServQueueInfo(enumServQueueMsg.fromLocks, mySyncMem.theLock, "%M:0"))
                 Threading.Thread.Sleep(Math.Max(nextCallIn, 1000))
             End While
         Catch ex As Exception

@@ -1,4 +1,5 @@
 <Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("LockServ.Tests")>
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("LockView.Tests")>
 
 Namespace My
     ' The lock server starts through My.Application with frmStart as its start form.
