@@ -39,18 +39,18 @@ Friend Class clsLockProc
         Try
             Dim nextCallIn As Integer
             While sysAlive AndAlso mySyncMem.msMainCom.commAlive
-                If masterDisable Then
-                    updateValues("DISABLED")
-                    Threading.Thread.Sleep(1000)
-                    Continue While
-                End If
                 nextCallIn = 0
                 Dim asked As String = Nothing
                 While requests.anyData()
                     Dim q As clsServQueueInfo = requests.read()
                     If q.messageType = enumServQueueMsg.toLocks AndAlso q.theLock = mySyncMem.theLock AndAlso (q.msg = "*M0" OrElse q.msg = "*M2") Then asked = q.msg
                 End While
-                doClassicSync(Me, False, nextCallIn)
+                ' While the clients hold the polls off, the lock is synced only when a client asks (M2).
+                If masterDisable AndAlso asked <> "*M2" Then
+                    updateValues("DISABLED")
+                Else
+                    doClassicSync(Me, False, nextCallIn)
+                End If
                 ' A client waits for the answer to its mode request (LockView's SendModeRequest): M2 (update
                 ' now) is answered once this sync has run, and the lock is back in mode 0.
                 If asked = "*M2" Then mainServQueue.write(New clsServQueueInfo(enumServQueueMsg.fromLocks, mySyncMem.theLock, "%M:2"))

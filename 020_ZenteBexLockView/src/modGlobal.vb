@@ -602,8 +602,8 @@ Partial Public Module modGlobal
     End Function
 
     Public Sub HaltLockServUsbPolling(Optional ByVal allow As Boolean = False)
-        ' "P0" halts LockServ USB polling and "P2" resumes it.
-        ModTCP.SendTCPmsg(If(allow, "P2", "P0"), "", Nothing, 15)
+        ' "P0" halts LockServ USB polling and "P1" resumes it (LockServ clears its halt on "P1").
+        ModTCP.SendTCPmsg(If(allow, "P1", "P0"), "", Nothing, 15)
     End Sub
 
     Public Sub IncrProhibitUsbUpdate()

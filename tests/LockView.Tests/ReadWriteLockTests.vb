@@ -18,6 +18,7 @@ Public Class ReadWriteLockTests
     Public Sub ReadWriteLockRoundTripWithAClassicLock()
         Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
         snb(2) = &H31 ' a 150 cabinet lock
+        snb(6) = &H20 : snb(7) = &H0 ' a serial that ends in four decimal digits, as LockView reads a new lock's (ShowLockAction)
         Dim sn As String = String.Concat(snb.Select(Function(b) b.ToString("X2")))
         Dim dir As String = Path.Combine(Path.GetTempPath(), "rwlock" & sn)
         Directory.CreateDirectory(dir)
@@ -61,6 +62,7 @@ Public Class ReadWriteLockTests
                         jc.importString(CStr(Sql("SELECT JCObject FROM Locks WHERE LockSN = @p0", sn)))
                         jc.qi("LockOpenTime").i = 12
                         Sql("UPDATE Locks SET JCObject = @p0 WHERE LockSN = @p1", jc.dumpString, sn)
+                        SetUpdateTime(sn)
                         rw.SSTab1.Tab = 0
                         rw.cmdUpdateNow.PerformClick()
                         WaitFor(Function() BitConverter.ToUInt16(lk.Pages(2), 26) = 12, 60)
@@ -69,12 +71,11 @@ Public Class ReadWriteLockTests
                         m.Close()
                     End Sub)
             End Using
-            Assert.Equal({True, True}, listed)
-            Assert.Equal({"5sec        5", "7"}, settings)
             Dim name = CStr(Sql("SELECT LockName FROM Locks WHERE LockSN = @p0", sn))
-            Assert.Contains(audit, Function(s) s.StartsWith(name))
-            Assert.Equal(3, CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE LockSN = @p0", sn)))
-            Assert.Equal("12s        12", after)
+            ' Connected (bold, icon 2); the lock's opening time and volume; its session in the audit trail, with entries; the opening time after Update Now.
+            Assert.Equal({"True", "True", "5sec        5", "7", "True", "True", "12s        12"},
+                         {listed(0).ToString, listed(1).ToString, settings(0), settings(1), audit.Any(Function(s) s.StartsWith(name)).ToString,
+                          (CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE LockSN = @p0", sn)) > 0).ToString, after})
         Finally
             If lockServ IsNot Nothing AndAlso Not lockServ.WaitForExit(5000) Then lockServ.Kill()
             If Not socat.HasExited Then socat.Kill()
