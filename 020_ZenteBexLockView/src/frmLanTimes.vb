@@ -98,8 +98,8 @@ connection to reactivate the lock's network communication.")
                 checkBox.Checked = False
             End If
         End If
-        ' A Tag of "+" opens the dialog view-only, with the frame and box disabled and OK hidden.
-        If Tag = "+" = False Then
+        ' A Tag of "+" opens the dialog for editing; any other opens it view-only, with the frame and box disabled and OK hidden.
+        If Tag = "+" Then
             EnableMyFrame(Me, fraLANTimes, True, False)
             checkBox.Enabled = True
             If checkBox.Checked = False Then txtLanTimeHH(0).SetFocus()

@@ -145,7 +145,7 @@ Module modDSN
         Dim proc As Process = Nothing
         Try
             proc = Process.Start(New ProcessStartInfo() With {
-                                .FileName = GetAppPath() + "\Privilege.exe",
+                                .FileName = IO.Path.Combine(GetAppPath(), "Privilege.exe"),
                                  .Arguments = $"CreateDSN {name} {Chr(34)}{path}{Chr(34)}",
                                  .CreateNoWindow = True})
 
@@ -170,7 +170,7 @@ Module modDSN
         Dim proc As Process = Nothing
         Try
             proc = Process.Start(New ProcessStartInfo() With {
-                                .FileName = GetAppPath() + "\Privilege.exe",
+                                .FileName = IO.Path.Combine(GetAppPath(), "Privilege.exe"),
                                  .Arguments = $"DeleteDSN {name} {Chr(34)}{driver}{Chr(34)}",
                                  .CreateNoWindow = True})
 

@@ -342,7 +342,7 @@ Partial Public Module modGlobal
         Dim rc As Short
         Dim cbDsn As Short
         Dim cbDescription As Short
-        Dim Env As Integer
+        Dim Env As IntPtr
         Dim Ret As String = ""
         Dim DsnText As New VB6FixedString(1024)
         Dim DSN_Description As New VB6FixedString(1024)
@@ -427,8 +427,12 @@ Partial Public Module modGlobal
                     ' view.
                     ' Mono's registry gives key names in lower case; each is listed as its ODBC Data
                     ' Sources entry spells it, as Windows gives it.
-                    Dim listed = regsubkey.OpenSubKey("ODBC Data Sources")?.GetValueNames()
-                    lst.AddRange(regsubkey.GetSubKeyNames().Select(Function(k) If(listed?.FirstOrDefault(Function(v) String.Equals(v, k, StringComparison.OrdinalIgnoreCase)), k)))
+                    ' The key is closed once read: while a key stays open Mono keeps its values as
+                    ' first read, and Privilege.exe adds and removes data sources in another process.
+                    Using sources = regsubkey.OpenSubKey("ODBC Data Sources")
+                        Dim listed = sources?.GetValueNames()
+                        lst.AddRange(regsubkey.GetSubKeyNames().Select(Function(k) If(listed?.FirstOrDefault(Function(v) String.Equals(v, k, StringComparison.OrdinalIgnoreCase)), k)))
+                    End Using
                 End If
             End If
         End If

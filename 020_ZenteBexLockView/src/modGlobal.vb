@@ -281,7 +281,7 @@ Partial Public Module modGlobal
     ''' <param name="cbDSNMax"> - Length of the szDSN buffer.                                </param>
     ''' <returns> Returns SQL_SUCCESS or SQL_ERROR                                             </returns>
     <DllImport("ODBC32.DLL", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)>
-    Private Function SQLDataSources(ByVal henv As Integer,
+    Private Function SQLDataSources(ByVal henv As IntPtr,
                                     ByVal fdir As Short,
                                     <MarshalAs(UnmanagedType.VBByRefStr)> ByRef szDSN As String,
                                     ByVal cbDSNMax As Short,
@@ -299,7 +299,7 @@ Partial Public Module modGlobal
     ''' SQLAllocEnv to allocate the environment, or call SQLAllocHandle with fHandleType = SQL_HANDLE_ENV.
     ''' </remarks>
     <DllImport("ODBC32.DLL", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)>
-    Private Function SQLAllocEnv(ByRef env As Integer) _
+    Private Function SQLAllocEnv(ByRef env As IntPtr) _
         As Short
     End Function
 

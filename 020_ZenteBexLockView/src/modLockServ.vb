@@ -78,9 +78,9 @@ Module modLockServ
         Dim lsProcess As Process = Nothing
         Try
             Dim currPath = GetAppPath()
-            Dim privilegeExe = currPath & "\Privilege.exe"
+            Dim privilegeExe = IO.Path.Combine(currPath, "Privilege.exe")
             Dim psi = New ProcessStartInfo With {.FileName = privilegeExe,
-               .Arguments = $"CommandLockService {Chr(34)}{currPath & "\LockService\XYNTservice.exe"}{Chr(34)} -r LockService",
+               .Arguments = $"CommandLockService {Chr(34)}{IO.Path.Combine(currPath, "LockService", "XYNTservice.exe")}{Chr(34)} -r LockService",
                .CreateNoWindow = True}
             lsProcess = Process.Start(psi)
             ' This waits with no upper limit. ExitCode below is only readable once the process has
@@ -141,7 +141,7 @@ Module modLockServ
             Else
                 ' This path also runs when installed as server but the service bounced within the
                 ' last minute or so.
-                Process.Start(GetAppPath() & "\LockServ.exe")
+                Process.Start(IO.Path.Combine(GetAppPath(), "LockServ.exe"))
             End If
         Catch ex As Exception
             LogThisIDE(ex)
@@ -173,7 +173,7 @@ Module modLockServ
         If Not IsInstalledAsServer Then Exit Sub
         ' Shell returns the id of the "-k" process it starts. The handle opened on it is closed
         ' straight away, so LockServHandle ends as zero.
-        LockServHandle = OpenProcess(ProcessTerminate, False, Shell(GetAppPath() & "\LockService\XYNTservice.exe -k LockService", AppWinStyle.Hide))
+        LockServHandle = OpenProcess(ProcessTerminate, False, Shell(IO.Path.Combine(GetAppPath(), "LockService", "XYNTservice.exe") & " -k LockService", AppWinStyle.Hide))
         CloseHandle(LockServHandle)
         LockServHandle = IntPtr.Zero
     End Sub

@@ -4,12 +4,20 @@
  * driver's "Setup" in odbcinst.ini; no Debian driver ships one, and unixODBC loads it as a native
  * library, so this one is C. It writes or removes the data source in odbc.ini (the system or user
  * file, as SQLConfigDataSource has chosen) with unixODBC's installer calls; the driver itself can be
- * mdbtools' libmdbodbc.so. Register it, e.g. in odbcinst.ini:
+ * mdbtools' libmdbodbc.so. As Windows' ODBC installer does, the data source is also kept where the
+ * program reads data sources: HKLM\SOFTWARE\ODBC\ODBC.INI (a key per DSN, its driver under "ODBC Data
+ * Sources"), which on this machine is Mono's registry (MONO_REGISTRY_PATH, else /etc/mono/registry: a
+ * folder per key, named in lower case as Mono names it, holding values.xml). Register it, e.g. in odbcinst.ini:
  *   [Microsoft Access Driver (*.mdb)]
  *   Driver=/usr/lib/x86_64-linux-gnu/odbc/libmdbodbc.so
  *   Setup=/path/to/libaccessodbcsetup.so
  * Build: gcc -shared -fPIC -o libaccessodbcsetup.so accessodbcsetup.c -l:libodbcinst.so.2 */
+#include <ctype.h>
+#include <stdio.h>
+#include <stdlib.h>
 #include <string.h>
+#include <sys/stat.h>
+#include <unistd.h>
 
 typedef int BOOL;
 typedef void *HWND;
@@ -35,6 +43,94 @@ static const char *attribute(const char *attributes, const char *key, size_t *le
     return NULL;
 }
 
+/* Text as an XML attribute or element holds it. */
+static void xml(char *out, size_t n, const char *s)
+{
+    size_t len = 0;
+    for (; *s && len + 7 < n; s++) {
+        const char *e = *s == '&' ? "&amp;" : *s == '<' ? "&lt;" : *s == '>' ? "&gt;" : *s == '"' ? "&quot;" : NULL;
+        if (e) { strcpy(out + len, e); len += strlen(e); } else out[len++] = *s;
+    }
+    out[len] = 0;
+}
+
+/* The folder of a key under HKLM\SOFTWARE\ODBC\ODBC.INI in Mono's registry, made if missing. */
+static void regkey(char *dir, size_t n, const char *key, int make)
+{
+    const char *root = getenv("MONO_REGISTRY_PATH");
+    size_t len = snprintf(dir, n, "%s/LocalMachine/software/odbc/odbc.ini/", root ? root : "/etc/mono/registry");
+    for (; *key && len + 1 < n; key++)
+        dir[len++] = tolower((unsigned char)*key);
+    dir[len] = 0;
+    for (char *p = dir + 1; make && *p; p++)
+        if (*p == '/') { *p = 0; mkdir(dir, 0755); *p = '/'; }
+    if (make)
+        mkdir(dir, 0755);
+}
+
+/* Writes the DSN's name and driver into "ODBC Data Sources" (driver NULL: takes it out), keeping the other entries. */
+static BOOL source(const char *dsn, const char *driver)
+{
+    char dir[1024], path[1100], name[620], value[600], *old = NULL;
+    regkey(dir, sizeof dir, "ODBC Data Sources", 1);
+    snprintf(path, sizeof path, "%s/values.xml", dir);
+    FILE *f = fopen(path, "r");
+    if (f) {
+        fseek(f, 0, SEEK_END);
+        long len = ftell(f);
+        rewind(f);
+        old = calloc(len + 1, 1);
+        if (old && fread(old, 1, len, f) != (size_t)len) old[0] = 0;
+        fclose(f);
+    }
+    if (!(f = fopen(path, "w"))) { free(old); return 0; }
+    xml(value, sizeof value, dsn);
+    snprintf(name, sizeof name, "name=\"%s\"", value);
+    fputs("<values>\n", f);
+    for (char *p = old ? strstr(old, "<value ") : NULL, *end; p && (end = strstr(p, "</value>")); p = strstr(end, "<value ")) {
+        end += strlen("</value>");
+        char *attr = strstr(p, "name=");
+        if (!attr || attr > end || strncmp(attr, name, strlen(name)) != 0)
+            fprintf(f, "%.*s\n", (int)(end - p), p);
+    }
+    if (driver) {
+        xml(value, sizeof value, driver);
+        fprintf(f, "<value %s type=\"string\">%s</value>\n", name, value);
+    }
+    fputs("</values>\n", f);
+    free(old);
+    return fclose(f) == 0;
+}
+
+/* The DSN's own key with its attributes (attributes NULL: the key is removed). */
+static BOOL dsnkey(const char *dsn, const char *attributes)
+{
+    char dir[1024], path[1100], key[256], value[1024];
+    regkey(dir, sizeof dir, dsn, attributes != NULL);
+    snprintf(path, sizeof path, "%s/values.xml", dir);
+    if (!attributes) {
+        unlink(path);
+        rmdir(dir);
+        return 1;
+    }
+    FILE *f = fopen(path, "w");
+    if (!f)
+        return 0;
+    fputs("<values>\n", f);
+    for (const char *p = attributes; *p; p += strlen(p) + 1) {
+        const char *eq = strchr(p, '=');
+        if (!eq || (size_t)(eq - p) >= sizeof key / 2 || strncasecmp(p, "DSN=", 4) == 0)
+            continue;
+        memcpy(value, p, eq - p);
+        value[eq - p] = 0;
+        xml(key, sizeof key, value);
+        xml(value, sizeof value, eq + 1);
+        fprintf(f, "<value name=\"%s\" type=\"string\">%s</value>\n", key, value);
+    }
+    fputs("</values>\n", f);
+    return fclose(f) == 0;
+}
+
 BOOL ConfigDSN(HWND parent, WORD request, const char *driver, const char *attributes)
 {
     char dsn[256], key[256], value[1024];
@@ -45,7 +141,7 @@ BOOL ConfigDSN(HWND parent, WORD request, const char *driver, const char *attrib
     memcpy(dsn, v, len + 1);
 
     if (request == ODBC_REMOVE_DSN)
-        return SQLRemoveDSNFromIni(dsn);
+        return SQLRemoveDSNFromIni(dsn) && source(dsn, NULL) && dsnkey(dsn, NULL);
     if (request != ODBC_ADD_DSN && request != ODBC_CONFIG_DSN)
         return 0;
     if (!SQLWriteDSNToIni(dsn, driver))
@@ -62,5 +158,5 @@ BOOL ConfigDSN(HWND parent, WORD request, const char *driver, const char *attrib
         if (!SQLWritePrivateProfileString(dsn, key, value, "odbc.ini"))
             return 0;
     }
-    return 1;
+    return source(dsn, driver) && dsnkey(dsn, attributes);
 }

@@ -29,10 +29,10 @@ Public Class LockUserEditorTests
     End Function
 
     ''' <summary>A keypad lock as the editor's Add Lock stores one: its Locks row and two latches, latch 1 active.</summary>
-    Private Shared Sub SeedLock()
-        Sql("DELETE FROM AccessRights WHERE LockSN = @p0; DELETE FROM AccessRightsGroup WHERE LockSN = @p0; DELETE FROM Latch WHERE LockSN = @p0; DELETE FROM Locks WHERE LockSN = @p0", LockSN)
-        Sql("INSERT INTO Locks (LockSN, LockName, LockLocation, LockType, Voltage, AudioVolume, Reader_KBD, Reader_MAG, Reader_PRX, Reader_BAR, Reader_XBA, JCObject) VALUES (@p0, @p1, '', 'U', '9', '5', 1, 0, 0, 0, 0, '19{LockOpenTime=%5}18{PassageMode=%0}15{NoPinReq=%0}')", LockSN, LockName)
-        Sql("INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES (@p0, 1, 1, 'Latch 1', 1); INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES (@p0, 2, 0, 'Latch 2', 0)", LockSN)
+    Private Shared Sub SeedLock(Optional sn As String = LockSN, Optional name As String = LockName)
+        Sql("DELETE FROM AccessRights WHERE LockSN = @p0; DELETE FROM AccessRightsGroup WHERE LockSN = @p0; DELETE FROM Latch WHERE LockSN = @p0; DELETE FROM Locks WHERE LockSN = @p0", sn)
+        Sql("INSERT INTO Locks (LockSN, LockName, LockLocation, LockType, Voltage, AudioVolume, Reader_KBD, Reader_MAG, Reader_PRX, Reader_BAR, Reader_XBA, JCObject) VALUES (@p0, @p1, '', 'U', '9', '5', 1, 0, 0, 0, 0, '19{LockOpenTime=%5}18{PassageMode=%0}15{NoPinReq=%0}')", sn, name)
+        Sql("INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES (@p0, 1, 1, 'Latch 1', 1); INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES (@p0, 2, 0, 'Latch 2', 0)", sn)
     End Sub
 
     ''' <summary>Logs in, opens the editor from frmMain's menu, runs the work in it, closes both.
@@ -195,5 +195,304 @@ Public Class LockUserEditorTests
 
         Assert.Contains(closed, Function(t) t.Contains("Please choose another PIN." & vbCrLf & "This user has not been saved."))
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM UserDef WHERE UserName = @p0", name)))
+    End Sub
+
+    ''' <summary>Lock Editor: the seeded lock selected, and Edit clicked when editing.</summary>
+    Private Shared Sub SelectLock(f As eLock2_frmLockUser, edit As Boolean, Optional name As String = LockName)
+        f.SSTab1.Tab = 1
+        Application.DoEvents()
+        f.lstLocks.Text = name
+        If edit Then f.cmdEditLock.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub LatchConfigurationSavedWithTheLockShowsAgain()
+        SeedLock()
+        Dim shown As String = Nothing, refused As Boolean
+        Dim closed = InEditor(Sub(f)
+                                  ' Edit the lock, its latch configuration (open time 12 s), then OK.
+                                  SelectLock(f, True)
+                                  f.cmdLatchConfig.PerformClick()
+                                  Assert.True(f.Visible, "the editor comes back")
+                                  f.cmdLockOK.PerformClick()
+                                  ' Opened again (read-only), it shows what was saved.
+                                  SelectLock(f, False)
+                                  f.cmdLatchConfig.PerformClick()
+                              End Sub,
+                              Windows(Of frmLatch32Config)(
+                                  Sub(l)
+                                      ' An open time beyond 64800 s is refused when the box is left.
+                                      l.txtOpenTime.Text = "70000"
+                                      refused = Not l.ValidateChildren()
+                                      l.txtOpenTime.Text = "12"
+                                      l.cmdSave.PerformClick()
+                                  End Sub,
+                                  Sub(l)
+                                      shown = l.txtOpenTime.Text
+                                      l.cmdCancel.PerformClick()
+                                  End Sub))
+
+        Assert.True(refused)
+        Assert.Contains(closed, Function(t) t.Contains("Lock open time must be a value between 0 and 64800 seconds"))
+        Assert.Contains("{LockOpenTime=%12}", CStr(Sql("SELECT JCObject FROM Locks WHERE LockSN = @p0", LockSN)))
+        Assert.Equal("12", shown)
+    End Sub
+
+    ''' <summary>The seeded lock's JCObject as the program reads it.</summary>
+    Private Shared Function Jco(Optional sn As String = LockSN) As ZenteBex.JColDLL.jCollection
+        Dim j As New ZenteBex.JColDLL.jCollection
+        j.importString(CStr(Sql("SELECT JCObject FROM Locks WHERE LockSN = @p0", sn)))
+        Return j
+    End Function
+
+    ''' <summary>Edits the seeded lock: opens a window with its button, then OK saves the lock;
+    ''' selects the lock again and opens the window read-only.</summary>
+    Private Shared Function EditAndReopen(button As Func(Of eLock2_frmLockUser, Button), onModal As Func(Of Form, Boolean)) As List(Of String)
+        Return InEditor(Sub(f)
+                            SelectLock(f, True)
+                            button(f).PerformClick()
+                            f.cmdLockOK.PerformClick()
+                            SelectLock(f, False)
+                            button(f).PerformClick()
+                        End Sub, onModal)
+    End Function
+
+    <Fact>
+    Public Sub BadCredentialLockoutSavedWithTheLockShowsAgain()
+        SeedLock()
+        Dim shown As String = Nothing
+        Dim closed = EditAndReopen(Function(f) f.cmdBadCred,
+                                   Windows(Of frmBadCred)(
+                                       Sub(b)
+                                           Activate(b)
+                                           b.txtLockout2.Text = "0"
+                                           b.cmdOK.PerformClick()
+                                           b.txtLockout1.Text = "4" : b.txtLockout2.Text = "6" : b.txtLockout3.Text = "7"
+                                           b.cmdOK.PerformClick()
+                                       End Sub,
+                                       Sub(b)
+                                           Activate(b)
+                                           shown = String.Join("|", b.optLockoutOn.Value, b.txtLockout1.Text, b.txtLockout2.Text, b.txtLockout3.Text, b.cmdOK.Visible)
+                                           b.cmdExit.PerformClick()
+                                       End Sub))
+
+        Assert.Contains(closed, Function(t) t.Contains("Lock Out is set ON but a Lock Out value is set to zero"))
+        Dim p = Jco().qi("BadPinPenalties")
+        Assert.Equal({4, 360, 420}, {p.qi("Count").ii(0), p.qi("BaseTime").ii(0), p.qi("Penalty").ii(0)})
+        Assert.Equal("True|4|6|7|False", shown)
+    End Sub
+
+    <Fact>
+    Public Sub DoorSwitchAlarmSavedWithTheLockShowsAgain()
+        SeedLock()
+        Dim shown As String = Nothing
+        Dim closed = EditAndReopen(Function(f) f.cmdDoorSwitch,
+                                   Windows(Of frmDoorSwitch)(
+                                       Sub(d)
+                                           Activate(d)
+                                           d.chkAuxSwitch.Checked = True
+                                           d.chkBreakin.Checked = True
+                                           d.chkAjar.Checked = True
+                                           d.cmbDoorVolume.ListIndex = 3
+                                           d.cmdOK.PerformClick()
+                                           d.txtAjar.Text = "90"
+                                           d.cmdOK.PerformClick()
+                                       End Sub,
+                                       Sub(d)
+                                           Activate(d)
+                                           shown = String.Join("|", d.chkAuxSwitch.Checked, d.chkBreakin.Checked, d.chkAjar.Checked, d.txtAjar.Text, d.cmbDoorVolume.ListIndex, d.cmdOK.Visible)
+                                           d.cmdExit.PerformClick()
+                                       End Sub))
+
+        Assert.Contains(closed, Function(t) t.Contains("You have activated the Door Ajar alarm but did not enter a valid Ajar period."))
+        Dim a = Jco().qi("DoorAlarm")
+        Assert.Equal({1, 1, 90, 3}, {a.qi("AuxSwitch").ii(0), a.qi("BreakIn").ii(0), a.qi("Ajar").ii(0), a.qi("DoorVolume").ii(0)})
+        Assert.Equal("True|True|True|90|3|False", shown)
+    End Sub
+
+    ''' <summary>A cabinet with a display whose network is on (its serial number's state byte 02).</summary>
+    Private Const NetSN As String = "7730270200000004", NetName As String = "H-lockuser L4"
+
+    ''' <summary>The cabinet seeded as the editor stores it, its network on with its LAN times.</summary>
+    Private Shared Sub SeedNetLock()
+        SeedLock(NetSN, NetName)
+        Dim j = Jco(NetSN)
+        j.AddList("LanTimes", New ZenteBex.JColDLL.jCollection)
+        j.qi("LanTimes").qi("SuccessRepeat").i = 3600
+        j.qi("LanTimes").qi("RetryRepeat").i = 300
+        j.qi("LanTimes").qi("RetryCount").i = 3
+        j.qi("LanTimes").qi("FailureRepeat").i = 7200
+        j.qi("NetworkLock").i = 1
+        Sql("UPDATE Locks SET JCObject = @p0 WHERE LockSN = @p1", j.dumpString(), NetSN)
+    End Sub
+
+    <Fact>
+    Public Sub NetworkTimesSavedWithTheLockShowAgain()
+        SeedNetLock()
+        Dim shown As String = Nothing
+        Dim closed = InEditor(Sub(f)
+                                  SelectLock(f, True, NetName)
+                                  f.cmdLanTimes.PerformClick()
+                                  f.cmdLockOK.PerformClick()
+                                  SelectLock(f, False, NetName)
+                                  f.cmdLanTimes.PerformClick()
+                              End Sub,
+                              Windows(Of frmLanTimes)(
+                                  Sub(l)
+                                      Activate(l)
+                                      l.txtLanTimeHH(0).Text = "00" : l.txtLanTimeMM(0).Text = "00"
+                                      l.cmdOK.PerformClick()
+                                      l.txtLanTimeHH(0).Text = "02" : l.txtLanTimeMM(0).Text = "30"
+                                      l.cmdOK.PerformClick()
+                                  End Sub,
+                                  Sub(l)
+                                      Activate(l)
+                                      shown = String.Join("|", l.txtLanTimeHH(0).Text, l.txtLanTimeMM(0).Text, l.cmdOK.Visible)
+                                      l.cmdExit.PerformClick()
+                                  End Sub))
+
+        Assert.Contains(closed, Function(t) t.Contains("Update Interval cannot be 00:00."))
+        Assert.Equal(9000, Jco(NetSN).qi("LanTimes").qi("SuccessRepeat").ii(0))
+        Assert.Equal("02|30|False", shown)
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedLockOptionSavedShowsAgain()
+        SeedNetLock()
+        Dim shown As String = Nothing
+        InEditor(Sub(f)
+                     SelectLock(f, True, NetName)
+                     f.btnAdv.PerformClick()
+                     SelectLock(f, False, NetName)
+                     f.btnAdv.PerformClick()
+                 End Sub,
+                 Windows(Of ZenteBex.LockView.View.Forms.LockOptionsForm)(
+                     Sub(o)
+                         ' Advanced: "Show 'Menu Screen' to all users", then OK.
+                         Dim menu = AllControls(o).OfType(Of DevExpress.XtraEditors.CheckEdit)().Single()
+                         menu.Checked = True
+                         AllControls(o).OfType(Of Button)().Single(Function(b) b.DialogResult = DialogResult.OK).PerformClick()
+                     End Sub,
+                     Sub(o)
+                         Dim menu = AllControls(o).OfType(Of DevExpress.XtraEditors.CheckEdit)().Single()
+                         shown = String.Join("|", menu.Checked, menu.Enabled)
+                         o.Close()
+                     End Sub))
+
+        Assert.Equal(1, Jco(NetSN).qi("TempList").qi("SelectFC").ii(0))
+        Assert.Equal("True|False", shown)
+    End Sub
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    <Fact>
+    Public Sub LockAlertsSavedShowAgain()
+        SeedLock()
+        Dim shown As String = Nothing
+        Dim closed = InEditor(Sub(f)
+                                  SelectLock(f, False)
+                                  f.cmdAlertSetup.PerformClick()
+                                  f.cmdAlertSetup.PerformClick()
+                              End Sub,
+                              Windows(Of frmLockAlertConfig)(
+                                  Sub(a)
+                                      Activate(a)
+                                      ' The lock's own settings: a low battery alert at the second level.
+                                      a.optGlobal(1).Value = True
+                                      a.chkLowBat.Checked = True
+                                      a.cmbBatteryState.ListIndex = 1
+                                      ' Close with changes asks first; the answer closes nothing.
+                                      a.cmdClose.PerformClick()
+                                      a.cmdSave.PerformClick()
+                                  End Sub,
+                                  Sub(a)
+                                      Activate(a)
+                                      shown = String.Join("|", a.optGlobal(1).Value, a.chkLowBat.Checked, a.cmbBatteryState.ListIndex)
+                                      a.cmdClose.PerformClick()
+                                  End Sub))
+
+        Assert.Contains(closed, Function(t) t.Contains("If you continue you will lose changes you have made."))
+        Dim al = Jco().qi("Alerts")
+        Assert.Equal({0, 2}, {al.qi("Global").ii(1), al.qi("BattAlert").ii(0)})
+        Assert.Equal("True|True|1", shown)
+    End Sub
+
+    <Fact>
+    Public Sub PersonalMessagesOfAUserAndOfALockAreStoredAndListed()
+        Const sn = "7730610000000005", name = "H-lockuser L5"
+        SeedLock(sn, name)
+        Dim uid = SeedUser(Tag & "-u7", "737001")
+        Sql("DELETE FROM Reminders WHERE ReminderID IN (SELECT ReminderID FROM LockUserReminders WHERE UserID = @p0 OR LockSN = @p1); DELETE FROM LockUserReminders WHERE UserID = @p0 OR LockSN = @p1", uid, sn)
+        Dim shown As New List(Of String)
+        Dim write = Sub(m As frmPersonalMessages, text As String)
+                        m.cmdAdd.PerformClick()
+                        m.cmdSave.PerformClick()
+                        m.txtFullMsg.Text = text
+                        m.cmdSave.PerformClick()
+                        m.cmdClose.PerformClick()
+                    End Sub
+        Dim list = Sub(m As frmPersonalMessages)
+                       shown.Add(String.Join(",", Enumerable.Range(0, m.lstMsgs.ListCount).Select(Function(i) m.lstMsgs.List(CShort(i)))))
+                       m.cmdClose.PerformClick()
+                   End Sub
+        ' User messages are offered on a DortaTro system (Config.ini's LOCKSTYLE, read as frmMain opens).
+        clsSysParamUtil.SetIni("LOCKSTYLE", "DortaTro")
+        Try
+            Dim closed = InEditor(Sub(f)
+                                      f.lstUserEdit.Text = Tag & "-u7"
+                                      f.cmdMsgUser.PerformClick()
+                                      f.cmdMsgUser.PerformClick()
+                                      SelectLock(f, False, name)
+                                      f.cmdMsgLock.PerformClick()
+                                      f.cmdMsgLock.PerformClick()
+                                  End Sub,
+                                  Windows(Of frmPersonalMessages)(Sub(m) write(m, "H21 USER MSG"), list, Sub(m) write(m, "H21 LOCK MSG"), list))
+
+            Assert.Contains(closed, Function(t) t.Contains("You cannot save an empty message."))
+            Assert.Equal("H21 USER MSG", CStr(Sql("SELECT R.RemText FROM Reminders R INNER JOIN LockUserReminders L ON L.ReminderID = R.ReminderID WHERE L.UserID = @p0", uid)))
+            Assert.Equal("H21 LOCK MSG", CStr(Sql("SELECT R.RemText FROM Reminders R INNER JOIN LockUserReminders L ON L.ReminderID = R.ReminderID WHERE L.LockSN = @p0", sn)))
+            Assert.Equal(2, shown.Count)
+            Assert.Contains("H21 USER MSG", shown(0))
+            Assert.Contains("H21 LOCK MSG", shown(1))
+        Finally
+            clsSysParamUtil.SetIni("LOCKSTYLE", "eLock4")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DayTimeRestrictionsSavedWithTheUserShowAgain()
+        Dim name = Tag & "-u6"
+        Dim uid = SeedUser(name, "736001")
+        Dim shown As String = Nothing
+        Dim closed = InEditor(Sub(f)
+                                  f.lstUserEdit.Text = name
+                                  f.cmdEditUser.PerformClick()
+                                  f.cmdDayTime.PerformClick()
+                                  f.cmdUserEditOK.PerformClick()
+                                  f.lstUserEdit.Text = name
+                                  f.cmdDayTime.PerformClick()
+                              End Sub,
+                              Windows(Of frmDayTime)(
+                                  Sub(d)
+                                      ' Restricted: Monday only, first without times (refused), then 8 to 5.
+                                      d.optRes.Value = True
+                                      For Each c In {d.chkSun, d.chkTue, d.chkWed, d.chkThu, d.chkFri, d.chkSat}
+                                          c.Checked = False
+                                      Next
+                                      d.chkMon.Checked = True
+                                      d.cmdOK.PerformClick()
+                                      d.txtMonF.Text = "08:00 AM" : d.txtMonT.Text = "05:00 PM"
+                                      d.cmdOK.PerformClick()
+                                  End Sub,
+                                  Sub(d)
+                                      shown = String.Join("|", d.optRes.Value, d.chkMon.Checked, d.txtMonF.Text, d.txtMonT.Text, d.chkTue.Checked)
+                                      d.cmdClose.PerformClick()
+                                  End Sub))
+
+        Assert.Contains(closed, Function(t) t.Contains("Monday is checked to have access, but no times have been selected."))
+        Assert.Equal("08:00 AM|05:00 PM|No Access", Sql("SELECT CONCAT(D.MonF, '|', D.MonT, '|', D.TueF) FROM DayTimeRestrictions D INNER JOIN UserDef U ON U.DTRID = D.DTRID WHERE U.UserID = @p0", uid))
+        Assert.Equal("True|True|08:00 AM|05:00 PM|False", shown)
     End Sub
 End Class

@@ -67,6 +67,7 @@ Friend Module LockViewSession
     Friend Function LogIn() As frmMain
         ' As in a new LockView process (an earlier test's frmMain unloaded and dropped the latches).
         IsMainOpen = False
+        IsLoginOpen = False
         LatchIs = New ZenteBex.JColDLL.jCollection
         LatchToBe = New ZenteBex.JColDLL.jCollection
         ' ... and no ApplicationExit6 (an earlier test's end of LockView) under way.
@@ -96,11 +97,35 @@ Friend Module LockViewSession
         GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Types the user and password into the login and clicks OK.</summary>
+    ''' <summary>Shows the login as LockView does, behind its licence check: the login's Activate
+    ''' runs its own setup after AppLaunchOk (PrepLoginDsn: the DSN list, GetDsns) and passes over
+    ''' only that check, as it does while frmMain is open; then types the user and password and clicks OK.</summary>
     Friend Sub ClickOk(login As frmLogin, user As String, password As String)
-        Dsn = DsnName
+        login.Show()
+        IsMainOpen = True
+        Try
+            Activate(login)
+        Finally
+            IsMainOpen = False
+        End Try
         login.txtUserName.Text = user
         login.txtPassword.Text = password
         GetType(frmLogin).GetMethod("cmdOK_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(login, Nothing)
     End Sub
+
+    ''' <summary>For the modal windows of type T that a job opens: the first gets the first
+    ''' step, the next the second, ..., each run after the tick that found it (a step may open modal
+    ''' windows of its own). The test works in these; other modal windows are closed.</summary>
+    Friend Function Windows(Of T As Form)(ParamArray steps() As Action(Of T)) As Func(Of Form, Boolean)
+        Dim seen As New List(Of Form)
+        Return Function(w)
+                   If Not TypeOf w Is T Then Return False
+                   If Not seen.Contains(w) AndAlso seen.Count < steps.Length Then
+                       Dim [step] = steps(seen.Count)
+                       seen.Add(w)
+                       w.BeginInvoke(Sub() [step](DirectCast(w, T)))
+                   End If
+                   Return True
+               End Function
+    End Function
 End Module

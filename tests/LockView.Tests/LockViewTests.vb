@@ -51,5 +51,9 @@ Public Class LockViewTests
 
         Assert.Contains(closed, Function(s) s.Contains("Invalid username or password"))
         Assert.False(login.IsDisposed)
+        ' The login's own setup listed this machine's DSN (registry and ODBC) and chose it.
+        Assert.Equal({"Main"}, login.cmbDSNs.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray())
+        Assert.Equal("Log in to: Main", login.lblLoginDB.Caption)
+        Assert.Equal(DsnName, Dsn)
     End Sub
 End Class

@@ -168,4 +168,142 @@ Public Class OperatorAndSettingsTests
             Sql("UPDATE DbKeys SET DbKeyValue = @p0 WHERE DbKeyName = 'TcpPort'", If(was, "4308"))
         End Try
     End Sub
+
+    ''' <summary>The Access driver registered with its setup part (stubs/AccessOdbcSetup, built beside
+    ''' the tests), as the README registers it for Privilege.exe's CREATEDSN.</summary>
+    Private Shared Sub RegisterAccessDriver()
+        Dim psi As New ProcessStartInfo("odbcinst", "-i -d -r") With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Using p = Process.Start(psi)
+            p.StandardInput.Write("[Microsoft Access Driver (*.mdb)]" & vbLf & "Driver=/usr/lib/x86_64-linux-gnu/odbc/libmdbodbc.so" & vbLf &
+                                  "Setup=" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "libaccessodbcsetup.so") & vbLf)
+            p.StandardInput.Close()
+            p.WaitForExit()
+        End Using
+    End Sub
+
+    Private Shared Function Listed(o As frmOptions) As String()
+        Return o.cmbDSNs.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+    End Function
+
+    ''' <summary>Settings > DSN for an existing database: the DSN names the file, through
+    ''' Privilege.exe; the list shows it selected. Delete DSN (answered Yes) removes it again.</summary>
+    <Fact>
+    Public Sub DsnForAnExistingDatabaseIsAddedAndDeleteDsnRemovesIt()
+        RegisterAccessDriver()
+        Dim mdb = Path.Combine(Path.GetTempPath(), "H21 exist.mdb")
+        File.WriteAllText(mdb, "")
+        Dim added As String() = Nothing, selected As String = Nothing, deleted As String() = Nothing, ini As String = Nothing
+        Dim forms = Windows(Of frmAddNewDSN)(
+            Sub(a)
+                ' A name in use is refused, then the new one is taken.
+                a.txtDSNName.Text = "Main"
+                a.txtFilename.Text = mdb
+                a.cmdOK.PerformClick()
+                a.txtDSNName.Text = "H21exist"
+                a.cmdOK.PerformClick()
+            End Sub)
+        Dim closed = InSettings(Sub(o)
+                                    o.cmdExistDSN.PerformClick()
+                                    added = Listed(o)
+                                    selected = o.cmbDSNs.Text
+                                    ini = File.ReadAllText("/etc/odbc.ini")
+                                    o.cmdDeleteDSN.PerformClick()
+                                    deleted = Listed(o)
+                                    o.cmdCancel.PerformClick()
+                                End Sub,
+                                Function(f)
+                                    If f.Text <> "LockView - Question" Then Return forms(f)
+                                    Click(f, "Yes")
+                                    Return True
+                                End Function)
+
+        Assert.Contains(closed, Function(s) s.Contains("That DSN name is already in use."))
+        Assert.Contains("H21exist", added)
+        Assert.Equal("H21exist", selected)
+        Assert.Contains("[LockView5-H21exist]" & vbLf & "Driver=Microsoft Access Driver (*.mdb)" & vbLf & "DBQ=" & mdb, ini)
+        Assert.DoesNotContain("H21exist", deleted)
+        Assert.Contains("Main", deleted)
+        Assert.DoesNotContain("[LockView5-H21exist]", File.ReadAllText("/etc/odbc.ini"))
+    End Sub
+
+    ''' <summary>Settings > Create DSN: a new database file from the program's template and its DSN,
+    ''' through Privilege.exe; a file that exists already is refused.</summary>
+    <Fact>
+    Public Sub CreateDsnMakesTheDatabaseFromTheTemplateAndItsDsn()
+        RegisterAccessDriver()
+        Dim taken = Path.Combine(Path.GetTempPath(), "H21 taken.mdb"), mdb = Path.Combine(Path.GetTempPath(), "H21 new.mdb")
+        File.WriteAllText(taken, "")
+        File.Delete(mdb)
+        Dim added As String() = Nothing, ini As String = Nothing
+        Dim forms = Windows(Of frmAddNewDSN)(
+            Sub(a)
+                a.txtDSNName.Text = "H21new"
+                a.txtFilename.Text = taken
+                a.cmdOK.PerformClick()
+                a.txtFilename.Text = mdb
+                a.cmdOK.PerformClick()
+            End Sub)
+        Try
+            Dim closed = InSettings(Sub(o)
+                                        o.cmdAddNewDSN.PerformClick()
+                                        added = Listed(o)
+                                        ini = File.ReadAllText("/etc/odbc.ini")
+                                        o.cmdCancel.PerformClick()
+                                    End Sub, forms)
+
+            Assert.Contains(closed, Function(s) s.Contains("File already exists, please enter a new database filename."))
+            Assert.Contains("H21new", added)
+            Assert.Contains("[LockView5-H21new]" & vbLf & "Driver=Microsoft Access Driver (*.mdb)" & vbLf & "DBQ=" & mdb, ini)
+            Assert.Equal(File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LockView5.tpl")), File.ReadAllBytes(mdb))
+        Finally
+            Process.Start("mono", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Privilege.exe") & " DELETEDSN LockView5-H21new ""Microsoft Access Driver (*.mdb)""").WaitForExit()
+        End Try
+    End Sub
+
+    ''' <summary>Settings > Server activity: a server's IP and port that answer are kept (DbKeys
+    ''' MRUIpPort) and shown when the viewer opens again; a port where nothing answers is refused.
+    ''' LockView here connects to LockServ (started without -k).</summary>
+    <Fact>
+    Public Sub ServerActivityKeepsTheServerThatAnswers()
+        Dim was = CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'MRUIpPort'"))
+        Dim server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0), dead As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        server.Start()
+        dead.Start()
+        Dim port = CType(server.LocalEndpoint, Net.IPEndPoint).Port, deadPort = CType(dead.LocalEndpoint, Net.IPEndPoint).Port
+        dead.Stop()
+        Dim shown As String = Nothing
+        Dim viewers = Windows(Of frmServerActivity)(
+            Sub(s)
+                Activate(s)
+                For Each p In {deadPort, port}
+                    s.cmdIpPort.PerformClick()
+                    s.txtIP.Text = "127.0.0.1"
+                    s.txtPort.Text = CStr(p)
+                    s.cmdIpPort.PerformClick()
+                Next
+                s.cmdDone.PerformClick()
+            End Sub,
+            Sub(s)
+                Activate(s)
+                shown = s.txtIP.Text & ":" & s.txtPort.Text & "|" & s.Caption
+                s.cmdDone.PerformClick()
+            End Sub)
+        Try
+            Dim closed = InSettings(Sub(o)
+                                        Constant.LsNoConnect = False
+                                        o.cmdLsActivity.PerformClick()
+                                        o.cmdLsActivity.PerformClick()
+                                        o.Close()
+                                    End Sub, viewers)
+
+            Assert.Contains(closed, Function(s) s.Contains("Please verify or edit the Server IP and Port."))
+            Assert.Equal("127.0.0.1:" & port, CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'MRUIpPort'")))
+            Assert.Equal("127.0.0.1:" & port & "|Lockserver Activity", shown)
+        Finally
+            Constant.LsNoConnect = True
+            server.Stop()
+            Sql("DELETE FROM DbKeys WHERE DbKeyName = 'MRUIpPort'")
+            If was IsNot Nothing Then Sql("INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('MRUIpPort', @p0, GETDATE())", was)
+        End Try
+    End Sub
 End Class
