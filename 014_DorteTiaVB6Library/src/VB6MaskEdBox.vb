@@ -52,8 +52,11 @@ Public Class VB6MaskEdBox
                     MyBase.Text = SaveFocusText
                     SaveFocusText = Nothing
                 End If
-                '// Restore the .NET mask
+                '// Restore the .NET mask (Mono's base control empties its text when the mask is set,
+                '// so the text is put back under the mask)
+                Dim shown As String = MyBase.Text
                 MyBase.Mask = m_NetMask
+                If MyBase.Text <> shown Then MyBase.Text = shown
             Finally
                 ' Always reset, so a failed assignment cannot leave Change events suppressed.
                 ignoreChange = False

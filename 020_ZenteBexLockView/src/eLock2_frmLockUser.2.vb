@@ -289,7 +289,11 @@ Partial Friend Class eLock2_frmLockUser
         Else
             frmLatch32Config.Tag = "-"
         End If
+        ' As for the other windows of the lock: while it is open, the editor's Deactivate does not
+        ' take the focus back.
+        _subFormOpen = True
         frmLatch32Config.Show(vbModal)
+        _subFormOpen = False
         ' Runs after the modal dialog closes so the options frame reflects any latch changes made
         ' there.
         ConfigMyVoltageOptionsFrame()

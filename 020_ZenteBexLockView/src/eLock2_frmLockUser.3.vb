@@ -176,7 +176,9 @@ Partial Friend Class eLock2_frmLockUser
     Private Sub cmdDayTime_Click() Handles cmdDayTime.Click 'cmdDayTime.Click
         Try
             Dim dayTimeForm As New frmDayTime(Me)
+            _subFormOpen = True
             dayTimeForm.Show(vbModal)
+            _subFormOpen = False
             DayTime_Refresh()
         Catch ex As Exception
             LogThisIDE(ex)

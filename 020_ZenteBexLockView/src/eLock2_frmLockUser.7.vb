@@ -621,7 +621,10 @@ Partial Friend Class eLock2_frmLockUser
         Dim frm As New LockOptionsForm(_product, jc, txtLockSN.Text)
 
         ' The lock is saved and pushed only when the options dialog returns OK.
-        If frm.ShowDialog(Me) = DialogResult.OK Then
+        _subFormOpen = True
+        Dim result = frm.ShowDialog(Me)
+        _subFormOpen = False
+        If result = DialogResult.OK Then
             DoSaveLockCleanup()
             UpdateConnectedLock(False, 12)
         End If

@@ -23,8 +23,10 @@ Public Module modTime
     Function GetTzNameArray() As String()
         Dim regKey = Registry.LocalMachine.OpenSubKey(WindowsTimezonesSubkey)
         If regKey Is Nothing Then
-            ' A missing registry key yields an empty array rather than Nothing.
-            Return {}
+            ' No Windows time zone keys (Mono): this system's zones, named as Windows names its own,
+            ' e.g. "(UTC-05:00) America/New_York".
+            Return TimeZoneInfo.GetSystemTimeZones().Select(Function(z) $"(UTC{If(z.BaseUtcOffset = TimeSpan.Zero, "", If(z.BaseUtcOffset < TimeSpan.Zero, "-", "+") & z.BaseUtcOffset.ToString("hh\:mm"))}) {z.Id}").
+                OrderBy(Function(tzName) GetTZbiasFromName(tzName)).ToArray()
         End If
         Dim subKeyNames = regKey.GetSubKeyNames()
         Return subKeyNames.Select(Function(key) clsSysParamUtil.GetTzNameFromRegKey(WindowsTimezonesSubkey, key)). _

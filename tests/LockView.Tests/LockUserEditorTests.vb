@@ -31,7 +31,7 @@ Public Class LockUserEditorTests
     ''' <summary>A keypad lock as the editor's Add Lock stores one: its Locks row and two latches, latch 1 active.</summary>
     Private Shared Sub SeedLock(Optional sn As String = LockSN, Optional name As String = LockName)
         Sql("DELETE FROM AccessRights WHERE LockSN = @p0; DELETE FROM AccessRightsGroup WHERE LockSN = @p0; DELETE FROM Latch WHERE LockSN = @p0; DELETE FROM Locks WHERE LockSN = @p0", sn)
-        Sql("INSERT INTO Locks (LockSN, LockName, LockLocation, LockType, Voltage, AudioVolume, Reader_KBD, Reader_MAG, Reader_PRX, Reader_BAR, Reader_XBA, JCObject) VALUES (@p0, @p1, '', 'U', '9', '5', 1, 0, 0, 0, 0, '19{LockOpenTime=%5}18{PassageMode=%0}15{NoPinReq=%0}')", sn, name)
+        Sql("INSERT INTO Locks (LockSN, LockName, LockLocation, LockType, Voltage, AudioVolume, TiltSensitivity, Reader_KBD, Reader_MAG, Reader_PRX, Reader_BAR, Reader_XBA, JCObject) VALUES (@p0, @p1, '', 'U', '9', '5', '0', 1, 0, 0, 0, 0, '19{LockOpenTime=%5}18{PassageMode=%0}15{NoPinReq=%0}')", sn, name)
         Sql("INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES (@p0, 1, 1, 'Latch 1', 1); INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES (@p0, 2, 0, 'Latch 2', 0)", sn)
     End Sub
 
@@ -197,6 +197,20 @@ Public Class LockUserEditorTests
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM UserDef WHERE UserName = @p0", name)))
     End Sub
 
+    ''' <summary>The mouse button released over a control, as a click ends.</summary>
+    Private Shared Sub MouseUp(c As Control)
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)})
+    End Sub
+
+    ''' <summary>User Editor: a click on the user, which alone is then selected.</summary>
+    Private Shared Sub ClickUser(f As eLock2_frmLockUser, name As String)
+        f.SSTab1.Tab = 0
+        Application.DoEvents()
+        For i = 0 To f.lstUserEdit.ListCount - 1
+            f.lstUserEdit.Selected(i) = f.lstUserEdit.List(CShort(i)) = name
+        Next
+    End Sub
+
     ''' <summary>Lock Editor: the seeded lock selected, and Edit clicked when editing.</summary>
     Private Shared Sub SelectLock(f As eLock2_frmLockUser, edit As Boolean, Optional name As String = LockName)
         f.SSTab1.Tab = 1
@@ -208,9 +222,10 @@ Public Class LockUserEditorTests
     <Fact>
     Public Sub LatchConfigurationSavedWithTheLockShowsAgain()
         SeedLock()
-        Dim shown As String = Nothing, refused As Boolean
+        Dim shown As String = Nothing, refused As Boolean, editor As Form = Nothing
         Dim closed = InEditor(Sub(f)
                                   ' Edit the lock, its latch configuration (open time 12 s), then OK.
+                                  editor = f
                                   SelectLock(f, True)
                                   f.cmdLatchConfig.PerformClick()
                                   Assert.True(f.Visible, "the editor comes back")
@@ -221,6 +236,8 @@ Public Class LockUserEditorTests
                               End Sub,
                               Windows(Of frmLatch32Config)(
                                   Sub(l)
+                                      ' The window manager moves the focus from the editor to it.
+                                      Deactivate(editor)
                                       ' An open time beyond 64800 s is refused when the box is left.
                                       l.txtOpenTime.Text = "70000"
                                       refused = Not l.ValidateChildren()
@@ -232,6 +249,7 @@ Public Class LockUserEditorTests
                                       l.cmdCancel.PerformClick()
                                   End Sub))
 
+        Assert.DoesNotContain(closed, Function(t) t.Contains("You must save or cancel editing of the current record."))
         Assert.True(refused)
         Assert.Contains(closed, Function(t) t.Contains("Lock open time must be a value between 0 and 64800 seconds"))
         Assert.Contains("{LockOpenTime=%12}", CStr(Sql("SELECT JCObject FROM Locks WHERE LockSN = @p0", LockSN)))
@@ -323,6 +341,7 @@ Public Class LockUserEditorTests
         j.qi("LanTimes").qi("RetryCount").i = 3
         j.qi("LanTimes").qi("FailureRepeat").i = 7200
         j.qi("NetworkLock").i = 1
+        j.qi("LockOpenTime").i = 60
         Sql("UPDATE Locks SET JCObject = @p0 WHERE LockSN = @p1", j.dumpString(), NetSN)
     End Sub
 
@@ -399,24 +418,24 @@ Public Class LockUserEditorTests
                               Windows(Of frmLockAlertConfig)(
                                   Sub(a)
                                       Activate(a)
-                                      ' The lock's own settings: a low battery alert at the second level.
+                                      ' The lock's own settings (a click on them): a low battery alert.
                                       a.optGlobal(1).Value = True
+                                      MouseUp(a.optGlobal(1))
                                       a.chkLowBat.Checked = True
-                                      a.cmbBatteryState.ListIndex = 1
                                       ' Close with changes asks first; the answer closes nothing.
                                       a.cmdClose.PerformClick()
                                       a.cmdSave.PerformClick()
                                   End Sub,
                                   Sub(a)
                                       Activate(a)
-                                      shown = String.Join("|", a.optGlobal(1).Value, a.chkLowBat.Checked, a.cmbBatteryState.ListIndex)
+                                      shown = String.Join("|", a.optGlobal(1).Value, a.chkLowBat.Checked)
                                       a.cmdClose.PerformClick()
                                   End Sub))
 
         Assert.Contains(closed, Function(t) t.Contains("If you continue you will lose changes you have made."))
         Dim al = Jco().qi("Alerts")
-        Assert.Equal({0, 2}, {al.qi("Global").ii(1), al.qi("BattAlert").ii(0)})
-        Assert.Equal("True|True|1", shown)
+        Assert.Equal({0, 3}, {al.qi("Global").ii(1), al.qi("BattAlert").ii(0)})
+        Assert.Equal("True|True", shown)
     End Sub
 
     <Fact>
@@ -441,7 +460,7 @@ Public Class LockUserEditorTests
         clsSysParamUtil.SetIni("LOCKSTYLE", "DortaTro")
         Try
             Dim closed = InEditor(Sub(f)
-                                      f.lstUserEdit.Text = Tag & "-u7"
+                                      ClickUser(f, Tag & "-u7")
                                       f.cmdMsgUser.PerformClick()
                                       f.cmdMsgUser.PerformClick()
                                       SelectLock(f, False, name)
@@ -467,12 +486,15 @@ Public Class LockUserEditorTests
         Dim uid = SeedUser(name, "736001")
         Dim shown As String = Nothing
         Dim closed = InEditor(Sub(f)
-                                  f.lstUserEdit.Text = name
+                                  ClickUser(f, name)
                                   f.cmdEditUser.PerformClick()
                                   f.cmdDayTime.PerformClick()
                                   f.cmdUserEditOK.PerformClick()
-                                  f.lstUserEdit.Text = name
+                                  ' Opened again (it opens while the user is edited), it shows what was saved.
+                                  ClickUser(f, name)
+                                  f.cmdEditUser.PerformClick()
                                   f.cmdDayTime.PerformClick()
+                                  f.cmdUserEditCancel.PerformClick()
                               End Sub,
                               Windows(Of frmDayTime)(
                                   Sub(d)

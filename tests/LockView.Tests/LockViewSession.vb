@@ -97,6 +97,11 @@ Friend Module LockViewSession
         GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>What a window manager does to a window when another takes the focus from it.</summary>
+    Friend Sub Deactivate(f As Form)
+        GetType(Form).GetMethod("OnDeactivate", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Shows the login as LockView does, behind its licence check: the login's Activate
     ''' runs its own setup after AppLaunchOk (PrepLoginDsn: the DSN list, GetDsns) and passes over
     ''' only that check, as it does while frmMain is open; then types the user and password and clicks OK.</summary>

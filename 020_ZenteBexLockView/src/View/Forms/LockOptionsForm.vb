@@ -74,7 +74,7 @@ Public Class LockOptionsForm
             If _jcol.Find("TempList") Is Nothing Then _jcol.AddList("TempList",
                                                                     New JColDLL.jCollection)
             ' Checked stores 1 and unchecked stores 9.
-            _jcol.Find("TempList.SelectFC").i = If(_hasMenuScreen.Checked, 1, 9)
+            _jcol.qi("TempList").qi("SelectFC").i = If(_hasMenuScreen.Checked, 1, 9)
             Dim newJcol = _jcol.clone.dumpString
             If oldJcol <> newJcol Then
                 Controllers.LocksController.UpdateJcObjectNow(_jcol.dumpString, _sn)
