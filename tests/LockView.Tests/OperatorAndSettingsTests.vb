@@ -203,6 +203,9 @@ Public Class OperatorAndSettingsTests
                 a.cmdOK.PerformClick()
             End Sub)
         Dim closed = InSettings(Sub(o)
+                                    ' The DSN buttons are on the Database tab.
+                                    o.SSTab1.Tab = 1
+                                    Application.DoEvents()
                                     o.cmdExistDSN.PerformClick()
                                     added = Listed(o)
                                     selected = o.cmbDSNs.Text
@@ -245,6 +248,9 @@ Public Class OperatorAndSettingsTests
             End Sub)
         Try
             Dim closed = InSettings(Sub(o)
+                                        ' The DSN buttons are on the Database tab.
+                                        o.SSTab1.Tab = 1
+                                        Application.DoEvents()
                                         o.cmdAddNewDSN.PerformClick()
                                         added = Listed(o)
                                         ini = File.ReadAllText("/etc/odbc.ini")
