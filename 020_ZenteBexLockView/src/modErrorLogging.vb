@@ -46,11 +46,24 @@ Module modErrorLogging
     End Sub
 
     Public Sub LogThisIDE(ex As Exception)
-        LogThisIDE(ex.ToString(), "", True)
+        LogThisIDE(ExceptionText(ex), "", True)
         If ex.InnerException IsNot Nothing Then
-            LogThisIDE(ex.InnerException.ToString(), "", True)
+            LogThisIDE(ExceptionText(ex.InnerException), "", True)
         End If
     End Sub
+
+    ''' <summary>
+    ''' The exception as ex.ToString gives it. Mono with source lines (--debug) fails in ToString
+    ''' on a frame whose source file is blank (VB's My code, as My.Forms making a form), so then
+    ''' the trace is given without source files.
+    ''' </summary>
+    Private Function ExceptionText(ex As Exception) As String
+        Try
+            Return ex.ToString()
+        Catch e As IndexOutOfRangeException
+            Return ex.GetType().ToString() & ": " & ex.Message & vbCrLf & New StackTrace(ex, False).ToString()
+        End Try
+    End Function
 
     ''' <summary>
     ''' For very very verbose logging only.
