@@ -1,0 +1,581 @@
+''' <summary>
+''' The windows that File > More Windows codes, and the Notifier settings' and manufacturing
+''' screen's buttons, open from frmMain (see LockViewSession), each with its main work. Rows and
+''' files written here carry the tag H-mwin.
+''' </summary>
+Public Class MoreWindowsCodesTests
+    Private ReadOnly _seen As New HashSet(Of Form)
+
+    Shared Sub New()
+        LockViewSession.Prepare()
+    End Sub
+
+    Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
+        For Each x As Control In c.Controls
+            Yield x
+            For Each y In AllControls(x)
+                Yield y
+            Next
+        Next
+    End Function
+
+    ''' <summary>Clicks the button captioned text (as "&amp;Yes" shows "Yes") on the message loop,
+    ''' after the timer tick that found its window (a tick does not run inside another).</summary>
+    Private Shared Sub ClickLater(f As Form, text As String)
+        Dim b = AllControls(f).OfType(Of ButtonBase)().First(Function(x) x.Text.Replace("&", "") = text)
+        f.BeginInvoke(New Action(Sub() CObj(b).PerformClick()))
+    End Sub
+
+    Private Shared Sub Later(f As Form, work As Action)
+        f.BeginInvoke(work)
+    End Sub
+
+    ''' <summary>The text a message box or an input box shows.</summary>
+    Private Shared Function Said(f As Form) As String
+        Return String.Join("|", AllControls(f).OfType(Of Label)().Select(Function(l) l.Text).Concat(
+            f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
+    End Function
+
+    Private Shared Function IsMessage(f As Form) As Boolean
+        Return f.GetType().Name = "MessageBoxForm" OrElse f.Text.EndsWith(" - Input")
+    End Function
+
+    ''' <summary>Types answer into LockView's input box and clicks OK.</summary>
+    Private Shared Sub Answer(f As Form, answer As String)
+        For Each c In AllControls(f).Where(Function(x) x.GetType().Name = "TextEdit")
+            CObj(c).EditValue = answer
+        Next
+        ClickLater(f, "OK")
+    End Sub
+
+    ''' <summary>Clicks the answer on a message box the first time this test meets it (the
+    ''' other windows' own answer is WithModalsClosed's closing).</summary>
+    Private Function Reply(f As Form, answer As String) As Boolean
+        If _seen.Add(f) Then ClickLater(f, answer)
+        Return True
+    End Function
+
+    ''' <summary>True the first time this test meets the window: Xvfb runs no window manager, so
+    ''' the window gets the activation a window manager gives it.</summary>
+    Private Function FirstSeen(f As Form) As Boolean
+        If Not _seen.Add(f) Then Return False
+        Activate(f)
+        Return True
+    End Function
+
+    ''' <summary>Logs in, runs before, then File > More Windows with each of codes typed into the
+    ''' window code prompt in turn; work handles the other modal windows (as WithModalsClosed's
+    ''' onModal). Returns the texts of the windows closed unhandled.</summary>
+    Private Shared Function RunCodes(codes As String(), work As Func(Of Form, Boolean), Optional before As Action = Nothing) As List(Of String)
+        Dim typed = 0
+        Return LockViewSession.WithModalsClosed(
+            Sub()
+                Dim m = LogIn()
+                before?.Invoke()
+                For Each c In codes
+                    m.mnuMore.PerformClick()
+                Next
+                m.Close()
+            End Sub,
+            Function(f)
+                If f.Text.EndsWith(" - Input") AndAlso Said(f).Contains("Please enter the window code:") Then
+                    If f.Tag Is Nothing Then f.Tag = "typed" : Answer(f, codes(typed)) : typed += 1
+                    Return True
+                End If
+                Return work(f)
+            End Function)
+    End Function
+
+    <Fact>
+    Public Sub FirmwareFtpSettingsAreSavedAndReadBack()
+        Sql("DELETE FROM DbKeys WHERE DbKeyName = 'FwFtp'")
+        Dim stage = 0, shown As String = Nothing
+        Dim closed = RunCodes({"SETFWFTP", "SETFWFTP"},
+            Function(f)
+                Dim ftp = TryCast(f, frmFwFtp)
+                If ftp Is Nothing Then Return False
+                If Not FirstSeen(ftp) Then Return True
+                If stage = 0 Then
+                    stage = 1
+                    ftp.txtFtpPath.Text = "ftp://h-mwin.example/fw/"
+                    ftp.txtUsername.Text = " h-mwin "
+                    ftp.txtPassword.Text = "pw-17"
+                    ftp.chkAllowFirmware.Value = 1
+                    Later(ftp, AddressOf ftp.cmdSave.PerformClick)
+                    Later(ftp, AddressOf ftp.Close)
+                Else
+                    shown = String.Join(",", ftp.txtFtpPath.Text, ftp.txtUsername.Text, ftp.txtPassword.Text, CInt(ftp.chkAllowFirmware.Value))
+                    Later(ftp, AddressOf ftp.Close)
+                End If
+                Return True
+            End Function)
+
+        ' Saved: nothing was left unsaved, so Close asked nothing.
+        Assert.DoesNotContain(closed, Function(s) s.Contains("lose your changes") OrElse s.Contains("Error"))
+        Assert.Equal("ftp://h-mwin.example/fw/,h-mwin,pw-17,1", shown)
+        Assert.StartsWith("ftp://h-mwin.example/fw/,h-mwin,", CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'FwFtp'")))
+    End Sub
+
+    <Fact>
+    Public Sub SpreadsheetImportAddsItsUsersAndRefusesABadRow()
+        Sql("DELETE FROM UserGroup WHERE UserID IN (SELECT UserID FROM UserDef WHERE UserName LIKE 'H-mwin-%'); DELETE FROM UserDef WHERE UserName LIKE 'H-mwin-%'")
+        Dim csv = Path.Combine(Path.GetTempPath(), "H-mwin-users.csv")
+        ' user, full name, company, credential, its type, prox facility, prox code, prox format, super, passage, 2nd PIN
+        File.WriteAllLines(csv, {
+            "UserName,FullName,Company,Credential,CredType,ProxFacility,ProxCode,ProxFormat,Super,Passage,Pin2",
+            "H-mwin-u1,Ada One,H-mwin Co,583920,PIN,,,,N,N,",
+            "H-mwin-u2,Bo Two,H-mwin Co,774411,PIN,,,,Y,N,",
+            "H-mwin-u3,Cy Three,H-mwin Co,12,PIN,,,,N,N,"})
+        Dim messages As New List(Of String)
+        Dim browsed As Boolean
+        Dim closed = RunCodes({"XLTODB"},
+            Function(f)
+                Dim ui = TryCast(f, frmUserImport)
+                If ui IsNot Nothing Then
+                    If FirstSeen(ui) Then Later(ui, AddressOf ui.cmdBrowse.PerformClick)
+                    If Not browsed AndAlso ui.txtFilePathName.Text <> "" Then browsed = True : Later(ui, AddressOf ui.cmdOK.PerformClick)
+                    Return True
+                End If
+                If AllControls(f).Any(Function(c) c.GetType().Name = "DirComboBox") Then
+                    ' Mono's file dialog: the spreadsheet's name typed, Open clicked.
+                    If FirstSeen(f) Then
+                        AllControls(f).OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = csv
+                        ClickLater(f, "Open")
+                    End If
+                    Return True
+                End If
+                ' Yes: go on with the remaining users.
+                If Said(f).Contains("Shall we go on") Then messages.Add(Said(f)) : Return Reply(f, "Yes")
+                Return False
+            End Function)
+
+        Assert.Contains(messages, Function(s) s.Contains("H-mwin-u3") AndAlso s.Contains("Invalid credential data supplied"))
+        Assert.Contains(closed, Function(s) s.Contains("Users completed: 2 - Users skipped: 1"))
+        Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM UserDef WHERE UserName LIKE 'H-mwin-%'")))
+        Assert.Equal("z583920EA", Sql("SELECT PIN FROM UserDef WHERE UserName = 'H-mwin-u1' AND FullName = 'Ada One' AND PinType = 'EA' AND Superlevel = 1"))
+        ' "Y" in the super column makes a supervisor (level 9).
+        Assert.Equal("z774411EA", Sql("SELECT PIN FROM UserDef WHERE UserName = 'H-mwin-u2' AND Superlevel = 9"))
+    End Sub
+
+    ''' <summary>LockServ on its port (4308) as LockView's socket meets it, with locks on USB as
+    ''' LockServ lists them ("L:" owner, serial, link), taken with "T", and each lock in calibrate
+    ''' mode answering mode requests and the temperature commands the calibrator sends: a reading (kelvin x 100 from
+    ''' its probe's raw count through its calibration factors, as the calibrator computes it) and
+    ''' new factors stored. A test helper standing in for LockServ and the locks (devices).</summary>
+    Private NotInheritable Class LockServPeer
+        Implements IDisposable
+        Private ReadOnly _listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 4308)
+        ''' <summary>The serial numbers of the locks on USB (locks plugged in or out).</summary>
+        Public Sns As String()
+        Private _owned As String = ""
+        Public ReadOnly Received As New Concurrent.ConcurrentQueue(Of String)
+        Public Base As Integer = 2686, Scale As Integer = 47320, Square As Integer = 3876
+        Public Const Raw As Integer = 30000
+
+        Public Sub New(ParamArray sns As String())
+            Me.Sns = sns
+            _listener.Start()
+            Dim t As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
+            t.Start()
+        End Sub
+
+        Private Sub Serve()
+            Try
+                Do
+                    Dim c = _listener.AcceptTcpClient()
+                    Dim t As New Threading.Thread(Sub() Talk(c)) With {.IsBackground = True}
+                    t.Start()
+                Loop
+            Catch ex As Net.Sockets.SocketException
+                ' stopped
+            End Try
+        End Sub
+
+        Private Sub Talk(c As Net.Sockets.TcpClient)
+            Try
+                Using r As New StreamReader(c.GetStream(), Text.Encoding.ASCII)
+                    Dim w As New StreamWriter(c.GetStream(), Text.Encoding.ASCII) With {.AutoFlush = True, .NewLine = vbCrLf}
+                    Dim line = r.ReadLine()
+                    While line IsNot Nothing
+                        If line <> "" Then
+                            Received.Enqueue(line)
+                            For Each back In Answer(line)
+                                w.WriteLine(back)
+                            Next
+                        End If
+                        line = r.ReadLine()
+                    End While
+                End Using
+            Catch ex As IOException
+                ' LockView closed its socket
+            Finally
+                c.Close()
+            End Try
+        End Sub
+
+        ''' <summary>The temperature the lock reads: kelvin x 100.</summary>
+        Public ReadOnly Property K100 As Integer
+            Get
+                Return ((Raw * Scale + (Raw * Raw \ 65536) * Square) \ 65536) + Base
+            End Get
+        End Property
+
+        Private Shared Function LittleEndian(n As Integer) As String
+            Dim h = (n And &HFFFF).ToString("X4")
+            Return h.Substring(2) & h.Substring(0, 2)
+        End Function
+
+        Private Shared Function FromLittleEndian(h As String) As Integer
+            Return Convert.ToInt32(h.Substring(2, 2) & h.Substring(0, 2), 16)
+        End Function
+
+        Private Function Answer(cmd As String) As String()
+            Select Case True
+                Case cmd = "LV"
+                    Return {"OK"}
+                Case cmd = "L"
+                    Return Sns.Select(Function(sn) "L:" & If(sn = _owned, "Y", "Z") & "0 " & sn & " USB").Concat({"L:END"}).ToArray()
+                Case cmd = "T"
+                    _owned = ""
+                    Return {"T:RELEASED"}
+                Case cmd.StartsWith("T ")
+                    _owned = If(Sns.Contains(cmd.Substring(2)), cmd.Substring(2), "")
+                    Return {If(_owned = "", "T:GONE", "T:YOURS")}
+                Case cmd.StartsWith("M"), cmd.StartsWith("Z:")
+                    If _owned = "" Then Return {cmd(0) & ":NOBODY"}
+                    If cmd(0) = "Z"c Then Return {"Z:REQUESTED", LockReply(cmd.Substring(2))}
+                    ' A lock reports the mode asked for; after the transfer of mode 2 or 3 it is
+                    ' back in mode 0 or 1.
+                    Dim mode = cmd.Substring(1)
+                    Return {"M:REQUESTED", "%M:" & mode}.Concat(If(mode = "2" OrElse mode = "3", {"%M:" & (CInt(mode) - 2)}, {})).ToArray()
+                Case cmd.StartsWith("P"), cmd.StartsWith("#")
+                    Return {}
+                Case Else
+                    Return {cmd(0) & "?"}
+            End Select
+        End Function
+
+        ''' <summary>A lock's reply to "Z:" &amp; group, command, "0000" and data: "%Z:" &amp; group,
+        ''' the command with its top bit set, "0000" and the reply's data.</summary>
+        Private Function LockReply(z As String) As String
+            Dim op = Convert.ToInt32(z.Substring(2, 2), 16)
+            Dim data = ""
+            Select Case op
+                Case &H23
+                    data = New String("0"c, 12) & LittleEndian(K100) & "0000" & LittleEndian(Raw)
+                Case &H63
+                    Base = FromLittleEndian(z.Substring(8, 4))
+                    Scale = FromLittleEndian(z.Substring(12, 4))
+                    Square = FromLittleEndian(z.Substring(16, 4))
+            End Select
+            Return "%Z:" & z.Substring(0, 2) & (op Or &H80).ToString("X2") & "0000" & data
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _listener.Stop()
+        End Sub
+    End Class
+
+    ''' <summary>Logs in with LockServ (peer) on its port, runs codes, and puts back the no-LockServ
+    ''' start of the other tests.</summary>
+    Private Shared Function RunCodesWithLockServ(codes As String(), work As Func(Of Form, Boolean), Optional before As Action = Nothing) As List(Of String)
+        Constant.LsNoConnect = False
+        Try
+            Return RunCodes(codes, work, before)
+        Finally
+            Constant.LsNoConnect = True
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub TemperatureCalibrationIsSavedToTheLock()
+        Dim stage = 0
+        Using peer As New LockServPeer("0000270012345678")
+            Dim closed = RunCodesWithLockServ({"TEMPCAL"},
+                Function(f)
+                    Dim tc = TryCast(f, frmTempCalibrator)
+                    If tc IsNot Nothing Then
+                        If FirstSeen(tc) Then
+                            ' A one-point calibration at the target shown (0 C).
+                            tc.optCalPoints(0).Value = True
+                            Later(tc, AddressOf tc.cmdAccept.PerformClick)
+                        ElseIf stage = 0 AndAlso tc.fraCalControls.Visible AndAlso tc.rtbCurrTemp.Text <> "" Then
+                            stage = 1
+                            Later(tc, AddressOf tc.cmdTarget(0).PerformClick)
+                        ElseIf stage = 1 AndAlso tc.cmdSave.Visible Then
+                            stage = 2
+                            Later(tc, AddressOf tc.cmdSave.PerformClick)
+                        End If
+                        Return True
+                    End If
+                    Dim text = Said(f)
+                    If f.Text = "Enter Exact Applied Temperature" Then Return Reply(f, "OK")
+                    If text.Contains("not indicating temperature 'Stable'") OrElse text.Contains("It is unusual") Then Return Reply(f, "Yes")
+                    If text.Contains("add a note") Then Return Reply(f, "No")
+                    Return False
+                End Function)
+            Assert.Equal(2, stage)
+            Assert.Contains(closed, Function(s) s.Contains("Lock has been successfully calibrated."))
+            Assert.DoesNotContain(closed, Function(s) s.Contains("Error"))
+            ' The lock now reads the applied temperature, 0.00 C, at the probe's count.
+            Assert.Equal(27315, peer.K100)
+            Assert.Contains("M0", peer.Received)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TwoLocksOnUsbAreOfferedInTheLockSelection()
+        Dim listed As String = Nothing, picked As String = Nothing
+        Using peer As New LockServPeer()
+            RunCodesWithLockServ({"TEMPCAL"},
+                Function(f)
+                    Dim tc = TryCast(f, frmTempCalibrator)
+                    If tc IsNot Nothing Then
+                        If FirstSeen(tc) Then
+                            ' Two locks plugged in; Accept looks for the lock to calibrate.
+                            peer.Sns = {"0000270012345671", "0000270012345672"}
+                            Later(tc, AddressOf tc.cmdAccept.PerformClick)
+                        End If
+                        If picked IsNot Nothing AndAlso tc.cmdAccept.Visible AndAlso Not Application.OpenForms.Cast(Of Form)().Any(AddressOf IsMessage) Then Later(tc, AddressOf tc.Close)
+                        Return True
+                    End If
+                    Dim sl = TryCast(f, frmSelectLock)
+                    If sl IsNot Nothing Then
+                        If FirstSeen(sl) Then
+                            listed = String.Join(",", Enumerable.Range(0, sl.lstLocks.ListCount).Select(Function(i) Trim(Strings.Left(sl.lstLocks.List(i), 18))))
+                            sl.lstLocks.ListIndex = 1
+                            sl.lstLocks.Selected(1) = True
+                            Later(sl, Sub()
+                                          sl.OkButton.PerformClick()
+                                          picked = PickedLsn
+                                      End Sub)
+                        End If
+                        Return True
+                    End If
+                    ' Yes to choosing from the list, and to leaving the calibrator unsaved.
+                    If Said(f).Contains("select from a list") OrElse Said(f).Contains("Do you want to exit") Then Return Reply(f, "Yes")
+                    Return False
+                End Function,
+                Sub() PickedLsn = "")   ' as in a LockView that has not yet talked to a lock
+        End Using
+        Assert.Equal("0000270012345671,0000270012345672", listed)
+        Assert.Equal("0000270012345672", picked)
+    End Sub
+
+    <Fact>
+    Public Sub BatchCoderCodeOpensTheBatchCodeProgrammer()
+        Dim states As New List(Of String), closed As List(Of String) = Nothing
+        clsSysParamUtil.SetRegistry("PRIRALIX", "True")
+        Try
+            closed = RunCodes({"JSKERLSMV73HANFV9DFN"},
+                Function(f)
+                    Dim bcp = TryCast(f, Global.ZenteBex.LockView.View.Forms.BcpForm)
+                    If bcp IsNot Nothing Then
+                        If FirstSeen(bcp) Then
+                            Later(bcp, Sub()
+                                           Dim fld = Function(n As String) CObj(bcp.GetType().GetField(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(bcp))
+                                           Dim program = fld("_ac1")
+                                           fld("_ctrlLt").SelectedIndex = 0
+                                           fld("_ctrlUc").Text = "1234567890123456"
+                                           fld("_ctrlSc").Text = "12345678"
+                                           fld("_ctrlSn").Text = "12345678"
+                                           states.Add("7-prefix:" & program.Enabled)
+                                           fld("_ctrlSn").Text = "91234567"
+                                           states.Add("9-prefix:" & program.Enabled)
+                                           bcp.Close()
+                                       End Sub)
+                        End If
+                        Return True
+                    End If
+                    If TypeOf f Is frmBatchCodeProgrammer_Gen3 Then states.Add("Gen3") : Later(f, AddressOf f.Close) : Return True
+                    If Said(f).Contains("connection string") Then
+                        If _seen.Add(f) Then Answer(f, "Server=127.0.0.1,14330;Database=LockViewBcp;User ID=lockview;Password=lockview")
+                        Return True
+                    End If
+                    If Said(f).Contains("disconnect all locks") Then Return Reply(f, "Yes")
+                    Return False
+                End Function)
+        Finally
+            clsSysParamUtil.SetRegistry("PRIRALIX", "False")
+        End Try
+        Assert.Equal({"7-prefix:False", "9-prefix:True"}, states)
+    End Sub
+
+    <Fact>
+    Public Sub ManufacturingScreenOpensWithItsAdminLoginAndUserWindows()
+        Sql("DELETE FROM MfrAdminUsers WHERE Username = @p0; INSERT INTO MfrAdminUsers (Username, Password, Supervisor) VALUES (@p0, @p1, 1)", "H-mwin-admin", NewCrypt("Mfr-pw-17"))
+        Dim opened As New List(Of String), admins As String = Nothing
+        Dim stage = 0
+        Dim closed = RunCodes({"ZKJHNR83JSALF81LF89M"},
+            Function(f)
+                Dim mf = TryCast(f, frmManufacturer)
+                If mf IsNot Nothing Then
+                    If FirstSeen(mf) Then
+                        mf.SSTab1.Tab = 1
+                        stage = 1
+                        Later(mf, AddressOf mf.cmdAdminLogin.PerformClick)
+                    ElseIf stage = 2 AndAlso Application.OpenForms.Count = 3 Then
+                        stage = 3
+                        Later(mf, AddressOf mf.cmdAdminUsers.PerformClick)
+                    ElseIf stage = 4 AndAlso Application.OpenForms.Count = 3 Then
+                        stage = 5
+                        mf.chkAddUsers.Value = 1
+                        Later(mf, AddressOf mf.cmdEditUsers.PerformClick)
+                    ElseIf stage = 6 AndAlso Application.OpenForms.Count = 3 Then
+                        stage = 7
+                        Later(mf, AddressOf mf.cmdClose.PerformClick)
+                    End If
+                    Return True
+                End If
+                If TypeOf f Is frmMfrLogin OrElse TypeOf f Is frmManufInterfaceUser OrElse TypeOf f Is frmMFUsers Then
+                    If Not FirstSeen(f) Then Return True
+                    opened.Add(f.GetType().Name)
+                    Dim lg = TryCast(f, frmMfrLogin)
+                    If lg IsNot Nothing Then
+                        lg.txtUserName.Text = "H-mwin-admin"
+                        lg.txtPassword.Text = "Mfr-pw-17"
+                        stage = 2
+                        Later(lg, AddressOf lg.cmdOK.PerformClick)
+                    End If
+                    Dim iu = TryCast(f, frmManufInterfaceUser)
+                    If iu IsNot Nothing Then
+                        admins = String.Join(",", Enumerable.Range(0, iu.lstUsers.ListCount).Select(Function(i) iu.lstUsers.List(i)))
+                        stage = 4
+                        Later(iu, AddressOf iu.cmdClose.PerformClick)
+                    End If
+                    If TypeOf f Is frmMFUsers Then stage = 6 : Later(f, AddressOf f.Close)
+                    Return True
+                End If
+                If Said(f).Contains("save your configuration") Then Return Reply(f, "No")
+                Return False
+            End Function)
+        Assert.DoesNotContain(closed, Function(s) s.Contains("readonly") OrElse s.Contains("Error"))
+        Assert.Equal({"frmMfrLogin", "frmManufInterfaceUser", "frmMFUsers"}, opened)
+        Assert.Contains("H-mwin-admin", admins)
+        Assert.Equal(7, stage)
+    End Sub
+
+    <Fact>
+    Public Sub ServiceAccountsOpenOnAServerInstallWithTheSavedAccount()
+        Sql("DELETE FROM DbKeys WHERE DbKeyName IN ('LSAcct', 'NAcct'); INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('NAcct', @p0, GETDATE())", "h-mwin-svc,H-MWIN," & encodeString("svc-pw-17"))
+        Dim shown As String = Nothing
+        Try
+            RunCodes({"ALTEREGO"},
+                Function(f)
+                    Dim ae = TryCast(f, frmAlterEgo)
+                    If ae Is Nothing Then Return False
+                    If FirstSeen(ae) Then
+                        shown = String.Join(",", ae.chkDefault(0).Checked, ae.chkDefault(1).Checked, ae.txtUserName(1).Text, ae.txtDomain(1).Text, ae.txtPassword(1).Text)
+                        Later(ae, AddressOf ae.cmdCancel.PerformClick)
+                    End If
+                    Return True
+                End Function,
+                Sub() IsInstalledAsServer = True)
+        Finally
+            Sql("DELETE FROM DbKeys WHERE DbKeyName = 'NAcct'")
+        End Try
+        ' The LockServ account is the default; the Notifier's is the one saved.
+        Assert.Equal("True,False,h-mwin-svc,H-MWIN,svc-pw-17", shown)
+    End Sub
+
+    <Fact>
+    Public Sub NotifierSettingsOpenTheEfiSetupAndTheReportDestinationEditor()
+        Sql("DELETE FROM Destination WHERE DestName LIKE 'H-mwin%'")
+        Dim folder = Path.Combine(Path.GetTempPath(), "H-mwin-reports")
+        Directory.CreateDirectory(folder)
+        Dim listed As String = Nothing
+        Dim stage = 0
+        Dim closed = LockViewSession.WithModalsClosed(
+            Sub()
+                Dim m = LogIn()
+                m.mnuAlert.PerformClick()
+                m.Close()
+            End Sub,
+            Function(f)
+                Dim cfg = TryCast(f, frmMsgServiceConfig)
+                If cfg IsNot Nothing Then
+                    If FirstSeen(cfg) Then
+                        stage = 1
+                        Later(cfg, Sub()
+                                       cfg.SSTab1.Tab = 2
+                                       cfg.cmdEFIConfiguration.PerformClick()
+                                   End Sub)
+                    ElseIf stage = 2 AndAlso Application.OpenForms.Count = 3 Then
+                        stage = 3
+                        Later(cfg, Sub()
+                                       cfg.SSTab1.Tab = 3
+                                       cfg.cmdDest.PerformClick()
+                                   End Sub)
+                    ElseIf stage = 4 AndAlso Application.OpenForms.Count = 3 Then
+                        stage = 5
+                        Later(cfg, AddressOf cfg.cmdExit.PerformClick)
+                    End If
+                    Return True
+                End If
+                If TypeOf f Is frmConfigEFI Then
+                    If FirstSeen(f) Then stage = 2 : Later(f, AddressOf f.Close)
+                    Return True
+                End If
+                Dim rd = TryCast(f, frmReportDestinations)
+                If rd IsNot Nothing Then
+                    If FirstSeen(rd) Then
+                        Later(rd, Sub()
+                                      rd.cmdAddDest.PerformClick()
+                                      rd.txtDestName.Text = "H-mwin folder"
+                                      rd.optFolder.Value = True
+                                      rd.txtDest.Text = folder
+                                      rd.cmdSave.PerformClick()
+                                      rd.cmdAddDest.PerformClick()
+                                      rd.txtDestName.Text = "H-mwin mail"
+                                      rd.optEmail.Value = True
+                                      rd.txtDest.Text = "h-mwin@example.com"
+                                      rd.cmdSave.PerformClick()
+                                      listed = String.Join(",", Enumerable.Range(0, rd.cmbDestName.ListCount).Select(Function(i) rd.cmbDestName.List(i)).Where(Function(s) s.StartsWith("H-mwin")))
+                                      stage = 4
+                                      rd.cmdExit.PerformClick()
+                                  End Sub)
+                    End If
+                    Return True
+                End If
+                If Said(f).Contains("lose your changes") Then Return Reply(f, "Yes")
+                Return False
+            End Function)
+        Assert.Equal(5, stage)
+        Assert.Equal("H-mwin folder,H-mwin mail", listed)
+        Assert.Equal("F|" & folder, Sql("SELECT CONCAT(DestType, '|', DestAddress) FROM Destination WHERE DestName = 'H-mwin folder'"))
+        Assert.Equal("E|h-mwin@example.com", Sql("SELECT CONCAT(DestType, '|', DestAddress) FROM Destination WHERE DestName = 'H-mwin mail'"))
+    End Sub
+
+    <Fact>
+    Public Sub NotesRequiredAtLoginAreEntered()
+        Sql("DELETE FROM EntryLog WHERE SessionID = @p0; DELETE FROM EntryLogHistory WHERE SessionID = @p0", "H-mwin-S1")
+        Sql("INSERT INTO EntryLogHistory (SessionID, LastNumber, DateTimeRead, Archived, LockSN, LockName) VALUES (@p0, 1, GETDATE(), 0, 'H-mwin-SN', 'H-mwin-lock')", "H-mwin-S1")
+        Sql("INSERT INTO EntryLog (SessionID, Username, TypeofAccess, Status, ExtraData, DateOfEntry, TimeOfEntry, LockSN) VALUES (@p0, 'H-mwin-u1', 'PIN', 'Opened', 'XYESX', GETDATE(), GETDATE(), 'H-mwin-SN')", "H-mwin-S1")
+        Dim shown As String = Nothing, note As Object
+        Try
+            LockViewSession.WithModalsClosed(
+                Sub()
+                    Dim m = LogIn()
+                    m.Close()
+                End Sub,
+                Function(f)
+                    Dim nr = TryCast(f, frmNotesReqd)
+                    If nr IsNot Nothing Then
+                        If FirstSeen(nr) Then
+                            shown = nr.txtLockName(0).Text & "," & nr.txtStatus(0).Text
+                            nr.txtNotes(0).Text = "H-mwin note"
+                            Later(nr, AddressOf nr.cmdSave.PerformClick)
+                        End If
+                        Return True
+                    End If
+                    If Said(f).Contains("enter notes now") Then Return Reply(f, "Yes")
+                    Return False
+                End Function)
+        Finally
+            note = Sql("SELECT ExtraData FROM EntryLog WHERE SessionID = @p0", "H-mwin-S1")
+            Sql("DELETE FROM EntryLog WHERE SessionID = @p0; DELETE FROM EntryLogHistory WHERE SessionID = @p0", "H-mwin-S1")
+        End Try
+        Assert.Equal("H-mwin-lock,Opened", shown)
+        Assert.Equal("H-mwin note", note)
+    End Sub
+End Class
