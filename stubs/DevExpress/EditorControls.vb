@@ -711,6 +711,17 @@ Namespace DevExpress.XtraEditors
                 dp.Checked = False
             End If
         End Sub
+        ''' <summary>The date shown, empty when there is none; a date's text (in any form the
+        ''' culture reads) sets the date, other text empties it.</summary>
+        Public Overrides Property Text As String
+            Get
+                Return If(TypeOf EditValue Is DateTime, Inner.Text, "")
+            End Get
+            Set(value As String)
+                Dim d As DateTime
+                EditValue = If(DateTime.TryParse(value, d), CObj(d), Nothing)
+            End Set
+        End Property
         Public Property DateTime As DateTime
             Get
                 Return If(TypeOf EditValue Is DateTime, DirectCast(EditValue, DateTime), DateTime.MinValue)

@@ -283,7 +283,10 @@ Public Class MoreWindowsCodesTests
         Try
             Return RunCodes(codes, work, before)
         Finally
+            ' ... and the locks unplugged: none listed, none waiting for its first update.
             Constant.LsNoConnect = True
+            ModTCP.LocksSn = Nothing
+            Sql("DELETE FROM DbKeys WHERE DbKeyName = 'FreshUsbConn'")
         End Try
     End Function
 
