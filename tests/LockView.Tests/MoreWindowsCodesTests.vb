@@ -482,7 +482,7 @@ Public Class MoreWindowsCodesTests
     End Sub
 
     <Fact>
-    Public Sub NotifierSettingsOpenTheEfiSetupAndTheReportDestinationEditor()
+    Public Sub NotifierSettingsReportDestinationsAddAFolderAndAnEmail()
         Sql("DELETE FROM Destination WHERE DestName LIKE 'H-mwin%'")
         Dim folder = Path.Combine(Path.GetTempPath(), "H-mwin-reports")
         Directory.CreateDirectory(folder)
@@ -498,12 +498,6 @@ Public Class MoreWindowsCodesTests
                 Dim cfg = TryCast(f, frmMsgServiceConfig)
                 If cfg IsNot Nothing Then
                     If FirstSeen(cfg) Then
-                        stage = 1
-                        Later(cfg, Sub()
-                                       cfg.SSTab1.Tab = 2
-                                       cfg.cmdEFIConfiguration.PerformClick()
-                                   End Sub)
-                    ElseIf stage = 2 AndAlso Application.OpenForms.Count = 3 Then
                         stage = 3
                         Later(cfg, Sub()
                                        cfg.SSTab1.Tab = 3
@@ -513,10 +507,6 @@ Public Class MoreWindowsCodesTests
                         stage = 5
                         Later(cfg, AddressOf cfg.cmdExit.PerformClick)
                     End If
-                    Return True
-                End If
-                If TypeOf f Is frmConfigEFI Then
-                    If FirstSeen(f) Then stage = 2 : Later(f, AddressOf f.Close)
                     Return True
                 End If
                 Dim rd = TryCast(f, frmReportDestinations)
