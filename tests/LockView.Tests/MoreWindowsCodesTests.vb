@@ -170,7 +170,7 @@ Public Class MoreWindowsCodesTests
         Private _owned As String = ""
         Public ReadOnly Received As New Concurrent.ConcurrentQueue(Of String)
         Public Base As Integer = 2686, Scale As Integer = 47320, Square As Integer = 3876
-        Public Const Raw As Integer = 30000
+        Public Const Raw As Integer = 32500
 
         Public Sub New(ParamArray sns As String())
             Me.Sns = sns
