@@ -404,7 +404,7 @@ Public Class MoreWindowsCodesTests
         Assert.Equal({"7-prefix:False", "9-prefix:True"}, states)
     End Sub
 
-    <Fact(Skip:="Not yet passing: with no manufacturing database (an Access file) the screen opens after its messages about it, but the test does not get it closed, so the run waits")>
+    <Fact>
     Public Sub ManufacturingScreenOpensWithoutAnError()
         Dim opened = False
         ' This machine has no manufacturing database (an Access file): the screen's own messages
@@ -412,11 +412,12 @@ Public Class MoreWindowsCodesTests
         Dim closed = RunCodes({"ZKJHNR83JSALF81LF89M"},
             Function(f)
                 Dim mf = TryCast(f, frmManufacturer)
-                If mf Is Nothing Then Return Said(f).Contains("save your configuration") AndAlso Reply(f, "No")
-                ' Opened: the window shows with no other window over it; then it is closed.
+                ' Closing asks for the cables to be unplugged first; only OK lets the screen close.
+                If mf Is Nothing Then Return (Said(f).Contains("save your configuration") AndAlso Reply(f, "No")) OrElse (Said(f).Contains("disconnected your cables") AndAlso Reply(f, "OK"))
+                ' Opened: the window shows with no other window over it; then its Close button.
                 If mf.Visible AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(x) x IsNot mf AndAlso (x.Modal OrElse IsMessage(x))) Then
                     If FirstSeen(mf) Then opened = True
-                    Later(mf, AddressOf mf.Close)
+                    Later(mf, AddressOf mf.cmdClose.PerformClick)
                 End If
                 Return True
             End Function)
