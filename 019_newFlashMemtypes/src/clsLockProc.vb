@@ -14,7 +14,7 @@ Friend Class clsLockProc
     Public statMsg As String
     Private _curStat As ctlNewLockConn.myStat
     Private myThread As Threading.Thread
-    ''' <summary>What the clients ask of the locks: "*M0" and "*M2" from the client that holds this lock.</summary>
+    ''' <summary>What the clients ask of the locks: "*M0", "*M2" and "*Z:" from the client that holds this lock.</summary>
     Private ReadOnly requests As New clsQueue(Of clsServQueueInfo).reader(mainServQueue)
 
     Public ReadOnly Property curStat As ctlNewLockConn.myStat Implements iClsLockProc.curStat
@@ -44,6 +44,7 @@ Friend Class clsLockProc
                 While requests.anyData()
                     Dim q As clsServQueueInfo = requests.read()
                     If q.messageType = enumServQueueMsg.toLocks AndAlso q.theLock = mySyncMem.theLock AndAlso (q.msg = "*M0" OrElse q.msg = "*M2") Then asked = q.msg
+                    If q.messageType = enumServQueueMsg.toLocks AndAlso q.theLock = mySyncMem.theLock AndAlso q.msg.StartsWith("*Z:") Then doCommand(q.msg.Substring(3))
                 End While
                 ' While the clients hold the polls off, the lock is synced only when a client asks (M2).
                 If masterDisable AndAlso asked <> "*M2" Then
@@ -62,6 +63,20 @@ Friend Class clsLockProc
         Finally
             mySyncMem.Dispose()
         End Try
+    End Sub
+
+    ''' <summary>A client's "Z:" command, the hex of a classic packet: byte 1 the command, byte 2, byte 3
+    ''' the length (the client sends 0, so it is set here), then data. Byte 0 (the client sends &amp;H32 or
+    ''' &amp;H20; what it means is in no file) is the checksum on the wire, so it is put back in front of the
+    ''' lock's reply, which goes to the client as "%Z:" and the reply's hex.</summary>
+    Private Sub doCommand(hex As String)
+        Dim pkt As Byte() = HexToArr(hex)
+        If pkt.Length < 4 Then Return
+        pkt(3) = CByte(pkt.Length)
+        Dim reply As Byte() = mySyncMem.exchangeCommand(pkt, 0, "Command: " & hex2(pkt(1)))
+        If reply Is Nothing Then Return
+        reply(0) = pkt(0)
+        mainServQueue.write(New clsServQueueInfo(enumServQueueMsg.fromLocks, mySyncMem.theLock, "%Z:" & hexArr(reply)))
     End Sub
 
     Public Sub updateMessage(msg As String, frac As Integer, total As Integer)

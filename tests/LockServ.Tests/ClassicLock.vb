@@ -18,6 +18,9 @@ Friend Class ClassicLock
     Public Revision As UInteger = 7
     ''' <summary>Seconds since 1/1/2000 (UTC) on the lock's clock.</summary>
     Public Clock As UInteger
+    ''' <summary>The temperature probe's calibration factors (base, scale, square) and its raw count.</summary>
+    Public Base As Integer = 2686, Scale As Integer = 47320, Square As Integer = 3876
+    Public Const Raw As Integer = 32500
     Private ReadOnly pty As IO.FileStream
     Private ReadOnly pending As New Dictionary(Of Integer, Byte())
     Private writing As Byte()
@@ -54,6 +57,13 @@ Friend Class ClassicLock
         Dim answerer As New Threading.Thread(AddressOf answer) With {.IsBackground = True}
         answerer.Start()
     End Sub
+
+    ''' <summary>The temperature the lock reads: kelvin x 100, from the raw count through the factors.</summary>
+    Public ReadOnly Property K100 As Integer
+        Get
+            Return ((Raw * Scale + (Raw * Raw \ 65536) * Square) \ 65536) + Base
+        End Get
+    End Property
 
     Private Shared Function MakePage(blockType As Byte, writeCount As UInteger, param1 As Byte, dat As Byte(), Optional iparam As Integer = 0) As Byte()
         Dim p(527) As Byte
@@ -170,6 +180,12 @@ Friend Class ClassicLock
                 Next
                 pending.Clear()
                 Revision += 1UI
+                r = New Byte(3) {}
+            Case &H23 ' temperature: kelvin x 100 at 10, the raw count at 14
+                r = New Byte(15) {}
+                putUI(r, 10, K100) : putUI(r, 14, Raw)
+            Case &H63 ' new calibration factors
+                Base = getUI(p, 4) : Scale = getUI(p, 6) : Square = getUI(p, 8)
                 r = New Byte(3) {}
             Case Else
                 r = New Byte(3) {}

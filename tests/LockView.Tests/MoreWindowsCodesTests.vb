@@ -158,19 +158,14 @@ Public Class MoreWindowsCodesTests
     End Sub
 
     ''' <summary>LockServ on its port (4308) as LockView's socket meets it, with locks on USB as
-    ''' LockServ lists them ("L:" owner, serial, link), taken with "T", and each lock in calibrate
-    ''' mode answering mode requests and the temperature commands the calibrator sends: a reading (kelvin x 100 from
-    ''' its probe's raw count through its calibration factors, as the calibrator computes it) and
-    ''' new factors stored. A test helper standing in for LockServ and the locks (devices).</summary>
+    ''' LockServ lists them ("L:" owner, serial, link), taken with "T", and answering mode requests.
+    ''' A test helper standing in for LockServ and the locks (devices), for two locks on USB.</summary>
     Private NotInheritable Class LockServPeer
         Implements IDisposable
         Private ReadOnly _listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 4308)
         ''' <summary>The serial numbers of the locks on USB (locks plugged in or out).</summary>
         Public Sns As String()
         Private _owned As String = ""
-        Public ReadOnly Received As New Concurrent.ConcurrentQueue(Of String)
-        Public Base As Integer = 2686, Scale As Integer = 47320, Square As Integer = 3876
-        Public Const Raw As Integer = 32500
 
         Public Sub New(ParamArray sns As String())
             Me.Sns = sns
@@ -198,7 +193,6 @@ Public Class MoreWindowsCodesTests
                     Dim line = r.ReadLine()
                     While line IsNot Nothing
                         If line <> "" Then
-                            Received.Enqueue(line)
                             For Each back In Answer(line)
                                 w.WriteLine(back)
                             Next
@@ -213,22 +207,6 @@ Public Class MoreWindowsCodesTests
             End Try
         End Sub
 
-        ''' <summary>The temperature the lock reads: kelvin x 100.</summary>
-        Public ReadOnly Property K100 As Integer
-            Get
-                Return ((Raw * Scale + (Raw * Raw \ 65536) * Square) \ 65536) + Base
-            End Get
-        End Property
-
-        Private Shared Function LittleEndian(n As Integer) As String
-            Dim h = (n And &HFFFF).ToString("X4")
-            Return h.Substring(2) & h.Substring(0, 2)
-        End Function
-
-        Private Shared Function FromLittleEndian(h As String) As Integer
-            Return Convert.ToInt32(h.Substring(2, 2) & h.Substring(0, 2), 16)
-        End Function
-
         Private Function Answer(cmd As String) As String()
             Select Case True
                 Case cmd = "LV"
@@ -241,9 +219,8 @@ Public Class MoreWindowsCodesTests
                 Case cmd.StartsWith("T ")
                     _owned = If(Sns.Contains(cmd.Substring(2)), cmd.Substring(2), "")
                     Return {If(_owned = "", "T:GONE", "T:YOURS")}
-                Case cmd.StartsWith("M"), cmd.StartsWith("Z:")
-                    If _owned = "" Then Return {cmd(0) & ":NOBODY"}
-                    If cmd(0) = "Z"c Then Return {"Z:REQUESTED", LockReply(cmd.Substring(2))}
+                Case cmd.StartsWith("M")
+                    If _owned = "" Then Return {"M:NOBODY"}
                     ' A lock reports the mode asked for; after the transfer of mode 2 or 3 it is
                     ' back in mode 0 or 1.
                     Dim mode = cmd.Substring(1)
@@ -253,22 +230,6 @@ Public Class MoreWindowsCodesTests
                 Case Else
                     Return {cmd(0) & "?"}
             End Select
-        End Function
-
-        ''' <summary>A lock's reply to "Z:" &amp; group, command, "0000" and data: "%Z:" &amp; group,
-        ''' the command with its top bit set, "0000" and the reply's data.</summary>
-        Private Function LockReply(z As String) As String
-            Dim op = Convert.ToInt32(z.Substring(2, 2), 16)
-            Dim data = ""
-            Select Case op
-                Case &H23
-                    data = New String("0"c, 12) & LittleEndian(K100) & "0000" & LittleEndian(Raw)
-                Case &H63
-                    Base = FromLittleEndian(z.Substring(8, 4))
-                    Scale = FromLittleEndian(z.Substring(12, 4))
-                    Square = FromLittleEndian(z.Substring(16, 4))
-            End Select
-            Return "%Z:" & z.Substring(0, 2) & (op Or &H80).ToString("X2") & "0000" & data
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -290,40 +251,82 @@ Public Class MoreWindowsCodesTests
         End Try
     End Function
 
+    ''' <summary>The calibrator reads the lock's temperature and stores new factors in it through
+    ''' LockServ (019), started beside LockView with a classic lock (ClassicLock, from LockServ.Tests)
+    ''' on a pseudo-terminal behind its FTDI relay 005, as in ReadWriteLockTests.</summary>
     <Fact>
     Public Sub TemperatureCalibrationIsSavedToTheLock()
-        Dim stage = 0
-        Using peer As New LockServPeer("0000270012345678")
-            Dim closed = RunCodesWithLockServ({"TEMPCAL"},
-                Function(f)
-                    Dim tc = TryCast(f, frmTempCalibrator)
-                    If tc IsNot Nothing Then
-                        If FirstSeen(tc) Then
-                            ' A one-point calibration at the target shown (0 C).
-                            tc.optCalPoints(0).Value = True
-                            Later(tc, AddressOf tc.cmdAccept.PerformClick)
-                        ElseIf stage = 0 AndAlso tc.fraCalControls.Visible AndAlso tc.rtbCurrTemp.Text <> "" Then
-                            stage = 1
-                            Later(tc, AddressOf tc.cmdTarget(0).PerformClick)
-                        ElseIf stage = 1 AndAlso tc.cmdSave.Visible Then
-                            stage = 2
-                            Later(tc, AddressOf tc.cmdSave.PerformClick)
+        Dim stage = 0, deadline As Date
+        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
+        snb(2) = &H27 : snb(6) = &H20 : snb(7) = &H0
+        Dim sn As String = String.Concat(snb.Select(Function(b) b.ToString("X2")))
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "tempcal" & sn)
+        Directory.CreateDirectory(dir)
+        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim socat = Process.Start(New ProcessStartInfo("socat", String.Format("pty,raw,echo=0,link={0}/lock pty,raw,echo=0,link={0}/dev", dir)) With {.UseShellExecute = False})
+        Dim lockServ As Process = Nothing
+        Try
+            Dim until = Now.AddSeconds(5)
+            While Not (File.Exists(dir & "/lock") AndAlso File.Exists(dir & "/dev")) AndAlso Now < until
+                Threading.Thread.Sleep(50)
+            End While
+            Using lk As New ClassicLock(dir & "/lock", snb)
+                Dim psi As New ProcessStartInfo("mono", "LockServ.exe -P4308") With {.UseShellExecute = False, .WorkingDirectory = bin}
+                psi.EnvironmentVariables("LD_PRELOAD") = Path.Combine(bin, "libptytiocm.so")
+                psi.EnvironmentVariables("FTD2XX_DEVICES") = "1C411004:" & dir & "/dev:FT7A:Classic lock"
+                lockServ = Process.Start(psi)
+                Threading.Thread.Sleep(5000)
+                Constant.LsDisabled = False
+                Dim closed = RunCodesWithLockServ({"TEMPCAL"},
+                    Function(f)
+                        Dim tc = TryCast(f, frmTempCalibrator)
+                        If tc IsNot Nothing Then
+                            If FirstSeen(tc) Then
+                                deadline = Now.AddSeconds(90)
+                                ' A one-point calibration at the target shown (0 C).
+                                tc.optCalPoints(0).Value = True
+                                Later(tc, AddressOf tc.cmdAccept.PerformClick)
+                            ElseIf stage = 0 AndAlso tc.fraCalControls.Visible AndAlso tc.rtbCurrTemp.Text <> "" Then
+                                stage = 1
+                                Later(tc, AddressOf tc.cmdTarget(0).PerformClick)
+                            ElseIf stage = 1 AndAlso tc.cmdSave.Visible Then
+                                stage = 2
+                                Later(tc, AddressOf tc.cmdSave.PerformClick)
+                            ElseIf stage >= 0 AndAlso stage < 2 AndAlso Now > deadline Then
+                                stage = -1   ' no reading or no save from the lock: given up
+                                Later(tc, AddressOf tc.Close)
+                            End If
+                            Return True
                         End If
-                        Return True
-                    End If
-                    Dim text = Said(f)
-                    If f.Text = "Enter Exact Applied Temperature" Then Return Reply(f, "OK")
-                    If text.Contains("not indicating temperature 'Stable'") OrElse text.Contains("It is unusual") Then Return Reply(f, "Yes")
-                    If text.Contains("add a note") Then Return Reply(f, "No")
-                    Return False
-                End Function)
-            Assert.Equal(2, stage)
-            Assert.Contains(closed, Function(s) s.Contains("Lock has been successfully calibrated."))
-            Assert.DoesNotContain(closed, Function(s) s.Contains("Error"))
-            ' The lock now reads the applied temperature, 0.00 C, at the probe's count.
-            Assert.Equal(27315, peer.K100)
-            Assert.Contains("M0", peer.Received)
-        End Using
+                        Dim text = Said(f)
+                        If f.Text = "Enter Exact Applied Temperature" Then Return Reply(f, "OK")
+                        If text.Contains("not indicating temperature 'Stable'") OrElse text.Contains("It is unusual") OrElse text.Contains("Do you want to exit") Then Return Reply(f, "Yes")
+                        If text.Contains("add a note") Then Return Reply(f, "No")
+                        Return False
+                    End Function,
+                    Sub()
+                        ' LockView's "#USB" has LockServ start the relay; the lock is there once its first sync is in.
+                        Dim wait = Now.AddSeconds(240)
+                        While CInt(Sql("SELECT COUNT(*) FROM EntryLogHistory WHERE LockSN = @p0", sn)) = 0 AndAlso Now < wait
+                            Application.DoEvents()
+                            Threading.Thread.Sleep(200)
+                        End While
+                    End Sub)
+                Assert.Equal(2, stage)
+                Assert.Contains(closed, Function(s) s.Contains("Lock has been successfully calibrated."))
+                Assert.DoesNotContain(closed, Function(s) s.Contains("Error"))
+                ' The lock now reads the applied temperature, 0.00 C, at the probe's count.
+                Assert.Equal(27315, lk.K100)
+            End Using
+        Finally
+            Constant.LsDisabled = True
+            If lockServ IsNot Nothing AndAlso Not lockServ.WaitForExit(5000) Then lockServ.Kill()
+            If Not socat.HasExited Then socat.Kill()
+            For Each table In {"EntryLog", "EntryLogHistory", "lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "AccessRights", "Latch", "Locks", "lsLocks"}
+                Sql("DELETE FROM " & table & " WHERE LockSN = @p0", sn)
+            Next
+            Directory.Delete(dir, True)
+        End Try
     End Sub
 
     <Fact>
