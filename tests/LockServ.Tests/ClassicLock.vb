@@ -43,8 +43,9 @@ Friend Class ClassicLock
         ' The default user (slot 0), and in slot 1 a user with access level 2 who may open latch 1.
         Pages(32) = MakePage(3, 5, 0, {&HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, 1})
         Pages(33) = MakePage(3, 5, 0, {&H12, &H34, &H56, &H78, &H9A, &HBC, &HDE, &HF0, 1, 2, 0, 0, 1, 0, 0, 0})
-        ' The log: events 5 (1,000,000 s after 2000), 7 (30 s later) and 9 (258 s later); the end of the log; 320 pages for the sync's transaction records.
-        Pages(65) = MakePage(&H40, 6, 0, {0, 0, 0, 0, 6, &H61, &H40, &H42, &HF, 0, 4, &H2, 30, &HAB, 4, &H25, 2, 1}, 18)
+        ' The log: events 5 (1,000,000 s after 2000; 0A connection made), 7 (30 s later; 02 misc status 02, display unit reset) and 9 (258 s later;
+        ' 05 2nd PIN mismatch); the end of the log; 320 pages for the sync's transaction records.
+        Pages(65) = MakePage(&H40, 6, 0, {0, 0, 0, 0, 6, &H6A, &H40, &H42, &HF, 0, 4, &H2, 30, &H2, 4, &H25, 2, 1}, 18)
         Pages(66) = MakePage(30, 6, 0, Nothing)
         For i As Integer = 67 To 386
             Pages(i) = MakePage(4, 6, 0, Nothing)

@@ -432,7 +432,7 @@ Public Class LockServTests
                 Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM lsPasscodes WHERE LockSN=@@sn", sn)))
                 Assert.Equal(ClassicLock.Version, Scalar("SELECT Data FROM lsLockBin WHERE LockSN=@@sn AND subID=1 AND Page=-1", sn))
                 Assert.Equal("True 21 18 25 3 ac", Rows("SELECT BreakIn, CurrTemp, MinTemp, MaxTemp, BatteryState, Flags FROM LockStatus WHERE LockSN=@@sn", sn).First)
-                Assert.Equal({"4660 5 2000-01-12T13:46:40 SV01 ", "4660 7 2000-01-12T13:47:10 SV02 AB", "4660 9 2000-01-12T13:51:28 SV05 "},
+                Assert.Equal({"4660 5 2000-01-12T13:46:40 SV0A ", "4660 7 2000-01-12T13:47:10 SV02 02", "4660 9 2000-01-12T13:51:28 SV05 "},
                              Rows("SELECT changeSeed, eventID, eventWhen, eventWhat, eventMore FROM lsLog WHERE lockSN=@@sn ORDER BY eventID", sn))
                 ' The update went back into the lock: the LAN setup table's head, and the lock's write count moved on.
                 Assert.Equal(41, CInt(lk.Pages(64)(512)))

@@ -72,10 +72,11 @@ Public Class ReadWriteLockTests
                     End Sub)
             End Using
             Dim name = CStr(Sql("SELECT LockName FROM Locks WHERE LockSN = @p0", sn))
-            ' Connected (bold, icon 2); the lock's opening time and volume; its session in the audit trail, with entries; the opening time after Update Now.
-            Assert.Equal({"True", "True", "5sec        5", "7", "True", "True", "12s        12"},
+            ' Connected (bold, icon 2); the lock's opening time and volume; its session in the audit trail, with all three events the lock played; the opening time after Update Now.
+            Assert.Equal({"True", "True", "5sec        5", "7", "True", "3 of 3", "12s        12"},
                          {listed(0).ToString, listed(1).ToString, settings(0), settings(1), audit.Any(Function(s) s.StartsWith(name)).ToString,
-                          (CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE LockSN = @p0", sn)) > 0).ToString, after})
+                          CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE LockSN = @p0 AND Status IN ('Connection made.', 'Display unit reset', 'Access Denied- 2nd PIN mismatch.')", sn)) &
+                          " of " & CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE LockSN = @p0", sn)), after})
         Finally
             If lockServ IsNot Nothing AndAlso Not lockServ.WaitForExit(5000) Then lockServ.Kill()
             If Not socat.HasExited Then socat.Kill()
