@@ -2358,9 +2358,19 @@ Public Class VB6Form
         ElseIf modal = 0 OrElse Me.Modal Then
             MyBase.Show()
         Else
-            Me.ShowDialog()
+            ' Disposed once its modal loop has ended: Mono's loop, when its form is disposed
+            ' inside it, waits for a quit message posted to the destroyed window, which never comes.
+            ShowingModal = True
+            Try
+                Me.ShowDialog()
+            Finally
+                ShowingModal = False
+            End Try
+            If HasBeenClosed AndAlso AutoDisposeModalForm AndAlso Not IsDisposed Then MyBase.Dispose()
         End If
     End Sub
+
+    Private ShowingModal As Boolean
 
     ''' <summary>
     ''' A message loop runs on this thread. Mono's Application.MessageLoop stays False inside
@@ -2648,10 +2658,10 @@ Public Class VB6Form
     Protected Overrides Sub OnClosed(ByVal e As System.EventArgs)
         MyBase.OnClosed(e)
         ' Modal and MDI child forms move the foreground to their owner and dispose themselves on
-        ' close when AutoDisposeModalForm is True.
+        ' close when AutoDisposeModalForm is True (a form shown modal by Show, once Show ends).
         If Not IsDisposed AndAlso (Modal OrElse IsMdiChild) Then
             SetOwnerAsForegroundIfModal()
-            If AutoDisposeModalForm Then MyBase.Dispose()
+            If AutoDisposeModalForm AndAlso Not ShowingModal Then MyBase.Dispose()
         End If
         VB6HiddenStartupForm.NotifyFormClosed(Me)
     End Sub

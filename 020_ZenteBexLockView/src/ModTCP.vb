@@ -108,7 +108,7 @@ Module ModTCP
                     DoEvents6()
                 Loop Until ((sock.State6 = 7) Or (iCount > 6) Or (sock.State6 = 9))
 
-                If bLsSpawned Then modGlobal.HaltLockServUsbPolling(True)
+                If bLsSpawned AndAlso sock.State6 = 7 Then modGlobal.HaltLockServUsbPolling(True)
             End If
         End If
 

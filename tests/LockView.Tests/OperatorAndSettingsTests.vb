@@ -268,15 +268,27 @@ Public Class OperatorAndSettingsTests
 
     ''' <summary>Settings > Server activity: a server's IP and port that answer are kept (DbKeys
     ''' MRUIpPort) and shown when the viewer opens again; a port where nothing answers is refused.
-    ''' LockView here connects to LockServ (started without -k).</summary>
-    <Fact(Skip:="Hangs: with no LockServ answering on 127.0.0.1, ModTCP.OpenTCPsock's retry calls HaltLockServUsbPolling, whose SendTCPmsg calls OpenTCPsock again, without end")>
+    ''' LockView here connects to LockServ (started without -k), which runs beside it as the lock
+    ''' service runs it.</summary>
+    <Fact>
     Public Sub ServerActivityKeepsTheServerThatAnswers()
         Dim was = CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'MRUIpPort'"))
-        Dim server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0), dead As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        server.Start()
+        Dim port = CInt(If(CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'TcpPort'")), "4308"))
+        Dim dead As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         dead.Start()
-        Dim port = CType(server.LocalEndpoint, Net.IPEndPoint).Port, deadPort = CType(dead.LocalEndpoint, Net.IPEndPoint).Port
+        Dim deadPort = CType(dead.LocalEndpoint, Net.IPEndPoint).Port
         dead.Stop()
+        Dim lockServ = Process.Start(New ProcessStartInfo("mono", "LockServ.exe -P" & port) With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory})
+        Dim until = Now.AddSeconds(30)
+        Do While Now < until
+            Try
+                Using c As New Net.Sockets.TcpClient("127.0.0.1", port)
+                End Using
+                Exit Do
+            Catch ex As Net.Sockets.SocketException
+                Threading.Thread.Sleep(200)
+            End Try
+        Loop
         Dim shown As String = Nothing
         Dim viewers = Windows(Of frmServerActivity)(
             Sub(s)
@@ -307,7 +319,7 @@ Public Class OperatorAndSettingsTests
             Assert.Equal("127.0.0.1:" & port & "|Lockserver Activity", shown)
         Finally
             Constant.LsNoConnect = True
-            server.Stop()
+            If Not lockServ.HasExited Then lockServ.Kill()
             Sql("DELETE FROM DbKeys WHERE DbKeyName = 'MRUIpPort'")
             If was IsNot Nothing Then Sql("INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('MRUIpPort', @p0, GETDATE())", was)
         End Try
