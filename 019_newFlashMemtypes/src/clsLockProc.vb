@@ -43,8 +43,9 @@ Friend Class clsLockProc
                 Dim asked As String = Nothing
                 While requests.anyData()
                     Dim q As clsServQueueInfo = requests.read()
-                    If q.messageType = enumServQueueMsg.toLocks AndAlso q.theLock = mySyncMem.theLock AndAlso (q.msg = "*M0" OrElse q.msg = "*M2") Then asked = q.msg
-                    If q.messageType = enumServQueueMsg.toLocks AndAlso q.theLock = mySyncMem.theLock AndAlso q.msg.StartsWith("*Z:") Then doCommand(q.msg.Substring(3))
+                    If q.messageType <> enumServQueueMsg.toLocks OrElse q.theLock <> mySyncMem.theLock Then Continue While
+                    If q.msg = "*M0" OrElse q.msg = "*M2" Then asked = q.msg
+                    If q.msg.StartsWith("*Z:") Then doCommand(q.msg.Substring(3))
                 End While
                 ' While the clients hold the polls off, the lock is synced only when a client asks (M2).
                 If masterDisable AndAlso asked <> "*M2" Then

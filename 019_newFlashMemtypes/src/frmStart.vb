@@ -65,15 +65,19 @@ Public Class frmStart
 
     ''' <summary>
     ''' Shows whether USB is wanted; while a client wants it the relays beside this program (the
-    ''' FTDI relay usbLockServ.exe, and the HID relay a client named with #USBHIDLSMON) run, each
-    ''' with a fresh token, and they are stopped when nobody wants it.
+    ''' FTDI relay usbLockServ.exe, one for each FTDI adapter as each takes the first adapter not yet
+    ''' open, and the HID relay a client named with #USBHIDLSMON) run, each with a fresh token, and
+    ''' they are stopped when nobody wants it.
     ''' </summary>
     Public Sub updateIcons()
         Dim wanted As Boolean = usbTurnOnRequests > 0 AndAlso Not disableUSB
-        For Each name As String In {"usbLockServ.exe", usbHidLsmonName}
-            If String.IsNullOrEmpty(name) Then Continue For
+        Dim adapters As UInteger
+        Call New FTD2XX_NET.FTDI().GetNumberOfDevices(adapters)
+        For Each key As String In Enumerable.Range(1, CInt(Math.Max(adapters, 1UI))).Select(Function(i) "usbLockServ.exe|" & i).Concat({usbHidLsmonName})
+            If String.IsNullOrEmpty(key) Then Continue For
+            Dim name As String = key.Split("|"c)(0)
             Dim p As Process = Nothing
-            relayProcesses.TryGetValue(name, p)
+            relayProcesses.TryGetValue(key, p)
             If wanted AndAlso (p Is Nothing OrElse p.HasExited) AndAlso AdjNow() >= usbHoldoffUntil Then
                 Dim relay As String = IO.Path.Combine(Application.StartupPath, name)
                 If IO.File.Exists(relay) Then
@@ -81,11 +85,11 @@ Public Class frmStart
                     SyncLock expectedUsbTokens
                         expectedUsbTokens(token) = AdjNow()
                     End SyncLock
-                    relayProcesses(name) = Process.Start(relay, String.Format("-EXT -T{0} -P{1}", token, tcpPort))
+                    relayProcesses(key) = Process.Start(relay, String.Format("-EXT -T{0} -P{1}", token, tcpPort))
                 End If
             ElseIf Not wanted AndAlso p IsNot Nothing AndAlso Not p.HasExited Then
                 p.Kill()
-                relayProcesses.Remove(name)
+                relayProcesses.Remove(key)
             End If
         Next
     End Sub

@@ -157,88 +157,8 @@ Public Class MoreWindowsCodesTests
         Assert.Equal("z774411EA", Sql("SELECT PIN FROM UserDef WHERE UserName = 'H-mwin-u2' AND Superlevel = 9"))
     End Sub
 
-    ''' <summary>LockServ on its port (4308) as LockView's socket meets it, with locks on USB as
-    ''' LockServ lists them ("L:" owner, serial, link), taken with "T", and answering mode requests.
-    ''' A test helper standing in for LockServ and the locks (devices), for two locks on USB.</summary>
-    Private NotInheritable Class LockServPeer
-        Implements IDisposable
-        Private ReadOnly _listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 4308)
-        ''' <summary>The serial numbers of the locks on USB (locks plugged in or out).</summary>
-        Public Sns As String()
-        Private _owned As String = ""
-
-        Public Sub New(ParamArray sns As String())
-            Me.Sns = sns
-            _listener.Start()
-            Dim t As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
-            t.Start()
-        End Sub
-
-        Private Sub Serve()
-            Try
-                Do
-                    Dim c = _listener.AcceptTcpClient()
-                    Dim t As New Threading.Thread(Sub() Talk(c)) With {.IsBackground = True}
-                    t.Start()
-                Loop
-            Catch ex As Net.Sockets.SocketException
-                ' stopped
-            End Try
-        End Sub
-
-        Private Sub Talk(c As Net.Sockets.TcpClient)
-            Try
-                Using r As New StreamReader(c.GetStream(), Text.Encoding.ASCII)
-                    Dim w As New StreamWriter(c.GetStream(), Text.Encoding.ASCII) With {.AutoFlush = True, .NewLine = vbCrLf}
-                    Dim line = r.ReadLine()
-                    While line IsNot Nothing
-                        If line <> "" Then
-                            For Each back In Answer(line)
-                                w.WriteLine(back)
-                            Next
-                        End If
-                        line = r.ReadLine()
-                    End While
-                End Using
-            Catch ex As IOException
-                ' LockView closed its socket
-            Finally
-                c.Close()
-            End Try
-        End Sub
-
-        Private Function Answer(cmd As String) As String()
-            Select Case True
-                Case cmd = "LV"
-                    Return {"OK"}
-                Case cmd = "L"
-                    Return Sns.Select(Function(sn) "L:" & If(sn = _owned, "Y", "Z") & "0 " & sn & " USB").Concat({"L:END"}).ToArray()
-                Case cmd = "T"
-                    _owned = ""
-                    Return {"T:RELEASED"}
-                Case cmd.StartsWith("T ")
-                    _owned = If(Sns.Contains(cmd.Substring(2)), cmd.Substring(2), "")
-                    Return {If(_owned = "", "T:GONE", "T:YOURS")}
-                Case cmd.StartsWith("M")
-                    If _owned = "" Then Return {"M:NOBODY"}
-                    ' A lock reports the mode asked for; after the transfer of mode 2 or 3 it is
-                    ' back in mode 0 or 1.
-                    Dim mode = cmd.Substring(1)
-                    Return {"M:REQUESTED", "%M:" & mode}.Concat(If(mode = "2" OrElse mode = "3", {"%M:" & (CInt(mode) - 2)}, {})).ToArray()
-                Case cmd.StartsWith("P"), cmd.StartsWith("#")
-                    Return {}
-                Case Else
-                    Return {cmd(0) & "?"}
-            End Select
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _listener.Stop()
-        End Sub
-    End Class
-
-    ''' <summary>Logs in with LockServ (peer) on its port, runs codes, and puts back the no-LockServ
-    ''' start of the other tests.</summary>
+    ''' <summary>Logs in with LockServ on its port, runs codes, and puts back the no-LockServ start of
+    ''' the other tests.</summary>
     Private Shared Function RunCodesWithLockServ(codes As String(), work As Func(Of Form, Boolean), Optional before As Action = Nothing) As List(Of String)
         Constant.LsNoConnect = False
         Try
@@ -251,32 +171,76 @@ Public Class MoreWindowsCodesTests
         End Try
     End Function
 
+    Private Shared Function Hex(lk As ClassicLock) As String
+        Return String.Concat(lk.SN.Select(Function(b) b.ToString("X2")))
+    End Function
+
+    ''' <summary>Runs work with LockServ (019) started beside LockView and count classic locks
+    ''' (ClassicLock, from LockServ.Tests), each on a pseudo-terminal behind an FTDI adapter that a relay
+    ''' 005 carries to LockServ, as in ReadWriteLockTests; the locks' rows go after.</summary>
+    Private Shared Sub WithClassicLocks(count As Integer, work As Action(Of ClassicLock()))
+        Dim locks As New List(Of ClassicLock), socats As New List(Of Process), dirs As New List(Of String)
+        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim lockServ As Process = Nothing
+        Try
+            For i = 1 To count
+                Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
+                snb(2) = &H27 : snb(6) = &H20 : snb(7) = &H0
+                Dim dir As String = Path.Combine(Path.GetTempPath(), "tempcal" & String.Concat(snb.Select(Function(b) b.ToString("X2"))))
+                Directory.CreateDirectory(dir)
+                dirs.Add(dir)
+                socats.Add(Process.Start(New ProcessStartInfo("socat", String.Format("pty,raw,echo=0,link={0}/lock pty,raw,echo=0,link={0}/dev", dir)) With {.UseShellExecute = False}))
+                Dim until = Now.AddSeconds(5)
+                While Not (File.Exists(dir & "/lock") AndAlso File.Exists(dir & "/dev")) AndAlso Now < until
+                    Threading.Thread.Sleep(50)
+                End While
+                locks.Add(New ClassicLock(dir & "/lock", snb))
+            Next
+            Dim psi As New ProcessStartInfo("mono", "LockServ.exe -P4308") With {.UseShellExecute = False, .WorkingDirectory = bin}
+            psi.EnvironmentVariables("LD_PRELOAD") = Path.Combine(bin, "libptytiocm.so")
+            psi.EnvironmentVariables("FTD2XX_DEVICES") = String.Join(";", dirs.Select(Function(d, i) "1C411004:" & d & "/dev:FT7A" & i & ":Classic lock"))
+            lockServ = Process.Start(psi)
+            Threading.Thread.Sleep(5000)
+            Constant.LsDisabled = False
+            work(locks.ToArray())
+        Finally
+            Constant.LsDisabled = True
+            If lockServ IsNot Nothing AndAlso Not lockServ.WaitForExit(5000) Then lockServ.Kill()
+            For Each lk In locks
+                lk.Dispose()
+                For Each table In {"EntryLog", "EntryLogHistory", "lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "AccessRights", "Latch", "Locks", "lsLocks"}
+                    Sql("DELETE FROM " & table & " WHERE LockSN = @p0", Hex(lk))
+                Next
+            Next
+            For Each s In socats.Where(Function(x) Not x.HasExited)
+                s.Kill()
+            Next
+            For Each d In dirs
+                Directory.Delete(d, True)
+            Next
+        End Try
+    End Sub
+
+    ''' <summary>LockView's "#USB" has LockServ start the relays; waits until each lock's first sync is
+    ''' in, and LockView shows a lock connected and has given it its update (UpdateFreshlyConnectedLock
+    ''' on frmMain's timer), as a user who plugs a lock in sees before going on.</summary>
+    Private Shared Sub WaitForLocks(locks As ClassicLock())
+        Dim wait = Now.AddSeconds(240)
+        While Now < wait AndAlso (locks.Any(Function(lk) CInt(Sql("SELECT COUNT(*) FROM EntryLogHistory WHERE LockSN = @p0", Hex(lk))) = 0) OrElse
+                GetRtbStatusName(Application.OpenForms.OfType(Of frmMain)().Single().rtbStatus.Text) = "" OrElse
+                CInt(Sql("SELECT COUNT(*) FROM DbKeys WHERE DbKeyName = 'FreshUsbConn'")) > 0)
+            Application.DoEvents()
+            Threading.Thread.Sleep(200)
+        End While
+    End Sub
+
     ''' <summary>The calibrator reads the lock's temperature and stores new factors in it through
-    ''' LockServ (019), started beside LockView with a classic lock (ClassicLock, from LockServ.Tests)
-    ''' on a pseudo-terminal behind its FTDI relay 005, as in ReadWriteLockTests.</summary>
+    ''' LockServ and the lock's relay.</summary>
     <Fact>
     Public Sub TemperatureCalibrationIsSavedToTheLock()
         Dim stage = 0, deadline As Date
-        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
-        snb(2) = &H27 : snb(6) = &H20 : snb(7) = &H0
-        Dim sn As String = String.Concat(snb.Select(Function(b) b.ToString("X2")))
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "tempcal" & sn)
-        Directory.CreateDirectory(dir)
-        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
-        Dim socat = Process.Start(New ProcessStartInfo("socat", String.Format("pty,raw,echo=0,link={0}/lock pty,raw,echo=0,link={0}/dev", dir)) With {.UseShellExecute = False})
-        Dim lockServ As Process = Nothing
-        Try
-            Dim until = Now.AddSeconds(5)
-            While Not (File.Exists(dir & "/lock") AndAlso File.Exists(dir & "/dev")) AndAlso Now < until
-                Threading.Thread.Sleep(50)
-            End While
-            Using lk As New ClassicLock(dir & "/lock", snb)
-                Dim psi As New ProcessStartInfo("mono", "LockServ.exe -P4308") With {.UseShellExecute = False, .WorkingDirectory = bin}
-                psi.EnvironmentVariables("LD_PRELOAD") = Path.Combine(bin, "libptytiocm.so")
-                psi.EnvironmentVariables("FTD2XX_DEVICES") = "1C411004:" & dir & "/dev:FT7A:Classic lock"
-                lockServ = Process.Start(psi)
-                Threading.Thread.Sleep(5000)
-                Constant.LsDisabled = False
+        WithClassicLocks(1,
+            Sub(locks)
                 Dim closed = RunCodesWithLockServ({"TEMPCAL"},
                     Function(f)
                         Dim tc = TryCast(f, frmTempCalibrator)
@@ -304,68 +268,54 @@ Public Class MoreWindowsCodesTests
                         If text.Contains("add a note") Then Return Reply(f, "No")
                         Return False
                     End Function,
-                    Sub()
-                        ' LockView's "#USB" has LockServ start the relay; the lock is there once its first sync is in.
-                        Dim wait = Now.AddSeconds(240)
-                        While CInt(Sql("SELECT COUNT(*) FROM EntryLogHistory WHERE LockSN = @p0", sn)) = 0 AndAlso Now < wait
-                            Application.DoEvents()
-                            Threading.Thread.Sleep(200)
-                        End While
-                    End Sub)
+                    Sub() WaitForLocks(locks))
                 Assert.Equal(2, stage)
                 Assert.Contains(closed, Function(s) s.Contains("Lock has been successfully calibrated."))
                 Assert.DoesNotContain(closed, Function(s) s.Contains("Error"))
                 ' The lock now reads the applied temperature, 0.00 C, at the probe's count.
-                Assert.Equal(27315, lk.K100)
-            End Using
-        Finally
-            Constant.LsDisabled = True
-            If lockServ IsNot Nothing AndAlso Not lockServ.WaitForExit(5000) Then lockServ.Kill()
-            If Not socat.HasExited Then socat.Kill()
-            For Each table In {"EntryLog", "EntryLogHistory", "lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "AccessRights", "Latch", "Locks", "lsLocks"}
-                Sql("DELETE FROM " & table & " WHERE LockSN = @p0", sn)
-            Next
-            Directory.Delete(dir, True)
-        End Try
+                Assert.Equal(27315, locks(0).K100)
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub TwoLocksOnUsbAreOfferedInTheLockSelection()
-        Dim listed As String = Nothing, picked As String = Nothing
-        Using peer As New LockServPeer()
-            RunCodesWithLockServ({"TEMPCAL"},
-                Function(f)
-                    Dim tc = TryCast(f, frmTempCalibrator)
-                    If tc IsNot Nothing Then
-                        If FirstSeen(tc) Then
-                            ' Two locks plugged in; Accept looks for the lock to calibrate.
-                            peer.Sns = {"0000270012345671", "0000270012345672"}
-                            Later(tc, AddressOf tc.cmdAccept.PerformClick)
+        Dim listed As String() = Nothing, picked As String = Nothing, sns As String() = Nothing
+        WithClassicLocks(2,
+            Sub(locks)
+                sns = locks.Select(AddressOf Hex).ToArray()
+                RunCodesWithLockServ({"TEMPCAL"},
+                    Function(f)
+                        Dim tc = TryCast(f, frmTempCalibrator)
+                        If tc IsNot Nothing Then
+                            ' Accept looks for the lock to calibrate; once one is picked and reads, the calibrator is closed.
+                            If FirstSeen(tc) Then Later(tc, AddressOf tc.cmdAccept.PerformClick)
+                            If picked IsNot Nothing AndAlso (tc.cmdAccept.Visible OrElse tc.fraCalControls.Visible) AndAlso Not Application.OpenForms.Cast(Of Form)().Any(AddressOf IsMessage) Then Later(tc, AddressOf tc.Close)
+                            Return True
                         End If
-                        If picked IsNot Nothing AndAlso tc.cmdAccept.Visible AndAlso Not Application.OpenForms.Cast(Of Form)().Any(AddressOf IsMessage) Then Later(tc, AddressOf tc.Close)
-                        Return True
-                    End If
-                    Dim sl = TryCast(f, frmSelectLock)
-                    If sl IsNot Nothing Then
-                        If FirstSeen(sl) Then
-                            listed = String.Join(",", Enumerable.Range(0, sl.lstLocks.ListCount).Select(Function(i) Trim(Strings.Left(sl.lstLocks.List(i), 18))))
-                            sl.lstLocks.ListIndex = 1
-                            sl.lstLocks.Selected(1) = True
-                            Later(sl, Sub()
-                                          sl.OkButton.PerformClick()
-                                          picked = PickedLsn
-                                      End Sub)
+                        Dim sl = TryCast(f, frmSelectLock)
+                        If sl IsNot Nothing Then
+                            If FirstSeen(sl) Then
+                                listed = Enumerable.Range(0, sl.lstLocks.ListCount).Select(Function(i) Trim(Strings.Left(sl.lstLocks.List(i), 18))).ToArray()
+                                sl.lstLocks.ListIndex = 1
+                                sl.lstLocks.Selected(1) = True
+                                Later(sl, Sub()
+                                              sl.OkButton.PerformClick()
+                                              picked = PickedLsn
+                                          End Sub)
+                            End If
+                            Return True
                         End If
-                        Return True
-                    End If
-                    ' Yes to choosing from the list, and to leaving the calibrator unsaved.
-                    If Said(f).Contains("select from a list") OrElse Said(f).Contains("Do you want to exit") Then Return Reply(f, "Yes")
-                    Return False
-                End Function,
-                Sub() PickedLsn = "")   ' as in a LockView that has not yet talked to a lock
-        End Using
-        Assert.Equal("0000270012345671,0000270012345672", listed)
-        Assert.Equal("0000270012345672", picked)
+                        ' Yes to choosing from the list, and to leaving the calibrator unsaved.
+                        If Said(f).Contains("select from a list") OrElse Said(f).Contains("Do you want to exit") Then Return Reply(f, "Yes")
+                        Return False
+                    End Function,
+                    Sub()
+                        WaitForLocks(locks)
+                        PickedLsn = ""   ' as in a LockView that has not yet picked a lock
+                    End Sub)
+            End Sub)
+        Assert.Equal(sns.OrderBy(Function(s) s), listed.OrderBy(Function(s) s))
+        Assert.Equal(listed(1), picked)
     End Sub
 
     <Fact>

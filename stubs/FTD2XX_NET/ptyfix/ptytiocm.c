@@ -3,12 +3,16 @@
  * modem-line ioctls (TIOCMGET/TIOCMSET/TIOCMBIS/TIOCMBIC), which a pseudo-terminal has not, so it
  * throws "Inappropriate ioctl for device". Loaded with LD_PRELOAD, this library answers those four
  * ioctls on a terminal that refuses them as a port with no modem lines raised would: TIOCMGET gives
- * 0, the others do nothing. Every other call goes to the real ioctl unchanged.
+ * 0, the others do nothing. Every other call goes to the real ioctl unchanged. As a Windows COM port,
+ * a terminal that SerialPort opens is held by one opening at a time: the first of these ioctls takes
+ * an exclusive lock on it (kept until it is closed), and another opening fails there with EBUSY, so a
+ * second relay moves on to the next adapter.
  * Build: gcc -shared -fPIC -o libptytiocm.so ptytiocm.c -ldl */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <errno.h>
 #include <stdarg.h>
+#include <sys/file.h>
 #include <sys/ioctl.h>
 #include <unistd.h>
 
@@ -23,10 +27,13 @@ int ioctl(int fd, unsigned long request, ...)
     va_end(ap);
     if (!real_ioctl)
         real_ioctl = (int (*)(int, unsigned long, void *))dlsym(RTLD_NEXT, "ioctl");
+    int modem = (request == TIOCMGET || request == TIOCMSET || request == TIOCMBIS || request == TIOCMBIC);
+    if (modem && isatty(fd) && flock(fd, LOCK_EX | LOCK_NB) == -1) {
+        errno = EBUSY;
+        return -1;
+    }
     r = real_ioctl(fd, request, arg);
-    if (r == -1 && errno == ENOTTY &&
-        (request == TIOCMGET || request == TIOCMSET || request == TIOCMBIS || request == TIOCMBIC) &&
-        isatty(fd)) {
+    if (r == -1 && errno == ENOTTY && modem && isatty(fd)) {
         if (request == TIOCMGET)
             *(int *)arg = 0;
         return 0;
