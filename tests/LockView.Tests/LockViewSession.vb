@@ -133,4 +133,70 @@ Friend Module LockViewSession
                    Return True
                End Function
     End Function
+    ''' <summary>Whether something answers on the port of this machine.</summary>
+    Friend Function Listening(port As Integer) As Boolean
+        Try
+            Using c As New Net.Sockets.TcpClient("127.0.0.1", port)
+                Return True
+            End Using
+        Catch ex As Net.Sockets.SocketException
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>A played lock's serial number as LockView and the database write it.</summary>
+    Friend Function LockSerial(lk As ClassicLock) As String
+        Return String.Concat(lk.SN.Select(Function(b) b.ToString("X2")))
+    End Function
+
+    ''' <summary>Runs work with LockServ (019) started by hand (README) beside LockView and count
+    ''' classic locks of a type (ClassicLock, from LockServ.Tests), each on a pseudo-terminal behind an
+    ''' FTDI adapter that a relay 005 carries to LockServ; the locks' rows go after.</summary>
+    Friend Sub WithClassicLocks(lockType As Byte, count As Integer, work As Action(Of ClassicLock()))
+        Dim locks As New List(Of ClassicLock), socats As New List(Of Process), dirs As New List(Of String)
+        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim lockServ As Process = Nothing
+        Try
+            For i = 1 To count
+                Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
+                snb(2) = lockType
+                snb(6) = &H20 : snb(7) = &H0 ' a serial that ends in four decimal digits, as LockView reads a new lock's (ShowLockAction)
+                Dim dir As String = Path.Combine(Path.GetTempPath(), "classiclock" & String.Concat(snb.Select(Function(b) b.ToString("X2"))))
+                Directory.CreateDirectory(dir)
+                dirs.Add(dir)
+                socats.Add(Process.Start(New ProcessStartInfo("socat", String.Format("pty,raw,echo=0,link={0}/lock pty,raw,echo=0,link={0}/dev", dir)) With {.UseShellExecute = False}))
+                Dim until = Now.AddSeconds(5)
+                While Not (File.Exists(dir & "/lock") AndAlso File.Exists(dir & "/dev")) AndAlso Now < until
+                    Threading.Thread.Sleep(50)
+                End While
+                locks.Add(New ClassicLock(dir & "/lock", snb))
+            Next
+            Dim port As Integer = CInt(If(CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'TcpPort'")), "4308"))
+            Dim psi As New ProcessStartInfo("mono", "LockServ.exe -P" & port) With {.UseShellExecute = False, .WorkingDirectory = bin}
+            psi.EnvironmentVariables("LD_PRELOAD") = Path.Combine(bin, "libptytiocm.so")
+            psi.EnvironmentVariables("FTD2XX_DEVICES") = String.Join(";", dirs.Select(Function(d, i) "1C411004:" & d & "/dev:FT7A" & i & ":Classic lock"))
+            lockServ = Process.Start(psi)
+            Dim started = Now.AddSeconds(30)
+            While Now < started AndAlso Not Listening(port)
+                Threading.Thread.Sleep(200)
+            End While
+            Constant.LsDisabled = False
+            work(locks.ToArray())
+        Finally
+            Constant.LsDisabled = True
+            If lockServ IsNot Nothing AndAlso Not lockServ.WaitForExit(5000) Then lockServ.Kill()
+            For Each lk In locks
+                lk.Dispose()
+                For Each table In {"EntryLog", "EntryLogHistory", "lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "AccessRights", "Latch", "Locks", "lsLocks"}
+                    Sql("DELETE FROM " & table & " WHERE LockSN = @p0", LockSerial(lk))
+                Next
+            Next
+            For Each s In socats.Where(Function(x) Not x.HasExited)
+                s.Kill()
+            Next
+            For Each d In dirs
+                Directory.Delete(d, True)
+            Next
+        End Try
+    End Sub
 End Module

@@ -171,62 +171,12 @@ Public Class MoreWindowsCodesTests
         End Try
     End Function
 
-    Private Shared Function Hex(lk As ClassicLock) As String
-        Return String.Concat(lk.SN.Select(Function(b) b.ToString("X2")))
-    End Function
-
-    ''' <summary>Runs work with LockServ (019) started beside LockView and count classic locks
-    ''' (ClassicLock, from LockServ.Tests), each on a pseudo-terminal behind an FTDI adapter that a relay
-    ''' 005 carries to LockServ, as in ReadWriteLockTests; the locks' rows go after.</summary>
-    Private Shared Sub WithClassicLocks(count As Integer, work As Action(Of ClassicLock()))
-        Dim locks As New List(Of ClassicLock), socats As New List(Of Process), dirs As New List(Of String)
-        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
-        Dim lockServ As Process = Nothing
-        Try
-            For i = 1 To count
-                Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
-                snb(2) = &H27 : snb(6) = &H20 : snb(7) = &H0
-                Dim dir As String = Path.Combine(Path.GetTempPath(), "tempcal" & String.Concat(snb.Select(Function(b) b.ToString("X2"))))
-                Directory.CreateDirectory(dir)
-                dirs.Add(dir)
-                socats.Add(Process.Start(New ProcessStartInfo("socat", String.Format("pty,raw,echo=0,link={0}/lock pty,raw,echo=0,link={0}/dev", dir)) With {.UseShellExecute = False}))
-                Dim until = Now.AddSeconds(5)
-                While Not (File.Exists(dir & "/lock") AndAlso File.Exists(dir & "/dev")) AndAlso Now < until
-                    Threading.Thread.Sleep(50)
-                End While
-                locks.Add(New ClassicLock(dir & "/lock", snb))
-            Next
-            Dim psi As New ProcessStartInfo("mono", "LockServ.exe -P4308") With {.UseShellExecute = False, .WorkingDirectory = bin}
-            psi.EnvironmentVariables("LD_PRELOAD") = Path.Combine(bin, "libptytiocm.so")
-            psi.EnvironmentVariables("FTD2XX_DEVICES") = String.Join(";", dirs.Select(Function(d, i) "1C411004:" & d & "/dev:FT7A" & i & ":Classic lock"))
-            lockServ = Process.Start(psi)
-            Threading.Thread.Sleep(5000)
-            Constant.LsDisabled = False
-            work(locks.ToArray())
-        Finally
-            Constant.LsDisabled = True
-            If lockServ IsNot Nothing AndAlso Not lockServ.WaitForExit(5000) Then lockServ.Kill()
-            For Each lk In locks
-                lk.Dispose()
-                For Each table In {"EntryLog", "EntryLogHistory", "lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "AccessRights", "Latch", "Locks", "lsLocks"}
-                    Sql("DELETE FROM " & table & " WHERE LockSN = @p0", Hex(lk))
-                Next
-            Next
-            For Each s In socats.Where(Function(x) Not x.HasExited)
-                s.Kill()
-            Next
-            For Each d In dirs
-                Directory.Delete(d, True)
-            Next
-        End Try
-    End Sub
-
     ''' <summary>LockView's "#USB" has LockServ start the relays; waits until each lock's first sync is
     ''' in, and LockView shows a lock connected and has given it its update (UpdateFreshlyConnectedLock
     ''' on frmMain's timer), as a user who plugs a lock in sees before going on.</summary>
     Private Shared Sub WaitForLocks(locks As ClassicLock())
         Dim wait = Now.AddSeconds(240)
-        While Now < wait AndAlso (locks.Any(Function(lk) CInt(Sql("SELECT COUNT(*) FROM EntryLogHistory WHERE LockSN = @p0", Hex(lk))) = 0) OrElse
+        While Now < wait AndAlso (locks.Any(Function(lk) CInt(Sql("SELECT COUNT(*) FROM EntryLogHistory WHERE LockSN = @p0", LockSerial(lk))) = 0) OrElse
                 GetRtbStatusName(Application.OpenForms.OfType(Of frmMain)().Single().rtbStatus.Text) = "" OrElse
                 CInt(Sql("SELECT COUNT(*) FROM DbKeys WHERE DbKeyName = 'FreshUsbConn'")) > 0)
             Application.DoEvents()
@@ -239,7 +189,7 @@ Public Class MoreWindowsCodesTests
     <Fact>
     Public Sub TemperatureCalibrationIsSavedToTheLock()
         Dim stage = 0, deadline As Date
-        WithClassicLocks(1,
+        WithClassicLocks(&H27, 1,
             Sub(locks)
                 Dim closed = RunCodesWithLockServ({"TEMPCAL"},
                     Function(f)
@@ -280,9 +230,9 @@ Public Class MoreWindowsCodesTests
     <Fact>
     Public Sub TwoLocksOnUsbAreOfferedInTheLockSelection()
         Dim listed As String() = Nothing, picked As String = Nothing, sns As String() = Nothing
-        WithClassicLocks(2,
+        WithClassicLocks(&H27, 2,
             Sub(locks)
-                sns = locks.Select(AddressOf Hex).ToArray()
+                sns = locks.Select(AddressOf LockSerial).ToArray()
                 RunCodesWithLockServ({"TEMPCAL"},
                     Function(f)
                         Dim tc = TryCast(f, frmTempCalibrator)

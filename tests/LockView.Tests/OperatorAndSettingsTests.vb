@@ -280,15 +280,9 @@ Public Class OperatorAndSettingsTests
         dead.Stop()
         Dim lockServ = Process.Start(New ProcessStartInfo("mono", "LockServ.exe -P" & port) With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory})
         Dim until = Now.AddSeconds(30)
-        Do While Now < until
-            Try
-                Using c As New Net.Sockets.TcpClient("127.0.0.1", port)
-                End Using
-                Exit Do
-            Catch ex As Net.Sockets.SocketException
-                Threading.Thread.Sleep(200)
-            End Try
-        Loop
+        While Now < until AndAlso Not Listening(port)
+            Threading.Thread.Sleep(200)
+        End While
         Dim shown As String = Nothing
         Dim viewers = Windows(Of frmServerActivity)(
             Sub(s)

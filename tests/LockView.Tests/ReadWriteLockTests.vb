@@ -16,32 +16,10 @@ Public Class ReadWriteLockTests
     ''' </summary>
     <Fact>
     Public Sub ReadWriteLockRoundTripWithAClassicLock()
-        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
-        snb(2) = &H31 ' a 150 cabinet lock
-        snb(6) = &H20 : snb(7) = &H0 ' a serial that ends in four decimal digits, as LockView reads a new lock's (ShowLockAction)
-        Dim sn As String = String.Concat(snb.Select(Function(b) b.ToString("X2")))
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "rwlock" & sn)
-        Directory.CreateDirectory(dir)
-        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
-        Dim port As String = If(CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'TcpPort'")), "4308")
-        Dim socat = Process.Start(New ProcessStartInfo("socat", String.Format("pty,raw,echo=0,link={0}/lock pty,raw,echo=0,link={0}/dev", dir)) With {.UseShellExecute = False})
-        Dim lockServ As Process = Nothing
         Dim listed As Boolean(), settings As String(), audit As New List(Of String), after As String = ""
-        Try
-            Dim until = Now.AddSeconds(5)
-            While Not (File.Exists(dir & "/lock") AndAlso File.Exists(dir & "/dev")) AndAlso Now < until
-                Threading.Thread.Sleep(50)
-            End While
-            Using lk As New ClassicLock(dir & "/lock", snb)
-                ' LockServ as started by hand (README), its relays seeing the lock's pseudo-terminal.
-                Dim psi As New ProcessStartInfo("mono", String.Format("LockServ.exe -P{0}", port)) With {.UseShellExecute = False, .WorkingDirectory = bin}
-                psi.EnvironmentVariables("LD_PRELOAD") = Path.Combine(bin, "libptytiocm.so")
-                psi.EnvironmentVariables("FTD2XX_DEVICES") = "1C411004:" & dir & "/dev:FT7A:Classic lock"
-                lockServ = Process.Start(psi)
-                until = Now.AddSeconds(30)
-                While Now < until AndAlso Not Listening(CInt(port))
-                    Threading.Thread.Sleep(200)
-                End While
+        WithClassicLocks(&H31, 1,   ' a 150 cabinet lock
+            Sub(locks)
+                Dim lk = locks(0), sn = LockSerial(lk)
                 LockViewSession.WithModalsClosed(
                     Sub()
                         Dim m = LogIn()
@@ -70,32 +48,14 @@ Public Class ReadWriteLockTests
                         after = rw.lblOT.Caption
                         m.Close()
                     End Sub)
-            End Using
-            Dim name = CStr(Sql("SELECT LockName FROM Locks WHERE LockSN = @p0", sn))
-            ' Connected (bold, icon 2); the lock's opening time and volume; its session in the audit trail, with all three events the lock played; the opening time after Update Now.
-            Assert.Equal({"True", "True", "5sec        5", "7", "True", "3 of 3", "12s        12"},
-                         {listed(0).ToString, listed(1).ToString, settings(0), settings(1), audit.Any(Function(s) s.StartsWith(name)).ToString,
-                          CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE LockSN = @p0 AND Status IN ('Connection made.', 'Display unit reset', 'Access Denied- 2nd PIN mismatch.')", sn)) &
-                          " of " & CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE LockSN = @p0", sn)), after})
-        Finally
-            If lockServ IsNot Nothing AndAlso Not lockServ.WaitForExit(5000) Then lockServ.Kill()
-            If Not socat.HasExited Then socat.Kill()
-            For Each table In {"EntryLog", "EntryLogHistory", "lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "AccessRights", "Latch", "Locks", "lsLocks"}
-                Sql("DELETE FROM " & table & " WHERE LockSN = @p0", sn)
-            Next
-            Directory.Delete(dir, True)
-        End Try
+                Dim name = CStr(Sql("SELECT LockName FROM Locks WHERE LockSN = @p0", sn))
+                ' Connected (bold, icon 2); the lock's opening time and volume; its session in the audit trail, with all three events the lock played; the opening time after Update Now.
+                Assert.Equal({"True", "True", "5sec        5", "7", "True", "3 of 3", "12s        12"},
+                             {listed(0).ToString, listed(1).ToString, settings(0), settings(1), audit.Any(Function(s) s.StartsWith(name)).ToString,
+                              CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE LockSN = @p0 AND Status IN ('Connection made.', 'Display unit reset', 'Access Denied- 2nd PIN mismatch.')", sn)) &
+                              " of " & CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE LockSN = @p0", sn)), after})
+            End Sub)
     End Sub
-
-    Private Shared Function Listening(port As Integer) As Boolean
-        Try
-            Using c As New Net.Sockets.TcpClient("127.0.0.1", port)
-                Return True
-            End Using
-        Catch ex As Net.Sockets.SocketException
-            Return False
-        End Try
-    End Function
 
     ''' <summary>Runs LockView's message loop until done holds or the seconds have passed.</summary>
     Private Shared Sub WaitFor(done As Func(Of Boolean), seconds As Integer)
