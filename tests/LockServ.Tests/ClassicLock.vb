@@ -24,6 +24,9 @@ Friend Class ClassicLock
     Private ReadOnly pty As IO.FileStream
     Private ReadOnly pending As New Dictionary(Of Integer, Byte())
     Private writing As Byte()
+    ''' <summary>The last packets done and their answers: the server sends packets again from one whose answer came
+    ''' late (with the same sequence byte), and the lock answers those again without doing them twice.</summary>
+    Private ReadOnly done As New Queue(Of KeyValuePair(Of String, Byte()))
 
     Public Sub New(ptyPath As String, sn As Byte())
         Me.SN = sn
@@ -103,11 +106,17 @@ Friend Class ClassicLock
         While commAlive
             Dim p As Byte() = tryGetPacket(1000)
             If p Is Nothing OrElse p.Length < 4 Then Continue While
-            Dim r As Byte() = reply(p)
-            r(1) = p(1) Or &H80
-            r(2) = p(2)
-            r(3) = CByte(r.Length)
-            Dim bytes As Byte() = modCommMisc.arrToPacket(r, 0)
+            Dim key As String = BitConverter.ToString(p)
+            Dim bytes As Byte() = done.FirstOrDefault(Function(d) d.Key = key).Value
+            If bytes Is Nothing Then
+                Dim r As Byte() = reply(p)
+                r(1) = p(1) Or &H80
+                r(2) = p(2)
+                r(3) = CByte(r.Length)
+                bytes = modCommMisc.arrToPacket(r, 0)
+                done.Enqueue(New KeyValuePair(Of String, Byte())(key, bytes))
+                If done.Count > 8 Then done.Dequeue()
+            End If
             rawSend(bytes, 0, bytes.Length)
         End While
     End Sub
