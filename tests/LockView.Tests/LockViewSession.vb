@@ -38,13 +38,39 @@ Friend Module LockViewSession
         Sql("DELETE FROM InterfaceUsers WHERE Username = @p0; INSERT INTO InterfaceUsers (Username, Password, Acl) VALUES (@p0, @p1, 0)", OperatorUser, NewCrypt(OperatorPassword))
     End Sub
 
+    ''' <summary>How long a job's windows may stay open: past it the test fails, naming them.</summary>
+    Friend ReadOnly TimeBound As TimeSpan = TimeSpan.FromMinutes(6)
+
+    Private Function OpenWindows() As String
+        Return String.Join(", ", Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType() IsNot GetType(Form)).Select(Function(f) f.GetType().Name & " '" & f.Text & "'"))
+    End Function
+
     ''' <summary>Runs the job in a message loop, as the program runs (a form's Show returns at
     ''' once), while a timer closes each modal window it opens; returns their texts. A modal window
-    ''' for which onModal returns True is left open (the test works in it).</summary>
+    ''' for which onModal returns True is left open (the test works in it). Past TimeBound every
+    ''' window is hidden (which ends its modal loop) and the test fails naming them; a job that no
+    ''' longer runs its message loop ends the test host a minute later.</summary>
     Friend Function WithModalsClosed(job As Action, Optional onModal As Func(Of Form, Boolean) = Nothing) As List(Of String)
-        Dim closed As New List(Of String)
-        Using t As New Timer With {.Interval = 300}, host As New Form With {.ShowInTaskbar = False}
+        Dim closed As New List(Of String), stuck As String = Nothing, deadline = Now + TimeBound
+        Using t As New Timer With {.Interval = 300}, host As New Form With {.ShowInTaskbar = False}, done As New Threading.ManualResetEvent(False)
+            Dim watchdog As New Threading.Thread(Sub()
+                                                     If done.WaitOne(TimeBound + TimeSpan.FromMinutes(1)) Then Return
+                                                     Console.Error.WriteLine("LockView's windows still open after " & TimeBound.TotalMinutes & " minutes: " & OpenWindows())
+                                                     Process.GetCurrentProcess().Kill()
+                                                 End Sub) With {.IsBackground = True}
+            watchdog.Start()
             AddHandler t.Tick, Sub()
+                                   If stuck Is Nothing AndAlso Now > deadline Then stuck = OpenWindows()
+                                   If stuck IsNot Nothing Then
+                                       Dim shown = Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot host AndAlso x.Visible).ToList()
+                                       For Each f In shown
+                                           f.Hide()
+                                       Next
+                                       ' A modal loop whose window was disposed inside it waits for a quit message
+                                       ' (Mono): once nothing is left to hide, LockView is ended.
+                                       If shown.Count = 0 Then Application.Exit()
+                                       Return
+                                   End If
                                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal OrElse x.GetType().Name = "MessageBoxForm").ToList()
                                        If onModal IsNot Nothing AndAlso onModal(f) Then Continue For
                                        closed.Add(f.Text & "|" & String.Join("|", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
@@ -58,7 +84,9 @@ Friend Module LockViewSession
                                        If Not host.IsDisposed Then host.Close()
                                    End Sub
             Application.Run(host)
+            done.Set()
         End Using
+        If stuck IsNot Nothing Then Throw New TimeoutException("LockView's windows still open after " & TimeBound.TotalMinutes & " minutes: " & stuck)
         Return closed
     End Function
 

@@ -277,6 +277,9 @@ Public Class MoreWindowsCodesTests
                 Function(f)
                     Dim bcp = TryCast(f, Global.ZenteBex.LockView.View.Forms.BcpForm)
                     If bcp IsNot Nothing Then
+                        ' Where no connection string is saved yet, the programmer asks for one as it
+                        ' shows: it takes the test's work once that prompt is answered and gone.
+                        If Application.OpenForms.Cast(Of Form)().Any(Function(x) x IsNot bcp AndAlso IsMessage(x)) Then Return True
                         If FirstSeen(bcp) Then
                             Later(bcp, Sub()
                                            Dim fld = Function(n As String) CObj(bcp.GetType().GetField(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(bcp))
