@@ -52,11 +52,8 @@ Public Class VB6MaskEdBox
                     MyBase.Text = SaveFocusText
                     SaveFocusText = Nothing
                 End If
-                '// Restore the .NET mask (Mono's base control empties its text when the mask is set,
-                '// so the text is put back under the mask)
-                Dim shown As String = MyBase.Text
-                MyBase.Mask = m_NetMask
-                If MyBase.Text <> shown Then MyBase.Text = shown
+                '// Restore the .NET mask
+                SetNetMask()
             Finally
                 ' Always reset, so a failed assignment cannot leave Change events suppressed.
                 ignoreChange = False
@@ -424,7 +421,7 @@ Public Class VB6MaskEdBox
             m_Mask = Functions.FixNullString(Value)
             m_NetMask = ConvertMaskToNET(m_Mask, m_MaskWithoutPlaceholders)
             If MyBase.Focused Then
-                MyBase.Mask = m_NetMask
+                SetNetMask()
             ElseIf MyBase.Text = "" AndAlso SaveFocusText Is Nothing Then
                 SaveFocusText = StripMaskPlaceholders(m_Mask)
             End If
@@ -650,10 +647,23 @@ Public Class VB6MaskEdBox
                 SaveFocusText = Nothing
             End If
             '// Restore the .NET mask
-            MyBase.Mask = m_NetMask
+            SetNetMask()
         Finally
             ignoreChange = False
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Puts the converted mask on the base control. Mono's base control builds a new text provider
+    ''' when its mask is set: the text is emptied and TextMaskFormat goes back to IncludeLiterals
+    ''' (an empty "##:## ??" then reads "  :   ", not "__:__ __"), so both are put back.
+    ''' </summary>
+    Private Sub SetNetMask()
+        Dim shown As String = MyBase.Text
+        Dim textFormat As MaskFormat = TextMaskFormat
+        MyBase.Mask = m_NetMask
+        TextMaskFormat = textFormat
+        If MyBase.Text <> shown Then MyBase.Text = shown
     End Sub
 
     Protected Overrides Sub OnLeave(ByVal e As EventArgs)

@@ -202,6 +202,12 @@ Public Class LockUserEditorTests
         GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0)})
     End Sub
 
+    ''' <summary>A mouse click on a check box: it toggles and raises Click, as the user's click does
+    ''' (under Mono setting Checked raises no Click).</summary>
+    Private Shared Sub ClickBox(c As CheckBox)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>User Editor: a click on the user, which alone is then selected.</summary>
     Private Shared Sub ClickUser(f As eLock2_frmLockUser, name As String)
         f.SSTab1.Tab = 0
@@ -516,5 +522,44 @@ Public Class LockUserEditorTests
         Assert.Contains(closed, Function(t) t.Contains("Monday is checked to have access, but no times have been selected."))
         Assert.Equal("08:00 AM|05:00 PM|No Access", Sql("SELECT CONCAT(D.MonF, '|', D.MonT, '|', D.TueF) FROM DayTimeRestrictions D INNER JOIN UserDef U ON U.DTRID = D.DTRID WHERE U.UserID = @p0", uid))
         Assert.Equal("True|True|08:00 AM|05:00 PM|False", shown)
+    End Sub
+
+    <Fact>
+    Public Sub ADayCheckedWithoutTimesIsRefusedAndTheWindowStaysOpen()
+        Dim name = Tag & "-u7"
+        Dim uid = SeedUser(name, "736002")
+        Dim stayedOpen As Boolean, shown As String = Nothing
+        Dim closed = InEditor(Sub(f)
+                                  ClickUser(f, name)
+                                  f.cmdEditUser.PerformClick()
+                                  f.cmdDayTime.PerformClick()
+                                  f.cmdUserEditOK.PerformClick()
+                                  ClickUser(f, name)
+                                  f.cmdEditUser.PerformClick()
+                                  f.cmdDayTime.PerformClick()
+                                  f.cmdUserEditCancel.PerformClick()
+                              End Sub,
+                              Windows(Of frmDayTime)(
+                                  Sub(d)
+                                      ' Individual, Tuesday checked and no times: OK is refused.
+                                      d.optRes.Value = True
+                                      ClickBox(d.chkTue)
+                                      d.cmdOK.PerformClick()
+                                      stayedOpen = d.Visible
+                                      ' Tuesday in the morning and Thursday in the afternoon are saved.
+                                      d.txtTueF.Text = "08:00 AM" : d.txtTueT.Text = "11:30 AM"
+                                      ClickBox(d.chkThu)
+                                      d.txtThuF.Text = "01:00 PM" : d.txtThuT.Text = "05:30 PM"
+                                      d.cmdOK.PerformClick()
+                                  End Sub,
+                                  Sub(d)
+                                      shown = String.Join("|", d.optRes.Value, d.chkTue.Checked, d.txtTueF.Text, d.txtTueT.Text, d.chkThu.Checked, d.txtThuF.Text, d.txtThuT.Text, d.chkMon.Checked)
+                                      d.cmdClose.PerformClick()
+                                  End Sub))
+
+        Assert.Contains(closed, Function(t) t.Contains("Tuesday is checked to have access, but no times have been selected."))
+        Assert.True(stayedOpen, "the window stays open")
+        Assert.Equal("08:00 AM|11:30 AM|01:00 PM|05:30 PM|No Access", Sql("SELECT CONCAT(D.TueF, '|', D.TueT, '|', D.ThuF, '|', D.ThuT, '|', D.MonF) FROM DayTimeRestrictions D INNER JOIN UserDef U ON U.DTRID = D.DTRID WHERE U.UserID = @p0", uid))
+        Assert.Equal("True|True|08:00 AM|11:30 AM|True|01:00 PM|05:30 PM|False", shown)
     End Sub
 End Class
