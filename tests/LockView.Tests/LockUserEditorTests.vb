@@ -208,6 +208,11 @@ Public Class LockUserEditorTests
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>A time picked from a day's list (its Click copies it into the day's time box).</summary>
+    Private Shared Sub Pick(c As ComboBox, time As String)
+        c.SelectedIndex = c.FindStringExact(time)
+    End Sub
+
     ''' <summary>User Editor: a click on the user, which alone is then selected.</summary>
     Private Shared Sub ClickUser(f As eLock2_frmLockUser, name As String)
         f.SSTab1.Tab = 0
@@ -547,9 +552,9 @@ Public Class LockUserEditorTests
                                       d.cmdOK.PerformClick()
                                       stayedOpen = d.Visible
                                       ' Tuesday in the morning and Thursday in the afternoon are saved.
-                                      d.txtTueF.Text = "08:00 AM" : d.txtTueT.Text = "11:30 AM"
+                                      Pick(d.cmbTueF, "08:00 AM") : Pick(d.cmbTueT, "11:30 AM")
                                       ClickBox(d.chkThu)
-                                      d.txtThuF.Text = "01:00 PM" : d.txtThuT.Text = "05:30 PM"
+                                      Pick(d.cmbThuF, "01:00 PM") : Pick(d.cmbThuT, "05:30 PM")
                                       d.cmdOK.PerformClick()
                                   End Sub,
                                   Sub(d)
