@@ -60,9 +60,15 @@ Namespace DevExpress.Data
             Return New ArrayList()
         End Function
 
+        ''' <summary>A row of a list of simple values (strings, numbers, dates) is its one field "Column".</summary>
+        Friend Function IsSimple(t As Type) As Boolean
+            Return t IsNot Nothing AndAlso (t.IsPrimitive OrElse t Is GetType(String) OrElse t Is GetType(Decimal) OrElse t Is GetType(Date))
+        End Function
+
         ''' <summary>A field of a row: DataRowView/DataRow column, property, or list index.</summary>
         Public Function GetField(row As Object, field As String) As Object
             If row Is Nothing OrElse String.IsNullOrEmpty(field) Then Return Nothing
+            If field = "Column" AndAlso IsSimple(row.GetType()) Then Return row
             If TypeOf row Is DataRowView Then
                 Dim drv = DirectCast(row, DataRowView)
                 If drv.Row.Table.Columns.Contains(field) Then Return drv(field)
@@ -81,6 +87,7 @@ Namespace DevExpress.Data
         Public Function HasField(row As Object, field As String) As Boolean
             If TypeOf row Is DataRowView Then Return DirectCast(row, DataRowView).Row.Table.Columns.Contains(field)
             If TypeOf row Is DataRow Then Return DirectCast(row, DataRow).Table.Columns.Contains(field)
+            If row IsNot Nothing AndAlso field = "Column" AndAlso IsSimple(row.GetType()) Then Return True
             Return row IsNot Nothing AndAlso TypeDescriptor.GetProperties(row).Find(field, True) IsNot Nothing
         End Function
 
@@ -126,6 +133,7 @@ Namespace DevExpress.Data
                 Next
                 Return names
             End If
+            If IsSimple(If(rows.Count > 0 AndAlso rows(0) IsNot Nothing, rows(0).GetType(), ListBindingHelper.GetListItemType(source))) Then Return New List(Of String) From {"Column"}
             Dim props As PropertyDescriptorCollection = Nothing
             If rows.Count > 0 AndAlso rows(0) IsNot Nothing Then
                 props = TypeDescriptor.GetProperties(rows(0))

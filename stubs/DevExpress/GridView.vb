@@ -1,10 +1,12 @@
 ' Stand-in for DevExpress.XtraGrid views (DevExpress is not to be had): ColumnView keeps the rows of
 ' its GridControl's data source, filters and sorts them, and shows them in a virtual-mode
-' DataGridView. Row handles are positions in that filtered, sorted order.
+' DataGridView. Row handles are positions in that filtered, sorted order. A GridView's master row
+' opens its detail (the handlers' child list or the data source's relation) in a detail view
+' shown under the row.
 Namespace DevExpress.XtraGrid.Views.Base
     Public Class ColumnView
         Inherits BaseView
-        Private ReadOnly grid As New DataGridView With {.VirtualMode = True, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False,
+        Friend ReadOnly grid As New DataGridView With {.VirtualMode = True, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False,
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .RowHeadersVisible = False, .AutoGenerateColumns = False, .MultiSelect = False}
         Private dataRows As IList = New ArrayList()
         Private visibleRows As New List(Of Integer)
@@ -15,6 +17,9 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private _focusedColumn As GridColumn
         Private _filterCriteria As CriteriaOperator
         Private layingOut As Boolean
+        ''' <summary>A detail view's master view and the child list it shows.</summary>
+        Friend ParentView As ColumnView
+        Friend DetailSource As Object
         Public ReadOnly Property Columns As GridColumnCollection
         Public ReadOnly Property SortInfo As New GridColumnSortInfoCollection
         Public ReadOnly Property ActiveFilter As ActiveFilter
@@ -46,7 +51,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             ActiveFilter = New ActiveFilter(Me)
             SortInfo.View = Me
             AddHandler grid.CellValueNeeded, Sub(s, e)
-                                                 If e.RowIndex < visibleRows.Count AndAlso e.ColumnIndex < shownColumns.Count Then e.Value = GetRowCellDisplayText(e.RowIndex, shownColumns(e.ColumnIndex))
+                                                 If e.RowIndex < visibleRows.Count AndAlso e.ColumnIndex >= 0 AndAlso e.ColumnIndex < shownColumns.Count Then e.Value = GetRowCellDisplayText(e.RowIndex, shownColumns(e.ColumnIndex))
                                              End Sub
             AddHandler grid.CellValuePushed, Sub(s, e) PushCell(e.RowIndex, shownColumns(e.ColumnIndex), e.Value)
             AddHandler grid.CurrentCellChanged, Sub()
@@ -83,23 +88,35 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return If(index >= 0 AndAlso index < shownColumns.Count, shownColumns(index), Nothing)
         End Function
 
-        ''' <summary>Reads the rows of the GridControl's data source again.</summary>
+        ''' <summary>Reads the rows of the GridControl's data source (a detail view's child list) again.</summary>
         Friend Overrides Sub Reload()
             Dim gc = GridControl
-            dataRows = If(gc Is Nothing, New ArrayList(), Data.DataHelper.GetRows(gc.DataSource, gc.DataMember))
+            If ParentView IsNot Nothing Then
+                dataRows = Data.DataHelper.GetRows(DetailSource)
+            Else
+                dataRows = If(gc Is Nothing, New ArrayList(), Data.DataHelper.GetRows(gc.DataSource, gc.DataMember))
+            End If
             unboundValues.Clear()
-            If Columns.Count = 0 AndAlso gc IsNot Nothing AndAlso gc.DataSource IsNot Nothing AndAlso OptionsBehavior.AutoPopulateColumns Then PopulateColumns()
+            Dim source = If(ParentView IsNot Nothing, DetailSource, If(gc Is Nothing, Nothing, gc.DataSource))
+            If Columns.Count = 0 AndAlso source IsNot Nothing AndAlso OptionsBehavior.AutoPopulateColumns Then PopulateColumns()
             RefreshData()
             RaiseEvent DataSourceChanged(Me, EventArgs.Empty)
         End Sub
 
+        ''' <summary>The rows as read from the data source (a DataView, BindingSource or list).</summary>
+        Friend ReadOnly Property SourceRows As IList
+            Get
+                Return dataRows
+            End Get
+        End Property
+
         ''' <summary>One visible column for each field of the data source.</summary>
         Public Sub PopulateColumns()
             Dim gc = GridControl
-            If gc Is Nothing Then Return
+            If gc Is Nothing AndAlso ParentView Is Nothing Then Return
             layingOut = True
             Columns.Clear()
-            For Each n In Data.DataHelper.GetFieldNames(ListBindingHelper.GetList(gc.DataSource, gc.DataMember), dataRows)
+            For Each n In Data.DataHelper.GetFieldNames(If(ParentView IsNot Nothing, DetailSource, ListBindingHelper.GetList(gc.DataSource, gc.DataMember)), dataRows)
                 Columns.AddVisible(n)
             Next
             layingOut = False
@@ -124,6 +141,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             grid.RowCount = 0
             grid.RowCount = visibleRows.Count
             layingOut = False
+            ShowMasterRows()
             If visibleRows.Count = 0 Then
                 MoveFocus(GridControl.InvalidRowHandle)
             ElseIf _focused < 0 OrElse _focused >= visibleRows.Count Then
@@ -168,12 +186,12 @@ Namespace DevExpress.XtraGrid.Views.Base
                 grid.Columns.Add(col)
             Next
             grid.ColumnHeadersVisible = OptionsView.ShowColumnHeaders
-            grid.RowHeadersVisible = OptionsView.ShowIndicator
+            grid.RowHeadersVisible = OptionsView.ShowIndicator OrElse ShowsDetailButtons
             grid.ReadOnly = Not OptionsBehavior.Editable OrElse OptionsBehavior.ReadOnly
             grid.MultiSelect = OptionsSelection.MultiSelect
             grid.AutoSizeColumnsMode = If(OptionsView.ColumnAutoWidth, DataGridViewAutoSizeColumnsMode.Fill, DataGridViewAutoSizeColumnsMode.None)
             grid.RowCount = visibleRows.Count
-            If GridControl IsNot Nothing Then
+            If GridControl IsNot Nothing AndAlso ParentView Is Nothing Then
                 GridControl.NewItemRow.Visible = OptionsView.NewItemRowPosition <> NewItemRowPosition.None AndAlso OptionsBehavior.AllowAddRows <> DefaultBoolean.False AndAlso OptionsBehavior.Editable AndAlso Not OptionsBehavior.ReadOnly
                 GridControl.NewItemRow.Dock = If(OptionsView.NewItemRowPosition = NewItemRowPosition.Bottom, DockStyle.Bottom, DockStyle.Top)
                 If NewItemRowText <> "" Then GridControl.NewItemRow.Text = NewItemRowText
@@ -181,6 +199,16 @@ Namespace DevExpress.XtraGrid.Views.Base
             layingOut = False
             If _focusedColumn IsNot Nothing AndAlso Not Columns.Contains(_focusedColumn) Then _focusedColumn = Nothing
         End Sub
+
+        ''' <summary>Shows the master rows' detail buttons and open details (a GridView's).</summary>
+        Friend Overridable Sub ShowMasterRows()
+        End Sub
+
+        Friend Overridable ReadOnly Property ShowsDetailButtons As Boolean
+            Get
+                Return False
+            End Get
+        End Property
 
         Protected Overridable Sub FormatCell(sender As Object, e As DataGridViewCellFormattingEventArgs)
             If e.RowIndex < 0 OrElse e.ColumnIndex >= shownColumns.Count Then Return
@@ -366,7 +394,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             ' The focused row is the current one of the data source, for the form's other bindings to it.
             Dim gc = GridControl
             Dim i = ListIndexOf(handle)
-            If gc Is Nothing OrElse gc.DataSource Is Nothing OrElse gc.BindingContext Is Nothing OrElse i < 0 Then Return
+            If gc Is Nothing OrElse ParentView IsNot Nothing OrElse gc.DataSource Is Nothing OrElse gc.BindingContext Is Nothing OrElse i < 0 Then Return
             Dim cm = gc.BindingContext(gc.DataSource, gc.DataMember)
             If i < cm.Count AndAlso cm.Position <> i Then cm.Position = i
         End Sub
@@ -832,9 +860,24 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Event MasterRowExpanded As CustomMasterRowEventHandler
         Public Event ShowFilterPopupDate As FilterPopupDateEventHandler
 
+        ''' <summary>An open detail: the relation shown and its detail view, in a host under the master row.</summary>
+        Private Class MasterDetail
+            Public RelationIndex As Integer
+            Public View As GridView
+            Public Host As Panel
+        End Class
+        Private ReadOnly details As New Dictionary(Of Object, MasterDetail)
+        Private ReadOnly grown As New List(Of Integer)
+        Private relations As New List(Of PropertyDescriptor)
+
         Public Sub New()
+            AddHandler grid.RowHeaderMouseClick, Sub(s, e) If e.Button = MouseButtons.Left Then ToggleDetail(e.RowIndex)
+            AddHandler grid.CellPainting, AddressOf PaintDetailButton
+            AddHandler grid.Scroll, Sub() PlaceDetails()
+            AddHandler grid.Resize, Sub() PlaceDetails()
         End Sub
         Public Sub New(grid As GridControl)
+            Me.New()
             GridControl = grid
         End Sub
 
@@ -893,8 +936,14 @@ Namespace DevExpress.XtraGrid.Views.Grid
         End Sub
 
         Protected Overrides Sub FormatCell(sender As Object, e As DataGridViewCellFormattingEventArgs)
+            If e.ColumnIndex < 0 Then Return
             MyBase.FormatCell(sender, e)
             If e.RowIndex < 0 Then Return
+            If details.Count > 0 AndAlso DetailAt(e.RowIndex) IsNot Nothing Then
+                Dim a = e.CellStyle.Alignment
+                e.CellStyle.Alignment = If(a = DataGridViewContentAlignment.MiddleCenter OrElse a = DataGridViewContentAlignment.TopCenter, DataGridViewContentAlignment.TopCenter,
+                    If(a = DataGridViewContentAlignment.MiddleRight OrElse a = DataGridViewContentAlignment.TopRight, DataGridViewContentAlignment.TopRight, DataGridViewContentAlignment.TopLeft))
+            End If
             Dim shown = Columns.Where(Function(c) c.Visible).OrderBy(Function(c) c.VisibleIndex).ToList()
             If e.ColumnIndex >= shown.Count Then Return
             Dim ap As New AppearanceObject
@@ -904,13 +953,175 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If ap.Font IsNot Nothing Then e.CellStyle.Font = ap.Font
         End Sub
 
-        Public Function GetDetailView(rowHandle As Integer, relationIndex As Integer) As BaseView
-            Return Nothing
+        Friend Overrides ReadOnly Property ShowsDetailButtons As Boolean
+            Get
+                Return OptionsDetail.EnableMasterViewMode AndAlso (relations.Count > 0 OrElse MasterRowGetRelationCountEvent IsNot Nothing)
+            End Get
+        End Property
+
+        ''' <summary>The relations of the data source: its rows' list properties (a DataView's relations).</summary>
+        Private Function SourceRelations() As List(Of PropertyDescriptor)
+            Return ListBindingHelper.GetListItemProperties(SourceRows).Cast(Of PropertyDescriptor)().Where(Function(p) GetType(IList).IsAssignableFrom(p.PropertyType) AndAlso Not p.PropertyType.IsArray).ToList()
         End Function
-        Public Sub SetMasterRowExpanded(rowHandle As Integer, expand As Boolean)
-            If expand Then RaiseEvent MasterRowExpanded(Me, New CustomMasterRowEventArgs With {.RowHandle = rowHandle})
+
+        Private Function RelationCount(rowHandle As Integer) As Integer
+            Dim e As New MasterRowGetRelationCountEventArgs With {.RowHandle = rowHandle, .RelationCount = relations.Count}
+            RaiseEvent MasterRowGetRelationCount(Me, e)
+            Return e.RelationCount
+        End Function
+
+        Private Function RelationName(rowHandle As Integer, relationIndex As Integer) As String
+            Dim e As New MasterRowGetRelationNameEventArgs With {.RowHandle = rowHandle, .RelationIndex = relationIndex, .RelationName = If(relationIndex < relations.Count, relations(relationIndex).Name, "")}
+            RaiseEvent MasterRowGetRelationName(Me, e)
+            Return e.RelationName
+        End Function
+
+        Private Function ChildList(rowHandle As Integer, relationIndex As Integer) As IList
+            Dim e As New MasterRowGetChildListEventArgs With {.RowHandle = rowHandle, .RelationIndex = relationIndex}
+            If relationIndex < relations.Count Then e.ChildList = TryCast(relations(relationIndex).GetValue(GetRow(rowHandle)), IList)
+            RaiseEvent MasterRowGetChildList(Me, e)
+            Return e.ChildList
+        End Function
+
+        ''' <summary>A detail that is not the data source's relation is empty unless MasterRowEmpty says otherwise.</summary>
+        Private Function DetailEmpty(rowHandle As Integer, relationIndex As Integer) As Boolean
+            Dim e As New MasterRowEmptyEventArgs With {.RowHandle = rowHandle, .RelationIndex = relationIndex, .IsEmpty = True}
+            If relationIndex < relations.Count Then
+                Dim l = TryCast(relations(relationIndex).GetValue(GetRow(rowHandle)), IList)
+                e.IsEmpty = l Is Nothing OrElse l.Count = 0
+            End If
+            RaiseEvent MasterRowEmpty(Me, e)
+            Return e.IsEmpty
+        End Function
+
+        ''' <summary>The first relation of the row whose detail is not empty, else -1.</summary>
+        Private Function FirstDetail(rowHandle As Integer) As Integer
+            If Not OptionsDetail.EnableMasterViewMode OrElse Not IsValidRowHandle(rowHandle) Then Return -1
+            For r = 0 To RelationCount(rowHandle) - 1
+                If Not DetailEmpty(rowHandle, r) Then Return r
+            Next
+            Return -1
+        End Function
+
+        Private Function DetailAt(rowHandle As Integer) As MasterDetail
+            Dim row = GetRow(rowHandle)
+            Dim d As MasterDetail = Nothing
+            If row IsNot Nothing Then details.TryGetValue(row, d)
+            Return d
+        End Function
+
+        Private Function HandleOf(row As Object) As Integer
+            For h = 0 To RowCount - 1
+                If GetRow(h) Is row Then Return h
+            Next
+            Return GridControl.InvalidRowHandle
+        End Function
+
+        ''' <summary>Master rows show their buttons in the rows' header; an open detail's row grows to
+        ''' hold it (its cells' text at the top).</summary>
+        Friend Overrides Sub ShowMasterRows()
+            relations = SourceRelations()
+            For Each row In details.Keys.ToList()
+                If HandleOf(row) < 0 Then CloseDetail(row)
+            Next
+            grid.RowHeadersVisible = OptionsView.ShowIndicator OrElse ShowsDetailButtons
+            For Each h In grown
+                If h < grid.RowCount Then grid.Rows(h).Height = grid.RowTemplate.Height
+            Next
+            grown.Clear()
+            For Each kv In details
+                Dim h = HandleOf(kv.Key)
+                grid.Rows(h).Height = grid.RowTemplate.Height + DetailHeight(kv.Value)
+                grown.Add(h)
+            Next
+            PlaceDetails()
         End Sub
+
+        Private Function DetailHeight(d As MasterDetail) As Integer
+            Dim v = d.View.grid
+            Dim rows = Math.Max(1, d.View.RowCount) * v.RowTemplate.Height
+            Return Math.Min(350, 18 + If(v.ColumnHeadersVisible, v.ColumnHeadersHeight, 0) + rows + 6)
+        End Function
+
+        ''' <summary>Puts each open detail under its master row, where the row is shown.</summary>
+        Private Sub PlaceDetails()
+            For Each kv In details
+                Dim h = HandleOf(kv.Key)
+                Dim r = If(h < 0, Rectangle.Empty, grid.GetRowDisplayRectangle(h, False))
+                Dim top = r.Top + grid.RowTemplate.Height
+                Dim left = If(grid.RowHeadersVisible, grid.RowHeadersWidth, 0)
+                kv.Value.Host.Visible = r.Height > grid.RowTemplate.Height AndAlso top >= If(grid.ColumnHeadersVisible, grid.ColumnHeadersHeight, 0)
+                If kv.Value.Host.Visible Then kv.Value.Host.SetBounds(left, top, Math.Max(20, grid.ClientSize.Width - left - 2), r.Height - grid.RowTemplate.Height)
+            Next
+        End Sub
+
+        ''' <summary>Draws the button of a master row whose detail is not empty, a box with "+" ("-" while
+        ''' open), at the top of the row's header.</summary>
+        Private Sub PaintDetailButton(sender As Object, e As DataGridViewCellPaintingEventArgs)
+            If e.ColumnIndex >= 0 OrElse e.RowIndex < 0 OrElse e.RowIndex >= RowCount OrElse Not ShowsDetailButtons Then Return
+            Dim isOpen = DetailAt(e.RowIndex) IsNot Nothing
+            If Not isOpen AndAlso FirstDetail(e.RowIndex) < 0 Then Return
+            e.Paint(e.CellBounds, DataGridViewPaintParts.Background Or DataGridViewPaintParts.Border)
+            Dim box As New Rectangle(e.CellBounds.X + 6, e.CellBounds.Y + (grid.RowTemplate.Height - 10) \ 2, 10, 10)
+            e.Graphics.FillRectangle(Brushes.White, box)
+            e.Graphics.DrawRectangle(Pens.Gray, box)
+            e.Graphics.DrawLine(Pens.Black, box.Left + 2, box.Top + 5, box.Right - 2, box.Top + 5)
+            If Not isOpen Then e.Graphics.DrawLine(Pens.Black, box.Left + 5, box.Top + 2, box.Left + 5, box.Bottom - 2)
+            e.Handled = True
+        End Sub
+
+        Private Sub ToggleDetail(rowHandle As Integer)
+            If DetailAt(rowHandle) IsNot Nothing Then
+                SetMasterRowExpanded(rowHandle, False)
+            ElseIf ShowsDetailButtons Then
+                SetMasterRowExpanded(rowHandle, True)
+            End If
+        End Sub
+
+        ''' <summary>The open detail view of the master row for that relation, else Nothing.</summary>
+        Public Function GetDetailView(rowHandle As Integer, relationIndex As Integer) As BaseView
+            Dim d = DetailAt(rowHandle)
+            Return If(d IsNot Nothing AndAlso d.RelationIndex = relationIndex, d.View, Nothing)
+        End Function
+
+        ''' <summary>Opens (the first relation whose detail is not empty) or closes a master row's detail;
+        ''' an opened one raises MasterRowExpanded.</summary>
+        Public Sub SetMasterRowExpanded(rowHandle As Integer, expand As Boolean)
+            Dim row = GetRow(rowHandle)
+            If row Is Nothing Then Return
+            If Not expand Then
+                If details.ContainsKey(row) Then CloseDetail(row)
+                ShowMasterRows()
+                Return
+            End If
+            Dim rel = FirstDetail(rowHandle)
+            If rel < 0 OrElse details.ContainsKey(row) Then Return
+            Dim view As New GridView With {.ParentView = Me, .DetailSource = ChildList(rowHandle, rel), .ViewCaption = RelationName(rowHandle, rel)}
+            view.GridControl = GridControl
+            view.Reload()
+            Dim host As New Panel With {.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle}
+            host.Controls.Add(New Label With {.Text = view.ViewCaption, .Dock = DockStyle.Top, .Height = 18})
+            host.Controls.Add(view.Display)
+            view.Display.Dock = DockStyle.Fill
+            view.Display.BringToFront()
+            grid.Controls.Add(host)
+            details(row) = New MasterDetail With {.RelationIndex = rel, .View = view, .Host = host}
+            ShowMasterRows()
+            RaiseEvent MasterRowExpanded(Me, New CustomMasterRowEventArgs With {.RowHandle = rowHandle, .RelationIndex = rel})
+        End Sub
+
+        Private Sub CloseDetail(row As Object)
+            Dim d = details(row)
+            details.Remove(row)
+            d.Host.Dispose()
+            d.View.Dispose()
+        End Sub
+
         Public Sub CollapseAllDetails()
+            For Each row In details.Keys.ToList()
+                CloseDetail(row)
+            Next
+            ShowMasterRows()
         End Sub
         Public Sub HideCustomization()
         End Sub

@@ -8,7 +8,9 @@ Public Class NarcIdTests
     Private Const DrugName As String = "HnarcMorph"
     Private Const TagA As String = DrugName & "-7-9001"
     Private Const TagB As String = DrugName & "-7-9002"
+    Private Const TagC As String = DrugName & "-7-9003"
     Private Const Cabinet As String = "00007100H2A1"
+    Private Const Cabinet2 As String = "00007100H2A2"
     ''' <summary>LockView was closed when the test asked it to exit.</summary>
     Private _exited As Boolean
 
@@ -33,7 +35,7 @@ Public Class NarcIdTests
     End Sub
 
     Friend Shared Sub TakeOutDrugs()
-        Sql("DELETE FROM Drugs WHERE TagNumber IN (@p0, @p1); DELETE FROM DrugLogs WHERE TagNumber IN (@p0, @p1); DELETE FROM DrugWastes WHERE TagNumber IN (@p0, @p1); DELETE FROM Inventories WHERE LockSN = @p2; DELETE FROM Locks WHERE LockSN = @p2; DELETE FROM lsLocks WHERE LockSN = @p2", TagA, TagB, Cabinet)
+        Sql("DELETE FROM Drugs WHERE TagNumber IN (@p0, @p1, @p3); DELETE FROM DrugLogs WHERE TagNumber IN (@p0, @p1); DELETE FROM DrugWastes WHERE TagNumber IN (@p0, @p1); DELETE FROM Inventories WHERE LockSN IN (@p2, @p4); DELETE FROM Locks WHERE LockSN IN (@p2, @p4); DELETE FROM lsLocks WHERE LockSN IN (@p2, @p4)", TagA, TagB, Cabinet, TagC, Cabinet2)
     End Sub
 
     ''' <summary>Lets the window's loads (async, through the message loop) run.</summary>
@@ -67,8 +69,31 @@ Public Class NarcIdTests
 
     ''' <summary>The display texts of a grid's rows, one "a|b|c" a row.</summary>
     Friend Shared Function Rows(gc As DevExpress.XtraGrid.GridControl) As List(Of String)
-        Dim gv = CType(gc.MainView, DevExpress.XtraGrid.Views.Base.ColumnView)
+        Return ViewRows(CType(gc.MainView, DevExpress.XtraGrid.Views.Base.ColumnView))
+    End Function
+
+    Private Shared Function ViewRows(gv As DevExpress.XtraGrid.Views.Base.ColumnView) As List(Of String)
         Return Enumerable.Range(0, gv.RowCount).Select(Function(h) String.Join("|", gv.Columns.Where(Function(c) c.Visible).Select(Function(c) gv.GetRowCellDisplayText(h, c)))).ToList()
+    End Function
+
+    ''' <summary>The operator clicks the expand button of a master row (in the row's header).</summary>
+    Private Shared Sub ClickExpandButton(gc As DevExpress.XtraGrid.GridControl, rowHandle As Integer)
+        Dim grid = gc.Controls.OfType(Of DataGridView)().Single()
+        GetType(DataGridView).GetMethod("OnRowHeaderMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {New DataGridViewCellMouseEventArgs(-1, rowHandle, 8, 8, New MouseEventArgs(MouseButtons.Left, 1, 8, 8, 0))})
+        Pump(0.5)
+    End Sub
+
+    ''' <summary>The visible columns' field names and the rows' first texts of a master row's open
+    ''' detail, "" when it has none.</summary>
+    Private Shared Function Detail(gv As DevExpress.XtraGrid.Views.Grid.GridView, rowHandle As Integer) As String
+        Dim d = TryCast(gv.GetDetailView(rowHandle, 0), DevExpress.XtraGrid.Views.Base.ColumnView)
+        If d Is Nothing Then Return ""
+        Return String.Join(",", d.Columns.Where(Function(c) c.Visible).Select(Function(c) c.FieldName)) & ":" & String.Join(",", ViewRows(d).Select(Function(r) r.Split("|"c)(0)).OrderBy(Function(t) t))
+    End Function
+
+    ''' <summary>The cabinets' grid of a Box Inventory page.</summary>
+    Private Shared Function CabinetGrid(page As Control) As DevExpress.XtraGrid.GridControl
+        Return FindAll(page).OfType(Of DevExpress.XtraGrid.GridControl)().Single(Function(g) g.Visible AndAlso CType(g.MainView, DevExpress.XtraGrid.Views.Base.ColumnView).Columns.ColumnByFieldName("LockName") IsNot Nothing)
     End Function
 
     <Fact>
@@ -118,11 +143,13 @@ Public Class NarcIdTests
     End Sub
 
     ''' <summary>The Audit Trail, Quick AT (the selected drug's logs), Inventory and Consumption tiles
-    ''' each show their page with the rows put in.</summary>
+    ''' each show their page with the rows put in; on the Inventory page the operator opens the
+    ''' cabinet's row: its tags, without the LockSN column.</summary>
     <Fact>
     Public Sub TilesShowTheirPagesWithTheirRows()
         PutInDrugs()
         Dim pages As New List(Of List(Of String))
+        Dim tags As String = Nothing
         Try
             Dim closed = InNarcId(Sub(f)
                                       f.gvDrugTagEditor.FocusedRowHandle = f.gvDrugTagEditor.LocateByValue("TagNumber", TagB)
@@ -130,6 +157,11 @@ Public Class NarcIdTests
                                           tile.OnItemClick()
                                           Pump(1.5)
                                           pages.Add(FindAll(f.navFrame.SelectedPage).OfType(Of DevExpress.XtraGrid.GridControl)().SelectMany(Function(g) Rows(g)).ToList())
+                                          If tile IsNot f.tbiNarcBoxInventory Then Continue For
+                                          Dim gc = CabinetGrid(f.navFrame.SelectedPage)
+                                          Dim gv = CType(gc.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                                          ClickExpandButton(gc, gv.LocateByValue("LockSN", Cabinet))
+                                          tags = String.Join(",", gv.Columns.Where(Function(c) c.Visible).Select(Function(c) c.FieldName)) & "|" & Detail(gv, gv.LocateByValue("LockSN", Cabinet))
                                       Next
                                   End Sub)
             Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
@@ -141,6 +173,45 @@ Public Class NarcIdTests
         Assert.Contains(pages(2), Function(r) r.StartsWith(DrugName & "|2"))
         Assert.Contains(pages(2), Function(r) r.StartsWith("H-nid cabinet|2|"))
         Assert.Equal(2, pages(3).Where(Function(r) r.Contains("H-nid: 1 mL of " & DrugName)).Count())
+        Assert.Equal($"LockName,NarcCount,ReportDate,LastMemoryCheck|Column:{TagA},{TagB}", tags)
+    End Sub
+
+    ''' <summary>Incidents (switched on): the operator opens both incidents; each lists its drugs.
+    ''' Quick Incident on a drug's tag then shows the drug's incident opened, and only that one.</summary>
+    <Fact>
+    Public Sub IncidentsOpenToTheirDrugsAndADrugsTagOpensOnlyItsIncident()
+        PutInDrugs()
+        Sql("INSERT INTO Drugs (TagNumber, DrugTypeID, Manufacturer, Lot, AddDate, AddBy, Deleted, Active) SELECT @p0, ID, 'H-nid Pharma', 'L-2', GETDATE(), 'H-nid', 0, 1 FROM DrugTypes WHERE NarcName = @p1", TagC, DrugName)
+        Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'H-nid%'; INSERT INTO Incidents (IncidentNumber, IncidentDate, Details, AddBy, AddDate, Deleted) VALUES ('H-nid-A', GETDATE(), 'H-nid A', 'H-nid', GETDATE(), 0), ('H-nid-B', GETDATE(), 'H-nid B', 'H-nid', GETDATE(), 0)")
+        Sql("UPDATE Drugs SET IncidentNumber = 'H-nid-A' WHERE TagNumber IN (@p0, @p1); UPDATE Drugs SET IncidentNumber = 'H-nid-B' WHERE TagNumber = @p2", TagA, TagB, TagC)
+        Dim incidentOn = Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'IncidentOn'")
+        Sql("DELETE FROM DbKeys WHERE DbKeyName = 'IncidentOn'; INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('IncidentOn', 'True', GETDATE())")
+        Dim opened As New List(Of String), closed As List(Of String)
+        Try
+            closed = InNarcId(Sub(f)
+                                  f.tbiIncidentEditor.OnItemClick()
+                                  Pump(1)
+                                  Dim gv = f.gvIncident
+                                  Dim shown = Function() String.Join(" ", Enumerable.Range(0, gv.RowCount).Select(Function(h) Detail(gv, h)).Where(Function(d) d <> ""))
+                                  For Each n In {"H-nid-A", "H-nid-B"}
+                                      ClickExpandButton(f.gcIncident, gv.LocateByValue("IncidentNumber", n))
+                                  Next
+                                  opened.Add(shown())
+                                  f.tbiDrugTagEditor.OnItemClick()
+                                  f.gvDrugTagEditor.FocusedRowHandle = f.gvDrugTagEditor.LocateByValue("TagNumber", TagC)
+                                  f.tbiQuickInc.OnItemClick()
+                                  Pump(1)
+                                  opened.Add(f.navFrame.SelectedPage.Name & " " & shown())
+                              End Sub)
+        Finally
+            Sql("DELETE FROM DbKeys WHERE DbKeyName = 'IncidentOn'")
+            If incidentOn IsNot Nothing Then Sql("INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('IncidentOn', @p0, GETDATE())", incidentOn)
+            Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'H-nid%'")
+            TakeOutDrugs()
+        End Try
+        Dim cols = "TagNumber,NarcName,ContainerName,IncidentNumber:"
+        Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
+        Assert.Equal({$"{cols}{TagA},{TagB} {cols}{TagC}", $"pgIncidentEditor {cols}{TagC}"}, opened)
     End Sub
 
     ''' <summary>Batch Edit: the operator selects both drugs, types a manufacturer and answers the
@@ -320,6 +391,37 @@ Public Class NarcIdTests
         Assert.Contains(listed, Function(r) r.StartsWith(DrugName & "|2"))
         Assert.Contains(listed, Function(r) r.StartsWith("H-nid cabinet|2|"))
         Assert.Contains("H-nid cabinet", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(file)))
+    End Sub
+
+    ''' <summary>On the ribbon's Box Inventory page the operator opens the rows of two cabinets: each
+    ''' lists its tags, the tamper tag of the second left out.</summary>
+    <Fact>
+    Public Sub RibbonBoxInventoryOpensTheTagsOfEachCabinet()
+        PutInDrugs()
+        Sql("INSERT INTO lsLocks (RecordType, LockSN, PollTime, LockIs, WasTime, UpdateTime) VALUES (1, @p0, GETDATE(), '', GETDATE(), GETDATE())", Cabinet2)
+        Sql("INSERT INTO Locks (LockSN, LockName, LockLocation, DrawerAlarm, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (@p0, 'H-nid cabinet 2', 'Ward 8', 0, 0, 0, 0, 0, 0)", Cabinet2)
+        For Each t In {TagC, DrugName & "-7-9004"}
+            Sql("INSERT INTO Inventories (TagNumber, LockSN, LocalID, Tamper, Limbo, NotifyIfAbsent, LastSeenDate) VALUES (@p0, @p1, @p2, @p3, 0, 0, GETDATE())", t, Cabinet2, Right(t, 2), If(t = TagC, 0, 1))
+        Next
+        Dim tags As New List(Of String)
+        Dim closed As List(Of String)
+        Try
+            closed = ToolWindowsTests.MoreWindows("narcnav", Sub()
+                                                                 RibbonPage(NarcNav(), "Box Inventory")
+                                                                 Dim gc = CabinetGrid(NarcNav())
+                                                                 Dim gv = CType(gc.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+                                                                 For Each sn In {Cabinet, Cabinet2}
+                                                                     ClickExpandButton(gc, gv.LocateByValue("LockSN", sn))
+                                                                 Next
+                                                                 For Each sn In {Cabinet, Cabinet2}
+                                                                     tags.Add(Detail(gv, gv.LocateByValue("LockSN", sn)))
+                                                                 Next
+                                                             End Sub)
+        Finally
+            TakeOutDrugs()
+        End Try
+        Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
+        Assert.Equal({$"Column:{TagA},{TagB}", $"Column:{TagC}"}, tags)
     End Sub
 
     Friend Shared Iterator Function FindAll(c As Control) As IEnumerable(Of Control)
