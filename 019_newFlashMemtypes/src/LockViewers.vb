@@ -2,12 +2,21 @@
 Friend Class frmColView
     Inherits Form
     Private ReadOnly tree As New TreeView With {.Dock = DockStyle.Fill}
+    ''' <summary>The viewer of each title; used on the main form's thread only.</summary>
+    Private Shared ReadOnly viewers As New Dictionary(Of String, frmColView)
 
     Public Sub New(title As String, col As jCol)
         Text = title
         ClientSize = New Size(420, 520)
         Controls.Add(tree)
         addNodes(tree.Nodes, col)
+    End Sub
+
+    Private Sub showCol(col As jCol)
+        tree.BeginUpdate()
+        tree.Nodes.Clear()
+        addNodes(tree.Nodes, col)
+        tree.EndUpdate()
     End Sub
 
     Private Shared Sub addNodes(nodes As TreeNodeCollection, col As jCol)
@@ -21,9 +30,19 @@ Friend Class frmColView
         Next
     End Sub
 
-    ''' <summary>Opens a viewer on the main form's thread.</summary>
+    ''' <summary>Shows col in the title's viewer on the main form's thread: opened on the first call
+    ''' (and again once closed), showing the newest collection on each later call.</summary>
     Public Shared Sub ShowACollection(title As String, col As jCol)
-        frmStart.theFrmStart.BeginInvoke(New MethodInvoker(Sub() Call New frmColView(title, col).Show()))
+        frmStart.theFrmStart.BeginInvoke(New MethodInvoker(
+            Sub()
+                Dim v As frmColView = Nothing
+                If viewers.TryGetValue(title, v) AndAlso Not v.IsDisposed Then
+                    v.showCol(col)
+                Else
+                    viewers(title) = New frmColView(title, col)
+                    viewers(title).Show()
+                End If
+            End Sub))
     End Sub
 End Class
 

@@ -381,21 +381,13 @@ Public Class LockServTests
     End Sub
 
     ''' <summary>
-    ''' A classic lock (ClassicLock) on a pseudo-terminal behind the FTDI relay 005, started as
-    ''' LockServ starts it (a token of expectedUsbTokens), is synced: its password, memory image,
-    ''' status and logs reach the database, LockView's update takes it in as a new lock (Locks) and
-    ''' goes back into it, and the viewer the sync opens ("As read from lock") shows what was read.
+    ''' Plays a classic lock (ClassicLock) of serial snb on a pseudo-terminal behind the FTDI relay 005,
+    ''' started as LockServ starts it (a token of expectedUsbTokens), while work runs; the lock's rows go after.
     ''' </summary>
-    <Fact>
-    Public Sub ClassicLockBehindTheUsbRelayIsSynced()
-        PointAtTestDatabase()
-        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
-        snb(2) = &H31 ' a 150 cabinet lock
+    Private Sub WithPlayedLock(snb As Byte(), work As Action(Of ClassicLock))
         Dim sn As String = hexArr(snb)
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "lock" & sn)
         IO.Directory.CreateDirectory(dir)
-        Dim msgs As New clsQueue(Of String).reader(msgQueue)
-        Dim seen As New StringBuilder
         Dim socat As Process = Process.Start(New ProcessStartInfo("socat", String.Format("pty,raw,echo=0,link={0}/lock pty,raw,echo=0,link={0}/dev", dir)) With {.UseShellExecute = False})
         Dim relay As Process = Nothing
         Try
@@ -413,14 +405,47 @@ Public Class LockServTests
                 psi.EnvironmentVariables("LD_PRELOAD") = IO.Path.Combine(bin, "libptytiocm.so")
                 psi.EnvironmentVariables("FTD2XX_DEVICES") = "1C411004:" & dir & "/dev:FT7A:Classic lock"
                 relay = Process.Start(psi)
+                work(lk)
+            End Using
+        Finally
+            If relay IsNot Nothing AndAlso Not relay.HasExited Then relay.Kill()
+            If Not socat.HasExited Then socat.Kill()
+            For Each table In {"lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "AccessRights", "Latch", "Locks", "lsLocks"}
+                DoSql("DELETE FROM " & table & " WHERE LockSN=@@sn", sn)
+            Next
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>Waits until done holds or the seconds have passed, reading LockServ's messages into seen.</summary>
+    Private Shared Sub WaitFor(done As Func(Of Boolean), seconds As Integer, msgs As clsQueue(Of String).reader, seen As StringBuilder)
+        Dim until As DateTime = DateTime.Now.AddSeconds(seconds)
+        While Not done() AndAlso DateTime.Now < until
+            Thread.Sleep(500)
+            While msgs.anyData()
+                seen.AppendLine(msgs.read())
+            End While
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' A classic lock (ClassicLock) on a pseudo-terminal behind the FTDI relay 005 is synced: its
+    ''' password, memory image, status and logs reach the database, LockView's update takes it in as a
+    ''' new lock (Locks) and goes back into it, and the viewer the sync opens ("As read from lock") shows
+    ''' what was read.
+    ''' </summary>
+    <Fact>
+    Public Sub ClassicLockBehindTheUsbRelayIsSynced()
+        PointAtTestDatabase()
+        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
+        snb(2) = &H31 ' a 150 cabinet lock
+        Dim sn As String = hexArr(snb)
+        Dim msgs As New clsQueue(Of String).reader(msgQueue)
+        Dim seen As New StringBuilder
+        WithPlayedLock(snb,
+            Sub(lk)
                 ' Until the sync's update has gone back into the lock and LockView's update has taken the lock in.
-                until = DateTime.Now.AddSeconds(240)
-                While (ViewerLines("After write").Count = 0 OrElse CInt(Scalar("SELECT COUNT(*) FROM Locks WHERE LockSN=@@sn", sn)) = 0) AndAlso DateTime.Now < until
-                    Thread.Sleep(500)
-                    While msgs.anyData()
-                        seen.AppendLine(msgs.read())
-                    End While
-                End While
+                WaitFor(Function() lk.Revision > 7UI AndAlso CInt(Scalar("SELECT COUNT(*) FROM Locks WHERE LockSN=@@sn", sn)) > 0, 240, msgs, seen)
                 Dim shown As List(Of String) = ViewerLines("As read from lock")
                 Assert.True(shown.Contains("verInfo/romVersion = " & ClassicLock.Version), "Viewer: " & String.Join("|", shown) & vbCrLf & "LockServ: " & seen.ToString)
                 Assert.Contains("Time/TimeZone = 1", shown)
@@ -437,15 +462,43 @@ Public Class LockServTests
                 ' The update went back into the lock: the LAN setup table's head, and the lock's write count moved on.
                 Assert.Equal(41, CInt(lk.Pages(64)(512)))
                 Assert.True(lk.Revision > 7UI)
-            End Using
-        Finally
-            If relay IsNot Nothing AndAlso Not relay.HasExited Then relay.Kill()
-            If Not socat.HasExited Then socat.Kill()
-            For Each table In {"lsLog", "lsLockLogInfo", "lsLockBin", "lsPasscodes", "LockStatus", "AccessRights", "Latch", "Locks", "lsLocks"}
-                DoSql("DELETE FROM " & table & " WHERE LockSN=@@sn", sn)
-            Next
-            IO.Directory.Delete(dir, True)
-        End Try
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The viewers of a classic lock's syncs are one a title, however many syncs call them, and show
+    ''' the newest lock: an opening time changed in the database (the lock's Locks object and update
+    ''' time, as LockView's editor stores them) goes into the lock at a sync, and "As read from lock"
+    ''' shows it from the next.
+    ''' </summary>
+    <Fact>
+    Public Sub SyncViewersAreOneATitleAndShowTheNewestLock()
+        PointAtTestDatabase()
+        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
+        snb(2) = &H31
+        Dim sn As String = hexArr(snb)
+        Dim msgs As New clsQueue(Of String).reader(msgQueue)
+        Dim seen As New StringBuilder
+        Dim polls As Func(Of Integer) = Function() seen.ToString.Split({"POLL: " & sn}, StringSplitOptions.None).Length - 1
+        WithPlayedLock(snb,
+            Sub(lk)
+                ' LockView's update has taken the lock in and gone back into it, and that sync has ended.
+                WaitFor(Function() lk.Revision > 7UI AndAlso CInt(Scalar("SELECT COUNT(*) FROM Locks WHERE LockSN=@@sn", sn)) > 0, 240, msgs, seen)
+                Dim n As Integer = polls()
+                WaitFor(Function() polls() > n + 1, 60, msgs, seen)
+                Dim jc As New jCol
+                jc.ImportString(CStr(Scalar("SELECT JCObject FROM Locks WHERE LockSN=@@sn", sn)))
+                jc.qi("LockOpenTime").i = 12
+                DoSql("UPDATE Locks SET JCObject=@@p1 WHERE LockSN=@@sn", sn, jc.dumpString)
+                DoSql("UPDATE lsLocks SET UpdateTime=GETDATE() WHERE LockSN=@@sn AND RecordType=1", sn)
+                WaitFor(Function() ViewerLines("As read from lock").Contains("LockOpenTime = 12"), 120, msgs, seen)
+            End Sub)
+        Assert.True(ViewerLines("As read from lock").Contains("LockOpenTime = 12"), "LockServ: " & seen.ToString)
+        Assert.InRange(polls(), 4, Integer.MaxValue)
+        Dim titles As New List(Of String)
+        frmStart.theFrmStart.Invoke(New MethodInvoker(Sub() titles.AddRange(Application.OpenForms.OfType(Of frmColView)().Select(Function(f) f.Text))))
+        Assert.Contains("As read from DB", titles)
+        Assert.Equal(titles.Distinct().ToList(), titles)
     End Sub
 
     Private Shared Function Scalar(sql As String, sn As String) As Object
