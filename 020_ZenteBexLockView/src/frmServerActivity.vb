@@ -114,14 +114,15 @@ Friend Class frmServerActivity
             SendTCPmsg("L", "L:", Winsock1, 15)
             Dim uSerials As Integer = UBound6(LocksSn, 1)
             Dim i As Integer = 0
-            ' Mark and sweep: ItemData 0 means reported since the last tick. Entries still at 1
+            ' Mark and sweep: ItemData 0 means reported since the last tick (a row's serial, its
+            ' last 16 characters as in AddToList, is in the list just asked for). Entries still at 1
             ' are dropped, and the rest are reset to 1. After a removal, i stays put because the
             ' next item shifts into slot i.
             While i < iCount
                 If Not _unloading Then
                     If LocksSn(0) <> "" Then
                         For k = 0 To uSerials
-                            If lstLocks.List(i) = LocksSn(k) Then
+                            If Strings.Right(lstLocks.List(i), 16) = LocksSn(k) Then
                                 lstLocks.ItemData(i) = 0
                             End If
                         Next k
@@ -180,7 +181,10 @@ Friend Class frmServerActivity
             _buffer = Mid(_buffer, 20)
             AddToList(sLockSn)
         Else
-            ' Data with no marker at all is discarded.
+            ' Data with no marker (the lock list that tmrPersist asks for) goes to ModTCP as
+            ' frmMain's socket's data does, where the list fills LocksSn.
+            Buff &= _buffer
+            ProcessTcpData()
             _buffer = ""
         End If
     End Sub
