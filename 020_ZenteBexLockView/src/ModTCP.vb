@@ -781,7 +781,9 @@ errHandler:
                     Case "T:"
                     Case "M:"
                     Case "L:"
-
+                        ' A list that came unawaited still has its first line (m) to put back
+                        ' before SetDeviceList reads the list from Buff (an awaited one has it back).
+                        If Not Buff.StartsWith(m) Then Buff = m & vbCrLf & Buff
                         SetDeviceList()
                         ShowConnectedOnStatusBar()
                     Case "%M"
