@@ -3,21 +3,31 @@
  * unixODBC's SQLConfigDataSource hands the request to the ConfigDSN of the library named as the
  * driver's "Setup" in odbcinst.ini; no Debian driver ships one, and unixODBC loads it as a native
  * library, so this one is C. It writes or removes the data source in odbc.ini (the system or user
- * file, as SQLConfigDataSource has chosen) with unixODBC's installer calls; the driver itself can be
- * mdbtools' libmdbodbc.so. As Windows' ODBC installer does, the data source is also kept where the
- * program reads data sources: HKLM\SOFTWARE\ODBC\ODBC.INI (a key per DSN, its driver under "ODBC Data
+ * file, as SQLConfigDataSource has chosen) with unixODBC's installer calls. There is no Jet engine
+ * here: the driver is Debian's SQLite ODBC driver (libsqliteodbc's libsqlite3odbc.so), so an .mdb
+ * here is a SQLite file. The data source therefore also names its file under the key that driver
+ * reads (Database, beside Access's DBQ) and has the driver load this same library as a SQLite
+ * extension (LoadExt): its sqlite3_extension_init adds the Access functions that the program's SQL
+ * calls and SQLite lacks (CDATE). As Windows' ODBC installer does, the data source is also kept where
+ * the program reads data sources: HKLM\SOFTWARE\ODBC\ODBC.INI (a key per DSN, its driver under "ODBC Data
  * Sources"), which on this machine is Mono's registry (MONO_REGISTRY_PATH, else /etc/mono/registry: a
  * folder per key, named in lower case as Mono names it, holding values.xml). Register it, e.g. in odbcinst.ini:
  *   [Microsoft Access Driver (*.mdb)]
- *   Driver=/usr/lib/x86_64-linux-gnu/odbc/libmdbodbc.so
+ *   Driver=/usr/lib/x86_64-linux-gnu/odbc/libsqlite3odbc.so   (dpkg -L libsqliteodbc)
  *   Setup=/path/to/libaccessodbcsetup.so
- * Build: gcc -shared -fPIC -o libaccessodbcsetup.so accessodbcsetup.c -l:libodbcinst.so.2 */
+ * Build: gcc -shared -fPIC -o libaccessodbcsetup.so accessodbcsetup.c -l:libodbcinst.so.2
+ * (sqlite3ext.h from libsqlite3-dev). */
+#define _GNU_SOURCE
 #include <ctype.h>
+#include <dlfcn.h>
+#include <sqlite3ext.h>
 #include <stdio.h>
 #include <stdlib.h>
 #include <string.h>
 #include <sys/stat.h>
 #include <unistd.h>
+
+SQLITE_EXTENSION_INIT1
 
 typedef int BOOL;
 typedef void *HWND;
@@ -157,6 +167,61 @@ BOOL ConfigDSN(HWND parent, WORD request, const char *driver, const char *attrib
         strcpy(value, eq + 1);
         if (!SQLWritePrivateProfileString(dsn, key, value, "odbc.ini"))
             return 0;
+        if (strcasecmp(key, "DBQ") == 0 && !SQLWritePrivateProfileString(dsn, "Database", value, "odbc.ini"))
+            return 0;
     }
+    Dl_info self;
+    if (!dladdr((void *)ConfigDSN, &self) || !self.dli_fname || !SQLWritePrivateProfileString(dsn, "LoadExt", self.dli_fname, "odbc.ini"))
+        return 0;
     return source(dsn, driver) && dsnkey(dsn, attributes);
+}
+
+/* Access's CDATE, on the dates the program keeps as text: "M/D/Y" as the US locale writes them (a year
+ * of two digits is 1930-2029, as Access reads it) or "Y-M-D", either with an optional time "H:M[:S]"
+ * [AM|PM]. It gives the date as SQLite keeps dates, "YYYY-MM-DD", with " HH:MM:SS" when the text has a
+ * time; NULL stays NULL; other text fails the statement, as Access fails it. */
+static void cdate(sqlite3_context *ctx, int argc, sqlite3_value **argv)
+{
+    static const int mdays[] = {31, 29, 31, 30, 31, 30, 31, 31, 30, 31, 30, 31};
+    const char *s = (const char *)sqlite3_value_text(argv[0]);
+    int y = 0, m = 0, d = 0, hh = 0, mi = 0, ss = 0, n = 0, t = 0;
+    char ampm[3] = "", out[32];
+    if (!s) {
+        sqlite3_result_null(ctx);
+        return;
+    }
+    if (sscanf(s, " %d-%d-%d%n", &y, &m, &d, &n) != 3) {
+        n = 0;
+        if (sscanf(s, " %d/%d/%d%n", &m, &d, &y, &n) == 3 && y < 100)
+            y += y < 30 ? 2000 : 1900;
+    }
+    if (n && (s[n] == ' ' || s[n] == 'T') && sscanf(s + n + 1, "%d:%d%n", &hh, &mi, &t) == 2) {
+        n += 1 + t;
+        if (s[n] == ':' && sscanf(s + n + 1, "%d%n", &ss, &t) == 1)
+            n += 1 + t;
+        if (sscanf(s + n, " %2[AaPp]%*[Mm]%n", ampm, &t) == 1 && hh >= 1 && hh <= 12) {
+            hh = hh % 12 + (toupper((unsigned char)ampm[0]) == 'P' ? 12 : 0);
+            n += t;
+        }
+        t = 1;
+    }
+    while (n && s[n] == ' ')
+        n++;
+    if (!n || s[n] || m < 1 || m > 12 || d < 1 || d > mdays[m - 1] || (m == 2 && d == 29 && (y % 4 || (y % 100 == 0 && y % 400))) ||
+        y < 100 || y > 9999 || hh > 23 || mi > 59 || ss > 59 || hh < 0 || mi < 0 || ss < 0) {
+        sqlite3_result_error(ctx, "Data type mismatch in criteria expression.", -1);
+        return;
+    }
+    if (t)
+        snprintf(out, sizeof out, "%04d-%02d-%02d %02d:%02d:%02d", y, m, d, hh, mi, ss);
+    else
+        snprintf(out, sizeof out, "%04d-%02d-%02d", y, m, d);
+    sqlite3_result_text(ctx, out, -1, SQLITE_TRANSIENT);
+}
+
+/* The entry point SQLite calls when the driver loads this library (LoadExt of the data source). */
+int sqlite3_extension_init(sqlite3 *db, char **err, const sqlite3_api_routines *api)
+{
+    SQLITE_EXTENSION_INIT2(api);
+    return sqlite3_create_function(db, "CDATE", 1, SQLITE_UTF8 | SQLITE_DETERMINISTIC, NULL, cdate, NULL, NULL);
 }

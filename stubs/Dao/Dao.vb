@@ -2,7 +2,8 @@
 ' DBEngine.CompactDatabase and OpenDatabase(...).TableDefs(table).Fields(column).DefaultValue.
 ' There is no Jet engine here: CompactDatabase copies the database file to its new name (DAO's
 ' rule that the destination must not exist is kept), and a Database reads its table definitions
-' through the ODBC driver for Access files ("Microsoft Access Driver (*.mdb)", e.g. mdbtools).
+' through the ODBC driver for Access files ("Microsoft Access Driver (*.mdb)"), which here is SQLite's
+' (see stubs/AccessOdbcSetup): it takes the file under Database.
 Namespace dao
     Public Interface DBEngine
         Sub CompactDatabase(SrcName As String, DstName As String, Optional DstLocale As Object = Nothing,
@@ -27,7 +28,7 @@ Namespace dao
             For Each part In CStr(If(Connect, "")).Split(";"c)
                 If part.StartsWith("PWD=", StringComparison.OrdinalIgnoreCase) Then pwd = part.Substring(4)
             Next
-            Return New Database(New OdbcConnection("Driver={Microsoft Access Driver (*.mdb)};Dbq=" & Name & ";Pwd=" & pwd))
+            Return New Database(New OdbcConnection("Driver={Microsoft Access Driver (*.mdb)};Database=" & Name & ";Pwd=" & pwd))
         End Function
     End Class
 

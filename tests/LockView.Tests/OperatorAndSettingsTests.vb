@@ -169,12 +169,17 @@ Public Class OperatorAndSettingsTests
         End Try
     End Sub
 
-    ''' <summary>The Access driver registered with its setup part (stubs/AccessOdbcSetup, built beside
-    ''' the tests), as the README registers it for Privilege.exe's CREATEDSN.</summary>
-    Private Shared Sub RegisterAccessDriver()
+    ''' <summary>The Access driver registered as .ci/run and the README register it for Privilege.exe's
+    ''' CREATEDSN: Debian's SQLite ODBC driver (where its package put it) with the setup part
+    ''' stubs/AccessOdbcSetup (built beside the tests).</summary>
+    Friend Shared Sub RegisterAccessDriver()
+        Dim driver As String
+        Using p = Process.Start(New ProcessStartInfo("dpkg", "-L libsqliteodbc") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            driver = p.StandardOutput.ReadToEnd().Split(ControlChars.Lf).First(Function(l) l.EndsWith("/libsqlite3odbc.so"))
+        End Using
         Dim psi As New ProcessStartInfo("odbcinst", "-i -d -r") With {.UseShellExecute = False, .RedirectStandardInput = True}
         Using p = Process.Start(psi)
-            p.StandardInput.Write("[Microsoft Access Driver (*.mdb)]" & vbLf & "Driver=/usr/lib/x86_64-linux-gnu/odbc/libmdbodbc.so" & vbLf &
+            p.StandardInput.Write("[Microsoft Access Driver (*.mdb)]" & vbLf & "Driver=" & driver & vbLf &
                                   "Setup=" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "libaccessodbcsetup.so") & vbLf)
             p.StandardInput.Close()
             p.WaitForExit()

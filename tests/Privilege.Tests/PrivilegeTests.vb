@@ -9,10 +9,15 @@ Public Class PrivilegeTests : Implements IDisposable
         File.WriteAllText(Path.Combine(dir, "odbc.ini"), "")
     End Sub
 
+    ''' <summary>Debian's SQLite ODBC driver (where its package put it) as the Access driver, with the setup stand-in.</summary>
     Private Sub RegisterAccessDriver()
+        Dim driver As String
+        Using p = Process.Start(New ProcessStartInfo("dpkg", "-L libsqliteodbc") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            driver = p.StandardOutput.ReadToEnd().Split(ControlChars.Lf).First(Function(l) l.EndsWith("/libsqlite3odbc.so"))
+        End Using
         File.WriteAllText(Path.Combine(dir, "odbcinst.ini"),
             "[" & AccessDriver & "]" & vbLf &
-            "Driver=/usr/lib/x86_64-linux-gnu/odbc/libmdbodbc.so" & vbLf &
+            "Driver=" & driver & vbLf &
             "Setup=" & Path.Combine(bin, "libaccessodbcsetup.so") & vbLf)
     End Sub
 
@@ -51,6 +56,8 @@ Public Class PrivilegeTests : Implements IDisposable
         Dim ini = File.ReadAllText(Path.Combine(dir, "odbc.ini"))
         Assert.Contains("Driver=" & AccessDriver, ini)
         Assert.Contains("DBQ=" & mdb, ini)
+        ' ... and under the key that the SQLite driver reads.
+        Assert.Contains("Database=" & mdb, ini)
 
         Assert.Equal(0, Privilege("DELETEDSN", "LockViewTest", AccessDriver))
         Assert.DoesNotContain("[LockViewTest]", Dsns())
