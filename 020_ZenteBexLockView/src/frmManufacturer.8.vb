@@ -410,6 +410,9 @@ Partial Friend Class frmManufacturer
             'This best be done before any DSN ops
             _dbManuf = New ADOConnection()
             _dbPresets = New ADOConnection()
+            ' The scan parameters that SavePreset stores for a lock without an RFID scanner start as
+            ' their defaults, as the scan parameters window starts them.
+            SetScanParams()
 
             lblMode.Caption = ModeProduction            'Begin Production operations mode.
             lblMode.ForeColor = System.Drawing.Color.Green

@@ -6,10 +6,10 @@
  * file, as SQLConfigDataSource has chosen) with unixODBC's installer calls. There is no Jet engine
  * here: the driver is Debian's SQLite ODBC driver (libsqliteodbc's libsqlite3odbc.so), so an .mdb
  * here is a SQLite file. The data source therefore also names its file under the key that driver
- * reads (Database, beside Access's DBQ) and has the driver load this same library as a SQLite
- * extension (LoadExt): its sqlite3_extension_init adds the Access functions that the program's SQL
- * calls and SQLite lacks (CDATE). As Windows' ODBC installer does, the data source is also kept where
- * the program reads data sources: HKLM\SOFTWARE\ODBC\ODBC.INI (a key per DSN, its driver under "ODBC Data
+ * reads (Database, beside Access's DBQ; through a link, see dblink) and has the driver load this
+ * same library as a SQLite extension (LoadExt): its sqlite3_extension_init adds the Access functions
+ * that the program's SQL calls and SQLite lacks (CDATE). As Windows' ODBC installer does, the data
+ * source is also kept where the program reads data sources: HKLM\SOFTWARE\ODBC\ODBC.INI (a key per DSN, its driver under "ODBC Data
  * Sources"), which on this machine is Mono's registry (MONO_REGISTRY_PATH, else /etc/mono/registry: a
  * folder per key, named in lower case as Mono names it, holding values.xml). Register it, e.g. in odbcinst.ini:
  *   [Microsoft Access Driver (*.mdb)]
@@ -39,6 +39,8 @@ extern BOOL SQLWritePrivateProfileString(const char *section, const char *entry,
 #define ODBC_ADD_DSN 1
 #define ODBC_CONFIG_DSN 2
 #define ODBC_REMOVE_DSN 3
+
+BOOL ConfigDSN(HWND parent, WORD request, const char *driver, const char *attributes);
 
 /* Attributes come as KEY=VALUE pairs, each ended by a NUL, the list by a second NUL. */
 static const char *attribute(const char *attributes, const char *key, size_t *len)
@@ -141,17 +143,40 @@ static BOOL dsnkey(const char *dsn, const char *attributes)
     return fclose(f) == 0;
 }
 
+/* The name under which the DSN gives the SQLite driver its file (Database): a link of the DSN's own,
+ * accessdsn/<DSN> beside this library, to the file. unixODBC keeps what a process has read of odbc.ini
+ * for 20 seconds and more (its ini cache), so a program that points a DSN at another file and connects
+ * at once would be handed the file named before; the link's name stays, and moves with the DSN. */
+static int dblink(char *link, size_t n, const char *dsn)
+{
+    Dl_info self;
+    if (!dladdr((void *)ConfigDSN, &self) || !self.dli_fname || strlen(self.dli_fname) >= n)
+        return 0;
+    strcpy(link, self.dli_fname);
+    char *slash = strrchr(link, '/');
+    size_t len = slash ? (size_t)(slash - link) : 0;
+    if (snprintf(link + len, n - len, "%saccessdsn", slash ? "/" : "") >= (int)(n - len))
+        return 0;
+    mkdir(link, 0755);
+    len = strlen(link);
+    return snprintf(link + len, n - len, "/%s", dsn) < (int)(n - len);
+}
+
 BOOL ConfigDSN(HWND parent, WORD request, const char *driver, const char *attributes)
 {
-    char dsn[256], key[256], value[1024];
+    char dsn[256], key[256], value[1024], link[1024];
     size_t len;
     const char *v = attribute(attributes, "DSN", &len);
-    if (!v || len == 0 || len >= sizeof dsn)
+    if (!v || len == 0 || len >= sizeof dsn || strchr(v, '/'))
         return 0;
     memcpy(dsn, v, len + 1);
+    if (!dblink(link, sizeof link, dsn))
+        return 0;
 
-    if (request == ODBC_REMOVE_DSN)
+    if (request == ODBC_REMOVE_DSN) {
+        unlink(link);
         return SQLRemoveDSNFromIni(dsn) && source(dsn, NULL) && dsnkey(dsn, NULL);
+    }
     if (request != ODBC_ADD_DSN && request != ODBC_CONFIG_DSN)
         return 0;
     if (!SQLWriteDSNToIni(dsn, driver))
@@ -167,11 +192,11 @@ BOOL ConfigDSN(HWND parent, WORD request, const char *driver, const char *attrib
         strcpy(value, eq + 1);
         if (!SQLWritePrivateProfileString(dsn, key, value, "odbc.ini"))
             return 0;
-        if (strcasecmp(key, "DBQ") == 0 && !SQLWritePrivateProfileString(dsn, "Database", value, "odbc.ini"))
+        if (strcasecmp(key, "DBQ") == 0 && (unlink(link), symlink(value, link) != 0 || !SQLWritePrivateProfileString(dsn, "Database", link, "odbc.ini")))
             return 0;
     }
     Dl_info self;
-    if (!dladdr((void *)ConfigDSN, &self) || !self.dli_fname || !SQLWritePrivateProfileString(dsn, "LoadExt", self.dli_fname, "odbc.ini"))
+    if (!dladdr((void *)ConfigDSN, &self) || !SQLWritePrivateProfileString(dsn, "LoadExt", self.dli_fname, "odbc.ini"))
         return 0;
     return source(dsn, driver) && dsnkey(dsn, attributes);
 }

@@ -172,7 +172,8 @@ Namespace DevExpress.XtraGrid.Views.Base
             grid.ReadOnly = Not OptionsBehavior.Editable OrElse OptionsBehavior.ReadOnly
             grid.MultiSelect = OptionsSelection.MultiSelect
             grid.AutoSizeColumnsMode = If(OptionsView.ColumnAutoWidth, DataGridViewAutoSizeColumnsMode.Fill, DataGridViewAutoSizeColumnsMode.None)
-            grid.RowCount = visibleRows.Count
+            ' No rows without a column (Mono's DataGridView refuses them; a grid rebound clears its columns first).
+            grid.RowCount = If(grid.Columns.Count = 0, 0, visibleRows.Count)
             If GridControl IsNot Nothing Then
                 GridControl.NewItemRow.Visible = OptionsView.NewItemRowPosition <> NewItemRowPosition.None AndAlso OptionsBehavior.AllowAddRows <> DefaultBoolean.False AndAlso OptionsBehavior.Editable AndAlso Not OptionsBehavior.ReadOnly
                 GridControl.NewItemRow.Dock = If(OptionsView.NewItemRowPosition = NewItemRowPosition.Bottom, DockStyle.Bottom, DockStyle.Top)

@@ -56,8 +56,6 @@ Public Class PrivilegeTests : Implements IDisposable
         Dim ini = File.ReadAllText(Path.Combine(dir, "odbc.ini"))
         Assert.Contains("Driver=" & AccessDriver, ini)
         Assert.Contains("DBQ=" & mdb, ini)
-        ' ... and under the key that the SQLite driver reads.
-        Assert.Contains("Database=" & mdb, ini)
 
         Assert.Equal(0, Privilege("DELETEDSN", "LockViewTest", AccessDriver))
         Assert.DoesNotContain("[LockViewTest]", Dsns())
