@@ -139,7 +139,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             End If
             layingOut = True
             grid.RowCount = 0
-            grid.RowCount = visibleRows.Count
+            grid.RowCount = If(grid.Columns.Count = 0, 0, visibleRows.Count)
             layingOut = False
             ShowMasterRows()
             If visibleRows.Count = 0 Then
@@ -190,7 +190,8 @@ Namespace DevExpress.XtraGrid.Views.Base
             grid.ReadOnly = Not OptionsBehavior.Editable OrElse OptionsBehavior.ReadOnly
             grid.MultiSelect = OptionsSelection.MultiSelect
             grid.AutoSizeColumnsMode = If(OptionsView.ColumnAutoWidth, DataGridViewAutoSizeColumnsMode.Fill, DataGridViewAutoSizeColumnsMode.None)
-            grid.RowCount = visibleRows.Count
+            ' No rows without a column (Mono's DataGridView refuses them; a grid rebound clears its columns first).
+            grid.RowCount = If(grid.Columns.Count = 0, 0, visibleRows.Count)
             If GridControl IsNot Nothing AndAlso ParentView Is Nothing Then
                 GridControl.NewItemRow.Visible = OptionsView.NewItemRowPosition <> NewItemRowPosition.None AndAlso OptionsBehavior.AllowAddRows <> DefaultBoolean.False AndAlso OptionsBehavior.Editable AndAlso Not OptionsBehavior.ReadOnly
                 GridControl.NewItemRow.Dock = If(OptionsView.NewItemRowPosition = NewItemRowPosition.Bottom, DockStyle.Bottom, DockStyle.Top)

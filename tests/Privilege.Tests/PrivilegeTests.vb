@@ -9,10 +9,15 @@ Public Class PrivilegeTests : Implements IDisposable
         File.WriteAllText(Path.Combine(dir, "odbc.ini"), "")
     End Sub
 
+    ''' <summary>Debian's SQLite ODBC driver (where its package put it) as the Access driver, with the setup stand-in.</summary>
     Private Sub RegisterAccessDriver()
+        Dim driver As String
+        Using p = Process.Start(New ProcessStartInfo("dpkg", "-L libsqliteodbc") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            driver = p.StandardOutput.ReadToEnd().Split(ControlChars.Lf).First(Function(l) l.EndsWith("/libsqlite3odbc.so"))
+        End Using
         File.WriteAllText(Path.Combine(dir, "odbcinst.ini"),
             "[" & AccessDriver & "]" & vbLf &
-            "Driver=/usr/lib/x86_64-linux-gnu/odbc/libmdbodbc.so" & vbLf &
+            "Driver=" & driver & vbLf &
             "Setup=" & Path.Combine(bin, "libaccessodbcsetup.so") & vbLf)
     End Sub
 
