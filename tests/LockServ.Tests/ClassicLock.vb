@@ -21,7 +21,10 @@ Friend Class ClassicLock
     ''' <summary>The temperature probe's calibration factors (base, scale, square) and its raw count.</summary>
     Public Base As Integer = 2686, Scale As Integer = 47320, Square As Integer = 3876
     Public Const Raw As Integer = 32500
-    Private ReadOnly pty As IO.FileStream
+    ''' <summary>The terminal, read by one thread and written by another, so opened once for each: a FileStream is
+    ''' for one thread, and Mono's keeps a short write (a 4-byte answer, 5 bytes framed) in its 8-byte buffer until
+    ''' Flush, where a Read on the same stream meanwhile wrote it out too (the server got such answers twice).</summary>
+    Private ReadOnly pty, ptyOut As IO.FileStream
     Private ReadOnly pending As New Dictionary(Of Integer, Byte())
     Private writing As Byte()
     ''' <summary>The last packets done and their answers: the server sends packets again from one whose answer came
@@ -54,7 +57,8 @@ Friend Class ClassicLock
             Pages(i) = MakePage(4, 6, 0, Nothing)
         Next
         Clock = CUInt((DateTime.UtcNow - #1/1/2000#).TotalSeconds)
-        pty = New IO.FileStream(ptyPath, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite, 1)
+        pty = New IO.FileStream(ptyPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite, 1)
+        ptyOut = New IO.FileStream(ptyPath, IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.ReadWrite, 1)
         commAlive = True
         Dim reader As New Threading.Thread(AddressOf readPty) With {.IsBackground = True}
         reader.Start()
@@ -80,8 +84,8 @@ Friend Class ClassicLock
     End Function
 
     Public Overrides Sub rawSend(dat() As Byte, ofs As Integer, len As Integer)
-        pty.Write(dat, ofs, len)
-        pty.Flush()
+        ptyOut.Write(dat, ofs, len)
+        ptyOut.Flush()
     End Sub
 
     Private Sub readPty()
@@ -237,6 +241,7 @@ Friend Class ClassicLock
     Protected Overrides Sub Dispose(disposing As Boolean)
         commAlive = False
         pty.Dispose()
+        ptyOut.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 End Class
