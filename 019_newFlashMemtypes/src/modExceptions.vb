@@ -1,7 +1,8 @@
-''' <summary>The lock server's own errors; each kind says what went wrong with a lock.</summary>
+''' <summary>The lock server's own errors; each kind says what went wrong with a lock. They are
+''' ApplicationExceptions, as a sync catches them: an error in a sync ends that sync, not the lock's link.</summary>
 Public Module modExceptions
     Public Class jxErr
-        Inherits Exception
+        Inherits ApplicationException
         Public Sub New(msg As String)
             MyBase.New(msg)
         End Sub

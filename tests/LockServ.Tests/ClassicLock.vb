@@ -30,6 +30,8 @@ Friend Class ClassicLock
     ''' <summary>The last packets done and their answers: the server sends packets again from one whose answer came
     ''' late (with the same sequence byte), and the lock answers those again without doing them twice.</summary>
     Private ReadOnly done As New Queue(Of KeyValuePair(Of String, Byte()))
+    ''' <summary>A command whose next answer comes 2 s late, after the server has sent it again.</summary>
+    Public Late As Integer = -1
 
     Public Sub New(ptyPath As String, sn As Byte())
         Me.SN = sn
@@ -120,6 +122,10 @@ Friend Class ClassicLock
                 bytes = modCommMisc.arrToPacket(r, 0)
                 done.Enqueue(New KeyValuePair(Of String, Byte())(key, bytes))
                 If done.Count > 8 Then done.Dequeue()
+                If p(1) = Late Then
+                    Late = -1
+                    Threading.Thread.Sleep(2000)
+                End If
             End If
             rawSend(bytes, 0, bytes.Length)
         End While

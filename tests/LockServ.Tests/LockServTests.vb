@@ -466,6 +466,28 @@ Public Class LockServTests
     End Sub
 
     ''' <summary>
+    ''' An answer that comes late (the setting of the lock's clock, 100 s behind, answered after the
+    ''' server has sent it again) leaves a second answer that the sync's next read finds: that sync ends
+    ''' in an error, reported, and the lock stays linked, so a later sync takes LockView's update into it.
+    ''' </summary>
+    <Fact>
+    Public Sub LateAnswerEndsOnlyThatSync()
+        PointAtTestDatabase()
+        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
+        snb(2) = &H31
+        Dim msgs As New clsQueue(Of String).reader(msgQueue)
+        Dim seen As New StringBuilder
+        WithPlayedLock(snb,
+            Sub(lk)
+                lk.Clock -= 100UI
+                lk.Late = &H48
+                WaitFor(Function() lk.Revision > 7UI OrElse seen.ToString.Contains("Lock thread ended"), 240, msgs, seen)
+                Assert.True(lk.Revision > 7UI, "LockServ: " & seen.ToString)
+                Assert.Contains("Sync: DataErr in changecount", seen.ToString)
+            End Sub)
+    End Sub
+
+    ''' <summary>
     ''' The viewers of a classic lock's syncs are one a title, however many syncs call them, and show
     ''' the newest lock: an opening time changed in the database (the lock's Locks object and update
     ''' time, as LockView's editor stores them) goes into the lock at a sync, and "As read from lock"
