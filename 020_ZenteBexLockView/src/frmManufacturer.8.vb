@@ -286,12 +286,13 @@ Partial Friend Class frmManufacturer
         If System.IO.File.Exists(path) Then
             Try
 
-                Dim cnt1 = New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source='" & path & "';")
+                ' Through the Access ODBC driver, as the screen's other Access reads (no Jet OLE DB provider here).
+                Dim cnt1 = New System.Data.Odbc.OdbcConnection("Driver={Microsoft Access Driver (*.mdb)};DBQ=" & path & ";Database=" & path)
                 cnt1.Open()
                 Dim com As String = "SELECT LockFamily, el2Family, cmbMK FROM Presets WHERE ID = ?"
-                Dim cmd1 As OleDbCommand = New OleDbCommand(com, cnt1)
+                Dim cmd1 As System.Data.Odbc.OdbcCommand = New System.Data.Odbc.OdbcCommand(com, cnt1)
                 cmd1.Parameters.AddWithValue("ID", CInt(presentId))
-                Dim dasa1 As System.Data.OleDb.OleDbDataAdapter = New System.Data.OleDb.OleDbDataAdapter(cmd1)
+                Dim dasa1 As System.Data.Odbc.OdbcDataAdapter = New System.Data.Odbc.OdbcDataAdapter(cmd1)
                 Dim data1 = New DataSet
                 dasa1.Fill(data1)
 

@@ -347,9 +347,10 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
         End Sub
 
         ''' <summary>Sends the pages drawn so far to the printer (or the file) and starts a new
-        ''' document.</summary>
+        ''' document. Right after NewPage no blank page is added (as VB6's EndDoc); a document with
+        ''' nothing drawn is one blank page.</summary>
         Public Sub EndDoc()
-            If m_Page > m_Pages.Count Then G()
+            If m_Pages.Count = 0 Then G()
             Try
                 If PrintAction = PrintAction.PrintToFile Then
                     For i = 0 To m_Pages.Count - 1
@@ -360,11 +361,14 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
                     Using doc As New PrintDocument()
                         doc.PrinterSettings = m_Settings
                         doc.PrinterSettings.Duplex = {System.Drawing.Printing.Duplex.Simplex, System.Drawing.Printing.Duplex.Horizontal, System.Drawing.Printing.Duplex.Vertical}(Math.Max(0, Math.Min(2, Duplex - 1)))
-                        doc.DefaultPageSettings.Landscape = (m_Orientation = 2)
                         doc.DefaultPageSettings.Color = (ColorMode = 2)
                         doc.PrintController = New StandardPrintController()
                         Dim index = 0
                         AddHandler doc.PrintPage, Sub(s, e)
+                                                      ' A landscape page is turned onto the portrait sheet, as a printer turns it
+                                                      ' (Mono's PrintDocument lays a landscape page out in portrait bounds, and
+                                                      ' prints the pages after the first on portrait paper).
+                                                      If m_Orientation = 2 Then m_Pages(index).RotateFlip(RotateFlipType.Rotate270FlipNone)
                                                       e.Graphics.DrawImage(m_Pages(index), e.PageBounds)
                                                       index += 1
                                                       e.HasMorePages = index < m_Pages.Count

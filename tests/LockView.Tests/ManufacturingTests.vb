@@ -67,11 +67,12 @@ Public Class ManufacturingTests
     ''' no other window over it, runs work in it and closes it with its Close button. The file dialogs,
     ''' message and input boxes it opens are answered as files and replies say; other windows go to
     ''' other, else are closed. Returns the texts of the windows closed unanswered.</summary>
-    Private Function InScreen(work As Action(Of frmManufacturer), Optional other As Func(Of Form, Boolean) = Nothing) As List(Of String)
+    Private Function InScreen(work As Action(Of frmManufacturer), Optional other As Func(Of Form, Boolean) = Nothing, Optional before As Action = Nothing) As List(Of String)
         Dim typed = False, opened = False, failed As Exception = Nothing
         Dim closed = WithModalsClosed(
             Sub()
                 Dim m = LogIn()
+                If before IsNot Nothing Then before()
                 m.mnuMore.PerformClick()
                 m.Close()
             End Sub,
@@ -82,7 +83,8 @@ Public Class ManufacturingTests
                 End If
                 Dim mf = TryCast(f, frmManufacturer)
                 If mf IsNot Nothing Then
-                    If Not opened AndAlso mf.Visible AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(x) x IsNot mf AndAlso x.Modal) Then
+                    ' Once its Load is over (with LockServ, Load's calls pump messages, and this tick can run inside it).
+                    If Not opened AndAlso mf.Visible AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(x) x IsNot mf AndAlso x.Modal) AndAlso Not Environment.StackTrace.Contains("frmManufacturer.Form_Load") Then
                         opened = True
                         Activate(mf)
                         mf.BeginInvoke(New Action(Sub()
@@ -468,6 +470,129 @@ Public Class ManufacturingTests
         Assert.Empty(Errors(closed))
         ' Its date modified shown without its time of day (FixDateModified).
         Assert.Equal(String.Join("|", 2, id, "H-mfg-conf", "H-mfg-conf notes", "2024-03-15 00:00:00", "View Locks"), shown)
+    End Sub
+
+    ''' <summary>AutoFetch with a classic lock behind LockServ (LockViewSession.WithClassicLocks), the
+    ''' lock taken in by LockServ's first sync: the screen reads the lock's serial; its secure data
+    ''' (exclusive mode M1, then ZS:), which LockServ does not serve for a classic lock, is not had, and
+    ''' the fetch ends as failed once the screen's waits are over.</summary>
+    <Fact>
+    Public Sub AutoFetchReadsTheLocksSerialAndShowsTheRefusalOfItsSecureData()
+        Dim made = MakeDatabases()
+        AddPreset("H-mfg-fetch", made(1))
+        Dim sn As String = Nothing, shown As String = Nothing, took As TimeSpan, closed As List(Of String) = Nothing
+        WithClassicLocks(&H31, 1,
+            Sub(locks)
+                sn = LockSerial(locks(0))
+                Constant.LsNoConnect = False
+                Try
+                    closed = InScreen(Sub(mf)
+                                          mf.cmbPresets.ListIndex = CShort(Enumerable.Range(0, mf.cmbPresets.ListCount).First(Function(i) mf.cmbPresets.List(CShort(i)) = "H-mfg-fetch"))
+                                          Dim t0 = Now
+                                          mf.cmdAutoFetch.PerformClick()
+                                          took = Now - t0
+                                          shown = String.Join("|", mf.txtSN.Text, mf.lblStatus.Caption)
+                                      End Sub,
+                                      before:=Sub()
+                                                  Dim until = Now.AddSeconds(240)
+                                                  While Now < until AndAlso CInt(Sql("SELECT COUNT(*) FROM EntryLogHistory WHERE LockSN = @p0", sn)) = 0
+                                                      Application.DoEvents()
+                                                      Threading.Thread.Sleep(200)
+                                                  End While
+                                              End Sub)
+                Finally
+                    Constant.LsNoConnect = True
+                    ModTCP.LocksSn = Nothing
+                    Sql("DELETE FROM DbKeys WHERE DbKeyName = 'FreshUsbConn'")
+                End Try
+            End Sub)
+
+        Assert.Equal(sn & "|AutoFetch Failed", shown)
+        Assert.Contains(closed, Function(s) s.Contains("Unable to fetch secure data"))
+        Assert.True(took < TimeSpan.FromMinutes(3), took.ToString())
+    End Sub
+
+    ''' <summary>The PDF files in the folder where the cups-pdf printer (set up by .ci/run) writes them,
+    ''' as its configuration names it ("Out"; ${HOME} is the job's user's home, this test's).</summary>
+    Private Shared Function PrintedPdfs() As String()
+        Dim out = File.ReadAllLines("/etc/cups/cups-pdf.conf").Select(Function(l) l.Trim()).Last(Function(l) l.StartsWith("Out ")).Substring(4).Trim()
+        out = out.Replace("${HOME}", Environment.GetEnvironmentVariable("HOME")).Replace("${USER}", Environment.UserName)
+        Return If(Directory.Exists(out), Directory.GetFiles(out, "*.pdf"), New String() {})
+    End Function
+
+    ''' <summary>The one PDF printed since before, once cups-pdf has written it whole: for each of its
+    ''' pages, as pdftoppm (poppler-utils) renders it, whether it carries ink.</summary>
+    Private Shared Function Printed(before As String()) As Boolean()
+        Dim pdf As String = Nothing, until = Now.AddSeconds(90)
+        While pdf Is Nothing AndAlso Now < until
+            Threading.Thread.Sleep(500)
+            pdf = PrintedPdfs().Except(before).SingleOrDefault(Function(f) File.ReadAllText(f).TrimEnd().EndsWith("%%EOF"))
+        End While
+        Assert.NotNull(pdf)
+        Dim pages = Path.Combine(Path.GetTempPath(), "H-mfg pages " & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(pages)
+        Try
+            Tool("pdftoppm", "-r", "30", "-gray", "-png", pdf, Path.Combine(pages, "p"))
+            Return Directory.GetFiles(pages).OrderBy(Function(f) f).Select(
+                Function(f)
+                    Using page As New Drawing.Bitmap(f)
+                        Return Enumerable.Range(0, page.Width * page.Height).Any(Function(k) page.GetPixel(k Mod page.Width, k \ page.Width).R < 128)
+                    End Using
+                End Function).ToArray()
+        Finally
+            Directory.Delete(pages, True)
+        End Try
+    End Function
+
+    Private Shared Function Tool(name As String, ParamArray args() As String) As String
+        Using p = Process.Start(New ProcessStartInfo(name, String.Join(" ", args.Select(Function(a) """" & a & """"))) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim text = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return text
+        End Using
+    End Function
+
+    ''' <summary>View Database's Print: the records go to the printer chosen in the printer window.</summary>
+    <Fact>
+    Public Sub ViewDatabasePrintsTheRecords()
+        MakeDatabases()
+        For Each sn In {"H-mfg-0001", "H-mfg-0002", "H-mfg-0003"}
+            AddLock("ManufDSN", sn, "03/15/2024", "04/01/2024")
+        Next
+        Dim before = PrintedPdfs(), chosen As String = Nothing
+        Dim closed = InScreen(Sub(mf)
+                                  mf.SSTab1.Tab = 2
+                                  mf.cmdPrint.PerformClick()
+                              End Sub,
+                              Windows(Of frmPrinters)(Sub(p)
+                                                          chosen = p.cmbPrinters.Text
+                                                          p.cmdOK.PerformClick()
+                                                      End Sub))
+
+        Assert.Empty(Errors(closed))
+        Assert.Contains(closed, Function(s) s.Contains("Print Successful!"))
+        Assert.Equal("PDF", chosen)
+        Assert.Equal({True}, Printed(before))
+    End Sub
+
+    ''' <summary>View Database's Print Label: the selected record's labels, for the lock of the
+    ''' configuration it was programmed with (read from the configuration database its record names),
+    ''' each label a page.</summary>
+    <Fact>
+    Public Sub ViewDatabasePrintsALocksLabels()
+        Dim made = MakeDatabases()
+        Dim id = AddPreset("H-mfg-label", made(1))
+        AddLock("ManufDSN", "1031123456782000", "03/15/2024", "04/01/2024", id, made(0))
+        Dim before = PrintedPdfs()
+        Dim closed = InScreen(Sub(mf)
+                                  mf.SSTab1.Tab = 2
+                                  mf.grdManuf.Row = 1
+                                  mf.cmdViewPrintLabel.PerformClick()
+                              End Sub)
+
+        Assert.Empty(Errors(closed))
+        ' Its three labels (the lock's, the logo's, the serial's with its data code), no blank page after them.
+        Assert.Equal({True, True, True}, Printed(before))
     End Sub
 
     ''' <summary>Merge: the records of a source manufacturing database are added to the destination.</summary>
