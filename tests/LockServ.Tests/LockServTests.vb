@@ -508,11 +508,16 @@ Public Class LockServTests
                 WaitFor(Function() lk.Revision > 7UI AndAlso CInt(Scalar("SELECT COUNT(*) FROM Locks WHERE LockSN=@@sn", sn)) > 0, 240, msgs, seen)
                 Dim n As Integer = polls()
                 WaitFor(Function() polls() > n + 1, 60, msgs, seen)
+                ' Stored under the lock's database lock, as LockView's editor stores it (a sync's update of
+                ' the database from the lock holds it meanwhile).
+                Dim upd As New ZenteBex.lvupdate.clsUpdate
+                WaitFor(Function() upd.GetDbLock(ZenteBex.lvupdate.DBLOwner.LUPD_LOCKVIEW, sn), 30, msgs, seen)
                 Dim jc As New jCol
                 jc.ImportString(CStr(Scalar("SELECT JCObject FROM Locks WHERE LockSN=@@sn", sn)))
                 jc.qi("LockOpenTime").i = 12
                 DoSql("UPDATE Locks SET JCObject=@@p1 WHERE LockSN=@@sn", sn, jc.dumpString)
                 DoSql("UPDATE lsLocks SET UpdateTime=GETDATE() WHERE LockSN=@@sn AND RecordType=1", sn)
+                upd.DropDbLock(ZenteBex.lvupdate.DBLOwner.LUPD_LOCKVIEW, sn)
                 WaitFor(Function() ViewerLines("As read from lock").Contains("LockOpenTime = 12"), 120, msgs, seen)
             End Sub)
         Assert.True(ViewerLines("As read from lock").Contains("LockOpenTime = 12"), "LockServ: " & seen.ToString)
