@@ -348,11 +348,12 @@ Public Class OperatorAndSettingsTests
                             AddHandler s.tmrPersist.Tick,
                                 Sub()
                                     ticks.Add(String.Join(" ", Enumerable.Range(0, s.lstLocks.ListCount).Select(Function(i) Strings.Right(s.lstLocks.List(i), 16)).OrderBy(Function(x) x)))
-                                    If unplugged < 0 AndAlso ticks.Where(Function(t) t = both).Count() = 4 Then
-                                        unplugged = ticks.Count
-                                        For Each p In Process.GetProcessesByName("socat").Where(Function(x) File.ReadAllText("/proc/" & x.Id & "/cmdline").Contains("classiclock" & LockSerial(locks(1))))
-                                            p.Kill()
-                                        Next
+                                    If unplugged < 0 AndAlso ticks.Where(Function(t) t = both).Count() >= 4 Then
+                                        ' pkill, as Mono's process list throws when a process ends while it is read.
+                                        Using k = Process.Start("pkill", "-f classiclock" & LockSerial(locks(1)))
+                                            k.WaitForExit()
+                                            If k.ExitCode = 0 Then unplugged = ticks.Count
+                                        End Using
                                     ElseIf ticks.Last() = kept OrElse ticks.Count = 30 Then
                                         s.BeginInvoke(Sub() s.cmdDone.PerformClick())
                                     End If
