@@ -15,6 +15,8 @@ Public Class clsTcpServer
         End If
         rootSock = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
         Dim TcpEP As New IPEndPoint(IPAddress.Any, port)
+        ' As Windows binds it while connections of an earlier server on the port are in TIME_WAIT (Linux refuses them without it).
+        rootSock.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
         rootSock.Bind(TcpEP)
         rootSock.Listen(10)
         Return 0

@@ -96,10 +96,14 @@ Public Class frmStart
 
     Private Sub tmrMain_Tick(sender As Object, e As EventArgs) Handles tmrMain.Tick
         Static reader As New clsQueue(Of String).reader(msgQueue)
+        ' One layout for all the messages read (laid out at each one, the list fell behind the locks' messages
+        ' under Mono and the tick never ended, so the main thread answered no client).
+        lstMsgs.BeginUpdate()
         While reader.anyData()
             lstMsgs.Items.Add(reader.read())
             If lstMsgs.Items.Count > 1000 Then lstMsgs.Items.RemoveAt(0)
         End While
+        lstMsgs.EndUpdate()
         If showRequested Then
             showRequested = False
             Show()
