@@ -445,7 +445,7 @@ Public Class LockServTests
         WithPlayedLock(snb,
             Sub(lk)
                 ' Until the sync's update has gone back into the lock and LockView's update has taken the lock in.
-                WaitFor(Function() lk.Revision > 7UI AndAlso CInt(Scalar("SELECT COUNT(*) FROM Locks WHERE LockSN=@@sn", sn)) > 0, 240, msgs, seen)
+                WaitFor(Function() lk.Revision > 7UI AndAlso CInt(Scalar("SELECT COUNT(*) FROM Locks WHERE LockSN=@@sn", sn)) > 0 AndAlso Scalar("SELECT Data FROM lsLockBin WHERE LockSN=@@sn AND subID=1 AND Page=-1", sn) IsNot Nothing, 240, msgs, seen)
                 Dim shown As List(Of String) = ViewerLines("As read from lock")
                 Assert.True(shown.Contains("verInfo/romVersion = " & ClassicLock.Version), "Viewer: " & String.Join("|", shown) & vbCrLf & "LockServ: " & seen.ToString)
                 Assert.Contains("Time/TimeZone = 1", shown)
