@@ -2358,19 +2358,27 @@ Public Class VB6Form
         ElseIf modal = 0 OrElse Me.Modal Then
             MyBase.Show()
         Else
-            ' Disposed once its modal loop has ended: Mono's loop, when its form is disposed
-            ' inside it, waits for a quit message posted to the destroyed window, which never comes.
-            ShowingModal = True
-            Try
-                Me.ShowDialog()
-            Finally
-                ShowingModal = False
-            End Try
-            If HasBeenClosed AndAlso AutoDisposeModalForm AndAlso Not IsDisposed Then MyBase.Dispose()
+            Me.ShowDialog()
         End If
     End Sub
 
     Private ShowingModal As Boolean
+
+    Public Shadows Function ShowDialog() As DialogResult
+        Return ShowDialog(Nothing)
+    End Function
+
+    ''' <summary>Shows the form modal; it is disposed once its modal loop has ended: Mono's loop, when its
+    ''' form is disposed inside it, waits for a quit message posted to the destroyed window, which never comes.</summary>
+    Public Shadows Function ShowDialog(owner As IWin32Window) As DialogResult
+        ShowingModal = True
+        Try
+            ShowDialog = MyBase.ShowDialog(owner)
+        Finally
+            ShowingModal = False
+        End Try
+        If HasBeenClosed AndAlso AutoDisposeModalForm AndAlso Not IsDisposed Then MyBase.Dispose()
+    End Function
 
     ''' <summary>
     ''' A message loop runs on this thread. Mono's Application.MessageLoop stays False inside
@@ -2658,7 +2666,7 @@ Public Class VB6Form
     Protected Overrides Sub OnClosed(ByVal e As System.EventArgs)
         MyBase.OnClosed(e)
         ' Modal and MDI child forms move the foreground to their owner and dispose themselves on
-        ' close when AutoDisposeModalForm is True (a form shown modal by Show, once Show ends).
+        ' close when AutoDisposeModalForm is True (a form shown modal, once ShowDialog ends).
         If Not IsDisposed AndAlso (Modal OrElse IsMdiChild) Then
             SetOwnerAsForegroundIfModal()
             If AutoDisposeModalForm AndAlso Not ShowingModal Then MyBase.Dispose()

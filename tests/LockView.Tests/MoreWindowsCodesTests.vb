@@ -119,6 +119,8 @@ Public Class MoreWindowsCodesTests
     <Fact>
     Public Sub SpreadsheetImportAddsItsUsersAndRefusesABadRow()
         Sql("DELETE FROM UserGroup WHERE UserID IN (SELECT UserID FROM UserDef WHERE UserName LIKE 'H-mwin-%'); DELETE FROM UserDef WHERE UserName LIKE 'H-mwin-%'")
+        ' A message that a lock's sync queued (modUpdate.AddMsgBox) comes up over the import window as it opens.
+        Sql("DELETE FROM DbKeys WHERE DbKeyName = 'DbMsgBox'; INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('DbMsgBox', @p0, GETDATE())", "A lock was refused a user.,48,Lock User Add Denied")
         Dim csv = Path.Combine(Path.GetTempPath(), "H-mwin-users.csv")
         ' user, full name, company, credential, its type, prox facility, prox code, prox format, super, passage, 2nd PIN
         File.WriteAllLines(csv, {
@@ -151,6 +153,7 @@ Public Class MoreWindowsCodesTests
 
         Assert.Contains(messages, Function(s) s.Contains("H-mwin-u3") AndAlso s.Contains("Invalid credential data supplied"))
         Assert.Contains(closed, Function(s) s.Contains("Users completed: 2 - Users skipped: 1"))
+        Assert.Contains(closed, Function(s) s.StartsWith("Lock User Add Denied|"))
         Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM UserDef WHERE UserName LIKE 'H-mwin-%'")))
         Assert.Equal("z583920EA", Sql("SELECT PIN FROM UserDef WHERE UserName = 'H-mwin-u1' AND FullName = 'Ada One' AND PinType = 'EA' AND Superlevel = 1"))
         ' "Y" in the super column makes a supervisor (level 9).
