@@ -326,26 +326,35 @@ Public Class OperatorAndSettingsTests
 
     ''' <summary>Settings > Server activity, connected to LockServ (its last server), lists two
     ''' classic locks new to LockServ as they connect (LockView's #USB starts their relays) and keeps
-    ''' them listed over three persistence ticks while they stay connected.</summary>
+    ''' them listed over three persistence ticks while they stay connected; one unplugged (its
+    ''' adapter, the socat pair, gone) is dropped and the other stays.</summary>
     <Fact>
     Public Sub ServerActivityKeepsConnectedLocksListed()
         Dim was = CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'MRUIpPort'"))
         Dim port = CInt(If(CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'TcpPort'")), "4308"))
         Dim ticks As New List(Of String)   ' the serials listed as each persistence tick begins
-        Dim both As String = Nothing
+        Dim both As String = Nothing, kept As String = Nothing, unplugged As Integer = -1
         Try
             Sql("DELETE FROM DbKeys WHERE DbKeyName = 'MRUIpPort'; INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('MRUIpPort', @p0, GETDATE())", "127.0.0.1:" & port)
             WithClassicLocks(&H31, 2,
                 Sub(locks)
                     both = String.Join(" ", locks.Select(AddressOf LockSerial).OrderBy(Function(x) x))
-                    ' The window works on as the operator watches it; it closes after four ticks that
-                    ' began with both listed (three sweeps kept them), or after 30 ticks.
+                    kept = LockSerial(locks(0))
+                    ' The window works on as the operator watches it. After four ticks that began with
+                    ' both listed (three sweeps kept them) the second lock is unplugged; the window
+                    ' closes once a tick begins with the first alone, or after 30 ticks.
                     Dim viewers = Windows(Of frmServerActivity)(
                         Sub(s)
                             AddHandler s.tmrPersist.Tick,
                                 Sub()
                                     ticks.Add(String.Join(" ", Enumerable.Range(0, s.lstLocks.ListCount).Select(Function(i) Strings.Right(s.lstLocks.List(i), 16)).OrderBy(Function(x) x)))
-                                    If ticks.Where(Function(t) t = both).Count() = 4 OrElse ticks.Count = 30 Then
+                                    If unplugged < 0 AndAlso ticks.Where(Function(t) t = both).Count() >= 4 Then
+                                        ' pkill, as Mono's process list throws when a process ends while it is read.
+                                        Using k = Process.Start("pkill", "-f classiclock" & LockSerial(locks(1)))
+                                            k.WaitForExit()
+                                            If k.ExitCode = 0 Then unplugged = ticks.Count
+                                        End Using
+                                    ElseIf ticks.Last() = kept OrElse ticks.Count = 30 Then
                                         s.BeginInvoke(Sub() s.cmdDone.PerformClick())
                                     End If
                                 End Sub
@@ -363,9 +372,12 @@ Public Class OperatorAndSettingsTests
             Sql("DELETE FROM DbKeys WHERE DbKeyName = 'MRUIpPort'")
             If was IsNot Nothing Then Sql("INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('MRUIpPort', @p0, GETDATE())", was)
         End Try
-        ' From the tick that first began with both listed, the next three still do.
+        ' From the tick that first began with both listed, the next three still do; the unplugged
+        ' lock is gone within eight ticks (24 s), and the other is listed throughout.
         Dim seen = ticks.IndexOf(both)
         Assert.True(seen >= 0 AndAlso ticks.Count > seen + 3, String.Join(" | ", ticks))
         Assert.All(ticks.Skip(seen).Take(4), Sub(t) Assert.Equal(both, t))
+        Assert.True(unplugged > 0 AndAlso ticks.Last() = kept AndAlso ticks.Count - unplugged <= 8, String.Join(" | ", ticks))
+        Assert.All(ticks.Skip(seen), Sub(t) Assert.Contains(kept, t))
     End Sub
 End Class
