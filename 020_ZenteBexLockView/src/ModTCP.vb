@@ -1018,7 +1018,9 @@ errHandler:
 
                 ' An action other than NEW or REFUSED leaves strMsg empty, which blanks the panel.
                 My.Forms.frmMain.StatusBar.Panels(2).Text = strMsg
-                DoEvents6()
+                ' Painted at once, without DoEvents6: inside ProcessTcpData (busy) a timer run there began the new
+                ' lock's update (FreshUsbConn), whose reply ProcessTcpData could not take, and waited its 600 ticks.
+                My.Forms.frmMain.StatusBar.NetObject.Refresh()
             End If
         End If
     End Sub
