@@ -334,6 +334,8 @@ Public Class mgrForm
         If quit Then
             Try
                 myFH.Close()
+                ' thread2 may wait in Receive; ending the process does not end that wait under Mono, so the socket is shut down.
+                If mySock IsNot Nothing Then mySock.Shutdown(SocketShutdown.Both)
             Catch ex As Exception
             End Try
             TextBox1.BackColor = Color.Coral
