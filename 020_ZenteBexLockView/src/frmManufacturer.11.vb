@@ -649,7 +649,7 @@ Back2LoopItemsOnLabel:
             '******************************
             Dim Offset As Single
             Offset = TrueYinch / 10
-            Dim anImg = New Bitmap(String.Concat(GetAppPath(), "\Images\label.bmp"))
+            Dim anImg = New Bitmap(IO.File.OpenRead(String.Concat(GetAppPath(), "\Images\label.bmp")))
 
             'When printing image, set width (notice double parentheses)
             Dim dblWidth = CSng(((TrueXinch * 60) \ 100))

@@ -208,10 +208,10 @@ Partial Friend Class frmManufacturer
       Catch ex As Exception
          ModalMsgError(ex)
       Finally
-         ' Closing runs on both paths, including when db2 was never opened because the source was
-         ' empty.
-         db1.Close()
-         db2.Close()
+         ' Closing runs on both paths and closes only what was opened: db2 is never opened when the
+         ' source was empty.
+         If db1.State = 1 Then db1.Close()
+         If db2.State = 1 Then db2.Close()
       End Try
    End Sub
 

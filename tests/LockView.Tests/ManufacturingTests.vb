@@ -127,6 +127,16 @@ Public Class ManufacturingTests
         Return closed.Where(Function(s) s.Contains(" - Error|") AndAlso Not s.Contains("bootload file") AndAlso Not s.Contains("Invalid entry")).ToArray()
     End Function
 
+    ''' <summary>While busy, the windows that a job brings are noted in brought (title and text) and
+    ''' closed: for InScreen's other.</summary>
+    Private busy As Boolean
+    Private ReadOnly brought As New List(Of String)
+
+    Private Function Bringing(f As Form) As Boolean
+        If busy Then brought.Add(f.Text & "|" & Said(f))
+        Return False
+    End Function
+
     ''' <summary>Types answer into LockView's input box and clicks OK.</summary>
     Private Shared Sub Answer(f As Form, answer As String)
         For Each c In AllControls(f).Where(Function(x) x.GetType().Name = "TextEdit")
@@ -577,20 +587,22 @@ Public Class ManufacturingTests
 
     ''' <summary>View Database's Print Label: the selected record's labels, for the lock of the
     ''' configuration it was programmed with (read from the configuration database its record names),
-    ''' each label a page.</summary>
+    ''' each label a page, with no message box.</summary>
     <Fact>
     Public Sub ViewDatabasePrintsALocksLabels()
         Dim made = MakeDatabases()
         Dim id = AddPreset("H-mfg-label", made(1))
         AddLock("ManufDSN", "1031123456782000", "03/15/2024", "04/01/2024", id, made(0))
         Dim before = PrintedPdfs()
-        Dim closed = InScreen(Sub(mf)
-                                  mf.SSTab1.Tab = 2
-                                  mf.grdManuf.Row = 1
-                                  mf.cmdViewPrintLabel.PerformClick()
-                              End Sub)
+        InScreen(Sub(mf)
+                     mf.SSTab1.Tab = 2
+                     mf.grdManuf.Row = 1
+                     busy = True
+                     mf.cmdViewPrintLabel.PerformClick()
+                     busy = False
+                 End Sub, AddressOf Bringing)
 
-        Assert.Empty(Errors(closed))
+        Assert.Empty(brought)
         ' Its three labels (the lock's, the logo's, the serial's with its data code), no blank page after them.
         Assert.Equal({True, True, True}, Printed(before))
     End Sub
@@ -615,5 +627,29 @@ Public Class ManufacturingTests
         Assert.Contains(closed, Function(s) s.Contains("Databases merged successfully!"))
         Assert.Equal({"H-mfg-0001|03/15/2024|04/01/2024", "H-mfg-0002|12/05/2023|11/30/2024", "H-mfg-0003|07/04/2024|01/31/2025"},
                      Rows("ManufDSN", "SELECT SerialNumber, ManufactureDate, CompanyShipDate FROM Locks ORDER BY SerialNumber"))
+    End Sub
+
+    ''' <summary>Merge closes only the databases it opened: from a file that is not a database only
+    ''' that error shows, from a source with no records only the success.</summary>
+    <Fact>
+    Public Sub AMergeFromABadOrEmptySourceShowsOnlyItsOwnMessage()
+        MakeDatabases()
+        Dim notDb = Path.Combine(dir, "H-mfg text.mdb"), empty = Path.Combine(dir, "H-mfg empty.mdb")
+        File.WriteAllText(notDb, "H-mfg: a text file, not a database")
+        File.Copy(Path.Combine(bin, "batch.tpl"), empty)
+        files.Enqueue(notDb)
+        files.Enqueue(empty)
+        Dim login = AdminLogsIn()
+        InScreen(Sub(mf)
+                     EditOnTheDatabaseTab(mf)
+                     busy = True
+                     mf.cmdMerge.PerformClick()
+                     mf.cmdMerge.PerformClick()
+                     busy = False
+                 End Sub, Function(f) login(f) OrElse Bringing(f))
+
+        Assert.Equal(2, brought.Count)
+        Assert.Contains("file is not a database", brought(0))
+        Assert.Contains("Databases merged successfully!", brought(1))
     End Sub
 End Class
