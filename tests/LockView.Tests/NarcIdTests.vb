@@ -424,6 +424,45 @@ Public Class NarcIdTests
         Assert.Equal({$"Column:{TagA},{TagB}", $"Column:{TagC}"}, tags)
     End Sub
 
+    ''' <summary>Puts a message into a window's queue, as the X11 driver queues what the mouse and
+    ''' the keyboard do (Mono's XplatUI.PostMessage); the message loop translates and dispatches it.</summary>
+    Friend Shared Sub Post(c As Control, msg As Integer, wParam As Integer, lParam As Integer)
+        Dim post = Type.GetType("System.Windows.Forms.XplatUI, System.Windows.Forms").GetMethods(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Single(Function(x) x.Name = "PostMessage" AndAlso x.GetParameters().Length = 4)
+        post.Invoke(Nothing, {c.Handle, [Enum].ToObject(post.GetParameters()(1).ParameterType, msg), New IntPtr(wParam), New IntPtr(lParam)})
+    End Sub
+
+    ''' <summary>The operator moves the mouse to a point of a control and clicks there: the messages
+    ''' go to the innermost window under the point.</summary>
+    Friend Shared Sub ClickAt(c As Control, p As Drawing.Point)
+        Dim inner = c.GetChildAtPoint(p)
+        While inner IsNot Nothing AndAlso inner.Visible
+            p = inner.PointToClient(c.PointToScreen(p))
+            c = inner
+            inner = c.GetChildAtPoint(p)
+        End While
+        Dim at = p.Y << 16 Or p.X
+        Post(c, &H200, 0, at)   ' WM_MOUSEMOVE
+        Post(c, &H201, 1, at)   ' WM_LBUTTONDOWN, MK_LBUTTON
+        Post(c, &H202, 0, at)   ' WM_LBUTTONUP
+        Pump(0.7)
+    End Sub
+
+    Friend Shared Sub Click(c As Control)
+        ClickAt(c, New Drawing.Point(c.Width \ 2, c.Height \ 2))
+    End Sub
+
+    ''' <summary>The operator types on the keyboard (lower-case letters, digits, '-' and spaces): each
+    ''' key goes down and up into the window that has the focus; the message loop makes its character.</summary>
+    Friend Shared Sub TypeKeys(f As Form, text As String)
+        Dim focused = FindAll(f).Last(Function(c) c.Focused)
+        For Each ch In text
+            Dim vk = If(ch = "-"c, &HBD, AscW(Char.ToUpperInvariant(ch)))  ' VK_OEM_MINUS; letters, digits, space
+            Post(focused, &H100, vk, 1)                 ' WM_KEYDOWN
+            Post(focused, &H101, vk, &HC0000001)        ' WM_KEYUP
+        Next
+        Pump(0.7)
+    End Sub
+
     Friend Shared Iterator Function FindAll(c As Control) As IEnumerable(Of Control)
         For Each x As Control In c.Controls
             Yield x
