@@ -585,6 +585,12 @@ Public Class ManufacturingTests
         Assert.Equal({True}, Printed(before))
     End Sub
 
+    ''' <summary>The operator clicks the header of the screen's tab index.</summary>
+    Private Shared Sub ClickTab(mf As frmManufacturer, index As Integer)
+        Dim r = mf.SSTab1.GetTabRect(index)
+        NarcIdTests.ClickAt(mf.SSTab1, New Drawing.Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
+    End Sub
+
     ''' <summary>View Database's Print Label: the selected record's labels, for the lock of the
     ''' configuration it was programmed with (read from the configuration database its record names),
     ''' each label a page, with no message box.</summary>
@@ -595,10 +601,12 @@ Public Class ManufacturingTests
         AddLock("ManufDSN", "1031123456782000", "03/15/2024", "04/01/2024", id, made(0))
         Dim before = PrintedPdfs()
         InScreen(Sub(mf)
-                     mf.SSTab1.Tab = 2
-                     mf.grdManuf.Row = 1
+                     ClickTab(mf, 2)
+                     Dim grid = mf.grdManuf.Controls.OfType(Of DataGridView)().Single()
+                     Dim cell = grid.GetCellDisplayRectangle(0, 0, False)
+                     NarcIdTests.ClickAt(grid, New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2))
                      busy = True
-                     mf.cmdViewPrintLabel.PerformClick()
+                     NarcIdTests.Click(mf.cmdViewPrintLabel)
                      busy = False
                  End Sub, AddressOf Bringing)
 
@@ -640,11 +648,14 @@ Public Class ManufacturingTests
         files.Enqueue(notDb)
         files.Enqueue(empty)
         Dim login = AdminLogsIn()
+        Answering("save your configuration before exiting", "No")
         InScreen(Sub(mf)
-                     EditOnTheDatabaseTab(mf)
+                     NarcIdTests.Click(mf.cmdAdminLogin)
+                     NarcIdTests.Click(mf.cmdSaveOrEditPreset)
+                     ClickTab(mf, 0)
                      busy = True
-                     mf.cmdMerge.PerformClick()
-                     mf.cmdMerge.PerformClick()
+                     NarcIdTests.Click(mf.cmdMerge)
+                     NarcIdTests.Click(mf.cmdMerge)
                      busy = False
                  End Sub, Function(f) login(f) OrElse Bringing(f))
 
