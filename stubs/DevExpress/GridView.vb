@@ -198,6 +198,7 @@ Namespace DevExpress.XtraGrid.Views.Base
                 If NewItemRowText <> "" Then GridControl.NewItemRow.Text = NewItemRowText
             End If
             layingOut = False
+            ShowMasterRows() ' the rows made anew lose their open details' room (a fill column's width change lays out again)
             If _focusedColumn IsNot Nothing AndAlso Not Columns.Contains(_focusedColumn) Then _focusedColumn = Nothing
         End Sub
 
@@ -872,7 +873,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Private relations As New List(Of PropertyDescriptor)
 
         Public Sub New()
-            AddHandler grid.RowHeaderMouseClick, Sub(s, e) If e.Button = MouseButtons.Left Then ToggleDetail(e.RowIndex)
+            AddHandler grid.MouseClick, AddressOf ClickDetailButton
             AddHandler grid.CellPainting, AddressOf PaintDetailButton
             AddHandler grid.Scroll, Sub() PlaceDetails()
             AddHandler grid.Resize, Sub() PlaceDetails()
@@ -1051,8 +1052,9 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 Dim r = If(h < 0, Rectangle.Empty, grid.GetRowDisplayRectangle(h, False))
                 Dim top = r.Top + grid.RowTemplate.Height
                 Dim left = If(grid.RowHeadersVisible, grid.RowHeadersWidth, 0)
+                Dim right = grid.ClientSize.Width - grid.Controls.OfType(Of System.Windows.Forms.VScrollBar)().Where(Function(b) b.Visible).Sum(Function(b) b.Width)
                 kv.Value.Host.Visible = r.Height > grid.RowTemplate.Height AndAlso top >= If(grid.ColumnHeadersVisible, grid.ColumnHeadersHeight, 0)
-                If kv.Value.Host.Visible Then kv.Value.Host.SetBounds(left, top, Math.Max(20, grid.ClientSize.Width - left - 2), r.Height - grid.RowTemplate.Height)
+                If kv.Value.Host.Visible Then kv.Value.Host.SetBounds(left, top, Math.Max(20, right - left - 2), r.Height - grid.RowTemplate.Height)
             Next
         End Sub
 
@@ -1063,12 +1065,25 @@ Namespace DevExpress.XtraGrid.Views.Grid
             Dim isOpen = DetailAt(e.RowIndex) IsNot Nothing
             If Not isOpen AndAlso FirstDetail(e.RowIndex) < 0 Then Return
             e.Paint(e.CellBounds, DataGridViewPaintParts.Background Or DataGridViewPaintParts.Border)
-            Dim box As New Rectangle(e.CellBounds.X + 6, e.CellBounds.Y + (grid.RowTemplate.Height - 10) \ 2, 10, 10)
+            Dim box = DetailButton(e.CellBounds)
             e.Graphics.FillRectangle(Brushes.White, box)
             e.Graphics.DrawRectangle(Pens.Gray, box)
             e.Graphics.DrawLine(Pens.Black, box.Left + 2, box.Top + 5, box.Right - 2, box.Top + 5)
             If Not isOpen Then e.Graphics.DrawLine(Pens.Black, box.Left + 5, box.Top + 2, box.Left + 5, box.Bottom - 2)
             e.Handled = True
+        End Sub
+
+        ''' <summary>The button's box in the top of a row's header.</summary>
+        Private Function DetailButton(header As Rectangle) As Rectangle
+            Return New Rectangle(header.X + 6, header.Y + (grid.RowTemplate.Height - 10) \ 2, 10, 10)
+        End Function
+
+        ''' <summary>A left click on a master row's button opens or closes its detail; elsewhere in the
+        ''' row's header it only selects the row (the grid's own click). Taken from the grid's
+        ''' MouseClick, as Mono's DataGridView raises no RowHeaderMouseClick.</summary>
+        Private Sub ClickDetailButton(sender As Object, e As MouseEventArgs)
+            Dim hit = grid.HitTest(e.X, e.Y)
+            If e.Button = MouseButtons.Left AndAlso hit.Type = DataGridViewHitTestType.RowHeader AndAlso Rectangle.Inflate(DetailButton(grid.GetCellDisplayRectangle(-1, hit.RowIndex, False)), 1, 1).Contains(e.Location) Then ToggleDetail(hit.RowIndex)
         End Sub
 
         Private Sub ToggleDetail(rowHandle As Integer)

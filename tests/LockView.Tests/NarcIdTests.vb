@@ -11,6 +11,7 @@ Public Class NarcIdTests
     Private Const TagC As String = DrugName & "-7-9003"
     Private Const Cabinet As String = "00007100H2A1"
     Private Const Cabinet2 As String = "00007100H2A2"
+    Private Const Cabinet3 As String = "00007100H2A3"
     ''' <summary>LockView was closed when the test asked it to exit.</summary>
     Private _exited As Boolean
 
@@ -76,12 +77,27 @@ Public Class NarcIdTests
         Return Enumerable.Range(0, gv.RowCount).Select(Function(h) String.Join("|", gv.Columns.Where(Function(c) c.Visible).Select(Function(c) gv.GetRowCellDisplayText(h, c)))).ToList()
     End Function
 
-    ''' <summary>The operator clicks the expand button of a master row (in the row's header).</summary>
+    ''' <summary>The operator clicks the button of a master row ("+", "-" while open), drawn at the
+    ''' top of the row's header: the mouse's own messages posted into the grid.</summary>
     Private Shared Sub ClickExpandButton(gc As DevExpress.XtraGrid.GridControl, rowHandle As Integer)
         Dim grid = gc.Controls.OfType(Of DataGridView)().Single()
-        GetType(DataGridView).GetMethod("OnRowHeaderMouseClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {New DataGridViewCellMouseEventArgs(-1, rowHandle, 8, 8, New MouseEventArgs(MouseButtons.Left, 1, 8, 8, 0))})
-        Pump(0.5)
+        Dim header = grid.GetCellDisplayRectangle(-1, rowHandle, False)
+        ClickAt(grid, New Drawing.Point(header.X + 11, header.Y + grid.RowTemplate.Height \ 2))
     End Sub
+
+    ''' <summary>The master rows above the open details shown in a grid, top to bottom, each with
+    ''' " overlaps" unless its detail lies in its row under the row's own line and the next master
+    ''' row begins at or below the detail's bottom.</summary>
+    Private Shared Function DetailsUnder(gc As DevExpress.XtraGrid.GridControl, field As String) As String
+        Dim grid = gc.Controls.OfType(Of DataGridView)().Single()
+        Dim rows = Enumerable.Range(0, grid.RowCount).Select(Function(h) grid.GetRowDisplayRectangle(h, False)).ToList()
+        Return String.Join("|", grid.Controls.Cast(Of Control)().Where(Function(p) p.Visible AndAlso Not TypeOf p Is ScrollBar).OrderBy(Function(p) p.Top).Select(
+            Function(p)
+                Dim h = rows.FindLastIndex(Function(r) r.Height > 0 AndAlso r.Top < p.Top)
+                Dim fits = p.Top >= rows(h).Top + grid.RowTemplate.Height AndAlso p.Bottom <= rows(h).Bottom AndAlso (h + 1 = rows.Count OrElse rows(h + 1).Top >= p.Bottom)
+                Return CType(gc.MainView, DevExpress.XtraGrid.Views.Base.ColumnView).GetRowCellDisplayText(h, field) & If(fits, "", " overlaps")
+            End Function))
+    End Function
 
     ''' <summary>The visible columns' field names and the rows' first texts of a master row's open
     ''' detail, "" when it has none.</summary>
@@ -176,8 +192,9 @@ Public Class NarcIdTests
         Assert.Equal($"LockName,NarcCount,ReportDate,LastMemoryCheck|Column:{TagA},{TagB}", tags)
     End Sub
 
-    ''' <summary>Incidents (switched on): the operator opens both incidents; each lists its drugs.
-    ''' Quick Incident on a drug's tag then shows the drug's incident opened, and only that one.</summary>
+    ''' <summary>Incidents (switched on): the operator opens both incidents with their "+"; each
+    ''' lists its drugs; the first one's "-" closes it. Quick Incident on a drug's tag then shows the
+    ''' drug's incident opened, and only that one.</summary>
     <Fact>
     Public Sub IncidentsOpenToTheirDrugsAndADrugsTagOpensOnlyItsIncident()
         PutInDrugs()
@@ -197,6 +214,8 @@ Public Class NarcIdTests
                                       ClickExpandButton(f.gcIncident, gv.LocateByValue("IncidentNumber", n))
                                   Next
                                   opened.Add(shown())
+                                  ClickExpandButton(f.gcIncident, gv.LocateByValue("IncidentNumber", "H-nid-A"))
+                                  opened.Add(shown())
                                   f.tbiDrugTagEditor.OnItemClick()
                                   f.gvDrugTagEditor.FocusedRowHandle = f.gvDrugTagEditor.LocateByValue("TagNumber", TagC)
                                   f.tbiQuickInc.OnItemClick()
@@ -211,7 +230,7 @@ Public Class NarcIdTests
         End Try
         Dim cols = "TagNumber,NarcName,ContainerName,IncidentNumber:"
         Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
-        Assert.Equal({$"{cols}{TagA},{TagB} {cols}{TagC}", $"pgIncidentEditor {cols}{TagC}"}, opened)
+        Assert.Equal({$"{cols}{TagA},{TagB} {cols}{TagC}", $"{cols}{TagC}", $"pgIncidentEditor {cols}{TagC}"}, opened)
     End Sub
 
     ''' <summary>Batch Edit: the operator selects both drugs, types a manufacturer and answers the
@@ -393,17 +412,21 @@ Public Class NarcIdTests
         Assert.Contains("H-nid cabinet", Text.Encoding.ASCII.GetString(IO.File.ReadAllBytes(file)))
     End Sub
 
-    ''' <summary>On the ribbon's Box Inventory page the operator opens the rows of two cabinets: each
-    ''' lists its tags, the tamper tag of the second left out.</summary>
+    ''' <summary>On the ribbon's Box Inventory page the operator opens the rows of two of three
+    ''' cabinets with their "+": each lists its tags, the tamper tag of the second left out, under
+    ''' its own row, the rows below moved down past it; the first one's "-" closes it and the second
+    ''' comes up under it.</summary>
     <Fact>
     Public Sub RibbonBoxInventoryOpensTheTagsOfEachCabinet()
         PutInDrugs()
-        Sql("INSERT INTO lsLocks (RecordType, LockSN, PollTime, LockIs, WasTime, UpdateTime) VALUES (1, @p0, GETDATE(), '', GETDATE(), GETDATE())", Cabinet2)
-        Sql("INSERT INTO Locks (LockSN, LockName, LockLocation, DrawerAlarm, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (@p0, 'H-nid cabinet 2', 'Ward 8', 0, 0, 0, 0, 0, 0)", Cabinet2)
+        For Each sn In {Cabinet2, Cabinet3}
+            Sql("INSERT INTO lsLocks (RecordType, LockSN, PollTime, LockIs, WasTime, UpdateTime) VALUES (1, @p0, GETDATE(), '', GETDATE(), GETDATE())", sn)
+            Sql("INSERT INTO Locks (LockSN, LockName, LockLocation, DrawerAlarm, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (@p0, @p1, 'Ward 8', 0, 0, 0, 0, 0, 0)", sn, "H-nid cabinet " & Right(sn, 1))
+        Next
         For Each t In {TagC, DrugName & "-7-9004"}
             Sql("INSERT INTO Inventories (TagNumber, LockSN, LocalID, Tamper, Limbo, NotifyIfAbsent, LastSeenDate) VALUES (@p0, @p1, @p2, @p3, 0, 0, GETDATE())", t, Cabinet2, Right(t, 2), If(t = TagC, 0, 1))
         Next
-        Dim tags As New List(Of String)
+        Dim tags As New List(Of String), shown As New List(Of String)
         Dim closed As List(Of String)
         Try
             closed = ToolWindowsTests.MoreWindows("narcnav", Sub()
@@ -416,12 +439,17 @@ Public Class NarcIdTests
                                                                  For Each sn In {Cabinet, Cabinet2}
                                                                      tags.Add(Detail(gv, gv.LocateByValue("LockSN", sn)))
                                                                  Next
+                                                                 shown.Add(DetailsUnder(gc, "LockName"))
+                                                                 ClickExpandButton(gc, gv.LocateByValue("LockSN", Cabinet))
+                                                                 shown.Add(Detail(gv, gv.LocateByValue("LockSN", Cabinet)) & DetailsUnder(gc, "LockName"))
                                                              End Sub)
         Finally
             TakeOutDrugs()
+            Sql("DELETE FROM Locks WHERE LockSN = @p0; DELETE FROM lsLocks WHERE LockSN = @p0", Cabinet3)
         End Try
         Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
         Assert.Equal({$"Column:{TagA},{TagB}", $"Column:{TagC}"}, tags)
+        Assert.Equal({"H-nid cabinet|H-nid cabinet 2", "H-nid cabinet 2"}, shown)
     End Sub
 
     ''' <summary>Puts a message into a window's queue, as the X11 driver queues what the mouse and
