@@ -195,6 +195,7 @@ Namespace DevExpress.XtraEditors
         Private ReadOnly _props As RepositoryItem
         Private _value As Object
         Private _tip As String
+        Private _pushed As Boolean
         Protected Updating As Boolean
         Public Event EditValueChanged As EventHandler
         Public Event ParseEditValue As ConvertEditValueEventHandler
@@ -234,9 +235,43 @@ Namespace DevExpress.XtraEditors
             AddHandler Inner.GotFocus, Sub(s, e) OnGotFocus(e)
             ' The editors may stand on a transparent background (a radio group on its panel).
             SetStyle(ControlStyles.SupportsTransparentBackColor, True)
-            AddHandler DataBindings.CollectionChanged, Sub(s, e) If e.Action = CollectionChangeAction.Add Then AddHandler DirectCast(e.Element, Binding).Parse, AddressOf ParseEmptyValue
+            AddHandler DataBindings.CollectionChanged, AddressOf BindingAdded
             Size = New Size(100, 20)
             ApplyProperties()
+        End Sub
+
+        Private Sub BindingAdded(sender As Object, e As CollectionChangeEventArgs)
+            If e.Action <> CollectionChangeAction.Add Then Return
+            AddHandler DirectCast(e.Element, Binding).Parse, AddressOf ParseEmptyValue
+            AddHandler DirectCast(e.Element, Binding).Format, Sub() _pushed = True
+            Dim bs = TryCast(DirectCast(e.Element, Binding).DataSource, BindingSource)
+            If bs IsNot Nothing AndAlso Not FollowingAddNew.TryGetValue(bs, Nothing) Then
+                FollowingAddNew.Add(bs, Nothing)
+                Dim adding = False
+                AddHandler bs.AddingNew, Sub() adding = True
+                AddHandler bs.ListChanged, Sub(s2, e2)
+                                               If Not adding OrElse e2.ListChangedType <> ListChangedType.ItemAdded Then Return
+                                               adding = False
+                                               bs.Position = e2.NewIndex
+                                           End Sub
+            End If
+        End Sub
+
+        ''' <summary>The binding sources whose AddNew makes the new item current, as .NET's does (its
+        ''' bound editors then show the new item; Mono's AddNew leaves the position where it was).</summary>
+        Private Shared ReadOnly FollowingAddNew As New Runtime.CompilerServices.ConditionalWeakTable(Of BindingSource, Object)
+
+        ''' <summary>A value the code sets reaches the bound row, as on .NET, where the binding
+        ''' manager's EndCurrentEdit first pulls each changed control's value (Mono's pulls none,
+        ''' so an AddNew row kept what the code put into its editors out). A value the binding
+        ''' itself shows (its Format comes just before) is not written back.</summary>
+        Private Sub WriteSetValue(changed As Boolean)
+            Dim pushed = _pushed
+            _pushed = False
+            If pushed OrElse Not changed Then Return
+            For Each b As Binding In DataBindings
+                If b.DataSourceUpdateMode <> DataSourceUpdateMode.Never Then b.WriteValue()
+            Next
         End Sub
 
         ''' <summary>An empty editor writes null to a bound property of a reference or Nullable
@@ -282,7 +317,9 @@ Namespace DevExpress.XtraEditors
                 Return _value
             End Get
             Set(value As Object)
+                Dim changed = Not Object.Equals(value, _value)
                 SetEditValue(value, True)
+                WriteSetValue(changed)
             End Set
         End Property
 
@@ -323,7 +360,9 @@ Namespace DevExpress.XtraEditors
                 Return Inner.Text
             End Get
             Set(value As String)
+                Dim changed = value <> Inner.Text
                 Inner.Text = value
+                WriteSetValue(changed)
             End Set
         End Property
 

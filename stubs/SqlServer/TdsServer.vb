@@ -245,7 +245,12 @@ Public Class TdsSession
 
     Private Class Col
         Public Name As String, Tds As Byte, Size As Integer, Prec As Byte, Scale As Byte, Identity As Boolean
+        Public Nullable As Boolean = True
     End Class
+
+    ''' <summary>The fixed-length types (bit, tinyint ... bigint, real, float, datetime) in which SQL
+    ''' Server sends a NOT NULL column: no length in the metadata or before a value.</summary>
+    Private Shared ReadOnly FixedTypes As Byte() = {&H32, &H30, &H34, &H38, &H7F, &H3B, &H3E, &H3D}
 
     ''' <summary>Picks the SQL Server type that the client expects for each MariaDB column.</summary>
     Private Function Describe(r As MySqlDataReader, rows As List(Of Object())) As List(Of Col)
@@ -281,6 +286,18 @@ Public Class TdsSession
                     c.Tds = &HE7 : c.Size = CInt(Math.Min(CLng(s("ColumnSize")), Integer.MaxValue))
                     If c.Size <= 0 OrElse c.Size > 4000 Then c.Size = -1
             End Select
+            ' A NOT NULL column goes in its fixed-length type, as SQL Server sends it, so the client
+            ' reads it as not nullable (a command builder leaves a column the row has no value for out
+            ' of its INSERT, and the column's default applies).
+            c.Nullable = IsDBNull(s("AllowDBNull")) OrElse CBool(s("AllowDBNull")) OrElse rows.Any(Function(row) IsDBNull(row(k)))
+            If Not c.Nullable Then
+                Select Case c.Tds
+                    Case &H68 : c.Tds = &H32
+                    Case &H26 : c.Tds = If(c.Size = 1, &H30, If(c.Size = 2, &H34, If(c.Size = 4, &H38, &H7F)))
+                    Case &H6D : c.Tds = If(c.Size = 4, &H3B, &H3E)
+                    Case &H6F : c.Tds = &H3D
+                End Select
+            End If
             cols.Add(c)
         Next
         Return cols
@@ -302,13 +319,13 @@ Public Class TdsSession
     Private Sub WriteColMetadata(cols As List(Of Col))
         W(&H81) : W16(cols.Count)
         For Each c In cols
-            W32(0) : W16(9 Or If(c.Identity, &H10, 0))   ' nullable: this client reads a non-nullable INTN or BITN as fixed-length
+            W32(0) : W16(If(c.Nullable, 1, 0) Or 8 Or If(c.Identity, &H10, 0))
             W(c.Tds)
             Select Case c.Tds
                 Case &H6A : W(CByte(c.Size), c.Prec, c.Scale)
                 Case &HE7 : W16(If(c.Size < 0, &HFFFF, c.Size * 2)) : W(Collation)
                 Case &HA5 : W16(If(c.Size < 0, &HFFFF, c.Size))
-                Case Else : W(CByte(c.Size))
+                Case Else : If Not FixedTypes.Contains(c.Tds) Then W(CByte(c.Size))
             End Select
             WBVar(c.Name)
         Next
@@ -332,21 +349,27 @@ Public Class TdsSession
             ElseIf IsDBNull(v) Then
                 W(0)
             Else
+                Dim withLength = Not FixedTypes.Contains(c.Tds)
                 Select Case c.Tds
-                    Case &H68 : W(1, If(Convert.ToBoolean(v), CByte(1), CByte(0)))
-                    Case &H26
-                        W(CByte(c.Size))
+                    Case &H68, &H32
+                        If withLength Then W(1)
+                        W(If(Convert.ToBoolean(v), CByte(1), CByte(0)))
+                    Case &H26, &H30, &H34, &H38, &H7F
+                        If withLength Then W(CByte(c.Size))
                         Select Case c.Size
                             Case 1 : W(Convert.ToByte(v))
                             Case 2 : W16(Convert.ToInt16(v))
                             Case 4 : W32(Convert.ToInt32(v))
                             Case Else : W64(Convert.ToInt64(v))
                         End Select
-                    Case &H6D : If c.Size = 4 Then W(4) : W(BitConverter.GetBytes(Convert.ToSingle(v))) Else W(8) : W(BitConverter.GetBytes(Convert.ToDouble(v)))
+                    Case &H6D, &H3B, &H3E
+                        If withLength Then W(CByte(c.Size))
+                        W(If(c.Size = 4, BitConverter.GetBytes(Convert.ToSingle(v)), BitConverter.GetBytes(Convert.ToDouble(v))))
                     Case &H6A : W(17) : W(EncodeDecimal(Convert.ToDecimal(v), c.Scale))
-                    Case &H6F
+                    Case &H6F, &H3D
                         Dim d = Convert.ToDateTime(v)
-                        W(8) : W32(CInt((d.Date - New DateTime(1900, 1, 1)).TotalDays)) : W32(CInt(Math.Round(d.TimeOfDay.Ticks * 300.0 / TimeSpan.TicksPerSecond)))
+                        If withLength Then W(8)
+                        W32(CInt((d.Date - New DateTime(1900, 1, 1)).TotalDays)) : W32(CInt(Math.Round(d.TimeOfDay.Ticks * 300.0 / TimeSpan.TicksPerSecond)))
                     Case &H24 : W(16) : W(DirectCast(v, Guid).ToByteArray())
                 End Select
             End If
@@ -662,7 +685,9 @@ Public Class TdsSession
             Case &H6D : Return If(len = 4, CDbl(BitConverter.ToSingle(v, 0)), BitConverter.ToDouble(v, 0))
             Case &H3D, &H3A, &H6F
                 If len = 4 Then Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToUInt16(v, 0)).AddMinutes(BitConverter.ToUInt16(v, 2))
-                Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(v, 0)).AddTicks(CLng(BitConverter.ToUInt32(v, 4) * TimeSpan.TicksPerSecond / 300.0))
+                ' A datetime counts in 1/300 s: it stands as the whole milliseconds SQL Server shows for it,
+                ' which MariaDB keeps whole, so the value read back and sent in a WHERE equals the one stored.
+                Return New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(v, 0)).AddTicks(CLng(Math.Round(BitConverter.ToUInt32(v, 4) / 0.3)) * TimeSpan.TicksPerMillisecond)
             Case &H6A, &H6C
                 Dim mag(len - 1) As Byte
                 Array.Copy(v, 1, mag, 0, len - 1)

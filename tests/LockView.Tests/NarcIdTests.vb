@@ -424,6 +424,94 @@ Public Class NarcIdTests
         Assert.Equal({$"Column:{TagA},{TagB}", $"Column:{TagC}"}, tags)
     End Sub
 
+    ''' <summary>The button that stands for a tile of a tile bar.</summary>
+    Private Shared Function TileButton(bar As DevExpress.XtraBars.Navigation.TileBar, item As DevExpress.XtraBars.Navigation.TileBarItem) As Control
+        Return bar.Controls(bar.Groups.SelectMany(Function(g) g.Items).Where(Function(i) i.Visible).ToList().IndexOf(item))
+    End Function
+
+    ''' <summary>Incidents switched on: opens Narc iD (as InNarcId) and its Incidents tile, runs work
+    ''' there and exits LockView; returns the message boxes other than those of every login and exit.</summary>
+    Private Function OnIncidentPage(work As Action(Of frmNarcId)) As List(Of String)
+        Dim incidentOn = Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'IncidentOn'")
+        Sql("DELETE FROM DbKeys WHERE DbKeyName = 'IncidentOn'; INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('IncidentOn', 'True', GETDATE())")
+        Try
+            Return InNarcId(Sub(f)
+                                Click(TileButton(f.tbarPanelNav, f.tbiIncidentEditor))
+                                work(f)
+                            End Sub).Where(Function(s) Not s.StartsWith("Locks Requiring Sync|") AndAlso Not s.StartsWith("LockView - Question|Are you sure you want to exit")).ToList()
+        Finally
+            Sql("DELETE FROM DbKeys WHERE DbKeyName = 'IncidentOn'")
+            If incidentOn IsNot Nothing Then Sql("INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('IncidentOn', @p0, GETDATE())", incidentOn)
+        End Try
+    End Function
+
+    ''' <summary>An incident's row: number, details, AddBy, ModifyBy, IncidentDate, AddDate, ModifyDate.</summary>
+    Private Shared Function IncidentRow(number As String) As Object()
+        Using cn As New SqlClient.SqlConnection(ConnectionString), cmd As New SqlClient.SqlCommand("SELECT IncidentNumber, Details, AddBy, ModifyBy, IncidentDate, AddDate, ModifyDate FROM Incidents WHERE IncidentNumber = @p0 AND Deleted = 0", cn)
+            cmd.Parameters.AddWithValue("@p0", number)
+            cn.Open()
+            Using r = cmd.ExecuteReader()
+                If Not r.Read() Then Return Nothing
+                Dim row(r.FieldCount - 1) As Object
+                r.GetValues(row)
+                Return row
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>On the incident page the operator clicks Add, types a number, clicks into the
+    ''' details, types them and clicks Save: the row holds them, the operator as AddBy and the time
+    ''' of the add as AddDate and IncidentDate.</summary>
+    <Fact>
+    Public Sub OperatorAddsAnIncident()
+        Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'h-nid%'")
+        Dim started = Now.AddSeconds(-1), row As Object()
+        Try
+            Dim closed = OnIncidentPage(Sub(f)
+                                            Click(TileButton(f.tbarAddEditDelete, f.tbiAdd))
+                                            TypeKeys(f, "h-nid-7")
+                                            Click(f.txtDetails)
+                                            TypeKeys(f, "spilled in ward 7")
+                                            Click(f.btnSaveInc)
+                                        End Sub)
+            Assert.Empty(closed)
+            row = IncidentRow("h-nid-7")
+        Finally
+            Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'h-nid%'")
+        End Try
+        Assert.Equal({"h-nid-7", "spilled in ward 7", OperatorUser}, row.Take(3))
+        Assert.InRange(CDate(row(4)), started, Now)
+        Assert.InRange(CDate(row(5)), started, Now)
+        Assert.True(_exited)
+    End Sub
+
+    ''' <summary>The operator clicks an incident's row, clicks Edit, clicks behind the details, types
+    ''' more and clicks Save: the row holds them with the operator as ModifyBy and a new ModifyDate.</summary>
+    <Fact>
+    Public Sub OperatorEditsAnIncidentsDetails()
+        ' Its times as the program writes them: a DateTime sent as a datetime (1/300 s).
+        Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'h-nid%'; INSERT INTO Incidents (IncidentNumber, IncidentDate, Details, AddBy, AddDate, ModifyBy, ModifyDate, Deleted) VALUES ('h-nid-8', @p0, 'found open', 'H-nid', @p0, 'H-nid', @p0, 0)", New Date(2024, 5, 6, 10, 11, 12, 345))
+        Dim started = Now.AddSeconds(-1), row As Object()
+        Try
+            Dim closed = OnIncidentPage(Sub(f)
+                                            Dim grid = f.gcIncident.Controls.OfType(Of DataGridView)().Single()
+                                            Dim first = grid.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Visible).Index
+                                            ClickAt(grid, grid.GetCellDisplayRectangle(first, f.gvIncident.LocateByValue("IncidentNumber", "h-nid-8"), True).Location + New Drawing.Size(4, 4))
+                                            Click(TileButton(f.tbarAddEditDelete, f.tbiEdit))
+                                            ClickAt(f.txtDetails, New Drawing.Point(f.txtDetails.Width - 4, f.txtDetails.Height \ 2))
+                                            TypeKeys(f, " and emptied")
+                                            Click(f.btnSaveInc)
+                                        End Sub)
+            Assert.Empty(closed)
+            row = IncidentRow("h-nid-8")
+        Finally
+            Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'h-nid%'")
+        End Try
+        Assert.Equal({"h-nid-8", "found open and emptied", "H-nid", OperatorUser}, row.Take(4))
+        Assert.InRange(CDate(row(6)), started, Now)
+        Assert.True(_exited)
+    End Sub
+
     ''' <summary>Puts a message into a window's queue, as the X11 driver queues what the mouse and
     ''' the keyboard do (Mono's XplatUI.PostMessage); the message loop translates and dispatches it.</summary>
     Friend Shared Sub Post(c As Control, msg As Integer, wParam As Integer, lParam As Integer)
