@@ -242,9 +242,10 @@ Namespace DevExpress.XtraEditors
 
         Private Sub BindingAdded(sender As Object, e As CollectionChangeEventArgs)
             If e.Action <> CollectionChangeAction.Add Then Return
-            AddHandler DirectCast(e.Element, Binding).Parse, AddressOf ParseEmptyValue
-            AddHandler DirectCast(e.Element, Binding).Format, Sub() _pushed = True
-            Dim bs = TryCast(DirectCast(e.Element, Binding).DataSource, BindingSource)
+            Dim b = DirectCast(e.Element, Binding)
+            AddHandler b.Parse, AddressOf ParseEmptyValue
+            AddHandler b.Format, Sub() _pushed = True
+            Dim bs = TryCast(b.DataSource, BindingSource)
             If bs IsNot Nothing AndAlso Not FollowingAddNew.TryGetValue(bs, Nothing) Then
                 FollowingAddNew.Add(bs, Nothing)
                 Dim adding = False

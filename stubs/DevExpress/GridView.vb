@@ -1047,12 +1047,12 @@ Namespace DevExpress.XtraGrid.Views.Grid
 
         ''' <summary>Puts each open detail under its master row, where the row is shown.</summary>
         Private Sub PlaceDetails()
+            Dim right = grid.ClientSize.Width - grid.Controls.OfType(Of System.Windows.Forms.VScrollBar)().Where(Function(b) b.Visible).Sum(Function(b) b.Width)
             For Each kv In details
                 Dim h = HandleOf(kv.Key)
                 Dim r = If(h < 0, Rectangle.Empty, grid.GetRowDisplayRectangle(h, False))
                 Dim top = r.Top + grid.RowTemplate.Height
                 Dim left = If(grid.RowHeadersVisible, grid.RowHeadersWidth, 0)
-                Dim right = grid.ClientSize.Width - grid.Controls.OfType(Of System.Windows.Forms.VScrollBar)().Where(Function(b) b.Visible).Sum(Function(b) b.Width)
                 kv.Value.Host.Visible = r.Height > grid.RowTemplate.Height AndAlso top >= If(grid.ColumnHeadersVisible, grid.ColumnHeadersHeight, 0)
                 If kv.Value.Host.Visible Then kv.Value.Host.SetBounds(left, top, Math.Max(20, right - left - 2), r.Height - grid.RowTemplate.Height)
             Next
