@@ -75,7 +75,8 @@ namespace EvveRex
             if (nameFirst >= 0)
             {
                 nameFirst = inCmd.IndexOf("=", nameFirst) + 1;
-                int nameLast = Math.Min(inCmd.IndexOf("\r", nameFirst), inCmd.IndexOf("\n", nameFirst));
+                int nameLast = inCmd.IndexOfAny(new[] { '\r', '\n' }, nameFirst);
+                if (nameLast < 0) nameLast = inCmd.Length;
                 if (nameLast > nameFirst)
                 {
                     returnedValue = inCmd.Substring(nameFirst, nameLast - nameFirst);
