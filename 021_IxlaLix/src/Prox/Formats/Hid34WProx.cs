@@ -86,7 +86,11 @@ namespace IxlaLix.Prox.Formats
         }
         public override int TotalLengthForReaderType(ProxReaderType readerType)
         {
-          // this has a consistent total length on all reader types
+          // iclass adds one leading bit to the standard length
+          if (readerType == ProxReaderType.iClass)
+          {
+            return TotalLength + 1;
+          }
           return TotalLength;
         }
 
