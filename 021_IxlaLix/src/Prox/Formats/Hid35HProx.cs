@@ -86,8 +86,8 @@ namespace IxlaLix.Prox.Formats
         }
         public override int TotalLengthForReaderType(ProxReaderType readerType)
         {
-          // this has a consistent total length on all reader types
-          return TotalLength;
+          // the iclass encoding adds a leading bit to the total length
+          return readerType == ProxReaderType.iClass ? TotalLength + 1 : TotalLength;
         }
 
         #endregion
