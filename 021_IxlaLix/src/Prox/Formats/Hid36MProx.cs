@@ -123,7 +123,7 @@ namespace IxlaLix.Prox.Formats
 
         public override int TotalLengthForReaderType(ProxReaderType readerType)
         {
-            return TotalLength;
+            return readerType == ProxReaderType.iClass ? TotalLength + 1 : TotalLength;
         }
 
 #endregion
