@@ -474,9 +474,10 @@ Module RpCmdParser
     If stIx >= 0 Then
       ' With no "=" after the name, IndexOf gives -1, so the value is taken from the start of cmd.
       stIx = cmd.IndexOf("=", stIx) + 1
-      ' If either CR or LF is missing after the value, Min yields -1 and the result is empty, so
-      ' both must follow. Example: "at+rsi_x=1,2\r\n" with name "at+rsi_x" gives "1,2".
-      Dim endIx As Integer = Math.Min(cmd.IndexOf(vbCr, stIx), cmd.IndexOf(vbLf, stIx))
+      ' The value ends at the first CR or LF, or at the end of cmd. Example: "at+rsi_x=1,2\r\n" with
+      ' name "at+rsi_x" gives "1,2".
+      Dim endIx As Integer = cmd.IndexOfAny({CChar(vbCr), CChar(vbLf)}, stIx)
+      If endIx < 0 Then endIx = cmd.Length
       If endIx > stIx Then
         Return cmd.Substring(stIx, endIx - stIx)
       End If
