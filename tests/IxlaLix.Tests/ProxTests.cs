@@ -47,6 +47,16 @@ namespace IxlaLix.Tests
         }
 
         [Fact]
+        public void IClassLengthIsTheLengthOfTheIClassBits()
+        {
+            foreach (var format in ProxHelper.ProxList.Where(f => f.ReaderTypes.Contains(ProxReaderType.iClass)))
+            {
+                Assert.True(format.ConvertToBinaryString("3", "1234", ProxReaderType.iClass).Length ==
+                    format.TotalLengthForReaderType(ProxReaderType.iClass), format.Key);
+            }
+        }
+
+        [Fact]
         public void FacilityCodeTooWideForItsFieldIsRefused()
         {
             var format = new Hid26Prox();
