@@ -14,7 +14,7 @@ Imports ZenteBex.lvupdate.Models
 Partial Public Module modAuditProcessing
     Private Sub ProcessChunk(rs As ADORecordset, lsn As String, type As Byte, ByRef tzOffset As Short, isAuxOn As Boolean, sessionId As String, jc As jCollection)
         On Error GoTo L4
-        Dim eventWhook As String
+        Dim eventExtra As String
         Dim dLogRec As DateTime = DateTime.UtcNow
 
         Dim holdEventId As Int16
@@ -77,7 +77,7 @@ Partial Public Module modAuditProcessing
                     currTempLogger.Append(rs.Fields("eventMore").Value, rs.Fields(ColVirtualOccured).Value)
                 Case Else
 DoRec:
-                    eventWhook = ""
+                    eventExtra = ""
                     ' Dortatro times are converted with jc; other types apply tzOffset.
                     If type And 4 Then
                         dLogRec = modTime.DortaTroTimeFromUTC(rs.Fields(ColVirtualOccured).Value, jc)
@@ -96,7 +96,7 @@ DoRec:
                         ' The logger was flushed just above and is rebuilt just below, so readings
                         ' after this record use whatever limits the variables hold once this call
                         ' returns.
-                        eventWhere = GetLogRecUpdateStatus(lsn, rs.Fields("eventMore").Value, highMin, lowMax, highMinTime, lowMaxTime, tzOffsetM, tzOffset, didLog, jc, eventWhook)
+                        eventWhere = GetLogRecUpdateStatus(lsn, rs.Fields("eventMore").Value, highMin, lowMax, highMinTime, lowMaxTime, tzOffsetM, tzOffset, didLog, jc, eventExtra)
                         If didLog Then currTempLogger = New TemperatureLogger(lsn, highMin, lowMax, highMinTime, lowMaxTime, tzOffsetM, tzOffset)
                     ElseIf nextWhat = "1B" Then
                         _drugsChanged = True
@@ -107,12 +107,12 @@ DoRec:
                         ' recordset; otherwise the same record is read again.
                         Continue While
                     Else
-                        eventWhere = GetStatusDescription(nextWhat, rs.Fields("eventMore").Value, isAuxOn, type, dLogRec, lsn, sessionId, eventWhook)
+                        eventWhere = GetStatusDescription(nextWhat, rs.Fields("eventMore").Value, isAuxOn, type, dLogRec, lsn, sessionId, eventExtra)
                     End If
                     ' Blank descriptions, including those for unknown codes, write no entry log
                     ' row.
                     If Not String.IsNullOrWhiteSpace(eventWhere) Then
-                        InsertEntryLog(nextWhat, rs.Fields("eventActor").Value, rs.Fields("eventMore").Value, rs.Fields("eventTarget").Value, dLogRec, lsn, sessionId, eventWhere, type, eventWhook)
+                        InsertEntryLog(nextWhat, rs.Fields("eventActor").Value, rs.Fields("eventMore").Value, rs.Fields("eventTarget").Value, dLogRec, lsn, sessionId, eventWhere, type, eventExtra)
                         RefreshLogLock()
                     End If
             End Select
@@ -216,7 +216,7 @@ L4:
         Dim eventWhatFound, asciiWord As String
 
         Dim firstFlipBy, secondFlipBy As Byte
-        Dim byANDedWithNeg1 As Byte
+        Dim byChanged As Byte
         Dim byANDedWith2 As Byte
         Dim byANDedWith1 As Byte
         Dim byteHex As String = ""
@@ -238,9 +238,9 @@ L4:
                 ' Xor keeps the bits that changed. And with the new byte gives the bits that
                 ' turned on, and And with the old byte gives the bits that turned off. Example:
                 ' old &H01 and new &H03 give changed &H02, on &H02, off &H00.
-                byANDedWithNeg1 = firstFlipBy Xor secondFlipBy
-                byANDedWith2 = byANDedWithNeg1 And secondFlipBy
-                byANDedWith1 = byANDedWithNeg1 And firstFlipBy
+                byChanged = firstFlipBy Xor secondFlipBy
+                byANDedWith2 = byChanged And secondFlipBy
+                byANDedWith1 = byChanged And firstFlipBy
                 If type And 4 Then
                     GetStatusDescription = GetMechStatusDortaTro(secondFlipBy, byANDedWith2, byANDedWith1, doLog, lsn)
                 Else

@@ -114,11 +114,11 @@ Module modEFI
                 '
                 '   Get the lock object saved after the previous update.
                 '
-                Dim prevUserArray3 As jCollection = GetLockObject(lsn, "WAS")
+                Dim lockWas As jCollection = GetLockObject(lsn, "WAS")
 
                 ' Fewer than 10 entries counts as having no usable saved image. The lock's current
                 ' report becomes the baseline.
-                If prevUserArray3.Count < 10 Then
+                If lockWas.Count < 10 Then
                     LogThisIDE_LVU("FIRST TIME CONNECTION FOR LOCK MANUALLY ADDED TO DB... " & lsn, False)
 
                     If lenel15KUserFwDetected Then
@@ -126,15 +126,15 @@ Module modEFI
                         lockIs.AddList("Users", New jCollection)
                     End If
 
-                    prevUserArray3 = lockIs.clone
+                    lockWas = lockIs.clone
 
                     If (lockType And 32) <> 0 AndAlso Not IsDylan(lsn) Then
-                        prevUserArray3.removeName("LatchFunc")
+                        lockWas.removeName("LatchFunc")
                     End If
 
                     ' These are dropped from the baseline only. lockIs still has them.
-                    prevUserArray3.removeName("HardNetEnable")
-                    prevUserArray3.removeName("HardTempEnable")
+                    lockWas.removeName("HardNetEnable")
+                    lockWas.removeName("HardTempEnable")
                 Else
                     If lenel15KUserFwDetected Then
                         ' The corrupted user list is never compared. The users saved after the
@@ -146,10 +146,10 @@ Module modEFI
                     '
                     '   Copy the user array from the previous update.
                     '
-                    If prevUserArray3.Contains("Users") Then
-                        Xlog($"Lock had {prevUserArray3.qi("Users").Count} users after previous update.")
+                    If lockWas.Contains("Users") Then
+                        Xlog($"Lock had {lockWas.qi("Users").Count} users after previous update.")
                         If lenel15KUserFwDetected Then
-                            lockIs.AddList("Users", prevUserArray3.qi("Users"))
+                            lockIs.AddList("Users", lockWas.qi("Users"))
                         End If
                     Else
                         Xlog("Lock had zero users after previous update.")
@@ -172,21 +172,21 @@ Module modEFI
                     End If
                 End If
 
-                ValidateLatchFunc(lockIs, prevDataJc, prevUserArray3, lsn)
+                ValidateLatchFunc(lockIs, prevDataJc, lockWas, lsn)
 
                 If lockIs.Contains("VerInfo") Then
                     ' Whenever the lock reports these, they are removed from the database copy.
                     ' They reach the result only through Adds or Edits.
                     prevDataJc.removeName("VerInfo")
-                    prevUserArray3.removeName("VerInfo")
+                    lockWas.removeName("VerInfo")
                 End If
 
                 If (lockIs.Contains("CardAccessType")) Then
                     prevDataJc.removeName("CardAccessType")
-                    prevUserArray3.removeName("CardAccessType")
+                    lockWas.removeName("CardAccessType")
                 End If
 
-                Dim Adds As jCollection = GetYourAdds(lockIs, prevDataJc, prevUserArray3)
+                Dim Adds As jCollection = GetYourAdds(lockIs, prevDataJc, lockWas)
 
                 ' After PreProcessUserAddsEfi, Adds has no Users node. Slot values may already
                 ' have been written into prevDataJc before Removes and Edits are computed.
@@ -201,7 +201,7 @@ Module modEFI
                     PreProcessUserAddsEfi(Adds, prevDataJc)
                 End If
 
-                Dim Removes As jCollection = GetYourRemovals(lockIs, prevDataJc, prevUserArray3)
+                Dim Removes As jCollection = GetYourRemovals(lockIs, prevDataJc, lockWas)
 
                 If DorteTia.VB6Library.VB6SpecialMethods.AutoNew6(Removes).Count > 0 Then
 
@@ -231,7 +231,7 @@ Module modEFI
                     Removes.removeName("Users")
                 End If
 
-                Dim Edits As jCollection = GetYourEdits(lockIs, prevDataJc, prevUserArray3)
+                Dim Edits As jCollection = GetYourEdits(lockIs, prevDataJc, lockWas)
 
                 If DorteTia.VB6Library.VB6SpecialMethods.AutoNew6(Edits).Count > 0 Then
 

@@ -164,7 +164,7 @@ Public Module modTime
 
   Sub FillAryTzNames(ByRef tzs() As String, ByRef idx As Short)
   Try
-    Dim tscVendor As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Time Zones"
+    Dim tzKeyPath As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Time Zones"
     Dim tzName  As String = ""
     Dim i As Short
     Dim lTmp As Integer
@@ -179,7 +179,7 @@ Public Module modTime
     Dim ndx As Short
     Dim k As Short
 
-    If RegOpenKeyEx(HKLM, tscVendor, 0, KEY_ALL_ACCESS, lngHkey) = 0 Then
+    If RegOpenKeyEx(HKLM, tzKeyPath, 0, KEY_ALL_ACCESS, lngHkey) = 0 Then
       'make a collection of all zones
       Do
         sName.Value = ""
@@ -202,7 +202,7 @@ Public Module modTime
       ' idx ends as the index of the last stored name, or -1 if none was found.
       idx=-1
       For i = 1 To tzColl.Count
-        tzName = clsSysParamUtil.GetTzNameFromRegKey(tscVendor, tzColl(i))
+        tzName = clsSysParamUtil.GetTzNameFromRegKey(tzKeyPath, tzColl(i))
         'Replace single quotes with underbars because single quotes can't be parsed by SQL when inserted
         'into the SYSN table.
         pos = InStr(1, tzName, "'", CompareMethod.Binary)

@@ -21,14 +21,14 @@ Public Module UtilHelper
     End Function
 
     Public Function HexStringToAscii(ByVal str As String) As String
-        Dim strHex As String = ""
+        Dim strAscii As String = ""
 
         ' Two hex digits make one character. With an odd length, the last Substring call throws.
         For n As Integer = 0 To str.Length - 1 Step 2
-            strHex += ChrW(CInt("&H" + str.Substring(n, 2)))
+            strAscii += ChrW(CInt("&H" + str.Substring(n, 2)))
         Next
 
-        Return strHex
+        Return strAscii
     End Function
 End Module
 End Namespace
