@@ -178,7 +178,7 @@ Public Module LvuUtility
 	End Function
 
 	Public Function LockIsDortaTroLVU(lsn As String) As Boolean
-		Return GetSqlScalar(CStr(String.Format("SELECT Count(*) FROM Locks WHERE LockType = 'S' AND LockSN = '{0}'", Replace(lsn, "'", "''")))) > 0
+		Return GetSqlScalar(String.Format("SELECT Count(*) FROM Locks WHERE LockType = 'S' AND LockSN = '{0}'", Replace(lsn, "'", "''"))) > 0
 	End Function
 
 	''' <summary>

@@ -565,7 +565,7 @@ Partial Public Module modAuditProcessing
     Private Sub ClearFutureVals(ByVal lsn As String)
         ' Key names must match those built in RestoreFutureVals and StoreFutureVals: the prefix
         ' plus the LockSN.
-        Db.ExecuteSqlNonQuery(CStr(String.Format("DELETE FROM DbKeys WHERE DbKeyName = '{0}' OR DbKeyName = '{1}'", SqlText(AtHistDbKeyPrefixExpectNet & lsn), SqlText("UNW" & lsn))))
+        Db.ExecuteSqlNonQuery(String.Format("DELETE FROM DbKeys WHERE DbKeyName = '{0}' OR DbKeyName = '{1}'", SqlText(AtHistDbKeyPrefixExpectNet & lsn), SqlText("UNW" & lsn)))
 
     End Sub
 
