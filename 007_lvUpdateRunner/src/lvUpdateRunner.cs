@@ -20,7 +20,7 @@ namespace lvUpdateRunner
                 System.Collections.ObjectModel.ReadOnlyCollection<string> Args = My.MyProject.Application.CommandLineArgs;
                 if (Args.Count > 0)
                 {
-                    if (Args[0].ToString() == "/a")
+                    if (Args[0] == "/a")
                     {
                         System.Console.WriteLine("DLL Starting");
                         Result = theUpdater.UpdateFromAllLocks();
