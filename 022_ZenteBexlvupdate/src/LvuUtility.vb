@@ -78,14 +78,12 @@ Public Module LvuUtility
 
 	Public Function GetCredTypeFromPin(pin As String) As String
 		Dim crypto As New clsCrypt
-		Dim ct As String = crypto.GetCredType(pin)
-		Return ct
+		Return crypto.GetCredType(pin)
 	End Function
 
 	Public Function ValidCred(plain As String, type As String) As Boolean
 		Dim crypto As New clsCrypt
-		Dim valid = crypto.ValidCred(plain, type)
-		Return valid
+		Return crypto.ValidCred(plain, type)
 	End Function
 
 	Public Function decodeString(encoded As String) As String
@@ -96,10 +94,8 @@ Public Module LvuUtility
 	End Function
 
 	Public Function EncryptCredType(ByRef pin As String, type As String) As String
-		Dim enc As String
 		Dim crypto As New clsCrypt
-		enc = crypto.EncryptCredType(pin, type)
-		Return enc
+		Return crypto.EncryptCredType(pin, type)
 	End Function
 
 	''' <summary>
