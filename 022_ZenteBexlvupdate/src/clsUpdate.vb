@@ -1122,7 +1122,7 @@ Partial Public Class clsUpdate
     ''' </summary>
     Private Function GetLogLock() As Boolean
         Try
-            If GetSqlScalar($"SELECT COUNT(*) from lsLocks WHERE RecordType = {79}") = 0 Then
+            If GetSqlScalar($"SELECT COUNT(*) from lsLocks WHERE RecordType = {CInt(DbLock.Logs)}") = 0 Then
                 RecordDbLock(DbOwner.LvUpdate, DbLock.Logs, "")
                 MyDbOwner = DbOwner.LvUpdate
                 Return True
@@ -1135,7 +1135,7 @@ Partial Public Class clsUpdate
 
     Private Sub DropLogLock()
         Try
-            Db.ExecuteSqlNonQuery($"DELETE FROM lsLocks WHERE RecordType = {79}")
+            Db.ExecuteSqlNonQuery($"DELETE FROM lsLocks WHERE RecordType = {CInt(DbLock.Logs)}")
         Catch ex As Exception
             LogThisIDE_LVU(ex)
         End Try

@@ -232,7 +232,7 @@ Partial Public Module modAuditProcessing
             Dim iDays As Int16, iInterval As Int16
             ' Val returns 0 for non-numeric text, which turns off scheduled runs. A value outside
             ' the Int16 range throws and is logged.
-            iInterval = CType(Val(SettingsHelper.DbGet("AAInterval", CType(365, Short).ToString)), Int16)
+            iInterval = CType(Val(SettingsHelper.DbGet("AAInterval", AaintervalDefault.ToString)), Int16)
 
             '1/29/13: Adding AANow key to force processing on demand
             If SettingsHelper.DbGet("AANow", "") <> "" Then
