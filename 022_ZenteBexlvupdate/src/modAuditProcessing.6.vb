@@ -70,10 +70,10 @@ Partial Public Module modAuditProcessing
         tzByte = "&H" & Right(str, 2) & Left(str, 2)
         ' The low 5 bits hold the bias plus 12. With &HC7 that gives 7 - 12 = -5. Both flag bits
         ' are set, so the result is -4.
-        GetTzOffsetFromMore = CLng(tzByte) And &H1F
+        GetTzOffsetFromMore = CLng(tzByte) And LogRecUpdateFlags.DST_BASE_MASK
         GetTzOffsetFromMore = GetTzOffsetFromMore - 12
 
-        If (CLng(tzByte) And &H80&) > 0 And (CLng(tzByte) And &H40&) > 0 Then
+        If (CLng(tzByte) And LogRecUpdateFlags.DST_ENABLED) > 0 And (CLng(tzByte) And LogRecUpdateFlags.DST_ACTIVE) > 0 Then
             GetTzOffsetFromMore = GetTzOffsetFromMore + 1
         End If
     End Function
@@ -303,7 +303,7 @@ ErrorHandler:
                         gotFromSv07 = True
                         ' The two bytes at chars 19-22 are read low byte first. Only bit 1 sets
                         ' ta.
-                        ta = If((CLng("&H" & Mid(sv07, 21, 2) & Mid(sv07, 19, 2)) And 2) <> 0, 1, 0)
+                        ta = If((CLng("&H" & Mid(sv07, 21, 2) & Mid(sv07, 19, 2)) And LogRecUpdateFlags.TempAlarm) <> 0, 1, 0)
                     End If
                 End If
             End Using
@@ -374,7 +374,7 @@ ErrorHandler:
         hdr = sv07.Substring(0, 2)
         ' A set bit 6 means the last 4 hex chars are the temperature. The caller must have
         ' validated the length first.
-        If CLng("&H" & hdr) And &H40 Then   'Bit 6 set = temperature bit set, so current temperature is 
+        If CLng("&H" & hdr) And ParamsPresent.TempCurrent Then   'Bit 6 set = temperature bit set, so current temperature is 
             '2 bytes (4 hex chars) at the end of the SV07
             GetCurrentTemperature = sv07.Substring(sv07.Length - 4, 4)
         Else
@@ -388,7 +388,7 @@ ErrorHandler:
         hdr = sv07.Substring(0, 2)
 
         If CLng("&H" & hdr) And &H3F Then   'Was something other than temperature set in the 6 low bits?
-            If CLng("&H" & hdr) And &H40 Then  'Was the temp bit set?
+            If CLng("&H" & hdr) And ParamsPresent.TempCurrent Then  'Was the temp bit set?
                 'If so, strip last two bytes of temperature.  Either way, strip temp bit.
                 sv07 = LvuUtility.hex2(CLng("&H" & hdr) And &H3F) & sv07.Substring(2, sv07.Length - 6)
             End If

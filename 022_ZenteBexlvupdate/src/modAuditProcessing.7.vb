@@ -84,7 +84,7 @@ Partial Public Module modAuditProcessing
                 ' Words follow the flags in ascending bit order, and each one present is taken
                 ' off the front of sData. These blocks must therefore stay in this order. Old
                 ' word k (0 to 5) sits at position 3 + 4k of oldMore.
-                If (CLng(sFlags) And 1) Then
+                If (CLng(sFlags) And ParamsPresent.TripLow) Then
                     sOldVal = Mid$(oldMore, 3, 4)
                     sNewVal = Left$(sData, 4)
                     ' sData is advanced even when the word is unchanged, so the next flagged
@@ -113,7 +113,7 @@ Partial Public Module modAuditProcessing
                         UpdateOldMoreParam(0, oldMore, sNewVal)
                     End If
                 End If
-                If (CLng(sFlags) And 2) Then
+                If (CLng(sFlags) And ParamsPresent.TripHigh) Then
                     sOldVal = Mid$(oldMore, 7, 4)
                     sNewVal = Left$(sData, 4)
                     sData = Mid$(sData, 5)
@@ -132,7 +132,7 @@ Partial Public Module modAuditProcessing
                         UpdateOldMoreParam(1, oldMore, sNewVal)
                     End If
                 End If
-                If (CLng(sFlags) And 4) Then
+                If (CLng(sFlags) And ParamsPresent.InPeriod) Then
                     sOldVal = Mid$(oldMore, 11, 4)
                     sNewVal = Left$(sData, 4)
                     sData = Mid$(sData, 5)
@@ -150,7 +150,7 @@ Partial Public Module modAuditProcessing
                         UpdateOldMoreParam(2, oldMore, sNewVal)
                     End If
                 End If
-                If (CLng(sFlags) And 8) Then
+                If (CLng(sFlags) And ParamsPresent.PeriodOut) Then
                     sOldVal = Mid$(oldMore, 15, 4)
                     sNewVal = Left$(sData, 4)
                     sData = Mid$(sData, 5)
@@ -165,7 +165,7 @@ Partial Public Module modAuditProcessing
                         UpdateOldMoreParam(3, oldMore, sNewVal)
                     End If
                 End If
-                If (CLng(sFlags) And 16) Then
+                If (CLng(sFlags) And ParamsPresent.Flags) Then
                     sOldVal = Mid$(oldMore, 19, 4)
                     sNewVal = Left$(sData, 4)
                     sData = Mid$(sData, 5)
@@ -198,7 +198,7 @@ Partial Public Module modAuditProcessing
                         UpdateOldMoreParam(4, oldMore, sNewVal)
                     End If
                 End If
-                If (CLng(sFlags) And 32) Then
+                If (CLng(sFlags) And ParamsPresent.Dst) Then
                     sOldVal = Mid$(oldMore, 23, 4)
                     sNewVal = Left$(sData, 4)
                     sData = Mid$(sData, 5)
@@ -247,9 +247,9 @@ Partial Public Module modAuditProcessing
 
         ' A change in bit 16 is reported only while bit 1024 is set in the old or the new
         ' word.
-        If ((CLng(sThis) Or CLng(sOld)) And 1024) Then
-            If (CLng(sThis) And 16) <> (CLng(sOld) And 16) Then
-                If (CLng(sThis) And 16) Then
+        If ((CLng(sThis) Or CLng(sOld)) And LogRecUpdateFlags.AUX_AJAR_ENABLE) Then
+            If (CLng(sThis) And LogRecUpdateFlags.AUX_AJAR_ALARM) <> (CLng(sOld) And LogRecUpdateFlags.AUX_AJAR_ALARM) Then
+                If (CLng(sThis) And LogRecUpdateFlags.AUX_AJAR_ALARM) Then
                     sFlagStatus &= "Door Alarm: Ajar; "
                     sExtraData = "XYESX"
                 Else
@@ -258,8 +258,8 @@ Partial Public Module modAuditProcessing
             End If
         End If
         ' A change in bit 32 is reported only while bit 512 is set in the old or the new word.
-        If ((CLng(sThis) Or CLng(sOld)) And 512) Then
-            If (CLng(sThis) And 32) <> (CLng(sOld) And 32) Then
+        If ((CLng(sThis) Or CLng(sOld)) And LogRecUpdateFlags.AUX_BREAKIN_ENABLE) Then
+            If (CLng(sThis) And LogRecUpdateFlags.AUX_BREAKIN_ALARM) <> (CLng(sOld) And LogRecUpdateFlags.AUX_BREAKIN_ALARM) Then
                 Dim doorAlarms As String
 
                 If bIsNarcLock Then
@@ -267,7 +267,7 @@ Partial Public Module modAuditProcessing
                 Else
                     doorAlarms = "Unauthorized Entry"
                 End If
-                If (CLng(sThis) And 32) Then
+                If (CLng(sThis) And LogRecUpdateFlags.AUX_BREAKIN_ALARM) Then
                     sFlagStatus &= "Door Alarm: " & doorAlarms & "; "
                     sExtraData = "XYESX"
                 Else
@@ -275,21 +275,21 @@ Partial Public Module modAuditProcessing
                 End If
             End If
         End If
-        ' &H8000S is a Short that widens to Long with its sign, so the And still isolates bit
-        ' 15 of a value up to &HFFFF.
-        If (CLng(sThis) And &H8000S) <> (CLng(sOld) And &H8000S) Then
-            If (CLng(sThis) And &H8000S) Then
+        ' TempEnable (&H8000S) is -32768, which widens to Long with its sign, so the And still
+        ' isolates bit 15 of a value up to &HFFFF.
+        If (CLng(sThis) And LogRecUpdateFlags.TempEnable) <> (CLng(sOld) And LogRecUpdateFlags.TempEnable) Then
+            If (CLng(sThis) And LogRecUpdateFlags.TempEnable) Then
                 sFlagStatus &= "Temperature alarm enabled; "
             Else
                 sFlagStatus &= "Temperature alarm disabled; "
             End If
         End If
-        If ((CLng(sThis) Or CLng(sOld)) And &H8000S) Then
-            If (CLng(sThis) And 8192) <> (CLng(sOld) And 8192) Then
+        If ((CLng(sThis) Or CLng(sOld)) And LogRecUpdateFlags.TempEnable) Then
+            If (CLng(sThis) And LogRecUpdateFlags.TempMute) <> (CLng(sOld) And LogRecUpdateFlags.TempMute) Then
                 ' Bit 8192 turning on while the old word had bit 2 set is reported as a mute.
                 ' The early return skips the alarm and warning checks below; any door alarm
                 ' text already added is kept.
-                If ((CLng(sThis) And 8192) > 0) And ((CLng(sOld) And 2) > 0) Then
+                If ((CLng(sThis) And LogRecUpdateFlags.TempMute) > 0) And ((CLng(sOld) And LogRecUpdateFlags.TempAlarm) > 0) Then
                     sFlagStatus &= "Temperature alarm muted; "
                     iTalarm = 0
                     Return sFlagStatus
@@ -297,8 +297,8 @@ Partial Public Module modAuditProcessing
             End If
             ' A change in alarm bit 2 takes precedence, and warning bit 1 is reported only
             ' when bit 2 is unchanged.
-            If (CLng(sThis) And 2) <> (CLng(sOld) And 2) Then
-                If (CLng(sThis) And 2) Then
+            If (CLng(sThis) And LogRecUpdateFlags.TempAlarm) <> (CLng(sOld) And LogRecUpdateFlags.TempAlarm) Then
+                If (CLng(sThis) And LogRecUpdateFlags.TempAlarm) Then
                     sFlagStatus &= "Alarm: Temperature; "
                     iTalarm = 1
                     sExtraData = "XYESX"
@@ -306,8 +306,8 @@ Partial Public Module modAuditProcessing
                     sFlagStatus &= "Temperature alarm cleared; "
                     iTalarm = 0
                 End If
-            ElseIf (CLng(sThis) And 1) <> (CLng(sOld) And 1) Then
-                If (CLng(sThis) And 1) Then
+            ElseIf (CLng(sThis) And LogRecUpdateFlags.TempWarn) <> (CLng(sOld) And LogRecUpdateFlags.TempWarn) Then
+                If (CLng(sThis) And LogRecUpdateFlags.TempWarn) Then
                     sFlagStatus &= "Temperature warning; "
                 Else
                     sFlagStatus &= "Temperature warning cleared; "
@@ -330,8 +330,8 @@ errtrap:
         sThis = "&H" & Mid$(sThisIn, 3, 2) & Mid$(sThisIn, 1, 2)
         sOld = "&H" & Mid$(sOldIn, 3, 2) & Mid$(sOldIn, 1, 2)
 
-        If (CLng(sThis) And 128) <> (CLng(sOld) And 128) Then
-            If (CLng(sThis) And 128) Then
+        If (CLng(sThis) And LogRecUpdateFlags.DST_ENABLED) <> (CLng(sOld) And LogRecUpdateFlags.DST_ENABLED) Then
+            If (CLng(sThis) And LogRecUpdateFlags.DST_ENABLED) Then
                 sDstStatus &= "DST function enabled; "
             Else
                 sDstStatus &= "DST function disabled; "
@@ -344,8 +344,8 @@ errtrap:
         ' A change in bit 64 is reported only when the offset has changed too. A flip of that
         ' bit alone gives no text.
         If iTz <> iTzOff Then ' cond: time zone offset has changed
-            If (CLng(sThis) And 64) <> (CLng(sOld) And 64) Then  '   1 in this bit means DST is ON
-                If (CLng(sThis) And 64) Then '  0 in this bit means DST is OFF
+            If (CLng(sThis) And LogRecUpdateFlags.DST_ACTIVE) <> (CLng(sOld) And LogRecUpdateFlags.DST_ACTIVE) Then  '   1 in this bit means DST is ON
+                If (CLng(sThis) And LogRecUpdateFlags.DST_ACTIVE) Then '  0 in this bit means DST is OFF
                     sDstStatus &= "DST begins; "
                 Else
                     sDstStatus &= "DST ends; "

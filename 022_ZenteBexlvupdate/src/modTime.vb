@@ -359,9 +359,9 @@ Public Module modTime
           ' 5 bits 10 minus 12 give a bias of -2.
           tz = Mid(rds("SV07_State").Value,23,4)
           tz = "&H" & Right(tz,2) & Left(tz,2)
-          tzi.DstEnabled = (CLng(tz) AND &H80L) > 0
-          tzi.DstActive = (CLng(tz) AND &H40L) > 0
-          tzi.BiasBase = CShort((CLng(tz) AND &H1FL) - 12L)
+          tzi.DstEnabled = (CLng(tz) AND LogRecUpdateFlags.DST_ENABLED) > 0
+          tzi.DstActive = (CLng(tz) AND LogRecUpdateFlags.DST_ACTIVE) > 0
+          tzi.BiasBase = CShort((CLng(tz) AND LogRecUpdateFlags.DST_BASE_MASK) - 12L)
           If tzi.DstEnabled And tzi.DstActive Then
             tzi.CurrentBias = tzi.BiasBase + 1
           Else
