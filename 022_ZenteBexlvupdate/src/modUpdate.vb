@@ -908,7 +908,7 @@ Public Module modUpdate
             Dim lname As String = "", active As Integer
             ' With type bit 4 set, every latch starts inactive except L32, which is set below, and
             ' RequireCanOpen is left out.
-            If (byteLockType And 4) <> 0 Then
+            If (byteLockType And LockTypeByte.snap) <> 0 Then
                 active = 0
             Else
                 active = 1
@@ -923,7 +923,7 @@ Public Module modUpdate
                 .qi(lname).AddInt("Active", active)
             Next
             'The second condition is for narcs to be entered from update and have the latch 32 activated so they can set a narc to 4 latches
-            If (byteLockType And 4) <> 0 Then
+            If (byteLockType And LockTypeByte.snap) <> 0 Then
                 .qi("L32").qi("Active").i = 1
             End If
 
@@ -932,14 +932,14 @@ Public Module modUpdate
             .AddList("LatchFunc", New jCollection)
             .qi("LatchFunc").AddList("Multilatch", multiLatch.clone)
 
-            If (byteLockType And 4) = 0 Then
+            If (byteLockType And LockTypeByte.snap) = 0 Then
                 .AddInt("RequireCanOpen", 1)
             End If
 
             .AddInt("NoPinReq", 0)
             .AddInt("PassageMode", 0)
             ' Either bit 4 or the arms bit gives 60 seconds; otherwise the open time is 5.
-            If (byteLockType And (4 Or LockTypeByte.arms)) <> 0 Then
+            If (byteLockType And (LockTypeByte.snap Or LockTypeByte.arms)) <> 0 Then
                 .AddInt("LockOpenTime", 60)
             Else
                 .AddInt("LockOpenTime", 5)
