@@ -253,7 +253,7 @@ Namespace Controllers
                     s = "" ' 3.67 do not report at all - obsolete commmand
                     Exit Sub
                 ElseIf s.Contains("CS-31 Key") Then
-                    'OSC-55 - when removing MC in powersave, an unlock audit was recorded after the lock command but before the lock audit
+                    'when removing MC in powersave, an unlock audit was recorded after the lock command but before the lock audit
                     s = "" ' 3.67 do not report at all - this was added to remave confusion with help desk
                     Exit Sub
                 ElseIf s.Contains("CS-31 Latch") Then
