@@ -207,10 +207,8 @@ namespace ZenteBex.TagIdManager
             this._uuid_hex = this._epc.Substring(0x10, 8);
             this._stationid_hex = this._uuid_hex.Substring(0, 2);
             this._narcid_hex = this._uuid_hex.Substring(2);
-            string narcName = modSql.GetSqlString("SELECT NarcName FROM DrugTypes WHERE NarcName6 = '" + this.DecodeNarcNameHex(_narcname_hex) + "'", _db);
-            this._narcname = narcName;
-            int narcNameId = modSql.GetSqlScalar("SELECT ID FROM DrugTypes WHERE NarcName6 = '" + this.DecodeNarcNameHex(_narcname_hex) + "'", _db);
-            this._narcname_id = narcNameId;
+            this._narcname = modSql.GetSqlString("SELECT NarcName FROM DrugTypes WHERE NarcName6 = '" + this.DecodeNarcNameHex(_narcname_hex) + "'", _db);
+            this._narcname_id = modSql.GetSqlScalar("SELECT ID FROM DrugTypes WHERE NarcName6 = '" + this.DecodeNarcNameHex(_narcname_hex) + "'", _db);
             this.BuildTagId();
         }
         private void ParseTagId(string str)
@@ -228,8 +226,7 @@ namespace ZenteBex.TagIdManager
             this._stationid_hex = stationId.ToString("X2");
             this._narcid_hex = narcId.ToString("X6");
             this._uuid_hex = this._stationid_hex + this._narcid_hex;
-            int narcNameId = modSql.GetSqlScalar("SELECT ID FROM DrugTypes WHERE NarcName = '" + modSql.SqlQuote(parts[0]) + "'", _db);
-            this._narcname_id = narcNameId;
+            this._narcname_id = modSql.GetSqlScalar("SELECT ID FROM DrugTypes WHERE NarcName = '" + modSql.SqlQuote(parts[0]) + "'", _db);
             string narcName = modSql.GetSqlString("SELECT NarcName FROM DrugTypes WHERE NarcName = '" + modSql.SqlQuote(parts[0]) + "'", _db);
             this._narcname = narcName;
             parts[0] = narcName;
