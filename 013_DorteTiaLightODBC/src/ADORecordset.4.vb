@@ -560,7 +560,7 @@ Partial Public Class ADORecordset
             UpdResync = UpdateResync
             UpdatedFieldIndex = 0
 
-            'Issue 80. Joined queries need separate handling: the changes are applied
+            'Joined queries need separate handling: the changes are applied
             'table by table, with one update command for each table in the join.
             Dim updated As Boolean = False
 
@@ -697,7 +697,7 @@ Partial Public Class ADORecordset
 
 
     ''' <summary>
-    ''' Issue 80: removes the quotes or brackets around a table name
+    ''' Removes the quotes or brackets around a table name
     ''' </summary>
     ''' <param name="tblName"></param>
     ''' <returns></returns>
@@ -709,9 +709,6 @@ Partial Public Class ADORecordset
         Return tblName
     End Function
 
-    ''' <summary>
-    ''' Issue 80 &amp; Issue 615 
-    ''' </summary>
     ''' <param name="cmdBuilder">
     ''' The command builder returned by the caller. Allows the function to work with any database.
     ''' </param>

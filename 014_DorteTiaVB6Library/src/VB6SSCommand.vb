@@ -644,7 +644,7 @@ Public Class VB6SSCommand
 
 #End Region
 
-    'MOM 1525 ISSUE: Retain the text alignment
+    'Retain the text alignment
 
     Private InsideSetControlImage As Boolean = False
 

@@ -1072,7 +1072,7 @@ Public Module VB6VariantMethods
     ' @param value A VB6Variant value
     ' @return True if the VB6Variant value is Missing, otherwise returns False.
     '
-    ' @task BF_VariantMissingValues Raise Type Mismatch when trying to compare a Missing value
+    ' Raise Type Mismatch when trying to compare a Missing value
     '  assigned to a Variant/VB6Variant with the Nothing value or with other data types.
     ' @remark Declaring a Variant as an Optional parameter has a different meaning than
     ' to declare it as a Variant with the default value of Nothing. A Variant of Nothing
@@ -1111,7 +1111,7 @@ Public Module VB6VariantMethods
     ' @return True if the value is Null, otherwise returns False.
     ' @see IsNull6(VB6Variant)
     ' @see IsMissing6
-    ' @task BF_VariantMissingValues Raise Type Mismatch when trying to compare a Missing value
+    ' Raise Type Mismatch when trying to compare a Missing value
     '  assigned to a Variant/VB6Variant with the Nothing value or with other data types.
     ' @remark the VB6 implementation of compare throws a Type Mismatch error in this case;
     ' this method returns always False instead
@@ -1177,7 +1177,7 @@ Public Module VB6VariantMethods
     ' @return True if the VB6Variant value is Empty, otherwise returns False.
     ' @see IsEmpty6(VB6Variant)
     ' @see IsMissing6
-    ' @task BF_VariantMissingValues Raise Type Mismatch when trying to compare a Missing value
+    ' Raise Type Mismatch when trying to compare a Missing value
     '  assigned to a Variant/VB6Variant with the Nothing value or with other data types.
     ' @remark the VB6 implementation of compare throws a Type Mismatch error in this case;
     ' this method returns always False instead
@@ -1220,7 +1220,6 @@ Public Module VB6VariantMethods
     ' @param value The original value to pass in.
     ' @return The value itself if it already is a VB6Variant, otherwise a new VB6Variant that wraps it.
     '
-    ' @task BF_CVarIsNotVariant Incorrect conversion of Variant values to VB6Variant type.
     ' @remark In VB6 a variant can contain any value, included Null value.
     ''
     Public Function CVar6(ByVal value As Object) As VB6Variant
