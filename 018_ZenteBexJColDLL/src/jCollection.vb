@@ -287,10 +287,10 @@ Public Class jCollection
                     dictName = "(nothing)"
                 Else
                     ' Key 3.0F holds the dictionary's name.
-                    dictName = "(unbound:" & peekBindRead()(3.0F) & ")"
+                    dictName = "(unbound:" & peekBindRead()(jjc_DictID) & ")"
                 End If
             Else
-                dictName = myRef(3.0F)
+                dictName = myRef(jjc_DictID)
             End If
         End Get
     End Property
@@ -338,7 +338,7 @@ Public Class jCollection
             Else
                 bindInfo = "(" & bindingAncestor.LongName & "/" & bindingAncestor.dictName & ")"
             End If
-            vs = Space(indent) & LongName & " (dict " & dictName & "/" & dict(1.0F) & "/" & bindInfo & "):" & vbCrLf & jjc_dumpDict(CShort(indent + 2), dict)
+            vs = Space(indent) & LongName & " (dict " & dictName & "/" & dict(jjC_ShareFlag) & "/" & bindInfo & "):" & vbCrLf & jjc_dumpDict(CShort(indent + 2), dict)
         End If
     End Function
 

@@ -540,7 +540,7 @@ Catch1:
         ' Subdictionaries are converted before this one's flag is set. A flag of 2 stops the walk,
         ' since everything below it is already shared. Any other flag is only logged and left as
         ' is.
-        If Share = 0 Then
+        If Share = jjc_ShareModes.unshared Then
             K = src.Keys
             I = src.Items
             For Share = 0 To src.Count - 1
@@ -555,7 +555,7 @@ Catch1:
                 End If
             Next
             src(jjC_ShareFlag) = jjc_ShareModes.sharedimmutable
-        ElseIf Share = 2 Then
+        ElseIf Share = jjc_ShareModes.sharedimmutable Then
             Erase6(K)
             Erase6(I)
             Exit Sub
@@ -581,10 +581,10 @@ Catch1:
         ' Flag 0 clones by sharing: the same instance is returned, with it and every subdictionary
         ' marked shared, so the result must not be changed in place. Use jjc_AsWritableDict to get
         ' a writable one.
-        If Share = 0 Then
+        If Share = jjc_ShareModes.unshared Then
             jjc_MarkDictAsShared(src)
             jjc_CloneDict = src
-        ElseIf Share = 2 Then
+        ElseIf Share = jjc_ShareModes.sharedimmutable Then
             jjc_CloneDict = src
         Else
             ' A mutable source gets a new unshared top level with each subdictionary cloned.
@@ -619,10 +619,10 @@ Catch1:
         Dim K() As Object, V() As Object
         If Not src(jjC_ShareFlag).Equals("") Then Share = src(jjC_ShareFlag)
         ' Flag 0 turns the same instance mutable in place. Flag 1 is returned unchanged.
-        If Share = 0 Then
+        If Share = jjc_ShareModes.unshared Then
             src(jjC_ShareFlag) = jjc_ShareModes.mutable
             jjc_AsWritableDict = src
-        ElseIf Share = 1 Then
+        ElseIf Share = jjc_ShareModes.mutable Then
             jjc_AsWritableDict = src
         Else
             ' Any other flag gets a one-level copy. Subdictionaries are copied by reference and
