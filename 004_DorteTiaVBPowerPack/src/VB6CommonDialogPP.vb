@@ -166,7 +166,7 @@ Public Class VB6CommonDialogPP
     ' throw an exception if CancelError is True
     If result <> Windows.Forms.DialogResult.OK AndAlso _
           Me.CancelError Then
-      Err.Raise(32755, , "Cancel was selected")
+      Err.Raise(ErrorConstants.cdlCancel, , "Cancel was selected")
     End If
 
     Return (result = System.Windows.Forms.DialogResult.OK)
@@ -189,12 +189,12 @@ Public Class VB6CommonDialogPP
     InitializeFileDialog(dlg)
 
     '' must check the Flags property
-    dlg.Multiselect = Not ((Me.Flags And 512) = 0)
-    dlg.CheckFileExists = Not ((Me.Flags And 4096) = 0)
+    dlg.Multiselect = Not ((Me.Flags And FileOpenConstants.cdlOFNAllowMultiselect) = 0)
+    dlg.CheckFileExists = Not ((Me.Flags And FileOpenConstants.cdlOFNFileMustExist) = 0)
     ' The read-only box is shown only while bit 4 is clear. Bit 1 pre-checks it and gets the
     ' user's answer back after the dialog closes.
-    dlg.ShowReadOnly = ((Me.Flags And 4) = 0)
-    dlg.ReadOnlyChecked = Not ((Me.Flags And 1) = 0)
+    dlg.ShowReadOnly = ((Me.Flags And FileOpenConstants.cdlOFNHideReadOnly) = 0)
+    dlg.ReadOnlyChecked = Not ((Me.Flags And FileOpenConstants.cdlOFNReadOnly) = 0)
 
     '' show this dialog to the client
     If Not ShowCommonDialog(dlg) Then Exit Sub
@@ -206,9 +206,9 @@ Public Class VB6CommonDialogPP
 
       '' update ReadOnly flag in Flags property
       If dlg.ReadOnlyChecked Then
-        Me.Flags = Me.Flags Or 1
+        Me.Flags = Me.Flags Or FileOpenConstants.cdlOFNReadOnly
       Else
-        Me.Flags = Me.Flags And Not 1
+        Me.Flags = Me.Flags And Not FileOpenConstants.cdlOFNReadOnly
       End If
     Else
       '' update the FileName property
@@ -217,7 +217,7 @@ Public Class VB6CommonDialogPP
       ' Bit 524288 selects the NUL-separated format. For C:\d\a.txt and C:\d\b.txt it gives
       ' "C:\d\a.txt" & ChrW(0) & "b.txt": the first entry keeps its full path, later ones are
       ' bare names.
-      If (Me.Flags And 524288) <> 0 Then
+      If (Me.Flags And FileOpenConstants.cdlOFNExplorer) <> 0 Then
         '' new style, filenames separated with NULLs
         sb.Append(dlg.FileNames(0))
         Dim i As Integer
@@ -259,8 +259,8 @@ Public Class VB6CommonDialogPP
     InitializeFileDialog(dlg)
 
     '' process properties not yet used in InitializeFileDialog
-    dlg.CheckFileExists = Not ((Me.Flags And 8192) = 0)
-    dlg.OverwritePrompt = Not ((Me.Flags And 2) = 0)
+    dlg.CheckFileExists = Not ((Me.Flags And FileOpenConstants.cdlOFNCreatePrompt) = 0)
+    dlg.OverwritePrompt = Not ((Me.Flags And FileOpenConstants.cdlOFNOverwritePrompt) = 0)
 
     '' show this dialog to the client
     If Not ShowCommonDialog(dlg) Then Exit Sub
@@ -301,13 +301,13 @@ Public Class VB6CommonDialogPP
     End If
 
     '' handle the ShowHelp flag
-    dlg.ShowHelp = ((Me.Flags And 16) <> 0)
+    dlg.ShowHelp = ((Me.Flags And FileOpenConstants.cdlOFNHelpButton) <> 0)
 
     '' handled flags
-    dlg.DereferenceLinks = ((Me.Flags And 1048576) = 0)
-    dlg.ValidateNames = ((Me.Flags And 256) = 0)
-    dlg.RestoreDirectory = ((Me.Flags And 8) <> 0)
-    dlg.CheckPathExists = ((Me.Flags And 2048) <> 0)
+    dlg.DereferenceLinks = ((Me.Flags And FileOpenConstants.cdlOFNNoDereferenceLinks) = 0)
+    dlg.ValidateNames = ((Me.Flags And FileOpenConstants.cdlOFNNoValidate) = 0)
+    dlg.RestoreDirectory = ((Me.Flags And FileOpenConstants.cdlOFNNoChangeDir) <> 0)
+    dlg.CheckPathExists = ((Me.Flags And FileOpenConstants.cdlOFNPathMustExist) <> 0)
 
     '' NOTE: the following flags are exceptions that can be handled 
     ''   within ProcessFileResult() after the dialog is executed
@@ -316,7 +316,7 @@ Public Class VB6CommonDialogPP
     ''    FileName doesn't exist, prompt the user for creation
 
     '' clear the cdlOFNExtensionDifferent flag
-    Me.Flags = Me.Flags And Not 1024
+    Me.Flags = Me.Flags And Not FileOpenConstants.cdlOFNExtensionDifferent
 
     '' save the current dir
     saveCurrDir = System.IO.Directory.GetCurrentDirectory()
@@ -338,12 +338,12 @@ Public Class VB6CommonDialogPP
       If System.IO.Path.GetExtension(Me.FileName).TrimStart("."c).ToLower() <> Me.DefaultExt.TrimStart("."c).ToLower() Then
         '' set the cdlOFNExtensionDifferent flag
         '' (as if user typed a wrong extension)
-        Me.Flags = Me.Flags Or 1024
+        Me.Flags = Me.Flags Or FileOpenConstants.cdlOFNExtensionDifferent
       End If
     End If
 
     '' make it writable if necessary
-    If ((Me.Flags And 32768) <> 0) AndAlso _
+    If ((Me.Flags And FileOpenConstants.cdlOFNNoReadOnlyReturn) <> 0) AndAlso _
           (Me.FileName.Length > 0) AndAlso System.IO.File.Exists(Me.FileName) Then
       Dim attr As System.IO.FileAttributes = System.IO.File.GetAttributes(Me.FileName)
       If (attr And System.IO.FileAttributes.ReadOnly) <> 0 Then
@@ -357,7 +357,7 @@ Public Class VB6CommonDialogPP
     m_FilterIndex = CShort(dlg.FilterIndex)
 
     '' set the current dir back if necessary
-    If (Me.Flags And 8) <> 0 Then
+    If (Me.Flags And FileOpenConstants.cdlOFNNoChangeDir) <> 0 Then
       System.IO.Directory.SetCurrentDirectory(saveCurrDir)
     End If
   End Sub
@@ -374,12 +374,12 @@ Public Class VB6CommonDialogPP
     End If
 
     '' setup properties
-    dlg.ShowHelp = TestFlag(8)
+    dlg.ShowHelp = TestFlag(ColorConstants.cdlCCHelpButton)
     dlg.AllowFullOpen = TestFlag(4)
-    dlg.FullOpen = TestFlag(2)
+    dlg.FullOpen = TestFlag(ColorConstants.cdlCCFullOpen)
     ' The dialog starts from Color only when bit 1 is set, but after OK Color is always
     ' overwritten with the user's choice.
-    If TestFlag(1) Then dlg.Color = Me.Color
+    If TestFlag(ColorConstants.cdlCCRGBInit) Then dlg.Color = Me.Color
 
     '' show the dialog and process results
     If Not ShowCommonDialog(dlg) Then Exit Sub
@@ -412,19 +412,19 @@ Public Class VB6CommonDialogPP
     dlg.Font = New Drawing.Font(Me.FontName, Me.FontSize, fs)
     dlg.Color = Me.Color
 
-    dlg.AllowVectorFonts = Not TestFlag(2048)
-    dlg.AllowSimulations = Not TestFlag(4096)
-    dlg.FixedPitchOnly = TestFlag(16384)
-    dlg.FontMustExist = TestFlag(65536)
-    dlg.ShowApply = TestFlag(512)
+    dlg.AllowVectorFonts = Not TestFlag(FontsConstants.cdlCFNoVectorFonts)
+    dlg.AllowSimulations = Not TestFlag(FontsConstants.cdlCFNoSimulations)
+    dlg.FixedPitchOnly = TestFlag(FontsConstants.cdlCFFixedPitchOnly)
+    dlg.FontMustExist = TestFlag(FontsConstants.cdlCFForceFontExist)
+    dlg.ShowApply = TestFlag(FontsConstants.cdlCFApply)
     ' Bit 256 turns on both the color list and the effects, so one of them can't be enabled
     ' without the other.
-    dlg.ShowColor = TestFlag(256)
-    dlg.ShowEffects = TestFlag(256)
-    dlg.ShowHelp = TestFlag(4)
+    dlg.ShowColor = TestFlag(FontsConstants.cdlCFEffects)
+    dlg.ShowEffects = TestFlag(FontsConstants.cdlCFEffects)
+    dlg.ShowHelp = TestFlag(FontsConstants.cdlCFHelpButton)
     ' Size limits apply only with bit 8192 set, and a zero Max or Min leaves the dialog's own
     ' limit in place.
-    If TestFlag(8192) Then
+    If TestFlag(FontsConstants.cdlCFLimitSize) Then
       If Me.Max <> 0 Then dlg.MaxSize = Me.Max
       If Me.Min <> 0 Then dlg.MinSize = Me.Min
     End If
@@ -462,17 +462,17 @@ Public Class VB6CommonDialogPP
     ps.ToPage = Me.ToPage
     ps.MinimumPage = Me.Min
     ps.MaximumPage = Me.Max
-    ps.Collate = TestFlag(16)
-    ps.PrintRange = Functions.IIF(TestFlag(1), Drawing.Printing.PrintRange.Selection, Drawing.Printing.PrintRange.AllPages)
+    ps.Collate = TestFlag(PrinterConstants.cdlPDCollate)
+    ps.PrintRange = Functions.IIF(TestFlag(PrinterConstants.cdlPDSelection), Drawing.Printing.PrintRange.Selection, Drawing.Printing.PrintRange.AllPages)
 
-    dlg.AllowPrintToFile = Not (TestFlag(524288) OrElse TestFlag(1048576))
-    dlg.AllowSelection = Not TestFlag(4)
-    dlg.ShowHelp = TestFlag(2048)
-    dlg.AllowSomePages = Not TestFlag(8)
+    dlg.AllowPrintToFile = Not (TestFlag(PrinterConstants.cdlPDDisablePrintToFile) OrElse TestFlag(PrinterConstants.cdlPDHidePrintToFile))
+    dlg.AllowSelection = Not TestFlag(PrinterConstants.cdlPDNoSelection)
+    dlg.ShowHelp = TestFlag(PrinterConstants.cdlPDHelpButton)
+    dlg.AllowSomePages = Not TestFlag(PrinterConstants.cdlPDNoPageNums)
 
     ' Page numbers survive only when some-pages is allowed (bit 8 clear) and bit 2 is set; in
     ' every other case all four page fields are zeroed.
-    If Not dlg.AllowSomePages OrElse Not TestFlag(2) Then
+    If Not dlg.AllowSomePages OrElse Not TestFlag(PrinterConstants.cdlPDPageNums) Then
       '' page numbers don't make sense in this case
       ps.FromPage = 0
       ps.ToPage = 0
@@ -482,7 +482,7 @@ Public Class VB6CommonDialogPP
 
     dlg.UseEXDialog = True
 
-    ps.PrintToFile = TestFlag(32)
+    ps.PrintToFile = TestFlag(PrinterConstants.cdlPDPrintToFile)
 
     '' show dialog to the client
     If Not ShowCommonDialog(dlg) Then Exit Sub
@@ -493,12 +493,12 @@ Public Class VB6CommonDialogPP
         PrinterOrientationConstants.cdlPortrait, PrinterOrientationConstants.cdlLandscape)
     ' The chosen copy count is copied back only when bit 262144 is set; otherwise Copies is
     ' reset to 1.
-    Me.Copies = Functions.IIF(TestFlag(262144), ps.Copies, CShort(1))
-    SetFlag(16, ps.Collate)
-    SetFlag(32, ps.PrintToFile)
-    SetFlag(0, ps.PrintRange = Drawing.Printing.PrintRange.AllPages)
-    SetFlag(1, ps.PrintRange = Drawing.Printing.PrintRange.Selection)
-    SetFlag(2, ps.PrintRange = Drawing.Printing.PrintRange.SomePages)
+    Me.Copies = Functions.IIF(TestFlag(PrinterConstants.cdlPDUseDevModeCopies), ps.Copies, CShort(1))
+    SetFlag(PrinterConstants.cdlPDCollate, ps.Collate)
+    SetFlag(PrinterConstants.cdlPDPrintToFile, ps.PrintToFile)
+    SetFlag(PrinterConstants.cdlPDAllPages, ps.PrintRange = Drawing.Printing.PrintRange.AllPages)
+    SetFlag(PrinterConstants.cdlPDSelection, ps.PrintRange = Drawing.Printing.PrintRange.Selection)
+    SetFlag(PrinterConstants.cdlPDPageNums, ps.PrintRange = Drawing.Printing.PrintRange.SomePages)
     '' save the new printer name
     m_PrinterName = ps.PrinterName
 
