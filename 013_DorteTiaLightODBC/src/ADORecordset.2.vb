@@ -737,8 +737,7 @@ UpdateColumn:
         ' When no column needs sending, no statement runs, but the row is still accepted below, so
         ' it reads as Unchanged afterwards.
         If count > 0 Then
-            Dim isql As String = sql.ToString()
-            ExecuteTextCommand(isql, False)
+            ExecuteTextCommand(sql.ToString(), False)
         End If
         ' the current values become the original values
         dr.AcceptChanges()

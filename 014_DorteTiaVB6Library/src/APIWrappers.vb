@@ -395,8 +395,7 @@ Friend Module APIWrappers
         ' hWndList stays 0 and IntPtr.Zero is returned.
         info.cbSize = Len(info)
         GetComboBoxInfo(comboboxHwnd, info)
-        Dim result As IntPtr = New IntPtr(info.hWndList)
-        Return result
+        Return New IntPtr(info.hWndList)
     End Function
 
     ''' <summary>

@@ -1180,16 +1180,14 @@ Public Class VB6Form
         Optional ByVal ignoreMenu As Boolean = False) As Point
         Dim xPix As Integer = ToPixelsX(x, isSize)
         Dim yPix As Integer = ToPixelsY(y, isSize, ignoreMenu)
-        Dim retValue As New Point(xPix, yPix)
-        Return retValue
+        Return New Point(xPix, yPix)
     End Function
 
     Friend Overloads Function PixelsToScaleCoords(ByVal x As Integer, ByVal y As Integer, Optional ByVal isSize As Boolean = False, _
         Optional ByVal ignoreMenu As Boolean = False) As PointF
         Dim xCoord As Single = FromPixelsX(x, isSize)
         Dim yCoord As Single = FromPixelsY(y, isSize, ignoreMenu)
-        Dim retValue As New PointF(xCoord, yCoord)
-        Return retValue
+        Return New PointF(xCoord, yCoord)
     End Function
 
     <Category("Behavior"), DefaultValue(False)> _

@@ -254,9 +254,8 @@ Public Module VB6Methods
     ''' </summary>
     Public Function CVErr6(ByVal errNumber As Integer) As Object
         ' create a VB6Variant with Empty value and Error type
-        Dim result As New VB6Variant(CObj(errNumber), VariantType.[Error])
         ' return it typed as a plain Object
-        Return result
+        Return New VB6Variant(CObj(errNumber), VariantType.[Error])
     End Function
     ''' <summary>
     ''' Returns a value representing a date or a date with a time value.

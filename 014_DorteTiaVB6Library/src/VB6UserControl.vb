@@ -1624,15 +1624,13 @@ Partial Public Class VB6UserControl
     Friend Function ScaleCoordsToPixels(x As Single, y As Single, Optional isSize As Boolean = False, Optional ignoreMenu As Boolean = False) As Point
         Dim pixelX As Integer = ToPixelsX(x, isSize)
         Dim pixelY As Integer = ToPixelsY(y, isSize, ignoreMenu)
-        Dim pt As New Point(pixelX, pixelY)
-        Return pt
+        Return New Point(pixelX, pixelY)
     End Function
 
     Friend Function PixelsToScaleCoords(x As Integer, y As Integer, Optional isSize As Boolean = False, Optional ignoreMenu As Boolean = False) As PointF
         Dim scaleX As Single = FromPixelsX(x, isSize)
         Dim scaleY As Single = FromPixelsY(y, isSize, ignoreMenu)
-        Dim pt As New PointF(scaleX, scaleY)
-        Return pt
+        Return New PointF(scaleX, scaleY)
     End Function
 
     <Category("Behavior")>

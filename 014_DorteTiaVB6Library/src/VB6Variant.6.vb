@@ -711,63 +711,51 @@ Partial Public Structure VB6Variant
     ''' there and not here.
     ''' </summary>
     Public Shared Widening Operator CType(ByVal val As Boolean) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Byte) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Short) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Integer) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Long) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Single) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Double) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Decimal) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Date) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As String) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Array) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As DBNull) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     ''' <summary>
@@ -775,13 +763,11 @@ Partial Public Structure VB6Variant
     ''' Color conversion above.
     ''' </summary>
     Public Shared Widening Operator CType(ByVal val As System.Drawing.Color) As VB6Variant
-        Dim var As New VB6Variant(VB6Support.ToOleColor6(val))
-        Return var
+        Return New VB6Variant(VB6Support.ToOleColor6(val))
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Collection) As VB6Variant
-        Dim var As New VB6Variant(val)
-        Return var
+        Return New VB6Variant(val)
     End Operator
 
     ''' <summary>
@@ -789,123 +775,99 @@ Partial Public Structure VB6Variant
     ''' recorded, so one- and two-dimensional arrays carry the same flags.
     ''' </summary>
     Public Shared Widening Operator CType(ByVal val As Boolean()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Boolean)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Boolean)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Byte()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Byte)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Byte)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Short()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Short)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Short)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Integer()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Integer)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Integer)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Long()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Long)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Long)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Single()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Single)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Single)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Double()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Double)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Double)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Decimal()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Decimal)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Decimal)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Date()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Date)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Date)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As String()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.String)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.String)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Object()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Object)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Object)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As VB6Variant()) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Variant)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Variant)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Boolean(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Boolean)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Boolean)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Byte(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Byte)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Byte)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Short(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Short)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Short)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Integer(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Integer)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Integer)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Long(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Long)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Long)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Single(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Single)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Single)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Double(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Double)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Double)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Decimal(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Decimal)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Decimal)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Date(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Date)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Date)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As String(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.String)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.String)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As Object(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Object)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Object)
     End Operator
 
     Public Shared Widening Operator CType(ByVal val As VB6Variant(,)) As VB6Variant
-        Dim var As New VB6Variant(val, VariantType.Array Or VariantType.Variant)
-        Return var
+        Return New VB6Variant(val, VariantType.Array Or VariantType.Variant)
     End Operator
 
 #End Region

@@ -1227,13 +1227,11 @@ Public Module VB6VariantMethods
         If TypeOf value Is VB6Variant Then
         ' The same instance is returned, not a copy. A change made through the result is
         ' therefore visible through the argument.
-            Dim var As VB6Variant = CType(value, VB6Variant)
-            Return var
+            Return CType(value, VB6Variant)
         End If
         ' essentially VB6Variant assignment
-        Dim newVar As New VB6Variant(value)
         ' Every other value, including Nothing, DBNull and arrays, gets a new wrapper.
-        Return newVar
+        Return New VB6Variant(value)
     End Function
 
     ''
