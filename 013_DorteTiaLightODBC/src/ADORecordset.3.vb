@@ -306,7 +306,7 @@ Partial Public Class ADORecordset
    ''' </summary>
    Private Function ApplyMaxRecords(ByVal sql As String) As String
       If MaxRecords <= 0 Then Return sql
-      Dim connection As ADOConnection = TryCast(ActiveCommand.ActiveConnection, ADOConnection)
+      Dim connection As ADOConnection = ActiveCommand.ActiveConnection
       If connection Is Nothing OrElse Not connection.IsAccessConnection(Nothing) AndAlso Not connection.IsSqlServerConnection() Then Return sql
 
       Dim selectMatch As Match = ADOHelpers.reSelectTop.Match(sql)

@@ -938,8 +938,8 @@ Public Class VB6Form
     'Form scaling methods and properties
     '--------------------------------------------------
 
-    Private RatioX As Single = CSng(SupportMethods.TwipsPerPixelX())
-    Private RatioY As Single = CSng(SupportMethods.TwipsPerPixelY())
+    Private RatioX As Single = SupportMethods.TwipsPerPixelX()
+    Private RatioY As Single = SupportMethods.TwipsPerPixelY()
     Private m_ScaleMode As VBRUN.ScaleModeConstants = VBRUN.ScaleModeConstants.vbTwips
 
     <Category("Scale"), DefaultValue(GetType(VBRUN.ScaleModeConstants), "1")> _

@@ -71,8 +71,8 @@ Partial Public Class VB6UserControl
     Private m_AcceptButton As IButtonControl
     Private m_CancelButton As IButtonControl
     Private m_DesignTimeResize As Boolean
-    Private RatioX As Single = CSng(SupportMethods.TwipsPerPixelX())
-    Private RatioY As Single = CSng(SupportMethods.TwipsPerPixelY())
+    Private RatioX As Single = SupportMethods.TwipsPerPixelX()
+    Private RatioY As Single = SupportMethods.TwipsPerPixelY()
     Private m_ScaleMode As VBRUN.ScaleModeConstants = VBRUN.ScaleModeConstants.vbTwips
     Private m_ScaleLeft As Single = 0
     Private m_ScaleTop As Single = 0

@@ -692,7 +692,7 @@ Public Module VB6Utils
     Private ReadOnly ToolTips As New System.Runtime.CompilerServices.ConditionalWeakTable(Of Control, ToolTip)
 
     Private Function GetToolTipOf(ByVal ctrl As Control) As ToolTip
-        Dim parent = TryCast(GetControlParent(ctrl), IVB6ComponentContainer)
+        Dim parent = GetControlParent(ctrl)
         If parent IsNot Nothing AndAlso parent.TooltipControl IsNot Nothing Then Return parent.TooltipControl
         Dim top As Control = If(ctrl.TopLevelControl, ctrl)
         Return ToolTips.GetValue(top, Function(k) New ToolTip())
