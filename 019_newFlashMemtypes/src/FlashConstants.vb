@@ -35,15 +35,15 @@ Public Class FlashConstants
         Dim dat(3) As Byte
 
         If dev Is Nothing Then
-            Return -1
+            Return qbt.blankBlock
         End If
         If dev.isBlank(block) Then
-            Return -1
+            Return qbt.blankBlock
         End If
         dev.readBlock(block, 0, 4, dat, 0)
         ' A header whose byte 1 is not FF is reported as -2, matching zapBlock.
         If dat(1) <> 255 Then
-            Return -2
+            Return qbt.zapBlock
         Else
             ' The type is the little-endian word at bytes 2..3, so bytes 02 F7 give &HF702.
             ' Results are always -1, -2 or 0..65535.

@@ -1894,7 +1894,7 @@ Friend Class clsNewFlash
                 jl.get_qi("AudVolume").i = .getB
 
                 If jl.get_qi("AudVolume").i > 9 Then
-                    clsAppLogging.LogToFile(String.Format("Weird volume ({0}:{1})" & vbCrLf, hexArr(memLock.lockSN), jl.get_qi("AudVolume").i), CType(3, clsAppLogging.SOURCE_APP))
+                    clsAppLogging.LogToFile(String.Format("Weird volume ({0}:{1})" & vbCrLf, hexArr(memLock.lockSN), jl.get_qi("AudVolume").i), clsAppLogging.SOURCE_APP.LockServ)
                     jl.get_qi("AudVolume").i = 9
                 End If
                 jl.get_qi("MaxPinTries").i = .getB

@@ -1854,7 +1854,7 @@ Friend Class clsSyncMem
 
         For pageRef = newLock.lZoneStart To newLock.lzoneEnd - 1
 
-            If newLock.pages(pageRef).blockType = 33 OrElse newLock.pages(pageRef).blockType = 32 Then
+            If newLock.pages(pageRef).blockType = FBT.MSGDATE OrElse newLock.pages(pageRef).blockType = FBT.MSGTEXT Then
 
                 ' Log-zone data pages (types 32 and 33) go out directly, outside the transaction,
                 ' when they land on a page the old model held as free.
@@ -1947,7 +1947,7 @@ Friend Class clsSyncMem
                     'quick write if it is supposed to be zapped
                     msMainCom.packetLogQueue.write(New clsComm.packetLogItem("A-Zap #" & blobTranslators.hex4(pageRef)))
                     ' // log zone data pages are zapped after the validation
-                    If (pageRef < newLock.lZoneStart) OrElse (pageRef >= newLock.lzoneEnd) OrElse Not (oldLock.pages(pageRef).blockType = 33) And Not (oldLock.pages(pageRef).blockType = 32) Then
+                    If (pageRef < newLock.lZoneStart) OrElse (pageRef >= newLock.lzoneEnd) OrElse Not (oldLock.pages(pageRef).blockType = FBT.MSGDATE) And Not (oldLock.pages(pageRef).blockType = FBT.MSGTEXT) Then
                         oldLock.pages(pageRef) = newLock.pages(pageRef)
 
                         updateKey(sendGroupPtr) = New Byte(19) {}
@@ -2106,7 +2106,7 @@ Friend Class clsSyncMem
         For i As Integer = newLock.lZoneStart To newLock.lzoneEnd - 1
 
             If newLock.pages(i).blockType = &HFF Then
-                If (oldLock.pages(i).blockType = 32) OrElse (oldLock.pages(i).blockType = 33) Then
+                If (oldLock.pages(i).blockType = FBT.MSGTEXT) OrElse (oldLock.pages(i).blockType = FBT.MSGDATE) Then
                     updateKey(sendGroupPtr) = New Byte(7) {}
                     msMainCom.packetLogQueue.write(New clsComm.packetLogItem("D-Zap #" & blobTranslators.hex4(i)))
                     updateKey(sendGroupPtr)(1) = &H52

@@ -118,11 +118,11 @@ Class hexView4k
         If myDevice IsNot Nothing Then
             myDevice.readBlock(_pageNumber, 0, 4096, dat, 0)
 
-            If FlashConstants.getBlockType(myDevice, _pageNumber) = &HF702 Then
+            If FlashConstants.getBlockType(myDevice, _pageNumber) = FlashConstants.qbt.sysParam Then
                 Me.handleFancyBlock()
             ElseIf FlashConstants.getBlockType(myDevice, _pageNumber) < &H8000 Then
                 handleDataBlock()
-            ElseIf FlashConstants.getBlockType(myDevice, _pageNumber) = &HFE01 Then
+            ElseIf FlashConstants.getBlockType(myDevice, _pageNumber) = FlashConstants.qbt.logRec Then
                 handleLogBlock()
             Else
                 Array.Clear(hilite, 0, 4096)

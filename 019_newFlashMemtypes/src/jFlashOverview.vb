@@ -94,14 +94,14 @@ Public Class jFlashOverview
             Dim prevT As Int32 = FlashConstants.getBlockType(myDevice, 7)
 
             For I = 0 To 3
-                Dim absblock As Int32 = 4 + I
+                Dim absblock As Int32 = FlashConstants.SysParamStart + I
                 t = FlashConstants.getBlockType(myDevice, absblock)
                 curBlockTypes(absblock) = t
-                If t = &HF702 Then
+                If t = FlashConstants.qbt.sysParam Then
                     If ppused Then
-                        curBlockTypes(absblock) = -5
-                    ElseIf prevT = &HF702 Then
-                        curBlockTypes(absblock) = -4
+                        curBlockTypes(absblock) = FlashConstants.qbt.faultySysParam
+                    ElseIf prevT = FlashConstants.qbt.sysParam Then
+                        curBlockTypes(absblock) = FlashConstants.qbt.secondSysParam
                     End If
                 End If
                 prevT = t
@@ -128,7 +128,7 @@ Public Class jFlashOverview
             ' it into prevBlockTypes.
             curBlockTypes(blockNum) = FlashConstants.getBlockType(Me.myDevice, blockNum)
 
-            If (blockNum >= 4) AndAlso (blockNum - 4 < 4) Then
+            If (blockNum >= FlashConstants.SysParamStart) AndAlso (blockNum - FlashConstants.SysParamStart < FlashConstants.SysParamCount) Then
                 sysParamWasHit = True
 
             End If

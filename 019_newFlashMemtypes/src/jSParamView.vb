@@ -62,9 +62,9 @@ Public Class jSParamView
 
         For I = 0 To 3
 
-            Dim t As Int32 = FlashConstants.getBlockType(myDevice, 4 + I)
-            If t = &HF702 AndAlso prevT <> &HF702 Then
-                sysparamIdx = I + 4
+            Dim t As Int32 = FlashConstants.getBlockType(myDevice, FlashConstants.SysParamStart + I)
+            If t = FlashConstants.qbt.sysParam AndAlso prevT <> FlashConstants.qbt.sysParam Then
+                sysparamIdx = I + FlashConstants.SysParamStart
                 Exit For
             End If
             prevT = t

@@ -706,7 +706,7 @@ Class jcLock
         Dim tData() As Byte
         Dim ldr As datRW
         For pageNum As Integer = newLock.lZoneStart To newLock.lzoneEnd - 1
-            If newLock.pages(pageNum).blockType = &H20 Then
+            If newLock.pages(pageNum).blockType = FBT.MSGTEXT Then
                 Dim ptr As Integer
                 Dim dataPtr As Integer
                 Dim dataLen As Integer
@@ -1541,7 +1541,7 @@ Class jcLock
 
             If Me.qi("AudVolume").i > 9 Then
                 showErrMsg("Adjusting E5 volume")
-                clsAppLogging.LogToFile(String.Format("Weird E5 volume ({0}:{1})" + vbCrLf, hexArr(memLock.lockSN), Me.qi("AudVolume").i), CType(3, clsAppLogging.SOURCE_APP))
+                clsAppLogging.LogToFile(String.Format("Weird E5 volume ({0}:{1})" + vbCrLf, hexArr(memLock.lockSN), Me.qi("AudVolume").i), clsAppLogging.SOURCE_APP.LockServ)
                 Me.qi("AudVolume").i = 9
             End If
             Me.qi("MaxPinTries").i = mr0.getB
@@ -1913,7 +1913,7 @@ Class jcLock
 
             If Me.qi("AudVolume").i > 99 Then
                 showErrMsg("Adjusting Snap5 volume")
-                clsAppLogging.LogToFile(String.Format("Weird volume ({0}:{1})" + vbCrLf, hexArr(memLock.lockSN), Me.qi("AudVolume").i), CType(3, clsAppLogging.SOURCE_APP))
+                clsAppLogging.LogToFile(String.Format("Weird volume ({0}:{1})" + vbCrLf, hexArr(memLock.lockSN), Me.qi("AudVolume").i), clsAppLogging.SOURCE_APP.LockServ)
                 Me.qi("AudVolume").i = 99
             End If
 

@@ -19,7 +19,7 @@ Public Class vblockLister
         For yi As Integer = 0 To yCount - 1
             yCoords(yi) = yi * 16
             ' Status row yi + 6 sits 7 px below block row yi, interleaving the two.
-            yCoords(yi + 6) = (yi * 16 + 7)
+            yCoords(yi + yCount) = (yi * 16 + 7)
         Next
         For xi As Integer = 0 To 63
             ' 13 px per column plus a 2 px gap every 4 columns and another every 16. Example:
@@ -63,7 +63,7 @@ Public Class vblockLister
         ' claim marks the slot -2.
         For bn As Integer = 8 To myDevice.numBlocks - 1
             Dim x As Integer = FlashConstants.getBlockType(myDevice, bn)
-            If x >= 0 And x < 384 Then
+            If x >= 0 And x < FlashConstants.vBlockCount Then
                 If currentLocs(x) = -1 Then
                     ' first time encountered
                     currentLocs(x) = bn
@@ -107,7 +107,7 @@ Public Class vblockLister
                 ' Redraws both the block cell and its status cell. Example: slot 130 is column 2
                 ' of rows 2 and 8.
                 ggc.updateThing(i \ 64, i And 63)
-                ggc.updateThing((i \ 64) + 6, i And 63)
+                ggc.updateThing((i \ 64) + yCount, i And 63)
             End If
         Next
     End Sub
