@@ -219,20 +219,20 @@ Friend Class ActionOf(Of TT)
     ''' </summary>
     Shared Function NewInv(Of T)(ByVal act As XAction(Of T),
                                  ByVal param1 As T) As paramInvoke.Action(Of TT)
-        Return CType(New Invoker(Of T)(act, param1), Invoker(Of T)).execDelegate
+        Return New Invoker(Of T)(act, param1).execDelegate
     End Function
 
     Shared Function NewInv(Of T, U)(ByVal act As XAction(Of T, U),
                                     ByVal param1 As T,
                                     ByVal param2 As U) As paramInvoke.Action(Of TT)
-        Return CType(New Invoker(Of T, U)(act, param1, param2), Invoker(Of T, U)).execDelegate
+        Return New Invoker(Of T, U)(act, param1, param2).execDelegate
     End Function
 
     Shared Function NewInv(Of T, U, V)(ByVal Act As XAction(Of T, U, V),
                                        ByVal param1 As T,
                                        ByVal param2 As U,
                                        ByVal param3 As V) As paramInvoke.Action(Of TT)
-        Return CType(New Invoker(Of T, U, V)(Act, param1, param2, param3), Invoker(Of T, U, V)).execDelegate
+        Return New Invoker(Of T, U, V)(Act, param1, param2, param3).execDelegate
     End Function
 
     Shared Function NewInv(Of T, U, V, W)(ByVal Act As XAction(Of T, U, V, W),
@@ -240,6 +240,6 @@ Friend Class ActionOf(Of TT)
                                        ByVal param2 As U,
                                        ByVal param3 As V,
                                        ByVal param4 As W) As paramInvoke.Action(Of TT)
-        Return CType(New Invoker(Of T, U, V, W)(Act, param1, param2, param3, param4), Invoker(Of T, U, V, W)).execDelegate
+        Return New Invoker(Of T, U, V, W)(Act, param1, param2, param3, param4).execDelegate
     End Function
 End Class
