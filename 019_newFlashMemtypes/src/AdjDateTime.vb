@@ -19,8 +19,6 @@ Public Module AdjDateTime
     Public Sub setMainTimeDelta(delta As Double)
         showMsg(String.Format("Time before adjustment: {0}", AdjNow()))
         SecondsAdjustment = delta
-        Dim newr As System.DateTime = AdjNow()
-        Dim asstring As String = String.Format("Time after adjustment: {0}", newr)
-        showMsg(asstring)
+        showMsg(String.Format("Time after adjustment: {0}", AdjNow()))
     End Sub
 End Module

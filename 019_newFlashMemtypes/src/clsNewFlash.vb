@@ -1754,8 +1754,7 @@ Friend Class clsNewFlash
         jc.addParam("@@subID", subID)
         jc.addParam("@@page", page)
 
-        Dim st As String = TryCast(jc.doObjScalar, String)
-        Return st
+        Return TryCast(jc.doObjScalar, String)
     End Function
 
     Public Function ExportToJcLock() As jcLock Implements iMemLock.ExportToJcLock
