@@ -51,7 +51,7 @@ Public Class clsTcpConn
         Dim lastmsg As ctlNewLockConn.myStat = Nothing
         Dim lastst As String = Nothing
         Dim lastSentTime As DateTime
-        Dim radar As Boolean
+        Dim usbRequested As Boolean
         Dim Nothingrecently As Boolean = False
 
         Try
@@ -382,8 +382,8 @@ Public Class clsTcpConn
                                         ElseIf dupfix.ToString = "#SALFUB" Then
                                             serverExtraCommands.ScanAllLocksForUnsealedBlocks(ConnectString2, Sub(st As String) sendSockString("#SALFUB: " & st & vbCrLf))
                                         ElseIf dupfix.ToString = "#USB" Then
-                                            If Not radar Then
-                                                radar = True
+                                            If Not usbRequested Then
+                                                usbRequested = True
                                                 Interlocked.Increment(frmStart.theFrmStart.usbTurnOnRequests)
                                                 frmStart.theFrmStart.updateIcons()
                                             End If
@@ -391,8 +391,8 @@ Public Class clsTcpConn
                                             frmStart.usbHidLsmonName = dupfix.ToString.Substring(13)
                                             showMsg("Setting USBHIDLSMON name " & frmStart.usbHidLsmonName)
                                         ElseIf dupfix.ToString = "#NOUSB" Then
-                                            If radar Then
-                                                radar = False
+                                            If usbRequested Then
+                                                usbRequested = False
                                                 Interlocked.Decrement(frmStart.theFrmStart.usbTurnOnRequests)
                                                 frmStart.theFrmStart.updateIcons()
                                             End If
@@ -453,8 +453,8 @@ Public Class clsTcpConn
 
                 Nothingrecently = True
             Finally
-                If radar Then
-                    radar = False
+                If usbRequested Then
+                    usbRequested = False
                     Interlocked.Decrement(frmStart.theFrmStart.usbTurnOnRequests)
                     frmStart.theFrmStart.updateIcons()
                 End If
