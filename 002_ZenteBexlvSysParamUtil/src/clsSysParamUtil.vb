@@ -99,7 +99,7 @@ Public Class clsSysParamUtil
     ''' </summary>
     Public Shared Function GetRegistry(key As String, Optional [default] As String = "") As String
         Try
-            Return GetRegistryValue(Hkcu, MyRegKey, key, 1, [default])
+            Return GetRegistryValue(Hkcu, MyRegKey, key, RegSz, [default])
         Catch ex As Exception
             NewLogThis(ex.ToString, "SysParam")
         End Try
@@ -173,7 +173,7 @@ Public Class clsSysParamUtil
 
     Public Shared Sub SetRegistry(key As String, val As String)
         Try
-            SetRegistryValue(Hkcu, MyRegKey, key, 1, val)
+            SetRegistryValue(Hkcu, MyRegKey, key, RegSz, val)
         Catch ex As Exception
             NewLogThis(ex.ToString, "SysParam")
         End Try
@@ -199,7 +199,7 @@ Public Class clsSysParamUtil
                 'Open the open key (cannot WRITE to HKEY_LOCAL_MACHINE - may not have admin rights)
                 rc = RegOpenKeyEx(key, name, 0, KeyRead, handle)
                 ' The key is absent or cannot be opened for reading.
-                If rc <> 0 Then Return result
+                If rc <> ErrorSuccess Then Return result
 
                 Select Case type
                     Case RegSz '1024-character strings
@@ -210,7 +210,7 @@ Public Class clsSysParamUtil
                         ' written, terminator included.
                         Dim retCode = RegQueryValueEx(handle, val, 0, RegSz, result, sizeWins)
 
-                        If retCode = 0 Then
+                        If retCode = ErrorSuccess Then
                             ' retCode = 0 means last call to regQueryValueExString was successful, 
                             ' so sizeWins now contains actual string length. Trim string and return.
                             If sizeWins > 0 Then
@@ -240,7 +240,7 @@ Public Class clsSysParamUtil
                     Case RegDword '4
                         ' rc is reused as the 4-byte output buffer.
                         Dim errLong = RegQueryValueEx(handle, val, 0, RegDword, rc, 4)
-                        If errLong = 0 Then
+                        If errLong = ErrorSuccess Then
                             NewLogThis("REG_DWORD errLong = 0 (good)", "SysParam")
                             ' The DWORD comes back as a decimal string.
                             Return CStr(rc)
@@ -326,7 +326,7 @@ Public Class clsSysParamUtil
     Public Shared Function GetDatabaseType(dsn As String) As String
         ' Reads this DSN's entry in the ODBC Data Sources list. Unlike the other getters, an empty
         ' dsn has no INI fallback here.
-        Return GetRegistryValue(Hklm, OdbcIniKey & "ODBC Data Sources", dsn, 1)
+        Return GetRegistryValue(Hklm, OdbcIniKey & "ODBC Data Sources", dsn, RegSz)
     End Function
 
     Public Shared Function GetDatabaseTrust(Optional name As String = "") As String
@@ -371,23 +371,23 @@ Public Class clsSysParamUtil
     Public Shared Function GetMinutesTzBias() As Integer
         ' Bias is in minutes, with UTC = local time + Bias. For example, 300 means UTC is 5 hours
         ' ahead. "300" is also returned when the value cannot be read.
-        Return CInt(GetRegistryValue(Hklm, "SYSTEM\CurrentControlSet\Control\TimeZoneInformation", "Bias", 4, "300"))
+        Return CInt(GetRegistryValue(Hklm, "SYSTEM\CurrentControlSet\Control\TimeZoneInformation", "Bias", RegDword, "300"))
     End Function
 
     Public Shared Function GetTzNameFromRegKey(key As String, subkey As Object) As String
         ' subkey is untyped, so any value CStr accepts can be passed.
-        Return GetRegistryValue(Hklm, key & "\" & CStr(subkey), "Display", 1, "")
+        Return GetRegistryValue(Hklm, key & "\" & CStr(subkey), "Display", RegSz, "")
     End Function
 
     Public Shared Function GetBrowserPathFromRegistry(browserName As String) As String
         ' An empty value name reads the key's default value.
         Return GetRegistryValue(Hklm,
             "SOFTWARE\Clients\StartMenuInternet\" & browserName & "\shell\open\command",
-            "", 1, "")
+            "", RegSz, "")
     End Function
     Public Shared Function GetDsnRegValue(name As String, param As String) As String
         ' Each DSN field is a string value under that DSN's own ODBC.INI subkey.
-        Return GetRegistryValue(Hklm, GetDsnSubKey(name), param, 1, "")
+        Return GetRegistryValue(Hklm, GetDsnSubKey(name), param, RegSz, "")
     End Function
 
 

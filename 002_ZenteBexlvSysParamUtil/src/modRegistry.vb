@@ -76,7 +76,7 @@ Module modRegistry
         Dim lhSys = New Integer
         Dim lDisp = New Integer
 
-        If (RegCreateKeyEx(key, name, 0, 0, 0, 0, 0, lhSys, lDisp) = 0) Then
+        If (RegCreateKeyEx(key, name, 0, 0, 0, 0, 0, lhSys, lDisp) = ErrorSuccess) Then
             NewLogThis("RegCreateKeyEx returned 0 for keyname: " & name, "SysParam")
         End If
         RegCloseKey(lhSys)
