@@ -62,7 +62,7 @@ Module SQLdbHandler
         ' the reconnect.
         On Error Resume Next
         If Not db Is Nothing Then
-            If db.State = 1 Then
+            If db.State = ADOObjectStateEnum.adStateOpen Then
                 db.Close()
             End If
             db = Nothing
@@ -108,7 +108,7 @@ Module SQLdbHandler
 L0:
 
         If Not db Is Nothing Then
-            If db.State = 1 Then
+            If db.State = ADOObjectStateEnum.adStateOpen Then
                 db.Close()
             End If
             db = Nothing

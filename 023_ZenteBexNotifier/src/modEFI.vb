@@ -69,7 +69,7 @@ Module modEFI
                 For Each testFile In treeFolder.Files
 
                     'reset user import error flags
-                    ImportErrs = 0
+                    ImportErrs = ImportErrType.ERROR_FREE
 
                     'onward with file processing
                     EFILog("Filename " & testFile.Name & " import started at " & Now)
@@ -160,7 +160,7 @@ hell:
         Dim sNotifyText As String = ""
 
         'if this were not an error, well...just go home now
-        If ImportErrs = 0 Then Return
+        If ImportErrs = ImportErrType.ERROR_FREE Then Return
 
         'compose the body of the email
         If errFilename <> "" Then
@@ -284,7 +284,7 @@ hell:
         sSQL = "INSERT INTO Notifications (StatusID, FirstSent, Subject, Body, RepeatTime, Status, AlertMore) "
         ' Single quotes in the body are doubled so the alert text stays inside its SQL string
         ' literal.
-        sSQL &= "VALUES(" & 999999991 & ", GETDATE(), 'Lockview EFI Issue', '" & SqlText(sBody) & "', GETDATE(), 'REPEATL1T0M0L2T0M0L3T1M5','F')"
+        sSQL &= "VALUES(" & SPECIAL_ID.EFI & ", GETDATE(), 'Lockview EFI Issue', '" & SqlText(sBody) & "', GETDATE(), 'REPEATL1T0M0L2T0M0L3T1M5','F')"
 
         ADOExtension.ExecuteSqlNonQuery(db, sSQL)
 

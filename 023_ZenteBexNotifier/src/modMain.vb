@@ -1866,7 +1866,7 @@ errBlock:
                     Do
                         ' Each loop closes the previous query's recordset. The one left open is
                         ' returned and closed by the caller's Using block.
-                        If rs.State = 1 Then rs.Close()
+                        If rs.State = ADOObjectStateEnum.adStateOpen Then rs.Close()
 
                         If theType = NOTIFY_TYPE.NarcAlert OrElse theType = NOTIFY_TYPE.EFI OrElse theType = NOTIFY_TYPE.NarcExpire Then
                             '---always to all call-in devices
