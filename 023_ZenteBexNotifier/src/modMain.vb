@@ -1024,11 +1024,11 @@ errBlock:
 
         '---NOTE: we should already have this Alerts list in our private jcObj variable, built by ExamineLockStatus
         Dim upd As New ZenteBex.lvupdate.clsUpdate
-        jcUpd = CType(jcObjUnderExam.clone, ZenteBex.JColDLL.jCollection)
+        jcUpd = jcObjUnderExam.clone
         Dim jcAns As New ZenteBex.JColDLL.jCollection
         If Not jcUpd.contains("Alerts") Then
             jcAns = upd.GetGlobalAlertsObject()
-            jcUpd.AddList("Alerts", CType(jcAns.qi("Alerts").clone, ZenteBex.JColDLL.jCollection))
+            jcUpd.AddList("Alerts", jcAns.qi("Alerts").clone)
             jcAns = Nothing
         End If
         upd = Nothing
@@ -1140,14 +1140,14 @@ errBlock:
                 joLock.qi("Alerts").removeName("BattAlertArmed")
                 joLock = upd.jcUnion(joLock, jcObjUnderExam) '-----this call cLONES the joLock root child query everytime called
             Else ' set joLock to object with children HL, Alerts, AlertRepeats, ForceAjar and deep clone them from jcObjUnderExam
-                joLock.AddList("Alerts", CType(jcObjUnderExam.qi("Alerts").clone, ZenteBex.JColDLL.jCollection))
+                joLock.AddList("Alerts", jcObjUnderExam.qi("Alerts").clone)
             End If
         Else
             joLock = upd.GetGlobalAlertsObject()
         End If
 L0:
         upd = Nothing
-        GetLockAlertsObject = CType(joLock.clone, ZenteBex.JColDLL.jCollection)
+        GetLockAlertsObject = joLock.clone
         joLock.ZAP()
         joLock = Nothing
         Exit Function
