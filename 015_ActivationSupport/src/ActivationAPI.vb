@@ -215,8 +215,7 @@ Public Class ActivationAPI
         End Using
 
         Using ZipOutput As New GZipStream(New MemoryStream(bufferEncrypted), CompressionMode.Decompress, False)
-            Dim data As Byte() = ReadAllBytes(ZipOutput)
-            Return data
+            Return ReadAllBytes(ZipOutput)
         End Using
     End Function
 
