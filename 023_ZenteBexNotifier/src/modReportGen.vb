@@ -310,7 +310,7 @@ ErrHandler:
         On Error GoTo ErrHandler
         Dim rsSRDD As New ADORecordset
         Dim datFuture As Date
-        Dim iHourDiff As Short
+        Dim iDayDiff As Short
         Dim iWeekdayDiff As Short
         Dim iCurHour As Short
         Dim iCurWkDay As Short
@@ -363,32 +363,31 @@ ErrHandler:
                     datFuture = DateAdd("d", iWeekdayDiff, datServerNow)
                 End If
             Else     ' monthly target
-                ' The monthly case covers every RepFreq other than 0 and 1. In this branch
-                ' iHourDiff holds a difference in days, not hours.
+                ' The monthly case covers every RepFreq other than 0 and 1.
                 Dim iCurMthDay As Short = DateAndTime.Day(datServerNow)
                 Dim iTargMthDay As Short = rsSRDD.Fields("TargetDay").Value + 1 ' +1 b/c of user-unfriendly difference btw Mthday values here & targdayOfMth ComboBox
-                iHourDiff = iTargMthDay - iCurMthDay
-                If iHourDiff = 0 Then                   ' set for a month from yest'y
+                iDayDiff = iTargMthDay - iCurMthDay
+                If iDayDiff = 0 Then                   ' set for a month from yest'y
                     If bCurTimePastTarget Then
                         datFuture = DateAdd("m", 1, datServerNow)
                     Else
                         datFuture = datServerNow
                     End If
-                ElseIf iHourDiff < 0 Then               ' targ Mthday has passed in curr month so target it in next month
+                ElseIf iDayDiff < 0 Then               ' targ Mthday has passed in curr month so target it in next month
                     ' Example: today is the 20th and the target day is the 15th. The date steps
                     ' back 5 days to the 15th, then forward one month. DateAdd with "m" clamps to
                     ' the last day of a shorter month, so January 31 plus one month gives the last
                     ' day of February.
-                    datFuture = DateAdd("m", 1, DateAdd("d", iHourDiff, datServerNow))
+                    datFuture = DateAdd("m", 1, DateAdd("d", iDayDiff, datServerNow))
                 Else
                     ' DateSerial with day 0 of the next month gives the last day of the current
                     ' month. Example: on April 10 with target day 31, the last day is 30, so the
                     ' difference becomes 20 and the report is due April 30.
-                    Dim targDay As Short = DateAndTime.Day(DateSerial(Year(datServerNow), Month(datServerNow) + 1, 0)) ' curr mth still has the targ day
-                    If iTargMthDay > targDay Then           ' targ Mthday hasn't occurred, but this month has less days than targ Mthday
-                        iHourDiff = targDay - iCurMthDay    ' so earlier in next month
+                    Dim iLastMthDay As Short = DateAndTime.Day(DateSerial(Year(datServerNow), Month(datServerNow) + 1, 0)) ' curr mth still has the targ day
+                    If iTargMthDay > iLastMthDay Then           ' targ Mthday hasn't occurred, but this month has less days than targ Mthday
+                        iDayDiff = iLastMthDay - iCurMthDay    ' so earlier in next month
                     End If
-                    datFuture = DateAdd("d", iHourDiff, datServerNow)
+                    datFuture = DateAdd("d", iDayDiff, datServerNow)
                 End If
             End If
             ' Every branch above yields a midnight date, and this adds TargetTime as hours.
