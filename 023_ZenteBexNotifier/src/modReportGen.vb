@@ -477,8 +477,8 @@ ErrHandler:
         Using rsLocks As ADORecordset = db.ExecuteQuery(sql)
             Dim sRepScheme As String = ""       ' Report ByteScheme
             Dim sRepType As Short               ' Report Type (0-3)
-            Dim sr2 As String = ""
-            Dim dNow As Date
+            Dim sRepFile As String = ""
+            Dim dStart As Date
             Dim dPrevEnd As Date
             Dim bSendOK As Boolean              ' allows LockReports, both Audit & Temp, to signify whether to delete each's src Data file
             Dim iterQ As Short                  ' transmittal iteration
@@ -497,32 +497,32 @@ ErrHandler:
                     ' true. Digits 4 and up are left to SendNarcReports, and IsTempLock is only
                     ' called for 2 and 3.
                     If sRepType < 2 OrElse sRepType < 4 AndAlso IsTempLock(CStr(rsLocks.Fields("LockSN").Value)) Then
-                        sr2 = ""
+                        sRepFile = ""
                         Select Case sRepType
                             Case 0
-                                dNow = CDate(rsLocks.Fields("NextStartTimeAudit").Value)
-                                dPrevEnd = dNow
+                                dStart = CDate(rsLocks.Fields("NextStartTimeAudit").Value)
+                                dPrevEnd = dStart
                                 ' sMyNewLine is module state read by every writer, so it must be
                                 ' set before each create call.
                                 sMyNewLine = "\line"
-                                sr2 = CreateAuditTextFile(rsLocks.Fields("LockSN").Value, rsRep.Fields("RepID").Value, sSourcePath, dNow, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
+                                sRepFile = CreateAuditTextFile(rsLocks.Fields("LockSN").Value, rsRep.Fields("RepID").Value, sSourcePath, dStart, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
                             Case 1
-                                dNow = CDate(rsLocks.Fields("NextStartTimeAudit").Value)
-                                dPrevEnd = dNow
+                                dStart = CDate(rsLocks.Fields("NextStartTimeAudit").Value)
+                                dPrevEnd = dStart
                                 sMyNewLine = vbNewLine
-                                sr2 = CreateAuditCsvFile(rsLocks.Fields("LockSN").Value, rsRep.Fields("RepID").Value, sSourcePath, dNow, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
+                                sRepFile = CreateAuditCsvFile(rsLocks.Fields("LockSN").Value, rsRep.Fields("RepID").Value, sSourcePath, dStart, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
                             Case 2
-                                dNow = CDate(rsLocks.Fields("NextStartTimeTemp").Value)
-                                dPrevEnd = dNow
+                                dStart = CDate(rsLocks.Fields("NextStartTimeTemp").Value)
+                                dPrevEnd = dStart
                                 sMyNewLine = "\line"
-                                sr2 = CreateTempTextFile(rsLocks.Fields("LockSN").Value, rsRep.Fields("RepID").Value, sSourcePath, dNow, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
+                                sRepFile = CreateTempTextFile(rsLocks.Fields("LockSN").Value, rsRep.Fields("RepID").Value, sSourcePath, dStart, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
                             Case 3
-                                dNow = CDate(rsLocks.Fields("NextStartTimeTemp").Value)
-                                dPrevEnd = dNow
+                                dStart = CDate(rsLocks.Fields("NextStartTimeTemp").Value)
+                                dPrevEnd = dStart
                                 sMyNewLine = vbNewLine
-                                sr2 = CreateTempCsvFile(rsLocks.Fields("LockSN").Value, rsRep.Fields("RepID").Value, sSourcePath, dNow, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
+                                sRepFile = CreateTempCsvFile(rsLocks.Fields("LockSN").Value, rsRep.Fields("RepID").Value, sSourcePath, dStart, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
                         End Select       ' the 4 big writes
-                        If sr2 <> "" Then           ' no file to send if sr2 = "" 
+                        If sRepFile <> "" Then           ' no file to send if sRepFile = "" 
                             ' The creator hands back in dPrevEnd the time of the newest data it
                             ' wrote. One second is added because the next query keeps only rows
                             ' strictly after the start. Example: a newest event at 10:15:30 stores
@@ -542,7 +542,7 @@ ErrHandler:
                             ' before each file goes to every destination.
                             rsDest.MoveFirst()
                             Do While Not rsDest.EOF
-                                If Not TransmitFile(sr2, CStr(rsDest.Fields("DestType").Value), CStr(rsDest.Fields("DestAddress").Value), CStr(rsDest.Fields("DestName").Value), CStr(rsRep.Fields("RepTitle").Value)) Then
+                                If Not TransmitFile(sRepFile, CStr(rsDest.Fields("DestType").Value), CStr(rsDest.Fields("DestAddress").Value), CStr(rsDest.Fields("DestName").Value), CStr(rsRep.Fields("RepTitle").Value)) Then
                                     bSendOK = False
                                 End If
                                 rsDest.MoveNext()
@@ -551,7 +551,7 @@ ErrHandler:
                             ' the report folder in place because it is not empty.
                             If bSendOK Then
                                 Try
-                                    fso.DeleteFile(fso.GetFile(sr2).Path)       'clean up
+                                    fso.DeleteFile(fso.GetFile(sRepFile).Path)       'clean up
                                 Catch ex As Exception
                                     LogThisIDE("Issue trying to delete eReport file after transmittal: " & ex.Message)
                                 End Try
@@ -895,8 +895,8 @@ ErrHandler:
             If Not rsNarcs.EOF Then
                 Dim sRepScheme As String = ""  ' Report ByteScheme
                 Dim sRepType As Short       ' Report Type (4-9)
-                Dim sr2 As String = ""
-                Dim dNow As Date
+                Dim sRepFile As String = ""
+                Dim dStart As Date
                 Dim dPrevEnd As Date
                 Dim bSendOK As Boolean
                 Dim iterQ As Short          ' transmittal iteration
@@ -908,36 +908,36 @@ ErrHandler:
                     sRepType = CShort(Mid$(sRepScheme, iterQ, 1))
                     ' Digits 0 to 3 are handled by SendLockReports.
                     If sRepType > 3 Then
-                        sr2 = ""
+                        sRepFile = ""
                         Select Case sRepType
                             Case 4
-                                dNow = CDate(rsNarcs.Fields("NextStartTimeUnaccountedFor").Value)
-                                dPrevEnd = dNow
+                                dStart = CDate(rsNarcs.Fields("NextStartTimeUnaccountedFor").Value)
+                                dPrevEnd = dStart
                                 sMyNewLine = "\line"
-                                sr2 = CreateNarcEventFile(REPORTTYPE.UnaccountedFor, DOCTYPE.Text, rsRep.Fields("RepID").Value, sSourcePath, dNow, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
+                                sRepFile = CreateNarcEventFile(REPORTTYPE.UnaccountedFor, DOCTYPE.Text, rsRep.Fields("RepID").Value, sSourcePath, dStart, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
                             Case 5
-                                dNow = CDate(rsNarcs.Fields("NextStartTimeUnaccountedFor").Value)
-                                dPrevEnd = dNow
+                                dStart = CDate(rsNarcs.Fields("NextStartTimeUnaccountedFor").Value)
+                                dPrevEnd = dStart
                                 sMyNewLine = vbNewLine
-                                sr2 = CreateNarcEventFile(REPORTTYPE.UnaccountedFor, DOCTYPE.CSV, rsRep.Fields("RepID").Value, sSourcePath, dNow, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
+                                sRepFile = CreateNarcEventFile(REPORTTYPE.UnaccountedFor, DOCTYPE.CSV, rsRep.Fields("RepID").Value, sSourcePath, dStart, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
                             Case 6
-                                dNow = CDate(rsNarcs.Fields("NextStartTimeUnusualUse").Value)
-                                dPrevEnd = dNow
+                                dStart = CDate(rsNarcs.Fields("NextStartTimeUnusualUse").Value)
+                                dPrevEnd = dStart
                                 sMyNewLine = "\line"
-                                sr2 = CreateNarcEventFile(REPORTTYPE.UnusualUse, DOCTYPE.Text, rsRep.Fields("RepID").Value, sSourcePath, dNow, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
+                                sRepFile = CreateNarcEventFile(REPORTTYPE.UnusualUse, DOCTYPE.Text, rsRep.Fields("RepID").Value, sSourcePath, dStart, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
                             Case 7
-                                dNow = CDate(rsNarcs.Fields("NextStartTimeUnusualUse").Value)
-                                dPrevEnd = dNow
+                                dStart = CDate(rsNarcs.Fields("NextStartTimeUnusualUse").Value)
+                                dPrevEnd = dStart
                                 sMyNewLine = vbNewLine
-                                sr2 = CreateNarcEventFile(REPORTTYPE.UnusualUse, DOCTYPE.CSV, rsRep.Fields("RepID").Value, sSourcePath, dNow, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
+                                sRepFile = CreateNarcEventFile(REPORTTYPE.UnusualUse, DOCTYPE.CSV, rsRep.Fields("RepID").Value, sSourcePath, dStart, dPrevEnd, rsRep.Fields("RepTitle").Value, bIncludeAll)
                             Case 8
                                 sMyNewLine = "\line"
-                                sr2 = CreateNarcExpirationFile(DOCTYPE.Text, rsRep.Fields("RepID").Value, sSourcePath, rsRep.Fields("RepTitle").Value, CShort(rsNarcs.Fields("ExpirationNotice").Value), CShort(rsRep.Fields("RepFreq").Value))
+                                sRepFile = CreateNarcExpirationFile(DOCTYPE.Text, rsRep.Fields("RepID").Value, sSourcePath, rsRep.Fields("RepTitle").Value, CShort(rsNarcs.Fields("ExpirationNotice").Value), CShort(rsRep.Fields("RepFreq").Value))
                             Case 9
                                 sMyNewLine = vbNewLine
-                                sr2 = CreateNarcExpirationFile(DOCTYPE.CSV, rsRep.Fields("RepID").Value, sSourcePath, rsRep.Fields("RepTitle").Value, CShort(rsNarcs.Fields("ExpirationNotice").Value), CShort(rsRep.Fields("RepFreq").Value))
+                                sRepFile = CreateNarcExpirationFile(DOCTYPE.CSV, rsRep.Fields("RepID").Value, sSourcePath, rsRep.Fields("RepTitle").Value, CShort(rsNarcs.Fields("ExpirationNotice").Value), CShort(rsRep.Fields("RepFreq").Value))
                         End Select
-                        If sr2 <> "" Then
+                        If sRepFile <> "" Then
                             dPrevEnd = dPrevEnd.AddSeconds(1)     ' so all prior data is skipped on next report
                             ' Expiration reports (8 and 9) keep no start time and list all current
                             ' drugs on every run, so nothing is stored for them.
@@ -949,14 +949,14 @@ ErrHandler:
                             bSendOK = True
                             rsDest.MoveFirst()
                             Do While Not rsDest.EOF
-                                If Not TransmitFile(sr2, CStr(rsDest.Fields("DestType").Value), CStr(rsDest.Fields("DestAddress").Value), CStr(rsDest.Fields("DestName").Value), CStr(rsRep.Fields("RepTitle").Value)) Then
+                                If Not TransmitFile(sRepFile, CStr(rsDest.Fields("DestType").Value), CStr(rsDest.Fields("DestAddress").Value), CStr(rsDest.Fields("DestName").Value), CStr(rsRep.Fields("RepTitle").Value)) Then
                                     bSendOK = False
                                 End If
                                 rsDest.MoveNext()
                             Loop
                             If bSendOK Then
                                 Try
-                                    fso.DeleteFile(fso.GetFile(sr2).Path)       'clean up
+                                    fso.DeleteFile(fso.GetFile(sRepFile).Path)       'clean up
                                 Catch ex As Exception
                                     LogThisIDE("Issue trying to delete eReport file after transmittal: " & ex.Message)
                                 End Try
