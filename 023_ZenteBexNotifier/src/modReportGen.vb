@@ -1398,8 +1398,8 @@ ErrHandler:
         Dim rsED As New ADORecordset    ' for EventData
         Dim fso As New VB6FileSystemObject
         Dim tStream As VB6TextStream
-        Dim sFirstRow As String = ""
-        Dim sLastRow As String = ""
+        Dim sCol0 As String = ""
+        Dim sCol1 As String = ""
         Dim sTempUnit As String = ""
         Dim iCol0 As Short = 20
         Dim iCol1 As Short = 90
@@ -1448,12 +1448,12 @@ ErrHandler:
         If Not rsED.EOF Then dtLastED = rsED.Fields("DateOfEntry").Value
 
         If Not (rsED.EOF And rsGetEventData.EOF) Then     ' both EOF should never occur b/c of entity creation event
-            sFirstRow = "|" & PadString("Event Time", iCol0, " ", 2) & "|"
-            sLastRow = PadString("Event Data", iCol1, " ", 2) & "|"
-            tStream.WriteLine(sFirstRow & sLastRow & sMyNewLine)
-            sFirstRow = "|" & PadString("", iCol0, "-", 1) & "|"
-            sLastRow = PadString("", iCol1, "-", 1) & "|"
-            tStream.WriteLine(sFirstRow & sLastRow & sMyNewLine)
+            sCol0 = "|" & PadString("Event Time", iCol0, " ", 2) & "|"
+            sCol1 = PadString("Event Data", iCol1, " ", 2) & "|"
+            tStream.WriteLine(sCol0 & sCol1 & sMyNewLine)
+            sCol0 = "|" & PadString("", iCol0, "-", 1) & "|"
+            sCol1 = PadString("", iCol1, "-", 1) & "|"
+            tStream.WriteLine(sCol0 & sCol1 & sMyNewLine)
 
             ' datEnd is the later of the newest reading and the newest event. With no TempLog
             ' rows, dtLastTempEnd stays at the minimum date, so the event time is used.
@@ -1470,16 +1470,16 @@ ErrHandler:
                 Do While Not rsGetEventData.EOF And (dtLastTempEnd >= dtLastED Or rsED.EOF) And Not bTooLong
                     ' Column 0 of sTemp holds the reading time and column 1 the value. A value
                     ' containing "*" is written as it stands, without unit or limits.
-                    sFirstRow = Format6(sTemp(indx5, 0), "mm/dd/yyyy h:mmam/pm")
+                    sCol0 = Format6(sTemp(indx5, 0), "mm/dd/yyyy h:mmam/pm")
                     If InStr(sTemp(indx5, 1), "*") > 0 Then
-                        sLastRow = sTemp(indx5, 1)
+                        sCol1 = sTemp(indx5, 1)
                     Else
-                        sLastRow = "Temp Rdg: " & sTemp(indx5, 1) & sTempUnit
-                        sLastRow = sLastRow & ", Limits: " & sLoLim & " to " & sHiLim & sAlarm
+                        sCol1 = "Temp Rdg: " & sTemp(indx5, 1) & sTempUnit
+                        sCol1 = sCol1 & ", Limits: " & sLoLim & " to " & sHiLim & sAlarm
                     End If
-                    sFirstRow = "|" & PadString(sFirstRow, iCol0, " ", 1) & "|"
-                    sLastRow = PadString(sLastRow, iCol1, " ", 1) & "|"
-                    tStream.WriteLine(sFirstRow & sLastRow & sMyNewLine)
+                    sCol0 = "|" & PadString(sCol0, iCol0, " ", 1) & "|"
+                    sCol1 = PadString(sCol1, iCol1, " ", 1) & "|"
+                    tStream.WriteLine(sCol0 & sCol1 & sMyNewLine)
                     ' Readings are taken from the highest index down. Below 0, the next TempLog
                     ' row is loaded and the index starts again at its top.
                     indx5 -= 1
@@ -1496,23 +1496,23 @@ ErrHandler:
                 Loop
 
                 Do While Not rsED.EOF And (dtLastED >= dtLastTempEnd Or rsGetEventData.EOF) And Not bTooLong
-                    sFirstRow = ShowDate(rsED.Fields("DateOfEntry").Value, True)
+                    sCol0 = ShowDate(rsED.Fields("DateOfEntry").Value, True)
                     If Mid$(rsED.Fields("Status").Value, 6, 4) = "revd" Then
-                        sLastRow = decodeString(Mid$(rsED.Fields("Status").Value, 10))
+                        sCol1 = decodeString(Mid$(rsED.Fields("Status").Value, 10))
                     Else
-                        sLastRow = rsED.Fields("Status").Value
+                        sCol1 = rsED.Fields("Status").Value
                     End If
                     If Not IsNull6(rsED.Fields("ExtraData").Value) Then
                         If rsED.Fields("ExtraData").Value = "XYESX" Then
-                            sLastRow = sLastRow & "; Note: TBD"
+                            sCol1 = sCol1 & "; Note: TBD"
                         ElseIf Len(rsED.Fields("ExtraData").Value) > 0 Then
-                            sLastRow = sLastRow & "; Note: " & rsED.Fields("ExtraData").Value
+                            sCol1 = sCol1 & "; Note: " & rsED.Fields("ExtraData").Value
                         End If
                     End If
 
-                    sFirstRow = "|" & PadString(sFirstRow, iCol0, " ", 1) & "|"
-                    sLastRow = PadString(sLastRow, iCol1, " ", 1) & "|"
-                    tStream.WriteLine(sFirstRow & sLastRow & sMyNewLine)
+                    sCol0 = "|" & PadString(sCol0, iCol0, " ", 1) & "|"
+                    sCol1 = PadString(sCol1, iCol1, " ", 1) & "|"
+                    tStream.WriteLine(sCol0 & sCol1 & sMyNewLine)
                     rsED.MoveNext()
                     If Not rsED.EOF Then dtLastED = rsED.Fields("DateOfEntry").Value
 
