@@ -1430,7 +1430,7 @@ errBlock:
         Dim iFinT As Short
         Dim iNdow As Short
         Dim sToday As String = ""
-        Dim sTomorrow As String = ""
+        Dim sYesterday As String = ""
         On Error GoTo errBlock
 
         sTime = TimeString
@@ -1444,7 +1444,7 @@ errBlock:
         Else
             iNdow = iDow - 1
         End If
-        sTomorrow = Mid(sAvail, iNdow * 10 + 3, 8)
+        sYesterday = Mid(sAvail, iNdow * 10 + 3, 8)
 
         If sToday = "00001440" Then Return True 'We good for ALL DAY TODAY, LEAVE!
         If Right(sToday, 4) = "0000" Then Return False 'Not in business
@@ -1463,11 +1463,11 @@ errBlock:
 
         If iCurrT > iStartT And iCurrT < iFinT Then Return True 'we are active today and active NOW!
         '---If here, we are not currently within NOW() today. now see if we set to start tonight....
-        iStartT = CType(Left(sTomorrow, 2) * 60, Short) + CType(Mid(sTomorrow, 3, 2), Short)
+        iStartT = CType(Left(sYesterday, 2) * 60, Short) + CType(Mid(sYesterday, 3, 2), Short)
         ' Only a previous-day window ending past 1440 minutes carries into today. For example,
         ' 22:00 for 600 minutes ends at 1920, so today counts as available before 08:00 (1920 -
         ' 1440 = 480). A day whose duration is 0000 has already returned False before this point.
-        iFinT = CType(iStartT + CType(Right(sTomorrow, 4), Short), Short)
+        iFinT = CType(iStartT + CType(Right(sYesterday, 4), Short), Short)
         '---if tomorrow not overnight, and start is > now, it is now false, we may hit the first IF
         '   and return per today, so we don't check rollover
         If iFinT < 1440 Then Return False
