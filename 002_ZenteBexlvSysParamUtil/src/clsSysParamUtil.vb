@@ -432,10 +432,10 @@ Public Class clsSysParamUtil
     Public Const IniLockStyle As String = "LOCKSTYLE"
     Public Const IniLrap As String = "LRAP"
     Public Const IniMfName As String = "MFNAME"
-    Public Const IniPrinterDbiX As String = "PRINTERDPI_X"
-    Public Const IniPrinterDbiY As String = "PRINTERDPI_Y"
+    Public Const IniPrinterDpiX As String = "PRINTERDPI_X"
+    Public Const IniPrinterDpiY As String = "PRINTERDPI_Y"
     Public Const IniRpBootWaitSecs As String = "RP_BOOT_WAIT_SECS"
-    Public Const IniRpBound As String = "RP_BAUD"
+    Public Const IniRpBaud As String = "RP_BAUD"
     Public Const IniTrue As String = "True"
 
     ''' <summary>
