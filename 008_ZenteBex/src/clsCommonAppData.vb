@@ -48,7 +48,7 @@ Public Class clsCommonAppData
 
     Private Shared Sub CreateFolders()
 
-        Dim soucerAcct As New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing)
+        Dim everyoneSid As New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing)
 
         Dim companyDirectoryInfo As DirectoryInfo = Nothing
         Dim applicationDirectoryInfo As DirectoryInfo = Nothing
@@ -63,7 +63,7 @@ Public Class clsCommonAppData
 
             ' ***** Set security for company directory *****
             acl = companyDirectoryInfo.GetAccessControl()
-            rule = New FileSystemAccessRule(soucerAcct, FileSystemRights.Modify, AccessControlType.Allow)
+            rule = New FileSystemAccessRule(everyoneSid, FileSystemRights.Modify, AccessControlType.Allow)
             Dim modified As Boolean
             acl.ModifyAccessRule(AccessControlModification.Add, rule, modified)
             companyDirectoryInfo.SetAccessControl(acl)
@@ -77,7 +77,7 @@ Public Class clsCommonAppData
 
             ' ***** Set security for application directory *****
             acl = applicationDirectoryInfo.GetAccessControl()
-            rule = New FileSystemAccessRule(soucerAcct,
+            rule = New FileSystemAccessRule(everyoneSid,
                                             FileSystemRights.Modify,
                                             InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit,
                                             PropagationFlags.InheritOnly,
