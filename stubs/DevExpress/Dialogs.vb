@@ -1,6 +1,5 @@
-' Stand-in for the DevExpress.XtraEditors message boxes, dialogs, error provider, tile items and
-' barcode control (DevExpress is not to be had). Boxes and dialogs show real Windows Forms windows;
-' the barcode control draws through ZXing.Net.
+' Stand-in for the DevExpress.XtraEditors message boxes, dialogs, error provider and tile items
+' (DevExpress is not to be had). Boxes and dialogs show real Windows Forms windows.
 Namespace DevExpress.XtraEditors
     Public Class XtraMessageShowingArgs
         Inherits EventArgs

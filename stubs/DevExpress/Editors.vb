@@ -1,6 +1,6 @@
-' Stand-in for DevExpress.XtraEditors editors and their Repository settings (DevExpress is not to
-' be had). Each editor is a Windows Forms control holding one inner control (TextBox, ComboBox,
-' DateTimePicker, NumericUpDown, CheckBox, ...); EditValue is what that control holds.
+' Stand-in for DevExpress.XtraEditors.Repository (DevExpress is not to be had): the settings objects
+' behind each editor of EditorControls.vb ("Properties"). A change that shows on screen tells the
+' owning editor, which updates its Windows Forms control.
 
 Namespace DevExpress.XtraEditors.Repository
     Public Class RepositoryItem

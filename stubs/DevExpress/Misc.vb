@@ -1,6 +1,6 @@
 ' Stand-in for DevExpress.XtraRichEdit, DevExpress.XtraCharts and DevExpress.XtraTab (DevExpress is
-' not to be had): a rich text editor over RichTextBox with its two rulers, a chart control, a tab
-' control.
+' not to be had): a rich text editor over RichTextBox with its two rulers, a chart control, and the
+' namespace XtraTab, empty (the code only imports it).
 Namespace DevExpress.XtraRichEdit
     ''' <summary>A RichTextBox with a horizontal and a vertical ruler (children 2 and 3).</summary>
     Public Class RichEditControl

@@ -1,6 +1,6 @@
-' Stand-in for DevExpress.XtraEditors.Repository, .Controls and .Mask (DevExpress is not to be
-' had): the settings objects behind each editor ("Properties") and their item classes. A change
-' that shows on screen tells the owning editor, which updates its Windows Forms control.
+' Stand-in for DevExpress.XtraEditors.Controls and .Mask (DevExpress is not to be had): the item
+' classes of the editors' settings ("Properties", in Editors.vb), their collections, which tell
+' their owner of each change, the enumerations and event arguments, and the mask settings.
 
 Namespace DevExpress.XtraEditors.Mask
     Public Enum MaskType
