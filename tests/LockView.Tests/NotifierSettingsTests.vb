@@ -1,6 +1,6 @@
 ''' <summary>
 ''' LockView's Notifier settings, Temperature options and About, from frmMain's menus (see
-''' LockViewSession). Rows written here carry the helper tag H-notify.
+''' LockViewSession). Rows written here carry the tag H-notify.
 ''' </summary>
 Public Class NotifierSettingsTests
     Private Const Responder As String = "H-notify responder"
