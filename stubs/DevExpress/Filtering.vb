@@ -72,8 +72,8 @@ Namespace DevExpress.Data.Filtering
             If b Is Nothing Then Return 1
             Dim da, db As Double
             If Not TypeOf a Is String AndAlso Not TypeOf b Is String AndAlso TypeOf a Is IConvertible AndAlso TypeOf b Is IConvertible AndAlso
-                Not TypeOf a Is DateTime AndAlso Double.TryParse(CStr(System.Convert.ToString(a, CultureInfo.InvariantCulture)), NumberStyles.Any, CultureInfo.InvariantCulture, da) AndAlso
-                Double.TryParse(CStr(System.Convert.ToString(b, CultureInfo.InvariantCulture)), NumberStyles.Any, CultureInfo.InvariantCulture, db) Then
+                Not TypeOf a Is DateTime AndAlso Double.TryParse(System.Convert.ToString(a, CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, da) AndAlso
+                Double.TryParse(System.Convert.ToString(b, CultureInfo.InvariantCulture), NumberStyles.Any, CultureInfo.InvariantCulture, db) Then
                 Return da.CompareTo(db)
             End If
             If TypeOf a Is DateTime AndAlso TypeOf b Is DateTime Then Return DirectCast(a, DateTime).CompareTo(b)
