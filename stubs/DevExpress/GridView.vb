@@ -919,8 +919,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 ShowMenu(New PopupMenuShowingEventArgs(ColumnMenu(col), GridControl.InvalidRowHandle))
                 Return
             End If
-            Dim me2 As New MouseEventArgs(e.Button, clicks, e.X, e.Y, e.Delta)
-            RaiseEvent RowClick(Me, New RowClickEventArgs(me2, e.RowIndex))
+            RaiseEvent RowClick(Me, New RowClickEventArgs(New MouseEventArgs(e.Button, clicks, e.X, e.Y, e.Delta), e.RowIndex))
             If e.Button = MouseButtons.Right AndAlso clicks = 1 Then
                 ShowMenu(New PopupMenuShowingEventArgs(New GridViewMenu With {.MenuType = GridMenuType.Row}, e.RowIndex))
             End If
