@@ -132,7 +132,7 @@ Partial Friend Class eLock2_frmLockUser
         PreventFalseHighlight(tvAccess, _selAccess)
     End Sub
 
-    'Bug# 81 Add Undo to click event when an item has not been selected 6/26/07
+    'Add Undo to click event when an item has not been selected 6/26/07
     'Moved from tvLeft_Click().  Since hidden Nodes cannot receive Click events,
     '   this was the only way to trap the event and do something with it.
     Private Sub tvLeft_NodeClick(ByVal node As VB6Node) Handles tvLeft.NodeClick
@@ -413,7 +413,7 @@ Partial Friend Class eLock2_frmLockUser
         Dim index As Short
         Printer6.FontBold = True
 
-        ' Bug# 43 Wide Group report 6/12/07
+        ' Wide Group report 6/12/07
         ' Removed long lock name, group name and lock lock-type 5/23/94
         If bMultiColumn Then
             For index = 1 To 7
@@ -522,10 +522,9 @@ Partial Friend Class eLock2_frmLockUser
                 Next ksj
                 strPrintString.Append("|")
 
-                'Bug 14036
                 Printer6.PrintLine(strPrintString.ToString())
 
-                ' Bug# 43 Wide Group report 6/12/07
+                ' Wide Group report 6/12/07
                 If AddToLineCnt(1, lineNum, page) Then
                     PrintGroupLockHeader(True)
                     PrintGroupLockColumnHeader(bMultiColumn)
@@ -534,11 +533,10 @@ Partial Friend Class eLock2_frmLockUser
                 strPrintString.Clear()
             Next jj
         Else
-            'Bug# 43 Wide Group Report 6/13/07
+            'Wide Group Report 6/13/07
             For i = 0 To lastLockIdx
-                'Bug 14036
                 Printer6.PrintLine("| " & PadString(arrLock(i), 15, " ", 1) & "|")
-                ' Bug# 43 Wide Group report 6/12/07
+                ' Wide Group report 6/12/07
                 If AddToLineCnt(1, lineNum, page) Then
                     PrintGroupLockHeader(True)
                     PrintGroupLockColumnHeader(bMultiColumn)
@@ -659,7 +657,7 @@ Partial Friend Class eLock2_frmLockUser
                     strPrintString.Append("|")
                     Printer6.PrintLine(strPrintString.ToString())
 
-                    ' Bug# 43 Wide Group report 6/12/07
+                    ' Wide Group report 6/12/07
                     If AddToLineCnt(1, iLineNum, iPage) Then
                         PrintGroupUserHeader(True)
                         PrintGroupUserColumnHeader(bMultiColumn)
@@ -672,7 +670,7 @@ Partial Friend Class eLock2_frmLockUser
                     Printer6.PrintLine("| " & PadString(arrUsername(index), 15, " ", 1) & "| " & PadString(arrFullName(index), _
                                                                                                  20, " ", 1) & "|")
 
-                    ' Bug# 43 Wide Group report 6/12/07
+                    ' Wide Group report 6/12/07
                     ' Check the line lenght against the bottom margin before printing,
                     ' re-adjust margin after printing
                     If AddToLineCnt(1, iLineNum, iPage) Then
@@ -748,7 +746,7 @@ Partial Friend Class eLock2_frmLockUser
     'Modification History:
     '   DATE        DESCRIPTION
     '   Unknown     Original version
-    '   05/10/06    Bug 13965 - removed the rclick variable
+    '   05/10/06    Removed the rclick variable
     '               Handle Narc scenarios when adding all
     '               Improved handling of all select controls
     '==============================================================================

@@ -649,7 +649,7 @@ Cleanup:
         ' dots are processed in mdiForm's TCPSCKT() sub
         If StrHelper.IsNothingOrEmpty(LSN) Then Exit Sub
 
-        'bug # LV-1434 thinking lock unicity is messing with this...
+        'thinking lock unicity is messing with this...
         'sending request to connected lock, even if the lock has been found elsewhere
         modLockServ.UpdateLockSn(LSN, LockRequestToSend.SendLogs, False)
 

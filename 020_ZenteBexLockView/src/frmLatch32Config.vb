@@ -1246,8 +1246,8 @@ SetCheckedState:
                 '    thus disallows 0, if has to be zero, disallow negative as well
                 Throw New Exception("Lock open time must be a value between " & MyLock.minOpenTime() & " and 64800 seconds (inclusive).")
             End If
-            ' LVSWE-6892 - snap.on does not relock automatically, so allow for infinite open time
-            ' LVSWE-6985 - snap.on cannot create an open time less than relock alarm time
+            ' snap.on does not relock automatically, so allow for infinite open time
+            ' snap.on cannot create an open time less than relock alarm time
             If IsLockUserOpen And MyLock.isGalletec Then
                 'galletec: if user open and relock time limit is not 0 and locktime is not 0,
                 'throw error if relock time is > than locktime

@@ -16,7 +16,7 @@ Imports ZenteBex.lvSysParamUtil.clsSysParamUtil
 ' 03/05/18   Add metro lock support, use proximity ID from lock
 ' 09/04/18   Use IxlaLix to support multiple prox formats
 ' 03/12/13   The code conversion tool didn't handle 'cmdOkay.Default = True statement.
-' 02/15/13   Corrected form closing behavior. Reference Navigator Issue # 1090
+' 02/15/13   Corrected form closing behavior.
 '********************************************************************************************************
 Partial Friend Class frmProxEntry
     Inherits VB6Form

@@ -713,7 +713,7 @@ SendEmpty:
         SendStatus("Storing Query Commands...")
         SetBlock(FwBlock.Mac, strtohex("at+rsi_mac?") & CmdStop, False)   'do own parse
         SetPBar(-91) ' Mac address delay
-        SetBlock(FwBlock.FwUpOk, strtohex("at+rsi_FWUPOK") & CmdStop, False)   'PIC-11099 Search FWUPOK block instead reading with GetBlock
+        SetBlock(FwBlock.FwUpOk, strtohex("at+rsi_FWUPOK") & CmdStop, False)   'Search FWUPOK block instead reading with GetBlock
         SetPBar(-91)
         SetBlock(FwBlock.FwVersion, strtohex("at+rsi_fwversion?") & CmdStop, False)
         SetPBar(-91) ' FW Version delay
