@@ -32,17 +32,17 @@ Public NotInheritable Class AccessRightController
             ' The batch operations below bypass the change tracker. Change detection is turned
             ' back on at the end.
             db.Configuration.AutoDetectChangesEnabled = False
-            Dim alcosss As List(Of Integer) = db.AccessRightsGroups.Where(Function(e) e.GroupID = GID And e.Deleted = False).Select(Function(e) e.LatchID).ToList
+            Dim groupLatchIds As List(Of Integer) = db.AccessRightsGroups.Where(Function(e) e.GroupID = GID And e.Deleted = False).Select(Function(e) e.LatchID).ToList
             ' These are latches that appear in access-right groups but are not in this group.
             ' The list may hold duplicates.
-            Dim alcdoorss As List(Of Integer) = db.AccessRightsGroups.Where(Function(e) Not alcosss.Contains(e.LatchID)).Select(Function(e) e.LatchID).ToList
+            Dim otherLatchIds As List(Of Integer) = db.AccessRightsGroups.Where(Function(e) Not groupLatchIds.Contains(e.LatchID)).Select(Function(e) e.LatchID).ToList
 
             ' Pending rights are dropped first. Then deleted rights on the group's latches are
             ' removed, so they can be inserted again as fresh rows.
             EFBatchOperation.For(db, db.AccessRights).Where(Function(e) UIDs.Contains(e.UserID) And e.Completed = False And e.Deleted = False).Delete()
-            EFBatchOperation.For(db, db.AccessRights).Where(Function(e) UIDs.Contains(e.UserID) And alcosss.Contains(e.LatchID) And e.Deleted = True).Delete()
-            EFBatchOperation.For(db, db.AccessRights).Where(Function(e) UIDs.Contains(e.UserID) And alcdoorss.Contains(e.LatchID)).Update(Function(f) f.Completed, Function(g) False)
-            EFBatchOperation.For(db, db.AccessRights).Where(Function(e) UIDs.Contains(e.UserID) And alcdoorss.Contains(e.LatchID)).Update(Function(f) f.Deleted, Function(g) True)
+            EFBatchOperation.For(db, db.AccessRights).Where(Function(e) UIDs.Contains(e.UserID) And groupLatchIds.Contains(e.LatchID) And e.Deleted = True).Delete()
+            EFBatchOperation.For(db, db.AccessRights).Where(Function(e) UIDs.Contains(e.UserID) And otherLatchIds.Contains(e.LatchID)).Update(Function(f) f.Completed, Function(g) False)
+            EFBatchOperation.For(db, db.AccessRights).Where(Function(e) UIDs.Contains(e.UserID) And otherLatchIds.Contains(e.LatchID)).Update(Function(f) f.Deleted, Function(g) True)
 
             Dim tGD As GroupDef = db.GroupDefs.FirstOrDefault(Function(e) e.GroupID = GID)
             If tGD IsNot Nothing Then
@@ -57,23 +57,23 @@ Public NotInheritable Class AccessRightController
             If db.AccessRightsGroups.Count(Function(e) e.GroupID = GID And e.Completed = False) > 0 Then
                 For Each uid As Integer In UIDs
                     ' A user with no UserDef row is handled as "EA".
-                    Dim tudtr As String = "EA"
-                    Dim tudef As UserDef = db.UserDefs.FirstOrDefault(Function(e) e.UserID = uid)
-                    If tudef IsNot Nothing Then
-                        tudtr = tudef.PINType
+                    Dim userPinType As String = "EA"
+                    Dim userDefRow As UserDef = db.UserDefs.FirstOrDefault(Function(e) e.UserID = uid)
+                    If userDefRow IsNot Nothing Then
+                        userPinType = userDefRow.PINType
                     End If
-                    Dim alassss As List(Of Integer)
-                    If tudtr = "EA" Then
-                        alassss = db.AccessRights.Where(Function(e) e.UserID = uid And alcdoorss.Contains(e.LatchID)).Select(Function(f) f.LatchID).ToList()
+                    Dim candidateLatchIds As List(Of Integer)
+                    If userPinType = "EA" Then
+                        candidateLatchIds = db.AccessRights.Where(Function(e) e.UserID = uid And otherLatchIds.Contains(e.LatchID)).Select(Function(f) f.LatchID).ToList()
                     Else
-                        alassss = db.AccessRightsGroups.Include("Lock").Where(Function(e) e.GroupID = GID And e.Deleted = False And e.Lock IsNot Nothing).Select(Function(f) f.LatchID).ToList()
+                        candidateLatchIds = db.AccessRightsGroups.Include("Lock").Where(Function(e) e.GroupID = GID And e.Deleted = False And e.Lock IsNot Nothing).Select(Function(f) f.LatchID).ToList()
                     End If
-                    Dim alaaccrig As List(Of Integer) = (db.AccessRights.Where(Function(e) e.UserID = uid And alassss.Contains(e.LatchID)).Select(Function(f) f.LatchID)).ToList
+                    Dim heldLatchIds As List(Of Integer) = (db.AccessRights.Where(Function(e) e.UserID = uid And candidateLatchIds.Contains(e.LatchID)).Select(Function(f) f.LatchID)).ToList
                     ' Only latches the user holds no right for are inserted, so no duplicate
                     ' rights are created.
-                    Dim alcosps As List(Of Latch) = db.Latches.Where(Function(e) alassss.Contains(e.LatchID) And Not alaaccrig.Contains(e.LatchID)).ToList
+                    Dim latchesToAdd As List(Of Latch) = db.Latches.Where(Function(e) candidateLatchIds.Contains(e.LatchID) And Not heldLatchIds.Contains(e.LatchID)).ToList
                     Dim acrTooAdd As New List(Of AccessRight)
-                    For Each cdo As Latch In alcosps
+                    For Each cdo As Latch In latchesToAdd
                         acrTooAdd.Add(New AccessRight With {.UserID = uid, .LockSN = cdo.LockSN, .SlotNum = 99999, .LatchID = cdo.LatchID, .Deleted = False, .Completed = False, .Changed = True})
                     Next
                     EFBatchOperation.For(db, db.AccessRights).InsertAll(acrTooAdd)

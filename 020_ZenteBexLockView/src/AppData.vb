@@ -227,10 +227,10 @@ Public Class NarcIdSettingsFwIndicators
     ''' Text shown on the collapsed grid row. It is empty when both indicators are off.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Dim dummy As New List(Of String)
-        If Beep Then dummy.Add("Beep")
-        If Flash Then dummy.Add("Screen Flash")
-        Return String.Join(", ", dummy)
+        Dim indicators As New List(Of String)
+        If Beep Then indicators.Add("Beep")
+        If Flash Then indicators.Add("Screen Flash")
+        Return String.Join(", ", indicators)
     End Function
 
 End Class

@@ -122,8 +122,8 @@ Friend Class frmAddNewDSN
         ' becomes "LockView5-Sales".
         If InStr(sAddedNewDSN, "LockView5-") = 0 Then sAddedNewDSN = "LockView5-" & txtDSNName.Text
 
-        Dim ohYeah As New Diagnostics.ProcessStartInfo
-        ohYeah.FileName = "CreateAccessODBC"
+        Dim startInfo As New Diagnostics.ProcessStartInfo
+        startInfo.FileName = "CreateAccessODBC"
         ' The form closes even when this fails, and sAddedNewDSN keeps the name.
         If Not CreateAccessODBC(sAddedNewDSN, txtFilename.Text) Then MessageBox.Show("Failed to Create ODBC Entry for the DSN", "Sorry...")
 

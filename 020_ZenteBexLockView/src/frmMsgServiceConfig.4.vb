@@ -203,14 +203,14 @@ Partial Friend Class frmMsgServiceConfig
     End Function
 
     Private Sub SSTab1_Click(ByRef prevTab As Short) Handles SSTab1.Click
-        Static aaa As Boolean
+        Static inTabClick As Boolean
 
         ' The static flag stops this handler from running inside itself. Setting SSTab1.Tab below
         ' raises Click again, and the nested call must return at once instead of prompting a
         ' second time. It also returns before Form_Activate sets _activated, so the tab chosen
         ' during activation never prompts.
-        If aaa Or Not _activated Then Exit Sub
-        aaa = True
+        If inTabClick Or Not _activated Then Exit Sub
+        inTabClick = True
 
         ' if user changes tabs with unsaved changes, ask whether to save, discard
         '  or stay on the old tab
@@ -231,7 +231,7 @@ Partial Friend Class frmMsgServiceConfig
                 End If
             End If
         End If
-        aaa = False
+        inTabClick = False
     End Sub
 
 #End Region
