@@ -90,14 +90,11 @@ Public NotInheritable Class NarcIdController
     End Function
 
     Public Shared Function GetContainers(db As lvupdate.Models.ContextSQL.ContextSql) As IQueryable(Of lvupdate.Models.ContextSQL.Container)
-        Dim q = From container In db.Containers Where container.Deleted = False Order By container.ContainerName
-        Return q
+        Return From container In db.Containers Where container.Deleted = False Order By container.ContainerName
     End Function
 
     Public Shared Function GetDrugs(db As lvupdate.Models.ContextSQL.ContextSql) As IQueryable(Of lvupdate.Models.ContextSQL.Drug)
-        Dim q = From drug In db.Drugs Where drug.Deleted = False
-
-        Return q
+        Return From drug In db.Drugs Where drug.Deleted = False
     End Function
     ''' <summary>
     ''' Runs at once with ToList, unlike the deferred queries above.

@@ -280,7 +280,7 @@ errHandler:
         ' In mode 2, selecting a latch after the first also adds sibling latch 1. Removing latch 1
         ' removes every sibling after it.
         If m_LVmode = 2 Then       '* UnivAdmin - wants only to select the ref-counted 1st latch:
-            If CBool(bSelected And LatchNum > 1) Then      '*---- > 1, check for selecting 1st latch
+            If bSelected And LatchNum > 1 Then      '*---- > 1, check for selecting 1st latch
                 n = clickedNode
                 While Not IsNothing(n.Previous)
                     n = n.Previous
@@ -292,7 +292,7 @@ errHandler:
                     m_coltvMultisel.Add(n.Index, "K" & CStr(n.Index))
                     n.BackColor = SystemColors.Highlight
                 End If
-            ElseIf CBool(bDeselected And LatchNum = 1) Then        '*---- == 1, check for de-selecting or clearing selection 
+            ElseIf bDeselected And LatchNum = 1 Then        '*---- == 1, check for de-selecting or clearing selection 
                 n = clickedNode
                 While Not IsNothing(n.Next)
                     n = n.Next
@@ -300,7 +300,7 @@ errHandler:
                 End While
             End If
         ElseIf m_LVmode = 3 Then   '* mainCartPlusAdmin - wants to select/de-select all
-            If CBool(bSelected And LatchNum = 1) Then         '*---- == 1, check only for POSITIVE (+ctrl) Click (else just want to add the clicked lock)
+            If bSelected And LatchNum = 1 Then         '*---- == 1, check only for POSITIVE (+ctrl) Click (else just want to add the clicked lock)
                 n = clickedNode
                 On Error Resume Next
                 While Not IsNothing(n.Next)
@@ -308,7 +308,7 @@ errHandler:
                     m_coltvMultisel.Add(n.Index, "K" & CStr(n.Index))
                     n.BackColor = SystemColors.Highlight
                 End While
-            ElseIf CBool(bDeselected And LatchNum > 1) Then        '*---- > 1, assure works for de/selecting 1st latch as well
+            ElseIf bDeselected And LatchNum > 1 Then        '*---- > 1, assure works for de/selecting 1st latch as well
                 n = clickedNode
                 While Not IsNothing(n.Previous)
                     n = n.Previous

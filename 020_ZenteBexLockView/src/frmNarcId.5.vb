@@ -47,8 +47,7 @@ Partial Public Class frmNarcId
     End Function
     Private Async Function LoadDrugs() As Task(Of List(Of DrugWithLatestStatus))
         Using _dbContext = New ContextSql
-            Dim drugs = NarcIdController.GetDrugsNew(_dbContext)
-            Return drugs
+            Return NarcIdController.GetDrugsNew(_dbContext)
 
         End Using
     End Function

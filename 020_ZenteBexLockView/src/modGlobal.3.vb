@@ -96,8 +96,7 @@ Partial Public Module modGlobal
     End Sub
 
     Public Function GetJcObjectFromLocksProxy(lsn As String) As ZenteBex.JColDLL.jCollection
-        Dim retVal As ZenteBex.JColDLL.jCollection = _lvu.GetJcObjectFromLocks(lsn)
-        Return retVal
+        Return _lvu.GetJcObjectFromLocks(lsn)
     End Function
 
     Public Sub HardDeleteAllUsers()

@@ -89,7 +89,7 @@ Module modNetwModuleComm
                 nRet += 10
                 Dim idx1 As String = Hex2(CType(nRet, Int16))
                 nRet += 5
-                Dim idx2 As Int32 = CType(nRet, Int32)
+                Dim idx2 As Int32 = nRet
 
                 Select Case connState
 
