@@ -460,7 +460,7 @@ Partial Friend Class eLock2_frmReadWrite
     ''' </summary>
     Private Sub ShowAutoArchive()
         Try
-            Dim autoArchiveInterval As Short = Val(DbKeyUpsert("AAInterval", 365))
+            Dim autoArchiveInterval As Short = Val(DbKeyUpsert("AAInterval", AAINTERVAL_DEFAULT))
             txtAutoArchive.Text = Abs6(autoArchiveInterval)
             If Val(autoArchiveInterval) > 0 Then chkAutoArchive.Checked = True Else chkAutoArchive.Checked = False
 
@@ -481,7 +481,7 @@ Partial Friend Class eLock2_frmReadWrite
             ' A value beyond the Short range throws. The error is logged and nothing is saved.
             Dim autoArchiveInterval As Short = Abs6(Val(txtAutoArchive.Text))
             ' Zero or non-numeric text falls back to 365 days.
-            If autoArchiveInterval = 0 Then autoArchiveInterval = 365
+            If autoArchiveInterval = 0 Then autoArchiveInterval = AAINTERVAL_DEFAULT
             If Not chkAutoArchive.Checked Then autoArchiveInterval = -autoArchiveInterval
 
             SettingsHelper.DbSet("AAInterval", autoArchiveInterval)

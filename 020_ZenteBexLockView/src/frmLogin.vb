@@ -217,7 +217,7 @@ Partial Friend Class frmLogin
                 ' Only non-Access databases are checked. A missing ScriptLevel reads as "500",
                 ' which is below 553, so that database is reported as needing an upgrade. A
                 ' non-numeric value makes CShort throw, and cmdOK_Click's Catch reports it.
-                If CShort(SettingsHelper.DbGet("ScriptLevel", "500")) < 553 Then
+                If CShort(SettingsHelper.DbGet("ScriptLevel", "500")) < MinScriptLevel Then
                     ModalMsgError("The database defined in DSN '" & Dsn & "' requires an upgrade." & vbCrLf & vbCrLf &
                                   "Close Lockview immediately and run the Db Update script" & vbCrLf &
                                   "provided with the install/upgrade package.")

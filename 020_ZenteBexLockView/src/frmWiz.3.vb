@@ -599,8 +599,8 @@ L_ExitPoint:
 
     Private Sub Form_Load() Handles MyBase.Load
         bActive = False
-        Me.Top = 1200          ' wouldn't want this form obscuring frmMain menu options 
-        Me.Left = 2100
+        Me.Top = WIZARDTOP          ' wouldn't want this form obscuring frmMain menu options 
+        Me.Left = WIZARDLEFT
         cTVMSAccess = New cTvMultiSel
         cTVMSNoAccess = New cTvMultiSel
         cTVMSAccess.Init(tvAccess)
