@@ -46,7 +46,13 @@ Public Class AssessmentReport
     Dim xlApp As New Excel.Application
     ' Stops Excel from prompting, e.g. when the template sheet is deleted.
     xlApp.DisplayAlerts = False
-    Dim xlWorkbook As Excel.Workbook = xlApp.Workbooks.Open(fileName)
+    Dim xlWorkbook As Excel.Workbook = Nothing
+    Try
+      xlWorkbook = xlApp.Workbooks.Open(fileName)
+    Catch
+      xlApp.Quit()
+      Throw
+    End Try
     Try
       ' The template must contain a sheet named "Report" with the named ranges Title,
       ' TotalLines, LinesOfCode, CyclomaticIndex, SupportedControls, UnsupportedControls and
@@ -101,10 +107,11 @@ Public Class AssessmentReport
   ''' </summary>
   Private Sub ExtractDefaultAssessmentTemplateToPath(ByVal destPath As String)
     Dim buf() As Byte
-    Dim strm As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("DorteTia.VBMigrationEngine.AssessmentReportTemplate.xls")
-    ReDim buf(CInt(strm.Length - 1))
-    strm.Read(buf, 0, CInt(strm.Length))
-    My.Computer.FileSystem.WriteAllBytes(destPath, buf, False)
+    Using strm As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("DorteTia.VBMigrationEngine.AssessmentReportTemplate.xls")
+      ReDim buf(CInt(strm.Length - 1))
+      strm.Read(buf, 0, CInt(strm.Length))
+      My.Computer.FileSystem.WriteAllBytes(destPath, buf, False)
+    End Using
   End Sub
 
   ''' <summary>
