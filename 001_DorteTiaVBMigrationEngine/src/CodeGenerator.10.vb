@@ -20,8 +20,9 @@ Partial Public Class CodeGenerator
          ' Missing brackets are added, so "Serializable" becomes "<Serializable>".
          If Not attribText.StartsWith("<") Then attribText = "<" & attribText
          If Not attribText.EndsWith(">") Then attribText &= ">"
+         If sameLine AndAlso builder.Length > 0 Then builder.Append(" ")
          builder.Append(attribText)
-         If sameLine Then Exit For
+         If sameLine Then Continue For
          ' The line continuation lets the next attribute or the declaration follow on the next
          ' line.
          builder.AppendLine(" _")
@@ -87,7 +88,7 @@ Partial Public Class CodeGenerator
       Dim interfaceName As String = currSymbol.Name.Remove(pos)
       Dim memberName As String = currSymbol.Name.Substring(pos + 1)
 
-      If Not ProjectItem.ImplementedWellKnownInterfaces.ContainsKey(interfaceName) Then Return True
+      If Not ProjectItem.ImplementedWellKnownInterfaces.ContainsKey(interfaceName) Then Return False
 
       If EqualStrings(interfaceName, "ObjectControl") AndAlso
          currSymbol.ParametersCount = 0 AndAlso ProjectItem.IsMtsClass Then
