@@ -1179,7 +1179,7 @@ Partial Public Class CodeGenerator
 
         ' The list is drained after each statement so entries never carry over.
         While NeedSetDefaultMember.Count > 0
-            AppendWarning(VB6WarningID.CompilerOptionsIgnored, NeedSetDefaultMember(0))
+            AppendWarning(VB6WarningID.DefaultMemberNotCalled, NeedSetDefaultMember(0))
             NeedSetDefaultMember.RemoveAt(0)
         End While
 
