@@ -91,7 +91,11 @@ Partial Public Class CodeGenerator
                 ' The text opens the method body and declares the VB parameter as a local
                 ' wrapping the construct string, so the converted body can follow it.
                 text = OutputCode.FormatCode("protected override void Construct(string comPlusConstructString)§n{§n§tVB6ObjectConstruct §0 = new VB6ObjectConstruct(comPlusConstructString);§n", currSymbol.Symbols(0).NetName)
+            Else
+                Return False
             End If
+        Else
+            Return False
         End If
 
         Return True
@@ -134,7 +138,7 @@ Partial Public Class CodeGenerator
 
             Dim argumentTypes As String = eventMatch.Groups("pars").Value
             Dim returnTypeName As String = eventMatch.Groups("type").Value
-            eventSourceName = eventMatch.Groups("itf").Value
+            If String.IsNullOrEmpty(eventSourceName) Then eventSourceName = eventMatch.Groups("itf").Value
             eventName = eventMatch.Groups("name").Value
 
             ' Explicit implementations in C# take no access modifier.
@@ -285,7 +289,7 @@ Partial Public Class CodeGenerator
         OutputCode.AppendCode(newText, "public delegate void §0(§1);§n§n", delegateName, paramDefs)
         OutputCode.AppendCode(newText, "public class §0 : VB6EventDispatcherBase§n{§n§n",
                               delegateName.Replace("EventHandler", "EventDispatcher"))
-        OutputCode.AppendCode(newText, "§tdelegate void ArrayEventHandler(ref short _index, §0);§n§n", paramDefs)
+        OutputCode.AppendCode(newText, "§tdelegate void ArrayEventHandler(ref short _index§0);§n§n", If(paramDefs.Length > 0, ", " & paramDefs, ""))
 
         OutputCode.AppendCode(newText, "§tpublic override void Dispatch(Delegate _handler, short _index, params object[] _args)§n§t{§n")
 
@@ -294,7 +298,7 @@ Partial Public Class CodeGenerator
         ' handler that receives the index by reference before the event arguments.
         OutputCode.AppendCode(newText, "§t§tif (_index < 0)§n")
         OutputCode.AppendCode(newText, "§t§t§t((§0)_handler).Invoke(§1);§n§t§telse§n", delegateName, paramNames)
-        OutputCode.AppendCode(newText, "§t§t§t((ArrayEventHandler)_handler).Invoke(ref _index, §0);§n§n", paramNames)
+        OutputCode.AppendCode(newText, "§t§t§t((ArrayEventHandler)_handler).Invoke(ref _index§0);§n§n", If(paramNames.Length > 0, ", " & paramNames, ""))
         OutputCode.AppendCode(newText, paramReturns)
         OutputCode.AppendCode(newText, "§t}§n§n")
 
@@ -304,7 +308,7 @@ Partial Public Class CodeGenerator
         OutputCode.AppendCode(newText, paramCopies)
         OutputCode.AppendCode(newText, "§t}§n§n")
 
-        OutputCode.AppendCode(newText, "§tpublic static void Raise(IVB6Component sender, string eventName, §0)§n§t{§n", paramDefs)
+        OutputCode.AppendCode(newText, "§tpublic static void Raise(IVB6Component sender, string eventName§0)§n§t{§n", If(paramDefs.Length > 0, ", " & paramDefs, ""))
         OutputCode.AppendCode(newText, "§t§tobject[] _args = { §0 };§n", paramList)
         OutputCode.AppendCode(newText, "§t§tVB6Utils.DispatchEvent(sender, eventName, _args);§n")
         OutputCode.AppendCode(newText, paramCopies)
