@@ -516,7 +516,7 @@ Partial Public Class CodeGenerator
                         ' In a class that generates an interface, a public field becomes an
                         ' interface property implemented over a private backing field. When the
                         ' optional "new" group matches, the getter creates the object lazily.
-                        Dim propertyMatch As Match = Regex.Match(symbolText, "^\s*public\s+(?<type>\S+)\s+(?<name>\S+)(/s*=/s*(?<new>new))?$", RegexOptions.IgnoreCase)
+                        Dim propertyMatch As Match = Regex.Match(symbolText, "^\s*public\s+(?<type>\S+)\s+(?<name>\S+)(\s*=\s*(?<new>new))?$", RegexOptions.IgnoreCase)
                         Dim symbolName As String = propertyMatch.Groups("name").Value
                         Dim typeName As String = propertyMatch.Groups("type").Value
 
@@ -1645,7 +1645,7 @@ Partial Public Class CodeGenerator
                         ' A VB6Variant loop variable gets a "_var" alias that is wrapped with
                         ' CVar. It is declared inside the loop unless the variable is tagged as
                         ' exclusive.
-                        aliasAffectationText = IIf(Not isVariableTagged, "§n§tVB6Variant §1 = §h.CVar(§1§2);", "§n§t§1 = §h.CVar(§1§2);")
+                        aliasAffectationText = IIf(Not isVariableTagged, "§n§t§1 = §h.CVar(§1§2);", "§n§tVB6Variant §1 = §h.CVar(§1§2);")
 
                     Case ForeachVariableIsAssigned(statIndex, stat.Arguments(0).Symbol)
                         aliasValue = "_var"
