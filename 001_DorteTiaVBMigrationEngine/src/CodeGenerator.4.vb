@@ -203,11 +203,11 @@ Partial Public Class CodeGenerator
         ' don't do anything if we are not in inline On Error Resume Next mode
         If Not ConvertOnErrorResumeNextToLambdas Then Return outputText
 
-        ' don't wrap if there is a possible byref parameter
-        Dim normalTryBlock As Boolean = Not UsesByrefParameters(outputText)
-
         ' add the pre- and post-assignments before the statement
         outputText = GetTemporaryVariablePreAssignmentsCS() & outputText & GetTemporaryVariablePostAssignmentsCS()
+
+        ' don't wrap if there is a possible byref parameter
+        Dim normalTryBlock As Boolean = Not UsesByrefParameters(outputText)
 
         ' The pre- and post-assignments are now inside the wrapper, so they run under the same
         ' error suppression as the statement. They have also been cleared from ProjectItem, so the
