@@ -418,8 +418,9 @@ Partial Public Class CodeGenerator
         If resultTypeName = "bool" Then
             If negateIt Then
                 Dim boolNeg As String = TranslateHelpersCS.EmbedInParenthesisIfNecessaryCS(result, False)
-                If result.StartsWith("!") Then
-                    result = result.Substring(1).TrimStart()
+                Dim negRest As String = If(result.StartsWith("!"), result.Substring(1).TrimStart(), Nothing)
+                If negRest IsNot Nothing AndAlso TranslateHelpersCS.EmbedInParenthesisIfNecessaryCS(negRest, False) = negRest Then
+                    result = negRest
                 Else
                     result = "!" & boolNeg
                 End If
