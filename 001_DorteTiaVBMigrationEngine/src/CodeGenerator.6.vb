@@ -64,7 +64,7 @@ Partial Public Class CodeGenerator
 
          ' Add default case statement:
          '
-         AppendCode(code, "§tdefault:§n§t§tif (§0 <= 255)§n§t§t§tgoto §1;§n",
+         AppendCode(code, "§tdefault:§n§t§tif (§0 >= 0 && §0 <= 255)§n§t§t§tgoto §1;§n",
             valueText, defaultLabel)
 
          ' Throw an error for values out of range:
