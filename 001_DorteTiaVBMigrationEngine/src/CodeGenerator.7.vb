@@ -708,7 +708,7 @@ Partial Public Class CodeGenerator
                      ' fix last line of header
                      If j = lastIERow Then
                         Dim prevLine As String = lines(prevIERow)
-                        prevLine = prevLine.Remove(prevLine.Length - 1) & OutputCode.FormatCode("§n);")
+                        lines(prevIERow) = prevLine.Remove(prevLine.Length - 1) & OutputCode.FormatCode("§n);")
                      End If
 
                   ElseIf j < lastIERow Then
@@ -776,7 +776,7 @@ Partial Public Class CodeGenerator
 
       ' String literals are matched whole, so words inside quotes are not translated. C# casts are
       ' kept, and any other text is copied one character at a time.
-      For Each tokenMatch As Match In Regex.Matches(code, """.*?""|\((bool|byte|short|int|float|double|decimal|string|DateTime)\)|(?<op>And|Or|Not|Mod)|(?<id>\w+(\.\w+)*)|.+?", RegexOptions.IgnoreCase)
+      For Each tokenMatch As Match In Regex.Matches(code, """.*?""|\((bool|byte|short|int|float|double|decimal|string|DateTime)\)|(?<op>\b(?:And|Or|Not|Mod)\b)|(?<id>\w+(\.\w+)*)|.+?", RegexOptions.IgnoreCase)
          ' Start current code with current match
          Dim currentCode As String = tokenMatch.Value
 
