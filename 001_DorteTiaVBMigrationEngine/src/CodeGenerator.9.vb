@@ -619,8 +619,10 @@ Partial Public Class CodeGenerator
                     arraySubType = "Currency"
                 Case "string"
                     arraySubType = "BStr"
-                Case "object", "variant"
+                Case "object"
                     arraySubType = "IDispatch"
+                Case "variant"
+                    arraySubType = "Struct"
             End Select
             If arraySubType.Length > 0 Then
                 param += ", ArraySubType:=§0UnmanagedType.§3"
