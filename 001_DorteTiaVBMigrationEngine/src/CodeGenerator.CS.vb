@@ -427,7 +427,7 @@ SkipSpecialTreatment:
                 result = OutputCode.FormatCode("§0 = §h.SetFontWeight(§0, §1)", DeleteFromEnd(dest.Substring(sz + 1), 1), source)
             End If
 
-        ElseIf dest.StartsWith(TranslateHelpers.VB6HelpersClassName & "GetPictureHandle(") AndAlso source.StartsWith(TranslateHelpers.VB6HelpersClassName & "GetPictureHandle(") Then
+        ElseIf dest.StartsWith(TranslateHelpers.VB6HelpersClassName & ".GetPictureHandle(") AndAlso source.StartsWith(TranslateHelpers.VB6HelpersClassName & ".GetPictureHandle(") Then
             ' Unwrap the picture handle on both sides of the assignment
             Dim objPicDest = Regex.Match(dest, "^\w+\.GetPictureHandle\((?<arg>.+?)\)$", RegexOptions.IgnoreCase)
             Dim objPicSource = Regex.Match(source, "^\w+\.GetPictureHandle\((?<arg>.+?)\)$", RegexOptions.IgnoreCase)
@@ -452,8 +452,8 @@ SkipSpecialTreatment:
                             ' Retrieve the default member of the source type
                             srcDefault = sourceType.TypeSymbol.GetDefaultSymbol(Nothing, False)
                             If srcDefault IsNot Nothing AndAlso srcDefault.ParametersCount = 0 AndAlso
-                                        srcDefault.EvalTypeSymbol(ProjectItem) IsNot Nothing AndAlso destDefault.TypeSymbol.Name <> "Object" Then
-                                If destDefault.IsAssignableFrom(sourceType, argKind) Then
+                                        srcDefault.EvalTypeSymbol(ProjectItem) IsNot Nothing AndAlso srcDefault.TypeSymbol.Name <> "Object" Then
+                                If destDefault.IsAssignableFrom(srcDefault, argKind) Then
                                     result = OutputCode.FormatCode("§0.§1 = §2", dest, destDefault.NetName, source)
                                     If result.EndsWith("." & srcDefault.NetName) = False Then
                                         result &= "." & srcDefault.NetName
