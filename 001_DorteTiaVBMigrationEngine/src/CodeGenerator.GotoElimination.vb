@@ -118,7 +118,7 @@ Partial Public Class CodeGenerator
       Next
 
       ' add else clause
-      OutputCode.AppendCode(sb, "§tCase Is <= 0, Is <= 255: GoTo §0§n", returnLabel)
+      OutputCode.AppendCode(sb, "§tCase 0 To 255: GoTo §0§n", returnLabel)
       OutputCode.AppendCode(sb, "§tCase Else: Err.Raise(5)§n")
       OutputCode.AppendCode(sb, "End Select§n")
 
@@ -135,7 +135,7 @@ Partial Public Class CodeGenerator
       If OutputMode = MigrationMode.Off OrElse CurrentBlockRemoveMode = MigrationMode.On Then
          mode = MigrationMode.Off
 
-      ElseIf OutputMode = MigrationMode.Remarks OrElse CurrentBlockRemoveMode = MigrationMode.On Then
+      ElseIf OutputMode = MigrationMode.Remarks OrElse CurrentBlockRemoveMode = MigrationMode.Remarks Then
          mode = MigrationMode.Remarks
 
       ElseIf StartOfUnreachableCode OrElse InsideUnreachableCode Then
