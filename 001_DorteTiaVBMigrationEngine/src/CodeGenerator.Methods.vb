@@ -368,7 +368,7 @@ Partial Public Class CodeGenerator
         Dim fileName As String
         Dim includeSymb As VBSymbol
         Select Case pragmaSymb.Name
-            Case "addreference", "addprojectreference", "addsourcefile", "adddatafile", "adddisposabletype"
+            Case "addreference", "addprojectreference", "addsourcefile", "adddatafile"
                 'passa al progetto
                 Project.ProcessPragma(pragmaSymb, True, Nothing)
 
@@ -382,7 +382,7 @@ Partial Public Class CodeGenerator
 
             Case "replacestatement"
                 'rimuove la linea corrente di codice e lo sostituisce
-                EmitCode(TranslateHelpers.Unquote(pragmaSymb.Text & vbCrLf))
+                EmitCode(TranslateHelpers.Unquote(pragmaSymb.Text) & vbCrLf)
                 IgnoreNextStatement = True
                 'se il codice ha una dichiarazione di una function/sub, la usa per generare la signature lato C#
                 If Regex.IsMatch(pragmaSymb.Text, "\b(Sub|Function)\b", RegexOptions.IgnoreCase) Then
@@ -407,6 +407,8 @@ Partial Public Class CodeGenerator
                 OutputModeScope = CInt(pragmaSymb.Arguments(1))
 
             Case "adddisposabletype"
+                'passa al progetto
+                Project.ProcessPragma(pragmaSymb, True, Nothing)
                 'forza la risoluzione del tipo
                 includeSymb = ProjectItem.FindSymbol(pragmaSymb.Arguments(0), Nothing, True, Nothing, "")
                 If includeSymb Is Nothing Then
