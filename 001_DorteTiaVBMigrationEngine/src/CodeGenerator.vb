@@ -313,7 +313,7 @@ Partial Public Class CodeGenerator
 
         If ProjectItem.Component.IsSimpleBoundClass() Then
             EmitCode("#region IVB6SimpleBoundClass members§n§n")
-            EmitCode("public event BoundPropertyChangedEventHandler BoundPropertyChanged;§n§npublic virtual bool CanPropertyChange(string propertyName)§n{§n§t// Changing a bound property is always allowed§n§treturn true;§n}§n§npublic virtual void PropertyChanged(string propertyName)§n{§n§tBoundPropertyChanged(this, new BoundPropertyChangedEventArgs(propertyName));§n}§n§n")
+            EmitCode("public event BoundPropertyChangedEventHandler BoundPropertyChanged;§n§npublic virtual bool CanPropertyChange(string propertyName)§n{§n§t// Changing a bound property is always allowed§n§treturn true;§n}§n§npublic virtual void PropertyChanged(string propertyName)§n{§n§tif (BoundPropertyChanged != null)§n§t§tBoundPropertyChanged(this, new BoundPropertyChangedEventArgs(propertyName));§n}§n§n")
             EmitCode("#endregion§n§n")
         End If
 
