@@ -171,7 +171,7 @@ Partial Public Class CodeGenerator
 
         If Not generateGetSetMethods Then propertyText.Append(inLineText)
 
-        If scopeText <> "" OrElse byRefText <> "" Then
+        If Not generateGetSetMethods AndAlso (scopeText <> "" OrElse byRefText <> "") Then
             ' Removes the 7 characters of "public " so the modifiers from GetModifiersText(True)
             ' replace it.
             If inLineText.StartsWith("public ") Then inLineText = inLineText.Substring(7).TrimStart
