@@ -60,7 +60,7 @@ Partial Public Class ExpressionConverter
 	Function CoerceEnumToIntCS(ByRef text As String, ByRef resultTypeName As String, Optional otherType As String = "") As String
 		If IsEnumTypeNameCS(resultTypeName) Then
 			resultTypeName = "int"
-			text = $"(int){text}"
+			text = $"(int){EmbedInParenthesisIfNecessaryCS(text, False)}"
 		ElseIf resultTypeName = "bool" Then
 			' A bool meeting another bool or object operand stays bool.
 			If Not IsAnyOf(otherType, "bool", "object") Then
