@@ -207,7 +207,7 @@ Partial Public Class ExpressionConverter
                End If
             End If
 
-         Case "Integer", "Long"
+         Case "Integer"
 
             If value < Integer.MinValue OrElse Integer.MaxValue < value Then
                ' A Color source is left as it is for an integer target.
@@ -364,7 +364,7 @@ Partial Public Class ExpressionConverter
          text = "-0x" & Hex(Val(text.Substring(1)))
       ElseIf text.EndsWith("%") Then
          If text.StartsWith("-") Then
-            text = "(short)(§0)".FormatCode(text)
+            text = "(short)(§0)".FormatCode(text.DeleteFromEnd(1))
          Else
             ' A non-negative Integer literal becomes a short cast, so 5% gives (short)5.
             text = "(short)" & text.DeleteFromEnd(1)
@@ -503,7 +503,7 @@ Partial Public Class ExpressionConverter
       End If
 
       If prefix.StartsEndsWith("(", ")") Then
-         prefix = "(" & prefix.Substring(1, prefix.Length - 2)
+         prefix = prefix.Substring(1, prefix.Length - 2)
       End If
 
       Return "(§0) §1".FormatCode(prefix, argText)
