@@ -42,6 +42,9 @@ Partial Public Class ExpressionConverter
                 End If
             End If
 
+            ' Arguments past the declared parameters have no slot to record
+            If index >= paramCount Then Continue For
+
             ' Don't consider missing values
             If arg.Symbol Is VBSymbol.MissingValueSymbol Then
                 ' A missing value keeps whatever kind its slot already holds, and is not
@@ -505,12 +508,12 @@ Partial Public Class ExpressionConverter
                     typeNameTo = "Icon" Then
                 argText = WrapArgumentText("§h.BitmapToIcon", argText, Nothing, "")
             ElseIf typeNameTo = "Icon" AndAlso StartsEndsWith(argText, FormatCode("§h.LoadPicture("), ")") Then
-                ' Only a single-argument LoadPicture call is rewritten, with its first token
-                ' replaced by an Icon construction. A call with a comma is left as it is.
+                ' Only a single-argument LoadPicture call is rewritten, with the helper call
+                ' before its parenthesis replaced by an Icon construction. A call with a comma is
+                ' left as it is.
                 Dim tokens As String() = ParseHelpers.GetTokens(argText, True)
                 If ParseHelpers.FindToken(tokens, 0, ",") < 0 Then
-                    tokens(0) = "new System.Drawing.Icon()"
-                    argText = String.Join("", tokens)
+                    argText = "new System.Drawing.Icon" & argText.Substring(argText.IndexOf("("c))
                 End If
 
             ElseIf typeNameFrom = "Icon" AndAlso
@@ -741,8 +744,9 @@ Partial Public Class ExpressionConverter
 
         ' Check for defined types in the VB6 COM Library and the standard OLE
         ' stuff defined in stdole.
-        If type.NetName.StartsWith(ExternalObjectsHelpers.LibraryNamespace & ".") OrElse
-           type.FullName.StartsWith("stdole.") OrElse
+        If (type IsNot Nothing AndAlso
+            (type.NetName.StartsWith(ExternalObjectsHelpers.LibraryNamespace & ".") OrElse
+             type.FullName.StartsWith("stdole."))) OrElse
                 IsAnyOf(text, "Collection6") Then
             ' Types from the VB6 library namespace or stdole, and Collection6, are never
             ' qualified.
