@@ -39,11 +39,11 @@ Partial Public Class ExpressionConverter
                bInQuotes = Not bInQuotes
             Case "("c, "["c : bkStack.Push(argText.Chars(i))
             Case ")"c
-               ' A closer takes the shape of the most recently seen opener, e.g. "a[0][1)" becomes
+               ' A closer takes the shape of the innermost still open opener, e.g. "a[0][1)" becomes
                ' "a[0][1]"; closers inside quotes stay as written.
-               If Not bInQuotes AndAlso bkStack.Count > 0 AndAlso bkStack.Peek <> "(" Then c = "]"c
+               If Not bInQuotes AndAlso bkStack.Count > 0 AndAlso bkStack.Pop <> "(" Then c = "]"c
             Case "]"c
-               If Not bInQuotes AndAlso bkStack.Count > 0 AndAlso bkStack.Peek <> "[" Then c = ")"c
+               If Not bInQuotes AndAlso bkStack.Count > 0 AndAlso bkStack.Pop <> "[" Then c = ")"c
          End Select
          sb.Append(c)
       Next
