@@ -323,7 +323,7 @@ Partial Public Class ExpressionConverter
 
 
             ' translate Debug.Write
-            If mainText.StartsWith("Debug.Write(") OrElse mainText.StartsWith("Debug.WriteLine(") AndAlso
+            If (mainText.StartsWith("Debug.Write(") OrElse mainText.StartsWith("Debug.WriteLine(")) AndAlso
                 opRight.Operands.Count <> 1 Then
                 mainText = Regex.Replace(mainText, "^Debug.Write(?<line>Line)?", "DebugPrint${line}6")
             End If
