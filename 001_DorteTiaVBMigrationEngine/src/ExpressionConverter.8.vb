@@ -442,7 +442,7 @@ Partial Public Class ExpressionConverter
 	End Function
 
 	Protected Function GenerateDateToDouble(ByVal argText As String, Optional ByVal toSymb As VBSymbol = Nothing) As String
-		If TranslateHelpers.UseCSharp Then Return GenerateDateToDouble(argText, toSymb)
+		If TranslateHelpers.UseCSharp Then Return GenerateDateToDoubleCS(argText, toSymb)
 
 		' EmptyDate6 is the reverse of the 0 case in GenerateDoubleToDate.
 		If argText = "EmptyDate6" Then
@@ -502,7 +502,7 @@ Partial Public Class ExpressionConverter
 		' Results of these calls are temporary values, not variables. Every wrapper this class
 		' generates must stay listed here, or its result would be treated as passable by
 		' reference.
-		If Regex.IsMatch(argText, "^(ByVal6|CByte|CBool6?|CShort|CInt|CSng|CDbl6?|CDate6?|CStr|CVar6|Int|Abs6|Math\..+|VB\..+|Left6?|Right6?|Mid6?|Val?6|IIf6?|Int6?|Fix|ToOleColor6|FromOleColor6|DateToDouble6|DoubleToDate6|BitmapToIcon6|ByteArrayToString6|StringToByteArray6)\(", RegexOptions.IgnoreCase) Then Return False
+		If Regex.IsMatch(argText, "^(ByVal6|CByte|CBool6?|CShort|CInt|CSng|CDbl6?|CDate6?|CStr|CVar6|CVarArray6|Int|Abs6|Math\..+|VB\..+|Left6?|Right6?|Mid6?|Val?6|IIf6?|Int6?|Fix|ToOleColor6|FromOleColor6|DateToDouble6|DoubleToDate6|BitmapToIcon6|ByteArrayToString6|StringToByteArray6)\(", RegexOptions.IgnoreCase) Then Return False
 		If IsAnyOf(argText, "", "False", "True") OrElse TranslateHelpers.IsSpecialConstant(argText) Then Return False
 		Dim tokens() As String = ParseHelpers.GetTokens(argText, False)
 		' Arithmetic or concatenation results are temporaries.
