@@ -723,7 +723,8 @@ Public Class FileParser
             ' ESC cancellation must still end the whole parse.
             Throw ex
         Catch ex As Exception
-            ' Any other exception is swallowed, so the remaining statements are still parsed.
+            ' Any other exception is logged, so the remaining statements are still parsed.
+            Solution.LogException(ParserMessageCategory.ParsingError, "Unable to parse statement at offset §0: §1", startIndex, ex.Message)
             If VB6SpecialMethods.ConditionalBreak(2) Then Stop
         End Try
 
