@@ -617,7 +617,7 @@ Public Class FormGenerator
             If propValueStr = "" Then
                 Exit Sub
             End If
-            AppendCode(code, VBT & VBT & "this.ToolTip1.SetToolTip(§0, §1);" & EOL, controlName, EmbedInQuotes(propValueStr))
+            AppendCode(code, VBT & VBT & "this.ToolTip1.SetToolTip(§0, §1);" & EOL, controlName, EmbedInQuotesCS(propValueStr))
             ' there are cases (e.g. VB.Line Visible) where setting the tooltiptext doesn't imply we don't
             ' need to assign the native property
             If Not comp.MustSerializeProperty(propName) Then
@@ -658,12 +658,12 @@ Public Class FormGenerator
             End If
         ElseIf propType Is GetType(String) Then
             ' Plain strings are quoted. Values of unknown type fall through unchanged.
-            propValueStr = EmbedInQuotes(propValueStr)
+            propValueStr = EmbedInQuotesCS(propValueStr)
         ElseIf propType Is GetType(Char) Then
             If String.IsNullOrEmpty(propValueStr) Then
-                propValueStr = "ChrW(0)"
+                propValueStr = "(char)0"
             Else
-                propValueStr = FormatString("""§0""c", propValueStr(0))
+                propValueStr = "(char)" & AscW(propValueStr(0)).ToString()
             End If
 
         ElseIf propType Is GetType(Boolean) Then
@@ -1155,6 +1155,7 @@ Public Class FormGenerator
                         addedComps.AddRange(newComps)
                     End If
                 Catch ex As Exception
+                    Solution.LogException(ParserMessageCategory.VBMisc, "Unable to parse properties of §0", comp.Name)
                 End Try
             End If
         Next
@@ -1902,8 +1903,8 @@ Public Class FormGenerator
             Dim pragma As VBPragma = Symbol.Pragmas.Search("formfont")
             If pragma IsNot Nothing Then
                 font.Name = pragma.Arguments(0)
-                ' The size argument goes through CInt, so "9.75" becomes 10.
-                If pragma.Arguments.Length >= 2 Then font.Size = CInt(pragma.Arguments(1))
+                ' The size argument goes through CSng, so "9.75" is kept as is.
+                If pragma.Arguments.Length >= 2 Then font.Size = CSng(pragma.Arguments(1))
             End If
             ' add property
             comp.Properties.Add("Font", font)
@@ -2325,10 +2326,12 @@ Public Class FormGenerator
         Dim resxFileName As String = Me.GetType().Namespace & ".Form.resx.xml"
         ' The template is the embedded resource named after this class's namespace plus
         ' ".Form.resx.xml".
-        Dim sr As New System.IO.StreamReader(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(resxFileName))
+        Dim resxCode As String
+        Using sr As New System.IO.StreamReader(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(resxFileName))
 
-        ' replace
-        Dim resxCode As String = sr.ReadToEnd
+            ' replace
+            resxCode = sr.ReadToEnd
+        End Using
         ' The "<data name="*"/>" marker in the template is replaced by all generated data
         ' elements.
         resxCode = resxCode.Replace("<data name=""*""/>", GetSBString(sbResxCode))
