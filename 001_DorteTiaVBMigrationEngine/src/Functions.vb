@@ -113,18 +113,20 @@ Friend Module Functions
     <DebuggerStepThrough()> _
     Function RemoveDictionaryValue(Of K, V)(ByVal dict As Dictionary(Of K, V), ByVal value As V) As Boolean
         Dim key As K = Nothing
+        Dim found As Boolean = False
 
         'cerca l'elemento nel dizionario
         For Each de As KeyValuePair(Of K, V) In dict
             If de.Value.Equals(value) Then
                 key = de.Key
+                found = True
                 Exit For
             End If
         Next
 
         'se l'elemento esiste, lo rimuove e notifica il successo
-        If key IsNot Nothing Then dict.Remove(key)
-        Return key IsNot Nothing
+        If found Then dict.Remove(key)
+        Return found
     End Function
 
     '--- elimina la sottostringa che arriva (è incluso il carattere da eliminare, es. ":")
@@ -214,7 +216,7 @@ Friend Module Functions
         If Not type.IsArray Then
             Select Case type.Name.ToLower
                 Case "integer", "long", "single", "double", "byte", "decimal", "short"
-                    defValue = CByte(0)
+                    defValue = Convert.ChangeType(0, type)
                 Case "boolean"
                     defValue = CBool(False)
                 Case "date"
