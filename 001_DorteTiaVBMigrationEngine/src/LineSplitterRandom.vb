@@ -15,7 +15,7 @@ Public Class LineSplitterRandom
     Public ReadOnly TextLength As Integer
 
     Private LineStart() As Integer
-    Private LineLength() As Int16
+    Private LineLength() As Integer
 
     ' ======================================================================================
     ' Create the break-down table of the text
@@ -51,7 +51,7 @@ Public Class LineSplitterRandom
                 LineStart(cntSplits) = splitStart
                 ' The stored length excludes the CR/LF pair, and the next line starts two
                 ' characters later.
-                LineLength(cntSplits) = CType(i - splitStart, Int16)
+                LineLength(cntSplits) = i - splitStart
 
                 splitStart = i + 2
                 cntSplits += 1
@@ -65,7 +65,7 @@ Public Class LineSplitterRandom
         ' Text after the last CR/LF always forms the final line. It is empty when the text is
         ' empty or ends with CR/LF.
         LineStart(cntSplits) = splitStart
-        LineLength(cntSplits) = CType(TextLength - splitStart, Int16)
+        LineLength(cntSplits) = TextLength - splitStart
     End Sub
 
     Public ReadOnly Property Length() As Integer
