@@ -160,7 +160,7 @@ Public Class SpecialRules
             ' ADOR.DBTypeEnum.adDBFileTime is not mapped in typelib but in PIA -- add it
             Dim symb As New VBSymbol("adDBFileTime", Nothing, symbol, SymbolKind.Const, SymbolScope.Global, SymbolModifiers.None, Nothing)
             symb.NetType = GetType(Short)
-            symb.Value = 135
+            symb.Value = 137
             symb.SetModifiers(SymbolModifiers.External)
             ' The constant is added only when the type lacks the field, so a library that already
             ' defines it gets no duplicate.
