@@ -1944,18 +1944,18 @@ Partial Public Class VBSymbol
       Return Short.Parse(text)
     ElseIf lastLetter = "&"c AndAlso Int32.TryParse(text, Nothing) Then
       Return Int32.Parse(text)
-    ElseIf lastLetter = "!"c AndAlso Single.TryParse(text, Nothing) Then
-      Return Single.Parse(text)
-    ElseIf lastLetter = "#"c AndAlso Double.TryParse(text, Nothing) Then
-      Return Double.Parse(text)
-    ElseIf lastLetter = "@"c AndAlso Decimal.TryParse(text, Nothing) Then
-      Return Decimal.Parse(text)
+    ElseIf lastLetter = "!"c AndAlso Single.TryParse(text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, Nothing) Then
+      Return Single.Parse(text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture)
+    ElseIf lastLetter = "#"c AndAlso Double.TryParse(text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, Nothing) Then
+      Return Double.Parse(text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture)
+    ElseIf lastLetter = "@"c AndAlso Decimal.TryParse(text, NumberStyles.Number, CultureInfo.InvariantCulture, Nothing) Then
+      Return Decimal.Parse(text, NumberStyles.Number, CultureInfo.InvariantCulture)
     ElseIf Short.TryParse(text, Nothing) Then
       Return Short.Parse(text)
     ElseIf Int32.TryParse(text, Nothing) Then
       Return Int32.Parse(text)
-    ElseIf Double.TryParse(text, Nothing) Then
-      Return Double.Parse(text)
+    ElseIf Double.TryParse(text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, Nothing) Then
+      Return Double.Parse(text, NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture)
     Else
       If VB6SpecialMethods.ConditionalBreak(1) Then
         Debugger.Break()
@@ -2627,7 +2627,10 @@ Partial Public Class VBSymbol
               End If
               [overloads].Add(subSymb)
             ElseIf attr2 IsNot Nothing AndAlso CType(attr2.ParamDefaultValues, Object()) IsNot Nothing Then
-              prjRef.Solution.ParametersDefaultValues.Add(subSymb, CType(attr2.ParamDefaultValues, Object()))
+              Dim defPrj As VBProject = prjRef
+              If defPrj Is Nothing AndAlso ParentSymbol IsNot Nothing Then defPrj = TryCast(ParentSymbol.Value, VBProject)
+              If defPrj Is Nothing AndAlso ParentSymbol IsNot Nothing AndAlso TypeOf ParentSymbol.Value Is VBProjectReference Then defPrj = CType(ParentSymbol.Value, VBProjectReference).Project
+              If defPrj IsNot Nothing Then defPrj.Solution.ParametersDefaultValues.Add(subSymb, CType(attr2.ParamDefaultValues, Object()))
             End If
             ' Graphic methods are marked with the Out modifier.
             If attr2 IsNot Nothing AndAlso attr2.GraphicMethod Then subSymb.SetModifiers(SymbolModifiers.Out)
@@ -2691,7 +2694,8 @@ Partial Public Class VBSymbol
         ' creates an unnamed copy of the default property
         ' this is needed to circumvent a bug in ActiveX control member array mapped as default properties (e.g. TabStrip.Tabs(xx))
         If subSymb.IsDefaultMember(False) AndAlso subSymb.Kind = SymbolKind.Property Then
-          Dim clonedSymbol As New VBSymbol("", Nothing, Me, subSymb.Kind, subSymb.Scope, subSymb.Modifiers)
+          Dim clonedSymbol As New VBSymbol("", Nothing, Nothing, subSymb.Kind, subSymb.Scope, subSymb.Modifiers)
+          clonedSymbol.ParentSymbol = Me
           clonedSymbol.NetType = subSymb.NetType
           CreateParametersSymbols(params, clonedSymbol)
           Symbols.Add(clonedSymbol)
@@ -3025,10 +3029,12 @@ Partial Public Class VBSymbol
           End If
         Next
       Case "input", "line input"
-        If stat.Arguments(1).Symbol.IsSameSymbol(Me) Then
-          isOutParam = False
-          Return True
-        End If
+        For argIndex As Integer = 1 To stat.Arguments.Count - 1
+          If stat.Arguments(argIndex).Symbol.IsSameSymbol(Me) Then
+            isOutParam = False
+            Return True
+          End If
+        Next
       Case "get"
         If stat.Arguments(0).Operands.Count >= 2 AndAlso stat.Arguments(0).Operands(1).Symbol.IsSameSymbol(Me) Then
           isOutParam = False
@@ -3348,7 +3354,7 @@ Partial Public Class VBSymbol
       Select Case fieldType.FullName
         Case "System.Byte", "System.Int16", "System.Int32", "System.Single", "System.Double", "System.Decimal"
           Return Convert.ChangeType(0, fieldType)
-        Case "System.Date"
+        Case "System.DateTime"
           Return New Date
         Case "System.String"
           Return ""
