@@ -111,9 +111,9 @@ Friend Module TranslateHelpersCS
     'decides if a text value is to be renamed
     Public Function RenameAsReservedCS(text As String, Optional appendRenamed As Boolean = False) As String
 
-        ' A name already in lower case goes to ProperCase. A name with any upper-case letter
-        ' gets the "_RENAMED" suffix, so "Class" becomes "Class_RENAMED".
-        If text.ToLower() = text Then
+        ' Unless appendRenamed is set, a name already in lower case goes to ProperCase. Any
+        ' other name gets the "_RENAMED" suffix, so "Class" becomes "Class_RENAMED".
+        If Not appendRenamed AndAlso text.ToLower() = text Then
             Return ProperCase(text)
         Else
             Return text & "_RENAMED"
@@ -456,7 +456,7 @@ Friend Module TranslateHelpersCS
             'simplify assignments to the return variable that are followed by a return
             Dim s As String = FormatCode("((byte|bool|short|int|float|double|decimal|DateTime|string|object)\s*(\[\])?\s+)?§0 = (?<value>[^};]+?);\s+return §0;", "_retValue")
             text = Regex.Replace(text, s, "return ${value};")
-            s = "(?<decl>\n[ \t]*\w+) (?<var>\w+)( = (0|""""|null);)?\s+\k<var> = (!\b\k<var>\b)(?<value>.+?);[ \t]*\r?\n"
+            s = "(?<decl>\n[ \t]*\w+) (?<var>\w+)( = (0|""""|null);)?\s+\k<var> = (?!\b\k<var>\b)(?<value>.+?);[ \t]*\r?\n"
             text = Regex.Replace(text, s, "${decl} ${var} = ${value};" & vbCrLf)
 
             'translate *6 methods
@@ -1416,12 +1416,12 @@ Friend Module TranslateHelpersCS
     '''----------------------------------------------------------------------------------------------------------------------------------
     Public Function DropParenthesisCS(text As String) As String
 
-        If text.StartsWith("(") AndAlso text.StartsWith(")") Then
+        If text.StartsWith("(") AndAlso text.EndsWith(")") Then
 
             Dim parts As String() = GetTokensCS(text, False)
-            Dim k As Integer = FindToken(parts, 0, ")")
+            Dim k As Integer = FindToken(parts, 1, ")")
 
-            If k = parts.Length - 2 Then
+            If k = parts.Length - 1 Then
                 text = text.Substring(1, text.Length - 2)
             End If
 
@@ -1856,7 +1856,7 @@ Friend Module TranslateHelpersCS
                 ' A line comment ends the scan before the call has closed, so the function
                 ' falls through to return Nothing.
                 Case "/"c
-                    If text.Chars(pos + 1) = "/"c Then
+                    If pos + 1 < text.Length AndAlso text.Chars(pos + 1) = "/"c Then
                         Exit While
                     Else
                         sb.Append(ch)
@@ -1876,7 +1876,7 @@ Friend Module TranslateHelpersCS
         End While
 
         'must never reach here
-        System.Diagnostics.Debugger.Break()
+        If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
         Return Nothing
 
     End Function
@@ -2115,7 +2115,7 @@ Friend Module TranslateHelpersCS
                 Return FormatCode("§0.ToOADate()", arg0)
 
             Case "DoubleToDate"
-                Return FormatCode("Date.FromOADate(§0)", args(0))
+                Return FormatCode("DateTime.FromOADate(§0)", args(0))
 
             Case "LBound"
                 ptr = "0"
@@ -2154,7 +2154,7 @@ Friend Module TranslateHelpersCS
                 ' Also guarded, because the argument appears twice in the generated
                 ' expression.
                 If arg0_simple OrElse aggressive Then
-                    Return FormatCode("(§0 == null && !(§0 is string))", arg0)
+                    Return FormatCode("(§0 == null || !(§0 is string))", arg0)
                 End If
 
             Case "IsArray"
