@@ -515,7 +515,7 @@ Public Class VB6TabStrip_Support : Inherits VB6ControlSupportBase
       Dim Align As String = comp.GetPropertyValue(Of String)(key, "")
       If Not String.IsNullOrEmpty(Align) Then
         Dim tabName As String = OutputCode.FormatString("§0_TabPage§1", comp.NetName, ndx)
-        OutputCode.AppendCode(code, "§t§tMe.§0.ToolTipText = §1;§n", tabName, TranslateHelpers.EmbedInQuotes(Align, False))
+        OutputCode.AppendCode(code, "§t§tthis.§0.ToolTipText = §1;§n", tabName, TranslateHelpers.EmbedInQuotes(Align, False))
       End If
     Next
 
