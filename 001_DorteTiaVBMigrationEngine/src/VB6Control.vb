@@ -515,6 +515,7 @@ Public Class VB6MonthView_Support
       Case DorteTia.VB6Library.MSComCtl2.DayConstants.mvwSaturday
         sCode &= "mvwSaturday§n"
     End Select
+    sCode = OutputCode.FormatCode(sCode, sRef)
 
     'MultiSelect = False
     If Not comp.GetPropertyValue(Of Boolean)("MultiSelect", False) Then
@@ -566,6 +567,7 @@ Public Class VB6MonthView_Support
       Case DorteTia.VB6Library.MSComCtl2.DayConstants.mvwSaturday
         sCode &= "mvwSaturday;§n"
     End Select
+    sCode = OutputCode.FormatCode(sCode, sRef)
 
     'MultiSelect = False
     If Not comp.GetPropertyValue(Of Boolean)("MultiSelect", False) Then
