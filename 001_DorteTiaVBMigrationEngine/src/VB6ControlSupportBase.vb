@@ -80,6 +80,7 @@ Public Class ControlSupportInfo
    ' find a component, given its name and index
    Public Function FindComponent(ByVal name As String, ByVal index As Integer) As VBComponent
       ' Returns the first child with that name and array index, or Nothing when none matches.
+      If Me.ChildComponents Is Nothing Then Return Nothing
       For Each comp As VBComponent In Me.ChildComponents
          If Functions.EqualStrings(comp.Name, name) AndAlso comp.Index = index Then
             Return comp
@@ -134,7 +135,7 @@ Public MustInherit Class VB6ControlSupportBase
    End Function
 
    Public Overrides Function GenerateEpilogueCode(info As Object) As String
-      Return MyBase.GenerateEpilogueCode(DirectCast(info, ControlSupportInfo))
+      Return GenerateEpilogueCode(DirectCast(info, ControlSupportInfo))
    End Function
 
    Public Overridable Overloads Function ParseProperties(ByVal info As ControlSupportInfo) As VBComponent()
