@@ -138,7 +138,7 @@ Public Class VB6ImageList_Support : Inherits VB6ControlSupportBase
             listImage = vb6Component.GetPropertyValue(Of Byte())(readOpName, listImage)
 
             ' Load into memory stream
-            Dim msLinkData As New IO.MemoryStream(listImage)
+            Dim msLinkData As New IO.MemoryStream(If(listImage, New Byte() {}))
             ' A copy used only for format detection; the converters read the stream itself and
             ' rewind it first.
             Dim linkData As Byte() = msLinkData.ToArray
@@ -271,7 +271,7 @@ Public Class VB6ImageList_Support : Inherits VB6ControlSupportBase
 
         Dim ccComponent As VBComponent
         ' Uses the same "_Control" suffix given to the companion in ParseProperties.
-        Dim refName = info.CompRef & "_Control"
+        Dim refName = CompRef & "_Control"
         ccComponent = vb6Component.CompanionComponent
 
 
@@ -342,7 +342,7 @@ Public Class VB6ImageList_Support : Inherits VB6ControlSupportBase
             listImage = vb6Component.GetPropertyValue(Of Byte())(readOpName, listImage)
 
             ' Load into memory stream
-            Dim msLinkData As New IO.MemoryStream(listImage)
+            Dim msLinkData As New IO.MemoryStream(If(listImage, New Byte() {}))
             Dim linkData As Byte() = msLinkData.ToArray
 
             ' Integer.MinValue marks a missing MaskColor; icons are added as bitmaps only when
