@@ -57,9 +57,9 @@ Public Class VB6ListBox_Support : Inherits VB6ControlSupportBase
         ' /////////////////////////////////////////////////////////////////////////////////////////////
         ' VB6 listbox has 'List' and 'ItemData' properties that are binary encoded
         Dim listCtlType As String = vb6Component.NetTypeName
-        ' Read after any renaming, so a list switched to its checked-list type takes the
-        ' StringList path below.
-        Dim BinaryBaseTest As Boolean = Functions.IsAnyOf(listCtlType, GetType(VB6WLList).FullName, GetType(VB6WLCombo).FullName)
+        ' Read after any renaming; a WL list switched to its checked-list type still takes
+        ' the WL path below.
+        Dim BinaryBaseTest As Boolean = Functions.IsAnyOf(listCtlType, GetType(VB6WLList).FullName, GetType(VB6WLCombo).FullName, GetType(VB6WLCheckedList).FullName)
 
         ' The WL types carry ItemData inside the List data, so only List is decoded for them.
         If Not BinaryBaseTest Then
@@ -96,8 +96,8 @@ Public Class VB6ListBox_Support : Inherits VB6ControlSupportBase
             ' ====================================================================
             If lst.Length > 0 Then
                 Dim newList As New List(Of String)
-                ' Builds a flat list of item and value pairs, one pair per ItemData entry.
-                For cnt As Integer = 0 To itemData.Length - 1
+                ' Builds a flat list of item and value pairs, one pair per ItemData entry that has a list item.
+                For cnt As Integer = 0 To Math.Min(itemData.Length, lst.Length) - 1
                     newList.Add(lst(cnt))
                     Dim key As String = "0"
                     If itemData.Length <= lst.Length Then
