@@ -244,7 +244,7 @@ Public Class VB6StatusBar_Support
             If value.Length > 0 AndAlso IsNumeric(value) Then
                 ' // convert the size from twips using a constant factor
                 Dim temp As Double = 26.4583
-                Dim heightTemp As Integer = ctrlComp.GetPropertyValue(Of Integer)("Height", 375)
+                Dim heightTemp As Integer = statusBarControl.GetPropertyValue(Of Integer)("Height", 375)
 
                 statusLabel.Properties.Add("Width", CInt(CInt(value) / temp))
                 statusLabel.Properties.Add("Height", CInt(CInt(heightTemp) / temp))
