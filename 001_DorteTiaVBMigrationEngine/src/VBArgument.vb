@@ -109,7 +109,7 @@ Public Class VBArgument
                         Dim fromSymbStep As VBSymbol = prjItem.FindSymbol(verifyArg.Operands(0).Symbol.Name, ctlSymbol)
                         ' A step that cannot be found in the current type makes the whole chain
                         ' Variant.
-                        If fromSymbStep Is Nothing Then Return "Variant"
+                        If fromSymbStep Is Nothing Then Return TranslateHelpersCS.ConvertVB6ToCSharpTypeNameCS("Variant")
 
                         ctlSymbol = fromSymbStep.EvalTypeSymbol(prjItem)
 
@@ -671,7 +671,7 @@ Public Class VBArgument
                         Return CInt(left) Xor CInt(right)
 
                     Case "eqv"
-                        Return Not (((Not CInt(left)) And (Not CInt(right))) = 0)
+                        Return Not ((Not (CInt(left) Xor CInt(right))) = 0)
 
                     Case "imp"
                         Return Not (((Not CInt(left)) Or CInt(right)) = 0)
