@@ -165,6 +165,8 @@ Public Class VBCodeMetrics
         ' Evaluate remaining statement metrics
         For Each stat As VBStatement In prjItem.Statements
             Select Case stat.Keyword
+                Case ""
+                    ' Empty lines are counted from the line split above
                 Case "pragma§"
                     Me(CodeMetric.Pragmas) += 1
                 Case "rem"
@@ -261,7 +263,7 @@ Public Class VBCodeMetrics
                     End If
                 Case "loop while", "loop until"
                     ' Sync with RSF method CyclomaticIndex
-                    If nestingStack.Count >= 1 Then nestingStack.Push(nestingStack.Pop() + 1)
+                    If nestingStack.Count >= 2 Then nestingStack.Push(nestingStack.Pop() + 1 + nestingStack.Pop())
                 ' Each early exit and the closing End are counted, so a procedure without early
                 ' exits has 1.
                 Case "exit sub", "exit function", "exit property"
