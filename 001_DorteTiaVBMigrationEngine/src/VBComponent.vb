@@ -384,7 +384,7 @@ Public Class VBComponent
     End Function
 
     ''' <summary>
-    ''' Moves the children into the outermost container. Each child is offset by this component's
+    ''' Moves the children into this component's direct container. Each child is offset by this component's
     ''' Left and Top, so its position is kept: a child at Left 30 inside a component at Left 120
     ''' becomes 150. Parent must not be Nothing.
     ''' </summary>
@@ -408,7 +408,7 @@ Public Class VBComponent
             Dim component As VBComponent = Me.Components(index)
             Me.Components.RemoveAt(index)
 
-            Me.Parent.Components.Add(component)
+            Me.Container.Components.Add(component)
             component.Container = Me.Container
 
             If component.TypeName <> "VB.Line" Then
