@@ -57,6 +57,7 @@ Partial Public Class VBProject
 			' Old settings are read before the folder is deleted, since the old project file
 			' is lost afterwards.
 			ReadOldSettings()
+			ProjectFileText = GenerateProjectFile()
 			Solution.LogInfo("Deleting contents of directory §0", outDir)
 			' An existing output folder is emptied before writing.
 			TranslateHelpers.DirectoryDelete(outDir, True, 1)
@@ -105,7 +106,10 @@ Partial Public Class VBProject
 					Directory.CreateDirectory(targetDir)
 				End If
 				Solution.LogInfo("Copying data file '§0'", dataFile)
-				TranslateHelpers.FileCopy(sourceFile, targetFile)
+				If Not TranslateHelpers.FileCopy(sourceFile, targetFile) Then
+					Solution.LogException(ParserMessageCategory.FileTransferError,
+										  "Unable to copy file '§0' to output directory", dataFile)
+				End If
 			Catch ex As Exception
 				Solution.LogException(ParserMessageCategory.FileTransferError,
 									  "Unable to copy file '§0' to output directory", dataFile)
@@ -1074,7 +1078,7 @@ Partial Public Class VBProject
 			Dim itemKind As ProjectItemKind = nameAndKind.Value
 			Select Case itemKind
 				Case ProjectItemKind.Form, ProjectItemKind.UserControl
-					Dim designerFile As String = Path.ChangeExtension(srcFile, ".Designer.vb")
+					Dim designerFile As String = Path.ChangeExtension(srcFile, IIf(TranslateHelpers.UseCSharp, ".Designer.cs", ".Designer.vb"))
 					' The .resx is checked at its source location, but listed by file name
 					' alone.
 					Dim resxFile As String = Path.ChangeExtension(nameAndKind.Key, ".resx")
@@ -1591,7 +1595,7 @@ Partial Public Class VBProject
 		If FixedLengthStringSizes.Count > 0 Then
 			Dim mustFixStrings As Boolean = Not (Symbol.GetOption("FixedStringsAsStructures"))
 			Dim UseClassOrStruct As String = IIf(mustFixStrings, "class", "struct")
-			Dim instantiateBuffer As String = IIf(mustFixStrings, "= VB6FixedString.GetEmptyBuffer(BUFFERSIZE);", "")
+			Dim instantiateBuffer As String = IIf(mustFixStrings, "= VB6FixedString.GetEmptyBuffer(BUFFERSIZE);", ";")
 			OutputCode.AppendCode(strBuilder, "// List of fixed-length string types§n§n")
 			For Each strSize As String In FixedLengthStringSizes
 				OutputCode.AppendCode(strBuilder,
