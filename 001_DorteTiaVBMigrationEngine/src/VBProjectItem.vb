@@ -281,11 +281,13 @@ Public Class VBProjectItem : Implements IComparable
             Else
                 sb.AppendLine("' UNABLE TO EXCLUDE STATEMENTS FROM THIS POINT ON")
                 sb.Append(text.Substring(startIndex))
+                startIndex = text.Length
                 Exit For
             End If
         Next
         ' No header or End line was matched, so the joined text is returned as is.
         If startIndex = 0 AndAlso sb.Length = 0 Then Return text
+        sb.Append(text.Substring(startIndex))
         Return sb.ToString
     End Function
 
@@ -661,7 +663,7 @@ Public Class VBProjectItem : Implements IComparable
         Dim pattern As String = OutputCode.FormatCode( _
                             "<data name=""§0"".+?>" + _
                             "\s+<value>(?<data>.+?)\s+</value>" + _
-                            "\s+</data>", Regex.Unescape(key))
+                            "\s+</data>", Regex.Escape(key))
 
         Dim m As Match = Regex.Match(Me.ExistingResxFileText, pattern, RegexOptions.IgnoreCase Or RegexOptions.Singleline)
         If Not m.Success Then Return defaultValue
