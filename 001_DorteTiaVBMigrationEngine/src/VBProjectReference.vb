@@ -280,7 +280,12 @@ Public Class VBProjectReference
                 typeLibRegKey2.Close()
 
                 If versions IsNot Nothing AndAlso versions.Length > 0 Then
-                    Dim latestVersion As String = versions(versions.Length - 1)
+                    Dim latestVersion As String = versions(0)
+                    For Each ver As String In versions
+                        If VersionKeyValue(ver) > VersionKeyValue(latestVersion) Then
+                            latestVersion = ver
+                        End If
+                    Next
                     DebugHelpers.Trace(2, "  Attempting to locate most recent OCX version...")
                     Dim versionedFileName As String = GetTypeLibFileName(fileName, guid, latestVersion, lcid, projectPath, piaDisplayName, Nothing)
                     If versionedFileName IsNot Nothing Then
@@ -296,6 +301,18 @@ Public Class VBProjectReference
         DebugHelpers.Trace(2, "  Returning Nothing  (all attempts failed")
         Return Nothing
 
+    End Function
+
+    Private Shared Function VersionKeyValue(ver As String) As Long
+        ' Registry version keys are "major.minor" in hexadecimal.
+        Dim parts As String() = ver.Split("."c)
+        Dim major As Integer = 0
+        Dim minor As Integer = 0
+        Integer.TryParse(parts(0), System.Globalization.NumberStyles.HexNumber, Nothing, major)
+        If parts.Length > 1 Then
+            Integer.TryParse(parts(1), System.Globalization.NumberStyles.HexNumber, Nothing, minor)
+        End If
+        Return CLng(major) * 65536L + minor
     End Function
 
     Private Shared Function DropTypelibNumber(fileName As String) As String
@@ -555,7 +572,7 @@ cacheOutdated:
         Try
             If Directory.Exists(assemblyFolder) Then
                 If Not TranslateHelpers.DirectoryDelete(assemblyFolder, True, 3) Then
-                    prj.Solution.LogException(ParserMessageCategory.TypeLibError, "Unable to clean §0 directory: §1", assemblyFolder)
+                    prj.Solution.LogException(ParserMessageCategory.TypeLibError, "Unable to clean §0 directory", assemblyFolder)
                     GoTo runTlbImp
                 End If
 
