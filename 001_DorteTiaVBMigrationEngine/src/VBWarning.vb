@@ -51,7 +51,7 @@ Public Class VBWarning
       Dim prefix As String = GetType(VBWarning).GetField(prefixField, _
          Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing).ToString()
 
-      Return OutputCode.FormatCode("§0 (#§1): §2", prefix, warningIDnum.ToString("X").Substring(4), text)
+      Return OutputCode.FormatCode("§0 (#§1): §2", prefix, warningIDnum.ToString("X8").Substring(4), text)
    End Function
 
    ' get a remark string prefixed by "UPGRADE_WARNING: " followed by indent tabs and an EOL
