@@ -28,7 +28,7 @@ Partial Public Class CodeGenerator
             result.Append(attribute)
 
             If sameLine Then
-                Exit For
+                Continue For
             Else
                 result.AppendLine()
             End If
