@@ -378,13 +378,13 @@ Partial Public Class CodeGenerator
       OutputCode.AppendCode(delegateDeclaration, "Public Class §0§n§tInherits VB6EventDispatcherBase§n§n", delegateName.Replace("EventHandler", "EventDispatcher"))
       ' Control-array handlers take the element index as an extra first argument. Dispatch uses
       ' them when _index is zero or more and the plain delegate when _index is negative.
-      OutputCode.AppendCode(delegateDeclaration, "§tDelegate Sub ArrayEventHandler(ByRef _index As Short, §0)§n§n", eventParamsString)
+      OutputCode.AppendCode(delegateDeclaration, "§tDelegate Sub ArrayEventHandler(ByRef _index As Short§0)§n§n", If(eventParamsString.Length > 0, ", " & eventParamsString, ""))
       ' ========== Dispatch method ==========
       OutputCode.AppendCode(delegateDeclaration, "§tPublic Overrides Sub Dispatch(ByVal _handler As [Delegate], ByVal _index As Short, ByVal ParamArray _args() As Object)§n")
       OutputCode.AppendCode(delegateDeclaration, dispachCase)
       OutputCode.AppendCode(delegateDeclaration, "§t§tIf _index < 0 Then§n")
       OutputCode.AppendCode(delegateDeclaration, "§t§t§tDirectCast(_handler, §0).Invoke(§1)§n§t§tElse§n", delegateName, eventArguments)
-      OutputCode.AppendCode(delegateDeclaration, "§t§t§tDirectCast(_handler, ArrayEventHandler).Invoke(_index, §0)§n§t§tEnd If§n", eventArguments)
+      OutputCode.AppendCode(delegateDeclaration, "§t§t§tDirectCast(_handler, ArrayEventHandler).Invoke(_index§0)§n§t§tEnd If§n", If(eventArguments.Length > 0, ", " & eventArguments, ""))
       OutputCode.AppendCode(delegateDeclaration, paramList)
       OutputCode.AppendCode(delegateDeclaration, "§tEnd Sub§n§n")
       ' ========== EventHandler method ==========
@@ -395,7 +395,7 @@ Partial Public Class CodeGenerator
       OutputCode.AppendCode(delegateDeclaration, byRefParams)
       OutputCode.AppendCode(delegateDeclaration, "§tEnd Sub§n§n")
       ' ========== Raise method ==========
-      OutputCode.AppendCode(delegateDeclaration, "§tPublic Shared Sub Raise(ByVal sender As IVB6Component, ByVal eventName As String, §0)§n", eventParamsString)
+      OutputCode.AppendCode(delegateDeclaration, "§tPublic Shared Sub Raise(ByVal sender As IVB6Component, ByVal eventName As String§0)§n", If(eventParamsString.Length > 0, ", " & eventParamsString, ""))
       OutputCode.AppendCode(delegateDeclaration, "§t§tDim _args() As Object = { §0 }§n", eventArguments)
       OutputCode.AppendCode(delegateDeclaration, "§t§tVB6Utils.DispatchEvent(sender, eventName, _args)§n")
       OutputCode.AppendCode(delegateDeclaration, byRefParams)
