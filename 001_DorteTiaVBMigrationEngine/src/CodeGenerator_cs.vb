@@ -452,7 +452,8 @@ Partial Public Class CodeGenerator
                 Case "double" : typeText = "R8"
                 Case "currency" : typeText = "Currency"
                 Case "string" : typeText = "BStr"
-                Case "object", "variant" : typeText = "IDispatch"
+                Case "object" : typeText = "IDispatch"
+                Case "variant" : typeText = "Struct"
             End Select
             If typeText.Length > 0 Then text &= ", ArraySubType=§0UnmanagedType.§3"
         End If
