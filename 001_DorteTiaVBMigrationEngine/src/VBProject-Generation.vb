@@ -1109,7 +1109,7 @@ Partial Public Class VBProject
 			Dim relPath As String = TranslateHelpers.GetRelativePath(nameAndKind.Key, OutputPath)
 			Select Case itemKind
 				Case ProjectItemKind.Form, ProjectItemKind.UserControl
-					Dim designerFile As String = Path.ChangeExtension(nameAndKind.Key, ".Designer.vb")
+					Dim designerFile As String = Path.ChangeExtension(nameAndKind.Key, IIf(TranslateHelpers.UseCSharp, ".Designer.cs", ".Designer.vb"))
 					Dim resxFile As String = Path.ChangeExtension(nameAndKind.Key, ".resx")
 					OutputCode.AppendCode(sbItems, "      <Compile Include=""§0"" >§n" &
 						"         <Link>§1</Link>" &
