@@ -198,4 +198,14 @@ Public Class VB6ExList
 
     End Sub
 
+    Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+        isUserNodeChanged = True
+        MyBase.OnMouseDown(e)
+    End Sub
+
+    Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
+        isUserNodeChanged = True
+        MyBase.OnKeyDown(e)
+    End Sub
+
 End Class
