@@ -277,12 +277,12 @@ Public Class VB6LinePP
      VB6Annotation(WarningID:=VB6WarningID.UnsupportedProperty)> _
     Shadows Property DrawMode() As DrawModeConstants
         Get
-            ' Always reads vbBlackness and stores nothing. Setting any other value is reported
+            ' Always reads vbCopyPen and stores nothing. Setting any other value is reported
             ' as unsupported.
-            Return DrawModeConstants.vbBlackness
+            Return DrawModeConstants.vbCopyPen
         End Get
         Set(ByVal value As DrawModeConstants)
-            If value <> DrawModeConstants.vbBlackness Then
+            If value <> DrawModeConstants.vbCopyPen Then
                 VB6Errors.UnsupportedMember(Me, "DrawMode property is partially supported and only works with the Line method")
             End If
         End Set
