@@ -33,11 +33,12 @@ Public Class VB6PrinterPP
     End Sub
 
     ''' <summary>
-    ''' Changes only the name. A PrinterObject that already exists keeps its device, because the
-    ''' getter consults the name only while m_Printer is Nothing.
+    ''' Changes the name and drops any existing printer object, so the next access to
+    ''' PrinterObject builds it for the new name.
     ''' </summary>
     Friend Sub SetPrinterByName(ByVal printerName As String)
         m_DeviceName = printerName
+        m_Printer = Nothing
     End Sub
 
     ''' <summary>
@@ -141,10 +142,10 @@ Public Class VB6PrinterPP
     Public Sub Line(ByVal options As GraphicsOptions, ByVal x1 As Single, ByVal y1 As Single, ByVal x2 As Single, ByVal y2 As Single, Optional ByVal color As Integer = -1)
         Dim rel1 As Boolean = (options And GraphicsOptions.vbRelative1) <> 0
         Dim rel2 As Boolean = (options And GraphicsOptions.vbRelative2) <> 0
-        Dim box As Boolean = (options And GraphicsOptions.vbBorder) <> 0
-        ' vbBorder alone also sets fill. As a result, vbBorder and vbBorder combined with
-        ' vbFilled pass the same flags to PrinterObject.Line.
-        Dim fill As Boolean = ((options And GraphicsOptions.vbFilled) <> 0) Or box
+        ' vbFilled (VB6's BF) alone also draws a box, as VB6Form.Line reads it.
+        Dim box As Boolean = (options And (GraphicsOptions.vbBorder Or GraphicsOptions.vbFilled)) <> 0
+        ' vbBorder alone draws an outlined box; vbFilled fills it.
+        Dim fill As Boolean = ((options And GraphicsOptions.vbFilled) <> 0)
         PrinterObject.Line(rel1, x1, y1, rel2, x2, y2, color, fill, box)
     End Sub
 
@@ -156,7 +157,7 @@ Public Class VB6PrinterPP
     ''' <param name="y">The horizontal and vertical coordinates for the point to set.</param>
     ''' <param name="color">The RGB color of the point. When using the RGB function, values from 0 to 255 must be used.</param>
     <VB6AnnotationAttribute(GraphicMethod:=True)> _
-    Public Sub PSet(ByVal options As GraphicsOptions, ByVal x As Single, ByVal y As Single, Optional ByVal color As Integer = 0)
+    Public Sub PSet(ByVal options As GraphicsOptions, ByVal x As Single, ByVal y As Single, Optional ByVal color As Integer = -1)
         ' Only the vbRelative1 bit of options is read.
         Dim rel As Boolean = (options And GraphicsOptions.vbRelative1) <> 0
         PrinterObject.PSet(rel, x, y, color)
