@@ -348,13 +348,13 @@ Public Class VB6ShapePP
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public Shadows Property DrawMode As VBRUN.DrawModeConstants
         Get
-            ' Always reports vbBlackness, whatever was assigned.
-            Return VBRUN.DrawModeConstants.vbBlackness
+            ' Always reports vbCopyPen, whatever was assigned.
+            Return VBRUN.DrawModeConstants.vbCopyPen
         End Get
         Set(value As VBRUN.DrawModeConstants)
-            ' vbBlackness is accepted silently. Every other mode is reported as unsupported,
+            ' vbCopyPen is accepted silently. Every other mode is reported as unsupported,
             ' and nothing is stored either way.
-            If value <> VBRUN.DrawModeConstants.vbBlackness Then
+            If value <> VBRUN.DrawModeConstants.vbCopyPen Then
                 VB6Errors.UnsupportedMember(Me, "DrawMode property is partially supported and only works with the Line method")
             End If
         End Set
