@@ -196,6 +196,9 @@ Public Class mgrForm
                     writeDieTime = Now.AddMinutes(60)
                     txStat = txStat + amtRx
                     stat2 = "tx " & txStat.ToString
+                Else
+                    ' Zero bytes means the service closed the connection.
+                    quit = True
                 End If
             End While
         Catch ex As Exception
@@ -218,6 +221,8 @@ Public Class mgrForm
             If myComm Is Nothing OrElse Not myComm.IsOpen Then Throw New ApplicationException("Can't open USB")
             GC.SuppressFinalize(myComm)
             GC.SuppressFinalize(myComm.BaseStream)
+            ' An idle Read returns each second, so the loop sees quit: under Mono the exit waits for this thread.
+            myComm.ReadTimeout = 1000
             Dim hi As String
             ' Each line ends in CR. The USBTOKEN line is only sent with -EXT and -T, since
             ' commandLineToken stays Nothing without -T.
@@ -237,12 +242,13 @@ Public Class mgrForm
             mySock = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
             mySock.Connect(New Net.IPEndPoint(16777343, serverPort))
             stat1 = "SEND-TCP"
-            ' Asc turns each character into one byte. The greeting must fit in the 256-byte rxBuf,
-            ' which is reused afterwards for serial data.
+            ' Asc turns each character into one byte. The greeting goes into its own buffer sized
+            ' to its length, and rxBuf is kept for serial data.
+            Dim hiBuf(0 To hi.Length - 1) As Byte
             For i = 0 To hi.Length - 1
-                rxBuf(i) = Asc(hi(i))
+                hiBuf(i) = Asc(hi(i))
             Next
-            mySock.Send(rxBuf, hi.Length, SocketFlags.None)
+            mySock.Send(hiBuf, hi.Length, SocketFlags.None)
             stat1 = "RUN"
             ' thread2 uses mySock and myComm, so it starts only after both are open and the
             ' greeting is sent.
@@ -251,7 +257,11 @@ Public Class mgrForm
             thread2.Start()
             While quit = False
                 stat1 = "RX " & rxStat.ToString
-                amt = myComm.Read(rxBuf, 0, 256)
+                Try
+                    amt = myComm.Read(rxBuf, 0, 256)
+                Catch ex As TimeoutException
+                    amt = 0
+                End Try
                 rxStat = rxStat + amt
                 stat1 = "rx " & rxStat.ToString
                 If amt > 0 Then

@@ -26,6 +26,17 @@ Public Class UsbLockServTests
     End Sub
 
     <Fact>
+    Public Sub EndsWhenLockServHangsUp()
+        Using r As New Relay
+            r.Start("usbLockServ.exe", "-P" & r.Port & " -EXT -TQUJDRA==", "FTD2XX_DEVICES", Adapter(r))
+            Using s = r.Accept()
+                Relay.Receive(s, 1)
+            End Using
+            Assert.True(r.Exited(30))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TokenThatIsNotBase64IsSentAsOops()
         Using r As New Relay
             r.Start("usbLockServ.exe", "-P" & r.Port & " -EXT -Tnot*base64", "FTD2XX_DEVICES", Adapter(r))
