@@ -338,7 +338,7 @@ Public Class VB6MSHFlexGrid
             End If
         End Get
         Set(value As Integer)
-            If lview.Columns.Count >= value Then lview.FocusedColumn = lview.Columns(value)
+            If value >= 0 AndAlso value < lview.Columns.Count Then lview.FocusedColumn = lview.Columns(value)
         End Set
     End Property
 
@@ -388,7 +388,7 @@ Public Class VB6MSHFlexGrid
     ''' </summary>
     Public Property ColWidth(index As Integer) As Integer
         Get
-            If lview.Columns.Count >= index Then
+            If index < lview.Columns.Count Then
                 Return lview.Columns(index).Width * Screen6.TwipsPerPixelX
             Else
                 Return 0
