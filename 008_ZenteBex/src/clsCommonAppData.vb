@@ -80,7 +80,7 @@ Public Class clsCommonAppData
             rule = New FileSystemAccessRule(everyoneSid,
                                             FileSystemRights.Modify,
                                             InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit,
-                                            PropagationFlags.InheritOnly,
+                                            PropagationFlags.None,
                                             AccessControlType.Allow)
 
             Dim modified As Boolean
