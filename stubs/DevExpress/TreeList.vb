@@ -172,6 +172,9 @@ Namespace DevExpress.XtraTreeList
                                                       FocusedNode = If(view.SelectedIndices.Count > 0, shown(view.SelectedIndices(0)), Nothing)
                                                   End Sub
             AddHandler view.ColumnClick, AddressOf ShowFilterList
+            ' The rows' mouse and keys reach the tree list, as a real tree list receives them itself
+            AddHandler view.MouseDown, Sub(s, e) OnMouseDown(e)
+            AddHandler view.KeyDown, Sub(s, e) OnKeyDown(e)
             AddHandler view.ItemChecked, Sub(s, e)
                                              If Not syncing Then shown(e.Item.Index).Checked = e.Item.Checked
                                          End Sub
