@@ -21,10 +21,9 @@ Public Class RpAntenna
         Dim aCmd As New Text.StringBuilder("at+rsi_antenna=")
 
         aCmd.Append(Me.AntennaSel).Append(",")
-        ' The gains come from GetIni each time, 2GG before 5GG. FiveGhzGain and TwoGhzGain are not
-        ' read here.
-        aCmd.Append(GetIni("2GG", DefaultGain)).Append(",")
-        aCmd.Append(GetIni("5GG", DefaultGain))
+        ' The gains come from TwoGhzGain and FiveGhzGain, 2GG before 5GG.
+        aCmd.Append(Me.TwoGhzGain).Append(",")
+        aCmd.Append(Me.FiveGhzGain)
 
         Return aCmd.ToString
 

@@ -31,4 +31,12 @@ Public Class EvveRexTests
         Assert.Contains(wait, seq)
     End Sub
 
+    <Fact>
+    Public Sub AntennaCommandSendsTheGainsSetOnIt()
+        Dim rel As New NorviRel()
+        rel.Antenna.TwoGhzGain = 5
+        rel.Antenna.FiveGhzGain = 2
+        Assert.Equal("at+rsi_antenna=0,5,2", rel.GetRPcmd(CmdType.Antenna))
+    End Sub
+
 End Class
