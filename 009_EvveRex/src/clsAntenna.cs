@@ -15,8 +15,8 @@ namespace EvveRex
         {
             var cmd = new StringBuilder("at+rsi_antenna=");
             cmd.Append(_antSel).Append(",");
-            cmd.Append(ZenteBex.lvSysParamUtil.clsSysParamUtil.GetMachineValue("2GG", "3")).Append(",");
-            cmd.Append(ZenteBex.lvSysParamUtil.clsSysParamUtil.GetMachineValue("5GG", "3"));
+            cmd.Append(_2G_gain).Append(",");
+            cmd.Append(_5G_gain);
             return cmd.ToString();
         }
 
