@@ -218,7 +218,7 @@ Private m_IsOdbcConnection As Object
 Friend Function IsOdbcConnection() As Boolean
     If m_IsOdbcConnection Is Nothing Then
         Dim providerName As String = GetConnectionAttribute("Provider")
-        m_IsOdbcConnection = providerName Is Nothing OrElse
+        m_IsOdbcConnection = String.IsNullOrEmpty(providerName) OrElse
             ADOHelpers.IsAnyOf(providerName, "msdasql")
     End If
     Return CBool(m_IsOdbcConnection)
@@ -630,7 +630,7 @@ Public Sub Open(Optional ByVal connectionString As String = Nothing,
                 Case "read"
                     m_Mode = ADOConnectModeEnum.adModeRead
                 Case "readwrite"
-                    m_Mode = ADOConnectModeEnum.adModeWrite
+                    m_Mode = ADOConnectModeEnum.adModeReadWrite
                 Case "share deny write"
                     m_Mode = ADOConnectModeEnum.adModeShareDenyWrite
                 Case "share deny read|share deny write"
@@ -753,23 +753,24 @@ Private Sub OpenCore(ByVal args As Object)
         OnConnectComplete(Nothing, adStatus, Me)
 
     Catch ex As Exception
+        Dim syncCall As Boolean = OpenThread Is Nothing
         Dim adError As New ADOError(ex)
         OnConnectComplete(adError, ADOEventStatusEnum.adStatusErrorsOccurred, Me)
-        If OpenThread Is Nothing Then 'Sync call
+        If syncCall Then 'Sync call
             Call ProcessOpenExceptions(ex)
         End If
     End Try
 End Sub
 
 ''' <summary>
-''' A provider-not-registered message is mapped to error 3706. Anything else is rethrown as is.
+''' A provider-not-registered message is mapped to error 3706. Anything else is raised as the
+''' generic error -2147467259 with the provider's message, as ADO reports a failed open.
 ''' </summary>
 Private Sub ProcessOpenExceptions(ByVal ex As Exception)
-    ADOException.Raise(-2147467259, ex.Message, ex)
     If TypeOf ex Is InvalidOperationException AndAlso ex.Message.Contains(" provider is not registered on the local machine") Then
         ADOException.Raise(3706, Nothing, ex)
     Else
-        Throw ex
+        ADOException.Raise(-2147467259, ex.Message, ex)
     End If
 End Sub
 
@@ -800,6 +801,7 @@ Public Function BeginTrans() As Integer
         ' After the push, Count is the new level, so the first BeginTrans reports 1. On
         ' failure, Count+1 is the level that would have been opened.
         OnBeginTransComplete(Transactions.Count, Nothing, ADOEventStatusEnum.adStatusOK, Me)
+        Return Transactions.Count
     Catch ex As Exception
         Dim adError As New ADOError(ex)
         OnBeginTransComplete(Transactions.Count + 1, adError, ADOEventStatusEnum.adStatusErrorsOccurred, Me)
