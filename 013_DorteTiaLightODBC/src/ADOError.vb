@@ -17,8 +17,9 @@ Imports DorteTia.VB6Library
     End Sub
 
     Friend Sub New(ByVal exception As Exception)
-        ' Wrapped exceptions always get number 9999, while Description and Source stay Nothing.
+        ' Wrapped exceptions always get number 9999 and the exception's message as Description, while Source stays Nothing.
         Me.Number = 9999
+        Me.Description = exception.Message
         Me.Exception = exception
     End Sub
 
