@@ -269,7 +269,7 @@ Imports DorteTia.VB6Library
 
     Protected Friend Overrides Sub RefreshProperties(ByVal properties As ADOProperties)
 
-        Const [readOnly] = ADOPropertyAttributesEnum.adPropRequired
+        Const [readOnly] = ADOPropertyAttributesEnum.adPropRead
         Const notSupported = ADOPropertyAttributesEnum.adPropNotSupported
 
         ' get schema information about the exposed field
