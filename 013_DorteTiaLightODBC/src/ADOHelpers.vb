@@ -918,13 +918,19 @@ Partial Module ADOHelpers
 
     If Not String.IsNullOrEmpty(filter) Then
       Dim match = reWhere.Match(sql)
+      Dim whereEnd = If(match.Success, match.Index + match.Length, 0)
+      Dim tail = New Regex("\b(GROUP|ORDER)\s+BY\b", RegexOptions.IgnoreCase).Match(sql, whereEnd)
+      Dim tailIndex = If(tail.Success, tail.Index, sql.Length)
+      Dim rest = If(tail.Success, " " & sql.Substring(tailIndex), "")
       If Not match.Success Then
-        sql = sql & " WHERE " & filter
+        sql = sql.Substring(0, tailIndex).TrimEnd() & " WHERE " & filter & rest
       Else
-        ' The filter goes right after the first WHERE match and is wrapped in parentheses so its
-        ' own OR terms stay grouped. "SELECT * FROM T WHERE x=1" with filter "y=2 OR z=3" becomes
-        ' "SELECT * FROM T WHERE (y=2 OR z=3) AND x=1".
-        sql = sql.Insert(match.Index + match.Length, " (" & filter & ") AND")
+        ' The filter goes right after the first WHERE match, and both it and the existing
+        ' condition are wrapped in parentheses so their own OR terms stay grouped.
+        ' "SELECT * FROM T WHERE x=1" with filter "y=2 OR z=3" becomes
+        ' "SELECT * FROM T WHERE (y=2 OR z=3) AND (x=1)".
+        Dim cond = sql.Substring(whereEnd, tailIndex - whereEnd).Trim()
+        sql = sql.Substring(0, whereEnd) & " (" & filter & ") AND (" & cond & ")" & rest
       End If
     End If
 
