@@ -707,9 +707,9 @@ UpdateColumn:
                     param = String.Format("N'{0}'", param.Replace("'", "''"))
                 ElseIf TypeOf value Is DateTime Then
                     Dim dt As Date = CDate(value)
-                    ' Date parts are not zero-padded and fractional seconds are dropped, so the
-                    ' value is sent to the nearest whole second below.
-                    param = String.Format("'{0}-{1}-{2} {3}:{4}:{5}'", dt.Year, dt.Month, dt.Day, dt.Hour, dt.Minute, dt.Second)
+                    ' Date parts are not zero-padded, and fractional seconds are sent as
+                    ' milliseconds.
+                    param = String.Format("'{0}-{1}-{2} {3}:{4}:{5}.{6:000}'", dt.Year, dt.Month, dt.Day, dt.Hour, dt.Minute, dt.Second, dt.Millisecond)
                 ElseIf TypeOf value Is Boolean Then
                     param = IIf(value.Equals(True), 1, 0).ToString
                 ElseIf TypeOf value Is Single OrElse TypeOf value Is Double OrElse TypeOf value Is Decimal Then
