@@ -69,7 +69,7 @@ Partial Public Class ADORecordset
             ' row.
             newDataTable = sp_cursorfetch(CursorHandle, 16, rowNumber, 1)
          Else
-            newDataTable = sp_cursorfetch(CursorHandle, moveType, rowNumber, 1)
+            newDataTable = sp_cursorfetch(CursorHandle, moveType, If(moveType = 32, 1, rowNumber), 1)
          End If
 
          ' The first fetch adopts the table and drops the view so it is rebuilt. Later fetches
@@ -433,8 +433,8 @@ Partial Public Class ADORecordset
                ' The token before "=" or "<>" is taken as the field name and looked up in Fields.
                ' Both sides are then replaced by the same sentinel literal, so "= NULL" is true
                ' only for null values and "<> NULL" only for non-null ones.
-               Dim fieldName As String = ADOHelpers.DropSquareBrackets(tokens(i - 1))
-               Select Case Fields(fieldName).Type
+               Dim fieldName As String = tokens(i - 1)
+               Select Case Fields(ADOHelpers.DropSquareBrackets(fieldName)).Type
                   Case ADODataTypeEnum.adBSTR
                   Case ADODataTypeEnum.adChar
                   Case ADODataTypeEnum.adVarChar, ADODataTypeEnum.adLongVarChar, ADODataTypeEnum.adVarWChar, ADODataTypeEnum.adLongVarWChar
