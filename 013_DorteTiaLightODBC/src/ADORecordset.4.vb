@@ -91,7 +91,7 @@ Partial Public Class ADORecordset
         End If
 
         If Me.m_ActiveCommand IsNot Nothing Then
-            m_DataAdapter = ADOHelpers.CreateDataAdapter(clonedRs.m_ActiveCommand)
+            clonedRs.m_DataAdapter = ADOHelpers.CreateDataAdapter(clonedRs.m_ActiveCommand)
         End If
 
         If clonedRs.m_ActiveConnection IsNot Nothing Then
@@ -336,7 +336,7 @@ Partial Public Class ADORecordset
         ElseIf affectRecords = ADOAffectEnum.adAffectGroup Then
 
             ' Delete all rows that pass the filter, unfiltered rows may remain
-            For i As Integer = 0 To RecordCount - 1
+            For i As Integer = RecordCount - 1 To 0 Step -1
                 If (DataView.Item(i).Row.RowState <> DataRowState.Deleted) Then
                     DataView.Item(i).Delete()
                 End If
@@ -752,18 +752,20 @@ Partial Public Class ADORecordset
         'hook up the events
         RegisterDataAdapterHandlers(adapter, True)
 
-        'This dumps all the changes back into the database.
-        'when there is an error during the update then it will
-        'fire the OnRowUpdated event.
-        adapter.ContinueUpdateOnError = True
-        adapter.AcceptChangesDuringUpdate = False
-        adapter.Update(table)
-
-        'unregister
-        RegisterDataAdapterHandlers(adapter, False)
-        'clean up and unhook the command builder
-        cmdBuilder.DataAdapter = Nothing
-        If AutoIncreResyncCommand IsNot Nothing Then AutoIncreResyncCommand.Dispose()
+        Try
+            'This dumps all the changes back into the database.
+            'when there is an error during the update then it will
+            'fire the OnRowUpdated event.
+            adapter.ContinueUpdateOnError = True
+            adapter.AcceptChangesDuringUpdate = False
+            adapter.Update(table)
+        Finally
+            'unregister
+            RegisterDataAdapterHandlers(adapter, False)
+            'clean up and unhook the command builder
+            cmdBuilder.DataAdapter = Nothing
+            If AutoIncreResyncCommand IsNot Nothing Then AutoIncreResyncCommand.Dispose()
+        End Try
 
         'Based on ADO.Net, Value of the DataRow may not be changed if it has RowError.
         'And state of DataRow may not be changed, if ContinueUpdateOnError = True

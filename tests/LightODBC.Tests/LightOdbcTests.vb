@@ -62,6 +62,17 @@ Public Class LightOdbcTests
     End Sub
 
     <Fact>
+    Public Sub GroupDeleteRemovesEveryFilteredRow()
+        Dim rs As New ADORecordset(ADOLibraryKind.Odbc)
+        rs.Open("SELECT id, name, qty FROM items ORDER BY id", conn, ADOCursorTypeEnum.adOpenStatic, ADOLockTypeEnum.adLockBatchOptimistic)
+        rs.Filter = "qty > 0"
+        rs.Delete(ADOAffectEnum.adAffectGroup)
+        rs.UpdateBatch()
+        rs.Close()
+        Assert.Equal("nut", Names())
+    End Sub
+
+    <Fact>
     Public Sub CommandBindsParameters()
         Dim cmd As New ADOCommand(ADOLibraryKind.Odbc) With {.ActiveConnection = conn, .CommandText = "INSERT INTO items (name, qty) VALUES (?, ?)"}
         Dim affected As Object = Nothing
