@@ -69,7 +69,7 @@ Partial Public Class ADORecordset
                         End If
                     End If
                 Next
-                Dim colList As String = String.Join("|", columnList.ToArray)
+                Dim colList As String = String.Join("|", columnList.ConvertAll(Function(n) Regex.Escape(n)).ToArray)
                 ' Builds an alternation of the collected names. For example, columns Name and
                 ' City give a pattern that matches "([Name] = ?)" or "([City] = @p3)", but
                 ' only when the comparison is wrapped in its own parentheses. When the list is
@@ -130,6 +130,9 @@ Partial Public Class ADORecordset
 
     Public Sub Requery(Optional ByVal options As Integer = -1)
         ADOTrace.TraceMethod(Me, options)
+        If OpenArguments Is Nothing Then
+            Throw New InvalidOperationException("Requery is only supported on a recordset opened with the Open method.")
+        End If
         ' Fire will move because recordset will be out of synch
         Dim tmp As ADOEventStatusEnum = ADOEventStatusEnum.adStatusOK
         ' A handler that cancels WillMove makes OnWillMove throw, so the recordset is not
@@ -198,6 +201,7 @@ Partial Public Class ADORecordset
                         param.ParameterName = "@p" & (command.Parameters.Count + 1).ToString
                         cmdText &= param.ParameterName
                     Case ADOLibraryKind.Odbc
+                        cmdText &= "?"
                     Case ADOLibraryKind.OracleClient
                 End Select
 
@@ -245,31 +249,34 @@ Partial Public Class ADORecordset
         da.FillLoadOption = LoadOption.OverwriteChanges
         ' Add primary key to DataTable (clear it just before returning), otherwise Find fails
         Dim OldKey = DataTable.PrimaryKey
-        ' The key columns must be the primary key so Fill merges each fetched row into the row
-        ' with the same key instead of appending it. Setting the key fails if existing rows
-        ' hold duplicate or null key values.
-        table.PrimaryKey = columns.ToArray
-        Select Case affectRecords
-            Case ADOAffectEnum.adAffectCurrent
-                ' Resync only current row
-                ResyncRow(command, da, CurrentCursorRow, table)
-            Case ADOAffectEnum.adAffectGroup
-                ' Resync only visible rows
-                For i As Integer = 0 To DataView.Count - 1
-                    ResyncRow(command, da, DataView(i).Row, table)
-                Next
-            Case ADOAffectEnum.adAffectAll, ADOAffectEnum.adAffectAllChapters
-                ' Resync every row
-                For Each row As DataRow In DataTable.Rows
-                    ResyncRow(command, da, row, table)
-                Next
-        End Select
-        ' Restore original DataTable.PrimaryKey and reset current record to 0
-        DataTable.PrimaryKey = OldKey
+        Try
+            ' The key columns must be the primary key so Fill merges each fetched row into the row
+            ' with the same key instead of appending it. Setting the key fails if existing rows
+            ' hold duplicate or null key values.
+            table.PrimaryKey = columns.ToArray
+            Select Case affectRecords
+                Case ADOAffectEnum.adAffectCurrent
+                    ' Resync only current row
+                    ResyncRow(command, da, CurrentCursorRow, table)
+                Case ADOAffectEnum.adAffectGroup
+                    ' Resync only visible rows
+                    For i As Integer = 0 To DataView.Count - 1
+                        ResyncRow(command, da, DataView(i).Row, table)
+                    Next
+                Case ADOAffectEnum.adAffectAll, ADOAffectEnum.adAffectAllChapters
+                    ' Resync every row
+                    For Each row As DataRow In DataTable.Rows
+                        ResyncRow(command, da, row, table)
+                    Next
+            End Select
+        Finally
+            ' Restore original DataTable.PrimaryKey
+            DataTable.PrimaryKey = OldKey
+            da.Dispose()
+            command.Dispose()
+        End Try
         ' After a resync the cursor always returns to the first row.
         SetRowIndex(0, ADOEventReasonEnum.adRsnResynch)
-        da.Dispose()
-        command.Dispose()
     End Sub
 
     Private Sub ResyncRow(cmd As DbCommand, da As DbDataAdapter, row As DataRow, dt As DataTable)
