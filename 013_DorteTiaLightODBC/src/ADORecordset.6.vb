@@ -139,7 +139,7 @@ Partial Public Class ADORecordset
                 If i + 2 < c AndAlso IsAnyOf(tok(i + 1), "as") Then ' "As" is optional
                     i += 2
                     tableAlias = tok(i)
-                ElseIf i + 1 < c AndAlso Not IsAnyOf(tok(i + 1), "on", "where", "group", "union", "left", "right", "outer", "inner", "full", "cross", "join") Then
+                ElseIf i + 1 < c AndAlso Not IsAnyOf(tok(i + 1), "on", "where", "group", "order by", "union", "left", "right", "outer", "inner", "full", "cross", "join") Then
                     i += 1
                     tableAlias = tok(i)
                 ElseIf tableName.Contains(".") Then
@@ -164,7 +164,7 @@ Partial Public Class ADORecordset
                 If Not allColumns.ContainsKey(tableAlias) Then
                     allColumns.Add(tableAlias, New List(Of String))
                 End If
-                Dim sql2 As String = String.Format("SELECT * FROM [{0}] WHERE 1=0", tableName)
+                Dim sql2 As String = String.Format("SELECT * FROM [{0}] WHERE 1=0", tableName.Replace(".", "].["))
                 Using r As DbDataReader = ActiveADOConnection.ServiceConnection.CreateEnrollCommand(sql2, CommandType.Text).ExecuteReader(CommandBehavior.SchemaOnly Or CommandBehavior.KeyInfo)
                     For col As Integer = 0 To r.FieldCount - 1
                         If withoutTableColumns.Count = 0 AndAlso Not allTableColumns Then Exit For
@@ -197,9 +197,9 @@ Partial Public Class ADORecordset
             If withoutTableColumns.Count > 0 AndAlso Not allTableColumns Then Return Nothing
             If crc.Count <> allColumns.Count Then Return Nothing
             Dim arr As New List(Of String)
-            For Each key As KeyValuePair(Of String, List(Of String)) In allColumns
-                Dim tableAlias As String = key.Key, tableName As String = crc(tableAlias)
-                Dim columnAliasList As List(Of String) = key.Value
+            For Each key As KeyValuePair(Of String, String) In crc
+                Dim tableAlias As String = key.Key, tableName As String = key.Value
+                Dim columnAliasList As List(Of String) = allColumns(tableAlias)
                 Dim sql2 As New StringBuilder, temp As String = "SELECT"
                 For Each columnAlias As String In columnAliasList
                     Dim j As Integer = columnAlias.IndexOf(" As ")
@@ -420,6 +420,7 @@ Public Class ADOStream
     Public Sub Close()
         CheckIsOpen()
         Stream.Close()
+        Stream = Nothing
     End Sub
 
     Public Sub Flush()
@@ -460,8 +461,8 @@ Public Class ADOStream
             Stream.WriteTo(destStream.Stream)
         ElseIf charNumber > 0 Then
             Dim buffer(charNumber - 1) As Byte
-            Stream.Read(buffer, 0, charNumber)
-            destStream.Stream.Write(buffer, 0, charNumber)
+            Dim count As Integer = Stream.Read(buffer, 0, charNumber)
+            destStream.Stream.Write(buffer, 0, count)
         End If
     End Sub
 
@@ -495,7 +496,13 @@ Public Class ADOStream
     Public Function ReadText(Optional numChars As Integer = -1) As String
         CheckIsOpen()
         Dim buffer() As Byte = Read(-1)
-        Return (New System.Text.UTF8Encoding).GetString(buffer)
+        Dim enc As Encoding = Encoding.GetEncoding(m_Charset)
+        Dim text As String = enc.GetString(buffer)
+        If numChars >= 0 AndAlso numChars < text.Length Then
+            Stream.Position -= enc.GetByteCount(text.Substring(numChars))
+            text = text.Substring(0, numChars)
+        End If
+        Return text
     End Function
 
     Public Sub SkipLine()
@@ -504,7 +511,10 @@ Public Class ADOStream
 
     Public Sub WriteText(data As String, Optional options As ADOStreamWriteEnum = ADOStreamWriteEnum.adWriteChar)
         CheckIsOpen()
-        Dim buffer() As Byte = (New System.Text.UTF8Encoding).GetBytes(data)
+        If options <> ADOStreamWriteEnum.adWriteChar Then
+            data &= If(m_LineSeparator = ADOLineSeparatorEnum.adCRLF, vbCrLf, CStr(ChrW(CInt(m_LineSeparator))))
+        End If
+        Dim buffer() As Byte = Encoding.GetEncoding(m_Charset).GetBytes(data)
         Write(buffer)
     End Sub
 
