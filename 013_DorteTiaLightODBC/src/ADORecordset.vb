@@ -326,10 +326,11 @@ Partial Public Class ADORecordset
          m_DataView = Nothing
       Catch ex As Exception When ex.Message.EndsWith("is a table object.")
          sp_cursoropen("SELECT * FROM " & ActiveCommand.CommandText, m_CursorHandle, scrollOptions, concurrencyOptions, m_RecordCount)
+      Finally
+         If MaxRecords > 0 Then
+            ExecuteTextCommand("SET ROWCOUNT 0", False)
+         End If
       End Try
-      If MaxRecords > 0 Then
-         ExecuteTextCommand("SET ROWCOUNT 0", False)
-      End If
 
       SqlServerCursorMove(ADOEventReasonEnum.adRsnMoveFirst, 0, 0, False)
       ' Checked after the first fetch. The cursor is closed and the handle zeroed before throwing,
@@ -596,7 +597,7 @@ Partial Public Class ADORecordset
       For i As Integer = 0 To count - 1
          changedFields(i) = Fields(indexes(i))
       Next
-      OnWillChangeField(count, fieldList, status, Me)
+      OnWillChangeField(count, changedFields, status, Me)
       EditInProgress = True
       Dim oldValues(count - 1) As Object
       Dim row As DataRow = CurrentDataViewRow.Row
