@@ -135,7 +135,7 @@ Partial Public Class ADOTrace
         ' E.g.: Debug.Write(rs.LockType)
 
 
-        s.AppendFormat("Debug.WriteLine({0}.{1}{2}", sObjName, sMethoName.Substring(4), sArgs)
+        s.AppendFormat("Debug.WriteLine({0}.{1}{2})", sObjName, sMethoName.Substring(4), sArgs)
 
         ' Since property reads can be nested within other tracing calls,
         ' don't add a newline 
