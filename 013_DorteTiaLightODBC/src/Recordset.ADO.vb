@@ -330,9 +330,13 @@ Partial Public Class ADORecordset
             OpenThread = Nothing
             m_CursorLocation = savedCursorLocation
             m_ActiveCommand = Nothing
-            ' Prepare detail about the error and throw the exception.
+            ' Prepare detail about the error and report or rethrow the exception.
             Dim err As ADOError = New ADOError(ex)
-            Throw ex
+            If ADOHelpers.IsAsyncCommand(options) Then
+                OnFetchComplete(err, ADOEventStatusEnum.adStatusErrorsOccurred, Me)
+            Else
+                Throw
+            End If
         End Try
 
     End Sub
