@@ -47,13 +47,16 @@ Public Class VB6Bookmark
       Return 1
     End If
     ' Hash codes give an arbitrary order, not row order. Distinct rows with equal hash codes
-    ' compare as 0 and so count as Equal.
-    Return dvrComp.GetHashCode.CompareTo(dvrOther.GetHashCode)
+    ' never compare as 0, so they do not count as Equal.
+    Dim result As Integer = dvrComp.GetHashCode.CompareTo(dvrOther.GetHashCode)
+    If result <> 0 Then Return result
+    Return 1
 
   End Function
 
   Public Shared Operator =(ByVal bm1 As VB6Bookmark, ByVal bm2 As VB6Bookmark) As Boolean
-    ' bm1 must not be Nothing, since CompareTo is called on it.
+    ' When bm1 is Nothing, the comparison is made from bm2.
+    If bm1 Is Nothing Then Return (bm2 Is Nothing) OrElse (bm2.CompareTo(bm1) = 0)
     Return (bm1.CompareTo(bm2) = 0)
   End Operator
 
