@@ -8,10 +8,9 @@ Public Class AssemblyLoader
 
   Public Shared NoLocks As Boolean = DebugHelpers.AssemblyNoLock    ' true: load dll's into memory
   ''' <summary>
-  ''' Each thread gets its own map, so a location recorded on one thread is invisible to GetLocation
-  ''' and the NoLocks reuse check on another.
+  ''' One map is shared by all threads; access to it is synchronized on the map itself.
   ''' </summary>
-  <ThreadStatic> Private Shared m_AssemblyInfos As Dictionary(Of Assembly, String)
+  Private Shared m_AssemblyInfos As New Dictionary(Of Assembly, String)
 
   Public Shared Function LoadFile(fileName As String, Optional throwIfError As Boolean = False, Optional useLoadFrom As Boolean = False) As Assembly
 
@@ -135,8 +134,7 @@ Public Class AssemblyLoader
   End Function
   Private Shared ReadOnly Property AssemblyInfos As Dictionary(Of Assembly, String)
     Get
-      ' A ThreadStatic field is Nothing on every new thread, so the map is created lazily per
-      ' thread.
+      ' The map is created once and shared by all threads.
       If m_AssemblyInfos Is Nothing Then m_AssemblyInfos = New Dictionary(Of Assembly, String)
       Return m_AssemblyInfos
     End Get
@@ -147,9 +145,11 @@ Public Class AssemblyLoader
     Dim asm As Assembly
     ' Loading the same bytes twice yields two distinct assemblies, so a path already recorded
     ' returns its earlier assembly instead.
-    For Each kv In AssemblyInfos
-      If Functions.EqualStrings(kv.Value, fileName) Then Return kv.Key
-    Next
+    SyncLock AssemblyInfos
+      For Each kv In AssemblyInfos
+        If Functions.EqualStrings(kv.Value, fileName) Then Return kv.Key
+      Next
+    End SyncLock
     Dim bytes() As Byte
     bytes = IO.File.ReadAllBytes(fileName)
     ' A byte-loaded assembly leaves the file unlocked but has an empty Location, so callers must
@@ -160,20 +160,24 @@ Public Class AssemblyLoader
   End Function
   Public Shared Sub SetLocation(asm As Assembly, fileName As String)
 
-    If Not AssemblyInfos.ContainsKey(asm) Then
-      AssemblyInfos.Add(asm, fileName)
-    ElseIf Not Functions.EqualStrings(AssemblyInfos(asm), fileName) Then
-      ' The first recorded path is kept; a different path for the same assembly only triggers a
-      ' conditional debug stop.
-      If VB6SpecialMethods.ConditionalBreak(1) Then Stop
-    End If
+    SyncLock AssemblyInfos
+      If Not AssemblyInfos.ContainsKey(asm) Then
+        AssemblyInfos.Add(asm, fileName)
+      ElseIf Not Functions.EqualStrings(AssemblyInfos(asm), fileName) Then
+        ' The first recorded path is kept; a different path for the same assembly only triggers a
+        ' conditional debug stop.
+        If VB6SpecialMethods.ConditionalBreak(1) Then Stop
+      End If
+    End SyncLock
 
   End Sub
   Public Shared Function GetLocation(asm As Assembly) As String
 
     Dim fileName As String = Nothing
-    If AssemblyInfos.TryGetValue(asm, fileName) Then Return fileName
-    ' Fallback for assemblies never recorded on this thread, such as those from Load or
+    SyncLock AssemblyInfos
+      If AssemblyInfos.TryGetValue(asm, fileName) Then Return fileName
+    End SyncLock
+    ' Fallback for assemblies never recorded, such as those from Load or
     ' LoadFromManifestResources.
     Return asm.Location
 
