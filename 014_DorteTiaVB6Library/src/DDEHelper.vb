@@ -543,7 +543,7 @@ Implements IDisposable
         ' cleared after the loop, because changing it inside For Each would throw.
         For Each dClient As DDEClient In DDEClients.Values
             VB6Utils.DispatchEvent(VB6Form, "LinkClose")
-            Dim dde = dClient.GetDDEData(DDECommand.SourceClosed, False)
+            Dim dde As DDEData = New DDEData(DDECommand.SourceClosed, Nothing, 0, "")
             If dde IsNot Nothing Then
                 dde.Send(dClient.Handle, Handle)
                 dde.Dispose()
@@ -552,7 +552,7 @@ Implements IDisposable
         Next
         DDEClients.Clear()
 
-        RemoveProp(ControlHandle, WindowPropertyName)
+        RemoveProp(Handle, WindowPropertyName)
         ReleaseHandle()
         Active = False
     End Sub
@@ -576,8 +576,9 @@ Implements IDisposable
         ' Number carries the link mode and Text the item. The sender handle becomes the server's
         ' key for this client.
         Dim dde As DDEData = New DDEData(DDECommand.Register, ControlHandle, CShort(linkMode), linkItem)
-        dde.Send(DDEServer, ControlHandle)
+        Dim rslt As Integer = dde.Send(DDEServer, ControlHandle)
         dde.Dispose()
+        If rslt = Integer.MinValue Then Return
 
         AssignHandle(ControlHandle)
         Active = True
@@ -592,7 +593,7 @@ Implements IDisposable
 
     Private Sub UnregisterAsClient()
         Dim dde As DDEData = New DDEData(DDECommand.UnRegister, OriginalHandle, 0, "")
-        dde.Send(DDEServer, ControlHandle)
+        dde.Send(DDEServer, Handle)
         dde.Dispose()
         ' Active is cleared before the handle is released, so no further WM_COPYDATA is processed
         ' for this link.
@@ -628,7 +629,7 @@ Implements IDisposable
         ' change events, and Request and Poke from it are ignored.
         If linkItem <> "*" Then
             sourceControl = VB6Utils.GetControlFromName(Control, linkItem)
-            If sourceControl Is Nothing Then Throw New Exception("Invalid server control")
+            If sourceControl Is Nothing Then Return True
         End If
         Dim client As DDEClient = New DDEClient(Me, Handle, sourceControl, linkMode)
         DDEClients.Add(Handle, client)
@@ -711,6 +712,8 @@ Implements IDisposable
     End Sub
 
     Private Sub SourceClosed(dde As DDEData)
+        Active = False
+        ReleaseHandle()
         VB6EventDispatcher.Raise(IVB6Control, "LinkClose")
     End Sub
 
