@@ -63,7 +63,7 @@ Public Class DebugHelpers
             If TypeOf defaultValue Is Encoding Then
                 defaultValue = CType(DirectCast(CreateEncoding(strValue), Object), T)
             Else
-                defaultValue = CType(DirectCast(strValue, Object), T)
+                defaultValue = CType(Convert.ChangeType(strValue, GetType(T)), T)
             End If
         End If
         Return defaultValue
@@ -81,6 +81,7 @@ Public Class DebugHelpers
 
     Private Shared Function CreateEncoding(ByVal encodingName As String) As Encoding
         ' An empty name yields Nothing, which replaces the caller's default.
+        encodingName = encodingName.Trim()
         Select Case encodingName.ToLower()
             Case ""
                 Return Nothing
