@@ -39,9 +39,11 @@ Partial Public Class VB6DocumentCompleteEventDispatcher
 
     Public Sub EventHandler(ByVal pDisp As Object, ByRef URL As Object)
         ' The order pDisp, URL must match the indexes Dispatch reads.
-        Interceptor.DispatchEvent(New Object() {pDisp, _
+        Dim args() As Object = New Object() {pDisp, _
                                                 URL _
-                                               })
+                                               }
+        Interceptor.DispatchEvent(args)
+        URL = args(1)
 
     End Sub
 
