@@ -364,7 +364,7 @@ Public Class VB6ByrefBooleanEventDispatcher
         Dim value As Boolean = args(0)
 
         If index < 0 Then
-            CType(handler, VB6BooleanEventHandler).Invoke(value)
+            CType(handler, VB6ByrefBooleanEventHandler).Invoke(value)
         Else
             CType(handler, ArrayEventHandler).Invoke(index, value)
         End If
@@ -505,6 +505,7 @@ Public Class VB6KeyEventDispatcher
         End If
 
         args(0) = keyCode
+        args(1) = shift
     End Sub
 
     Public Sub EventHandler(ByRef KeyCode As Short, ByRef Shift As Short)
@@ -609,6 +610,9 @@ Public Class VB6DragOverEventDispatcher
         }
         Interceptor.DispatchEvent(args)
 
+        Source = args(0)
+        X = args(1)
+        Y = args(2)
         state = args(3)
     End Sub
 
