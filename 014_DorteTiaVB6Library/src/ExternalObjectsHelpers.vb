@@ -40,9 +40,10 @@ Public Module ExternalObjectsHelpers
         Dim ctrlBaseType As Type = control.GetType.BaseType
         ' The walk starts at the base type. Objects that are not a Control must derive from a type
         ' in one of these namespaces.
-        Do Until ctrlBaseType.Namespace = "Microsoft.VisualBasic.PowerPacks" OrElse ctrlBaseType.Namespace = "Microsoft.VisualBasic.PowerPacks2"
+        Do Until ctrlBaseType Is Nothing OrElse ctrlBaseType.Namespace = "Microsoft.VisualBasic.PowerPacks" OrElse ctrlBaseType.Namespace = "Microsoft.VisualBasic.PowerPacks2"
             ctrlBaseType = ctrlBaseType.BaseType
         Loop
+        If ctrlBaseType Is Nothing Then Return Nothing
         Try
             ' Parent is read from the PowerPacks ancestor type. Any reflection error returns
             ' Nothing.
