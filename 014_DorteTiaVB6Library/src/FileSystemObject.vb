@@ -32,7 +32,7 @@ Public Class VB6Drives
       Get
          ' As per MSDOC, accepts a drive letter followed by a colon. We extend the support to a
          ' full path, even a UNC path. We only consider the first two characters, however.
-         key = FixNullString(key.ToLower()) ' Case JUST don't matter here, by default in VB6.
+         key = FixNullString(key).ToLower() ' Case JUST don't matter here, by default in VB6.
 
          ' Accepts an empty key for no drive.
          If key.Length > 0 Then
@@ -426,7 +426,7 @@ Public Class VB6TextStream
       ' ForAppending creates the file if it is missing.
       m_FileStream = System.IO.File.Open(fileName, IOMode2FileMode(ioMode, False), _
          IOMode2FileAccess(ioMode), IOMode2FileShare(ioMode))
-      CreateStreamReaderAndWriter(ioMode)
+      CreateStreamReaderAndWriter(ioMode, format = Scripting.Tristate.TristateTrue)
    End Sub
 
    Friend Sub CreateTextFile(ByVal fileName As String, _
@@ -461,7 +461,7 @@ Public Class VB6TextStream
 
       m_FileStream = System.IO.File.Open(fileName, IOMode2FileMode(ioMode, create), _
                         IOMode2FileAccess(ioMode), IOMode2FileShare(ioMode))
-      CreateStreamReaderAndWriter(ioMode)
+      CreateStreamReaderAndWriter(ioMode, format = Scripting.Tristate.TristateTrue)
 
    End Sub
 
@@ -469,7 +469,7 @@ Public Class VB6TextStream
    Public ReadOnly Property AtEndOfLine() As Boolean
       Get
          Dim i As Integer = m_StreamReader.Peek()
-         Return i = 13
+         Return i = 13 OrElse i = 10 OrElse i = -1
       End Get
    End Property
 
@@ -492,7 +492,7 @@ Public Class VB6TextStream
          ' Column is the length of the text after the last newline read, plus one. For example,
          ' after reading "ab" & vbCrLf & "cd" Column is 3.
          Dim s As String = tmp(tmp.Length - 1)
-         Return s.Trim((Char.ConvertFromUtf32(10) + Char.ConvertFromUtf32(10)).ToCharArray()).Length() + 1
+         Return s.Trim((Char.ConvertFromUtf32(13) + Char.ConvertFromUtf32(10)).ToCharArray()).Length() + 1
       End Get
    End Property
 
