@@ -48,7 +48,7 @@ Friend Class FsoHelpers
 
 
    Public Shared Function ToNetFileAttributes(ByVal value As Scripting.FileAttribute) As System.IO.FileAttributes
-      Dim attr As System.IO.FileAttributes = System.IO.FileAttributes.Normal
+      Dim attr As System.IO.FileAttributes = CType(0, System.IO.FileAttributes)
 
       If (value And Scripting.FileAttribute.Archive) = Scripting.FileAttribute.Archive Then
          attr = attr Or System.IO.FileAttributes.Archive
@@ -69,7 +69,7 @@ Friend Class FsoHelpers
          attr = attr Or System.IO.FileAttributes.System
       End If
 
-      Return attr
+      Return If(attr = CType(0, System.IO.FileAttributes), System.IO.FileAttributes.Normal, attr)
    End Function
 
    Public Shared Function GetFileDescription(ByVal path As String) As String
@@ -124,7 +124,8 @@ Friend Class FsoHelpers
          ' delete fails.
          My.Computer.FileSystem.DeleteFile(filePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
       Else
-         If (My.Computer.FileSystem.GetFileInfo(filePath).Attributes And FileAttributes.ReadOnly) _
+         If My.Computer.FileSystem.FileExists(filePath) AndAlso _
+                (My.Computer.FileSystem.GetFileInfo(filePath).Attributes And FileAttributes.ReadOnly) _
                    = FileAttributes.ReadOnly Then
             ' Error 70 (Permission denied) matches the Scripting behavior for read-only files
             ' when force is not set.
