@@ -310,13 +310,13 @@ Module Functions
          ' Matching is by the lowercased Type.Name. Arrays and unmatched reference types return
          ' defValue unchanged.
          Select Case type.Name.ToLower
-            Case "integer", "long", "single", "double", "byte", "decimal", "short"
+            Case "integer", "long", "single", "double", "byte", "decimal", "short", "int32", "int64", "int16"
                defValue = CByte(0)
 
             Case "boolean"
                defValue = False
 
-            Case "date"
+            Case "date", "datetime"
                ' The OLE Automation zero date, equal to DateTime.FromOADate(0).
                defValue = #12/30/1899#
 
@@ -697,6 +697,11 @@ Module Functions
             For Each ex2 As Exception In DirectCast(ex, ReflectionTypeLoadException).LoaderExceptions
                DebugHelpers.Trace(TraceFlags.Reflection, "  {0}", ex2.Message)
             Next
+            Dim loaded As New List(Of Type)
+            For Each t As Type In DirectCast(ex, ReflectionTypeLoadException).Types
+               If Not t Is Nothing AndAlso (includePrivateTypes OrElse t.IsVisible) Then loaded.Add(t)
+            Next
+            Return loaded.ToArray
          End If
          Return New Type() {}
       End Try
