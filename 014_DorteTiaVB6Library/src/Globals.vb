@@ -297,6 +297,7 @@ Public Class VB6ControlArray(Of T As IVB6Component)
                 Dim form = ctrl.FindForm
                 If form IsNot Nothing Then form.Refresh()
             End If
+            ctrl.Dispose()
 
         ElseIf TypeOf thisComp Is VB6Menu Then
             Dim menu = CType(CObj(thisComp), VB6Menu)
@@ -821,7 +822,7 @@ Public Class VB6DataBindings
     End Property
     Default Public ReadOnly Property Item(index As Integer) As VB6DataBinding
         Get
-            Return dataBindings(index + 1)
+            Return dataBindings(index)
         End Get
     End Property
     Default Public ReadOnly Property Item(key As String) As VB6DataBinding
