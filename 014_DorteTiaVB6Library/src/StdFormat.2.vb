@@ -421,7 +421,7 @@ End Class
 ''' <summary>
 ''' VB6DataFormats inherits the list and its 1-based indexing unchanged.
 ''' </summary>
-<VB6Object("StdFormat.DataFormats"), VB6Translate("VB6StdDataFormat")> Public Class VB6DataFormats : Inherits VB6StdDataFormats
+<VB6Object("StdFormat.DataFormats"), VB6Translate("VB6StdDataFormats")> Public Class VB6DataFormats : Inherits VB6StdDataFormats
 End Class
 
 <VB6Object("StdFormat.IDataFormatDisp"), VB6Translate("VB6StdDataFormat")> Public Class VB6IDataFormatDisp : Inherits VB6StdDataFormat
