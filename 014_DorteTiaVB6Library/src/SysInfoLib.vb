@@ -328,7 +328,7 @@ Public Class VB6SysInfo
                         ' Only the first nStrSize characters are kept. If nStrSize is larger
                         ' than the array, the String constructor throws and the Catch leaves
                         ' devName empty.
-                        devName = New String(dbd.dbcc_name, 0, nStrSize)
+                        devName = New String(dbd.dbcc_name, 0, nStrSize).TrimEnd(ChrW(0))
                     ElseIf hdr.dbcc_devicetype = 2 Then ' DBT_DEVTYP_VOLUME
                         Dim dbv As New DEV_BROADCAST_VOLUME()
                         Marshal.PtrToStructure(m.LParam, dbv)
@@ -421,7 +421,7 @@ Public Class VB6SysInfo
     Protected Overloads Sub Dispose(ByVal disposing As Boolean)
         ' The guard makes repeated Dispose calls release the subclass and the base only once.
         If Not disposedValue Then
-            Subclasser.Dispose()
+            If Subclasser IsNot Nothing Then Subclasser.Dispose()
             MyBase.Dispose()
         End If
         disposedValue = True
