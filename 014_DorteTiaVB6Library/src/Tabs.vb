@@ -205,7 +205,7 @@ Public Class VB6Tab
 			Return Me Is Collection.ParentControl.SelectedItem
 		End Get
 		Set(ByVal value As Boolean)
-			Collection.ParentControl.SelectedItem = Me
+			If value Then Collection.ParentControl.SelectedItem = Me
 		End Set
 	End Property
 
