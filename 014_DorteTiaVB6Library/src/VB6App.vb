@@ -207,7 +207,7 @@ Public Class VB6App
    ''' logging never throws to the caller.
    ''' </summary>
    Private Sub LogToEventLog(ByVal logBuffer As String, Optional ByVal eventType As Integer = EventLogEntryType.Information)
-      Dim TheEvent As EventLog
+      Dim TheEvent As EventLog = Nothing
       Dim Buffer As String
       Try
          Dim appName As String
@@ -226,6 +226,10 @@ Public Class VB6App
          ' Every entry is written with event ID 1, and eventType is cast to EventLogEntryType.
          TheEvent.WriteEntry(Buffer, CType(eventType, EventLogEntryType), 1)
       Catch
+      Finally
+         If TheEvent IsNot Nothing Then
+            TheEvent.Dispose()
+         End If
       End Try
    End Sub
 
