@@ -23,6 +23,8 @@ Public Class VB6AppTrace
     Private StartTime As Single
     ' the file output stream
     Private writer As StreamWriter
+    ' serializes opening of and writing to the file output stream
+    Private ReadOnly writerLock As New Object
     ' a counter for methods nesting level
     Private MethodLevel As Integer
     Private ExcludeRegex As Regex
@@ -156,6 +158,8 @@ Public Class VB6AppTrace
             MethodLevel -= 1
             ' trace an "implicit exit" record
             TraceImplicitExit(tracb)
+            ' restore the exclude mode that was in effect when the method was invoked
+            Me.ExcludeMode = tracb.SaveExcludeMode
         Loop
 
         ' The tracer is built before ExcludeMode is updated, so SaveExcludeMode holds the
@@ -294,11 +298,12 @@ Public Class VB6AppTrace
         ' should we write this line to a file?
         If (Options And AppTraceOptions.OmitFile) = 0 AndAlso Len(TraceFileName) > 0 Then
 
+            SyncLock writerLock
             ' open the file if this is the first time
-            If writer Is Nothing Then writer = New StreamWriter(TraceFileName)
+            If writer Is Nothing Then writer = New StreamWriter(TraceFileName, (Options And AppTraceOptions.FileAppend) <> 0)
 
-            ' The file is created on the first line written and overwrites any existing file.
-            ' Only the write and flush are inside the Try.
+            ' The file is created on the first line written and overwrites any existing file
+            ' unless FileAppend is set. Only the write and flush are inside the Try.
             Try
                 ' write to the output file
                 writer.WriteLine(text)
@@ -309,6 +314,7 @@ Public Class VB6AppTrace
                 ' ignore all errors in debug tracing methods
 
             End Try
+            End SyncLock
         End If
     End Sub
 
