@@ -134,7 +134,7 @@ Public Class VB6Array(Of T)
 
     Public Sub Dispose() Implements System.IDisposable.Dispose
         ' if the type implements the IDisposable interface, so call its Dispose method
-        If GetType(IDisposable).IsAssignableFrom(GetType(T)) Then
+        If Items IsNot Nothing AndAlso GetType(IDisposable).IsAssignableFrom(GetType(T)) Then
             For Each element As T In Items
                 SetNothing6(element)
             Next
@@ -169,7 +169,7 @@ Public Class VB6Array(Of T)
     ' support the Erase statement
     Public Sub Clear() Implements IVB6Array.Clear
         ' Erase resets every element to its default but keeps the bounds and the allocation.
-        Array.Clear(Items, 0, Items.Length)
+        If Items IsNot Nothing Then Array.Clear(Items, 0, Items.Length)
     End Sub
 
     ' support the ReDim statementa with **new** bounds
