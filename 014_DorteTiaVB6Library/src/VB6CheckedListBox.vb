@@ -313,6 +313,7 @@ End Sub
 ''' </summary>
 Protected Overrides Sub OnSelectedIndexChanged(e As System.EventArgs)
   MyBase.OnSelectedIndexChanged(e)
+  If IgnoreChangeEvent Then Return
   DataChanged = True
   VB6EventDispatcher.Raise(Me, "Click")
   CheckScroll()
