@@ -39,10 +39,12 @@ Public Class VB6Clipboard
    End Function
 
    Public Sub SetData(ByVal data As Object, Optional ByVal format As VBRUN.ClipBoardConstants = VBRUN.ClipBoardConstants.vbCFBitmap)
-      My.Computer.Clipboard.SetData(ClipboardConstant2DataFormat(CShort(format)), data)
+      Dim clipData As New DataObject()
+      clipData.SetData(ClipboardConstant2DataFormat(CShort(format)), data)
       If format = VBRUN.ClipBoardConstants.vbCFDIB Then
-         My.Computer.Clipboard.SetData(DataFormats.Dib, data)
+         clipData.SetData(DataFormats.Dib, data)
       End If
+      My.Computer.Clipboard.SetDataObject(clipData)
    End Sub
 
    ''' <summary>
