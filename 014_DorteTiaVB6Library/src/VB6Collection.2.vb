@@ -113,10 +113,12 @@ Public Class VB6Collection(Of T)
 		If before IsNot Nothing Then
 			If after IsNot Nothing Then VB6Errors.InvalidProcedureCall(Nothing) 'cannot specify after and before
 			beforeIndex = IndexFromArgument(before)
+			ValidateIndex(beforeIndex)
 			index = beforeIndex
 		Else
 			If after IsNot Nothing Then
 				afterIndex = IndexFromArgument(after)
+				ValidateIndex(afterIndex)
 				index = afterIndex + 1
 			Else
 				index = Values.Count + 1
@@ -341,7 +343,7 @@ Public Class VB6Collection(Of T)
 		' repeated index removes two items.
 		Array.Sort(indices)
 		Array.Reverse(indices)
-		For Each index As Short In indices
+		For Each index As Integer In indices
 			Remove(index)
 		Next
 	End Sub
