@@ -124,10 +124,12 @@ Public Class VB6Dictionary
 
             ' The old entry goes first so that renaming a key to an equal key, such as the
             ' same text in other casing under TextCompare, does not collide with itself. If
-            ' the new key matches a different entry, Dictionary.Add throws ArgumentException.
-            Dictionary.Remove(oldKey)
-
+            ' the new key matches a different entry, error 457 is raised before anything is
+            ' removed.
             value = GetKeyValue(value)
+            If Dictionary.ContainsKey(value) AndAlso Not Comparer.Equals(value, oldKey) Then Err.Raise(457)
+
+            Dictionary.Remove(oldKey)
 
             Dictionary.Add(value, itemvalue)
         End Set
@@ -508,8 +510,10 @@ Public Class VB6FileSystemObject
 
     Public Function GetTempName() As String
         ' GetTempFileName creates an empty file in the temp folder. Only its name is returned,
-        ' and the file stays on disk.
-        Return System.IO.Path.GetFileName(System.IO.Path.GetTempFileName)
+        ' and the file is deleted again.
+        Dim tempFile As String = System.IO.Path.GetTempFileName
+        System.IO.File.Delete(tempFile)
+        Return System.IO.Path.GetFileName(tempFile)
     End Function
 
     Public Sub MoveFile(ByVal source As String, ByVal destination As String)
@@ -553,7 +557,7 @@ Public Class VB6FileSystemObject
             End If
         Else
             If System.IO.Directory.Exists(destination) Then
-                destination = System.IO.Path.Combine(destination, New System.IO.DirectoryInfo(destination).Name)
+                destination = System.IO.Path.Combine(destination, New System.IO.DirectoryInfo(source).Name)
             End If
             My.Computer.FileSystem.MoveDirectory(source, destination)
         End If
@@ -725,9 +729,10 @@ Public Class VB6Folder
     Public Sub Move(ByVal destination As String)
         EnsureFolderIsValid()
         Dim fso As New VB6FileSystemObject
+        Dim target As String = destination
+        If System.IO.Directory.Exists(destination) Then target = System.IO.Path.Combine(destination, m_FolderInfo.Name)
         fso.MoveFolder(m_FolderInfo.FullName, destination)
-        If System.IO.Directory.Exists(destination) Then destination = System.IO.Path.Combine(destination, m_FolderInfo.Name)
-        m_FolderInfo = New System.IO.DirectoryInfo(destination)
+        m_FolderInfo = New System.IO.DirectoryInfo(target)
     End Sub
 
     Public ReadOnly Property Name() As String
@@ -740,6 +745,7 @@ Public Class VB6Folder
     Public ReadOnly Property ParentFolder() As VB6Folder
         Get
             EnsureFolderIsValid()
+            If m_FolderInfo.Parent Is Nothing Then Return Nothing
             Return New VB6Folder(m_FolderInfo.Parent.FullName)
         End Get
     End Property
