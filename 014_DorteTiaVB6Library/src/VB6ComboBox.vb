@@ -590,6 +590,11 @@ Public Property ItemDataValues() As String
 
     Protected Overrides Sub OnDropDown(ByVal e As System.EventArgs)
         MyBase.OnDropDown(e)
+        Try
+            SubclassListArea()
+        Catch ex As TypeLoadException
+            ' no GetComboBoxInfo on this platform (Mono): the list area can't be watched
+        End Try
         VB6EventDispatcher.Raise(Me, "DropDown")
     End Sub
 
