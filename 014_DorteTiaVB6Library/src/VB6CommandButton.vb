@@ -336,7 +336,7 @@ Public Class VB6CommandButton
     End Property
 
     Public Sub SetTextAlignment(ByVal align As System.Drawing.ContentAlignment, Optional ByVal force As Boolean = True)
-        MyBase.TextAlign = align
+        m_TextAlign = align
         Me.UseTextAlignment = force
     End Sub
 
@@ -391,16 +391,21 @@ Public Class VB6CommandButton
     ''' MaskColor and UseMaskColor call only this method. Their changes act on the image currently
     ''' shown and do not pick a different picture.
     ''' </summary>
+    Private m_MaskedImage As System.Drawing.Bitmap = Nothing
+
     Private Sub SetMaskColor()
         If Me.UseMaskColor Then
             ' make transparent and set
             If Not Me.MaskColor.Equals(Transparent_Color) AndAlso Not Me.Image Is Nothing Then
                 ' The mask is applied to a new Bitmap copy, so the Image objects stored in
                 ' Picture, DownPicture and DisabledPicture are never modified. Each call creates
-                ' another bitmap.
+                ' another bitmap and disposes the one it created before.
                 Dim bmp As New System.Drawing.Bitmap(Me.Image)
                 bmp.MakeTransparent(Me.MaskColor)
+                Dim oldBmp As System.Drawing.Bitmap = m_MaskedImage
+                m_MaskedImage = bmp
                 MyBase.Image = bmp
+                If oldBmp IsNot Nothing Then oldBmp.Dispose()
             End If
         End If
     End Sub
