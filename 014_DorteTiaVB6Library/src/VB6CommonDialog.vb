@@ -230,7 +230,7 @@ Public Class VB6CommonDialog
     ' set common properties
     InitializeFileDialog(dlg)
 
-    dlg.CheckFileExists = (Flags And MSComDlg.FileOpenConstants.cdlOFNCreatePrompt) <> 0
+    dlg.CreatePrompt = (Flags And MSComDlg.FileOpenConstants.cdlOFNCreatePrompt) <> 0
     dlg.OverwritePrompt = (Flags And MSComDlg.FileOpenConstants.cdlOFNOverwritePrompt) <> 0
 
     ' display dialog and exit if result isn't OK
