@@ -15,7 +15,7 @@ Public Class VB6ContextInfo
 
 		' ContextUtil reads the current COM+ context. Outside such a context these calls throw
 		' instead of returning an empty value.
-		Return ContextUtil.TransactionId.ToString()
+		Return ContextUtil.ActivityId.ToString()
 	End Function
 
 	''' <summary>
