@@ -119,6 +119,7 @@ Imports DorteTia.VB6Library.Events
     End Get
     Set(value As Color)
       m_ForeColor = value
+      MyBase.ForeColor = value
     End Set
   End Property
 
