@@ -64,7 +64,7 @@ Public Class VB6ControlItemCollectionBase(Of VB6Control, VB6Item As VB6ControlIt
     ' this checks the key uniqueness/index within bounds
     ' throws if something is wrong
     Protected Overridable Sub OnAddItem(Optional ByVal index As Integer = -1, Optional ByVal key As String = Nothing)
-        ' When a key is given, the index is not bounds-checked here.
+        ' The index is bounds-checked whether or not a key is given.
         If key IsNot Nothing Then
             ' check for key uniqueness
             If ItemDict.ContainsKey(key) Then
@@ -76,7 +76,8 @@ Public Class VB6ControlItemCollectionBase(Of VB6Control, VB6Item As VB6ControlIt
                 ' accepted.
                 Err.Raise(35603, , "Invalid Key")
             End If
-        ElseIf index <> -1 Then
+        End If
+        If index <> -1 Then
             ' check that the index is within bounds
             If index < BaseIndex OrElse (Collection IsNot Nothing AndAlso index > BaseIndex + Collection.Count) Then
                 ' An index one past the end is allowed, so an item can be appended. With BaseIndex
@@ -152,8 +153,11 @@ Public Class VB6ControlItemCollectionBase(Of VB6Control, VB6Item As VB6ControlIt
         ' remove any existing key
         If key <> newKey Then
             ' The old key is removed before the new one is added. If newKey already belongs to
-            ' another item, Dictionary.Add throws after that removal. An empty newKey leaves the
+            ' another item, error 35602 is raised before that removal. An empty newKey leaves the
             ' item without a key.
+            If newKey.Length > 0 AndAlso ItemDict.ContainsKey(newKey) Then
+                Err.Raise(35602, , "Key is not unique in the collection")
+            End If
             If ItemDict.ContainsKey(key) Then ItemDict.Remove(key)
             ' add a new key, if specified
             If newKey.Length > 0 Then ItemDict.Add(newKey, item)
