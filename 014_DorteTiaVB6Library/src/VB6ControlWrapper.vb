@@ -50,7 +50,7 @@ Public MustInherit Class VB6ControlWrapper
         ' The getters return the stored fields, and with the flag now False the setters call
         ' SetMouseCursor with both pointer and icon set.
         MouseIcon = MouseIcon
-        ToolTipText = ToolTipText
+        ToolTipText = m_ToolTipText
         ' Applies the DragMode chosen during initialization. It passes vbManual where the
         ' DragMode setter passes m_DragMode. m_DragMode is never assigned directly in this
         ' class, so any change to it comes through SetDragMode.
