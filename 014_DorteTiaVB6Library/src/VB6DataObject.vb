@@ -142,10 +142,10 @@ Public Class VB6DataObject
             Dim dataFormat As String = GetNetDataFormat(de.Key)
             data.SetData(dataFormat, de.Value)
         Next
-        ' Reading Files here creates the list and registers format 15 if it was missing.
+        ' m_Files is read directly, so no list is created and format 15 is not registered here.
         ' SetFileDropList then replaces the FileDrop entry written by the loop.
-        If Files.Count > 0 Then
-            data.SetFileDropList(Files)
+        If m_Files IsNot Nothing AndAlso m_Files.Count > 0 Then
+            data.SetFileDropList(m_Files)
         End If
 
         Return data
