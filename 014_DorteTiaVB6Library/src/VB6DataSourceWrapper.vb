@@ -54,7 +54,7 @@ Friend Class VB6DataSourceWrapper
             ' GetWrapperByDataSource must run before this wrapper is registered, so it finds
             ' the previous wrapper for the same dataSource and drops that entry.
             res = New VB6DataSourceWrapper(recordset, dataSource)
-            Wrappers.Add(recordset, New WeakReference(res))
+            Wrappers(recordset) = New WeakReference(res)
 
             If replacedWrapper IsNot Nothing Then
                 ' Copied so the loop stays valid if assigning DataSource changes the old
