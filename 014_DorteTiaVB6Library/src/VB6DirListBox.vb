@@ -119,11 +119,19 @@ Partial Public Class VB6DirListBox
 			' Assigning the current path or an empty value neither rebuilds the tree nor
 			' raises Change.
 			If m_Path <> Value AndAlso Value.Length > 0 Then
+				Dim oldPath As String = m_Path
 				m_Path = Value
 				Try
 					' preserve the node selection
 					DisableAfterSelect = True
-					Refresh()
+					Try
+						Refresh()
+					Catch
+						' keep the previous path and tree when the new folder can't be listed
+						m_Path = oldPath
+						If oldPath.Length > 0 Then Refresh()
+						Throw
+					End Try
 					' Change is raised after the rebuild, so handlers already see the new List
 					' contents. The flag is still set, so the selection made by Refresh raises
 					' no Click.
