@@ -5,6 +5,9 @@ Partial Class VB6DriveListBox
         If ListBoxSubclasser IsNot Nothing Then
             ListBoxSubclasser.Dispose()
         End If
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 
