@@ -249,13 +249,14 @@ Public Class VB6DriveListBox
             NetworkDriveDictionary = New StringDictionary(Of String)
 
             'Get a wmi object related to Network Drives.
-            Dim objWMI As New Management.ManagementClass("Win32_LogicalDisk")
+            Using objWMI As New Management.ManagementClass("Win32_LogicalDisk")
 
             'Get an object collection of all logical drives.
-            Dim objDrives As Management.ManagementObjectCollection = objWMI.GetInstances()
+            Using objDrives As Management.ManagementObjectCollection = objWMI.GetInstances()
 
             'Enumerate through the collection, looking for network drives and their shares.
             For Each objDrive As Management.ManagementObject In objDrives
+                Using objDrive
                 'Get a string for the provider name property of each drive
                 'NOTE: provider name property is only defined for network drives.
                 Dim strProvider As String
@@ -271,7 +272,10 @@ Public Class VB6DriveListBox
 
                     NetworkDriveDictionary.Add(strDriveLetter, strProvider.ToLower())
                 End If
+                End Using
             Next
+            End Using
+            End Using
         End If
 
         Dim result As String = Nothing
