@@ -306,6 +306,8 @@ Public Class VB6Error
         Microsoft.VisualBasic.Err.Number = number
         Microsoft.VisualBasic.Err.Source = source
         Microsoft.VisualBasic.Err.Description = description
+        Microsoft.VisualBasic.Err.HelpFile = helpFile
+        If helpContextID IsNot Nothing Then Microsoft.VisualBasic.Err.HelpContext = CInt(helpContextID)
         Return exception
     End Function
 
