@@ -242,6 +242,7 @@ Public Class VB6NotifyEventArgs
 
         ' DirectCast throws InvalidCastException if Source does not implement IVB6Control.
         DispatchEvent(DirectCast(Source, IVB6Control), EventName, Arguments)
+        Me.Cancel = cancel
     End Sub
 
     ''' <summary>
