@@ -186,7 +186,7 @@ Public Class VB6FileListBox
             ElseIf Text <> "" OrElse MultiSelect = VBRUN.MultiSelectConstants.vbMultiSelectNone OrElse ListCount = 0 Then
                 Return Text
             Else
-                Return List(1)
+                Return List(0)
             End If
         End Get
         Set(ByVal value As String)
