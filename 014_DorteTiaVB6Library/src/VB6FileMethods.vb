@@ -30,7 +30,7 @@ Public Module VB6FileMethods
     ''' <summary>
     ''' Greater than zero while a structure, or an array written item by item, is being transferred.
     ''' While it is raised, record alignment and DBCS reading are skipped, and strings default to
-    ''' length-prefixed. It is a module-wide field, not ThreadStatic like the fields below.
+    ''' length-prefixed. It is a module-wide field, like the fields below.
     ''' </summary>
     Private StructureNestLevel As Integer = 0
     '
@@ -44,13 +44,13 @@ Public Module VB6FileMethods
     End Structure
     '
     'support variables and properties for Input methods
-    <ThreadStatic()> Private usCulture As CultureInfo = New CultureInfo("en-US")
+    Private usCulture As CultureInfo = New CultureInfo("en-US")
     ''' <summary>
     ''' Matches a leading number with an optional sign, fraction and exponent, and allows E or D as
     ''' the exponent letter. For example, "12.5kg" yields "12.5". A digit is required before the
     ''' point, so ".5" does not match.
     ''' </summary>
-    <ThreadStatic()> Private reNumber As Regex = New Regex("^\s*[+-]?\d+(\.\d+)?([EDed][+-]?\d+)?")
+    Private reNumber As Regex = New Regex("^\s*[+-]?\d+(\.\d+)?([EDed][+-]?\d+)?")
 
     '********************************************************************************
     'File opening and closing
@@ -317,7 +317,7 @@ Public Module VB6FileMethods
             FileSystem.FileGet(fileNumber, temp, recordNumber, arrayIsDynamic OrElse stringIsFixedLength)
             value = temp
         ElseIf valueType Is GetType(Object) Then
-            FileSystem.FilePutObject(fileNumber, value, recordNumber)
+            FileSystem.FileGetObject(fileNumber, value, recordNumber)
             'check VB6FixedString instances
         ElseIf TypeOf value Is IVB6FixedString Then
             Dim tempFs As IVB6FixedString = DirectCast(value, IVB6FixedString)
@@ -337,11 +337,16 @@ Public Module VB6FileMethods
                 ' whose first element is Nothing goes to the bulk runtime read.
                 If TypeOf item Is IVB6FixedString OrElse TypeOf item Is IVB6FileGetPut Then
                     'process it
-                    For i As Integer = arr.GetLowerBound(0) To arr.GetUpperBound(0)
-                        item = arr.GetValue(i)
-                        FileGet6(fileNumber, item, -1, False, True)
-                        arr.SetValue(item, i)
-                    Next
+                    StructureNestLevel += 1
+                    Try
+                        For i As Integer = arr.GetLowerBound(0) To arr.GetUpperBound(0)
+                            item = arr.GetValue(i)
+                            FileGet6(fileNumber, item, -1, False, True)
+                            arr.SetValue(item, i)
+                        Next
+                    Finally
+                        StructureNestLevel -= 1
+                    End Try
                 Else
                     'differentiate the case of arrays of strings or of dynamic arrays
                     If FileSystem.FileAttr(fileNumber) = OpenMode.Binary AndAlso stringIsFixedLength Then
@@ -768,13 +773,16 @@ Public Module VB6FileMethods
                 If TypeOf item Is IVB6FileGetPut OrElse isFixedStringArray Then
                     'increment the structure nested level
                     StructureNestLevel += 1
-                    'write the array item by item
-                    For i As Integer = arr.GetLowerBound(0) To arr.GetUpperBound(0)
-                        ' Each item is written back-to-back with recordNumber -1. Items are forced
-                        ' to fixed-length only when the array holds fixed strings.
-                        FilePut6(fileNumber, arr.GetValue(i), -1, False, isFixedStringArray)
-                    Next
-                    StructureNestLevel -= 1
+                    Try
+                        'write the array item by item
+                        For i As Integer = arr.GetLowerBound(0) To arr.GetUpperBound(0)
+                            ' Each item is written back-to-back with recordNumber -1. Items are forced
+                            ' to fixed-length only when the array holds fixed strings.
+                            FilePut6(fileNumber, arr.GetValue(i), -1, False, isFixedStringArray)
+                        Next
+                    Finally
+                        StructureNestLevel -= 1
+                    End Try
                 Else
                     FileSystem.FilePut(fileNumber, arr, recordNumber, dynamicArray, stringIsFixedLength)
                 End If
@@ -1395,7 +1403,7 @@ Public Module VB6FileMethods
     Public Sub FileInput6(fileNumber%, ByRef value As String, dbcsSupport As Boolean)
         CheckFileNumber(fileNumber)
         FileInput6(fileNumber, value)
-        If dbcsSupport Then FixSeekPosition(fileNumber, value)
+        If dbcsSupport AndAlso Not VB6Config.DBCSSupport Then FixSeekPosition(fileNumber, value)
     End Sub
     '
     Private Function GetFileDoubleValue(fileNumber As Integer) As Double
@@ -1413,7 +1421,7 @@ Public Module VB6FileMethods
     End Function
     '
     Private Function GetFileDecimalValue(fileNumber As Integer) As Decimal
-        Dim temp As Double
+        Dim temp As Decimal
         Dim value As String = Nothing
         FileSystem.Input(fileNumber, value)
         'adjust localized symbols (--> American CultureInfo)
