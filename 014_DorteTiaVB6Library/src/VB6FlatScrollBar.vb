@@ -136,8 +136,8 @@ Partial Public Class VB6FlatScrollBar
             ' page by 1 instead of the stored value.
             If m_IgnoreLargeChange <> value Then
                 m_IgnoreLargeChange = value
-                HScrollBar.LargeChange = IIF(value, 1, m_LargeChange)
-                VScrollBar.LargeChange = IIF(value, 1, m_LargeChange)
+                HScrollBar.LargeChange = CInt(IIF(value, 1, m_LargeChange))
+                VScrollBar.LargeChange = CInt(IIF(value, 1, m_LargeChange))
             End If
         End Set
     End Property
@@ -304,9 +304,11 @@ Partial Public Class VB6FlatScrollBar
     Private Sub ScrollBar_Scroll(sender As Object, e As ScrollEventArgs) Handles HScrollBar.Scroll, VScrollBar.Scroll
         ' Only scrolling on the visible bar counts.
         If sender IsNot GetScrollBar() Then Return
-        If Value = e.NewValue Then Return
-        ' Assigning Value also moves the hidden bar. The VB6 Scroll event is raised afterwards.
-        Value = CShort(e.NewValue)
+        If GetScrollBar().Value = e.NewValue Then Return
+        ' The new inner position goes to both bars, so the hidden bar moves too. The VB6 Scroll
+        ' event is raised afterwards.
+        HScrollBar.Value = e.NewValue
+        VScrollBar.Value = e.NewValue
         VB6EventDispatcher.Raise(Me, "Scroll")
     End Sub
 
