@@ -335,7 +335,7 @@ Public Class VB6Form
                             IgnoreActivate = True
                         Else
                             'send the pending deactivate event to the form that was deactivated
-                            If Not FormIsUnavailable Then
+                            If Not DeactivatedFormPending.FormIsUnavailable Then
                                 If Not VB6Utils.HasFocusableChildControls(DeactivatedFormPending) Then
                                     VB6Utils.DispatchEvent(DeactivatedFormPending, "LostFocus")
                                 End If
@@ -1027,7 +1027,7 @@ Public Class VB6Form
             If value = ScaleHeight Then Return
             'force the mode to user
             SetUserScaleMode(VBRUN.ScaleModeConstants.vbUser)
-            RatioY = value / Me.ClientRectangle.Height
+            RatioY = value / (Me.ClientRectangle.Height - VB6Utils.GetMainMenuHeight(Me))
             SaveScaleHeight = value
         End Set
     End Property
@@ -1114,12 +1114,12 @@ Public Class VB6Form
             'if both scales are omitted, the value is assumed to be in himetric units
             fromScale = CInt(VBRUN.ScaleModeConstants.vbHimetric)
             toScale = CInt(Me.ScaleMode)
-        ElseIf fromScale < 0 OrElse toScale < 0 Then
-            Err.Raise(448)
         ElseIf fromScale < 0 Then
             fromScale = CInt(Me.ScaleMode)
         ElseIf toScale < 0 Then
             toScale = CInt(Me.ScaleMode)
+        ElseIf fromScale < 0 OrElse toScale < 0 Then
+            Err.Raise(448)
         End If
 
         ' Divides by the source ratio to get pixels, then multiplies by the target ratio. Example:
@@ -1510,7 +1510,9 @@ Public Class VB6Form
             ' point then becomes relative to the start and the offset is not added twice.
             options = (options And Not VBRUN.GraphicsOptions.Step) Or VBRUN.GraphicsOptions.Step2
         End If
-        Line(options, CurrentX, CurrentY, x2, y2, Nothing)
+        Dim colorArg As Object = Nothing
+        If color <> &H80000000 Then colorArg = color
+        Line(options, CurrentX, CurrentY, x2, y2, colorArg)
     End Sub
 
     <VB6Annotation(GraphicMethod:=True)> _
@@ -1532,6 +1534,7 @@ Public Class VB6Form
             'when filling with a solid style, paint the rectangle solid
             If FillStyle = VBRUN.FillStyleConstants.vbFSSolid Then options = options Or VBRUN.GraphicsOptions.BoxFilled
             Dim c As Color = VB6Support.FromOleColor6(color)
+            CurrentX = x2 : CurrentY = y2
             'drawing modes other than vbCopyPen are implemented with GDI raster operations
             If AutoRedraw Then
                 Dim gr As Graphics = AllocateGraphics(Nothing)
@@ -1666,6 +1669,7 @@ Public Class VB6Form
             PrintString(sb, gr, br, format)
         End Using
         ReleaseGraphics(gr)
+        format.Dispose()
     End Sub
 
     Private Sub PrintString(ByVal sb As StringBuilder, ByVal gr As Graphics, ByVal brush As Brush, ByVal strFormat As StringFormat)
@@ -1803,6 +1807,7 @@ Public Class VB6Form
                 gr.DrawImage(bmp, 0, 0, New Rectangle(leftOffset, topOffset, bmpWidth, bmpHeight), GraphicsUnit.Pixel)
             End Using
             VB6Utils.ProcessPrintForm(retBmp)
+            retBmp.Dispose()
         End Using
     End Sub
 
@@ -2435,7 +2440,7 @@ Public Class VB6Form
             ' Example: an MDI client area of 800x600 and a child at (100,50) sized 900x400. Right
             ' is 1000, which is more than 796, so the new size is min(900,800)-100-4 = 696 by
             ' min(400,600)-50-4 = 346.
-            If Me.Bounds.Right > rect.Width - 4 OrElse Me.Bounds.Height > rect.Height - 4 Then
+            If Me.Bounds.Right > rect.Width - 4 OrElse Me.Bounds.Bottom > rect.Height - 4 Then
                 ' Assigning Size may fail for some sizes; any failure leaves the size unchanged.
                 Try
                     Me.Size = New Size(Math.Min(Me.Size.Width, rect.Width) - pt.X - 4, _
