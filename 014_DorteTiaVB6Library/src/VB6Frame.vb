@@ -73,13 +73,19 @@ Public Class VB6Frame
     ' AllocateGraphics method
     Protected Function AllocateGraphics(Optional ByVal defaultGraphics As Graphics = Nothing) As Graphics Implements IVB6ControlContainer.AllocateGraphics
         ' NOTE: make sure to release the graphics
+        If defaultGraphics IsNot Nothing Then
+            m_BorrowedGraphics.Add(defaultGraphics)
+            Return defaultGraphics
+        End If
         Return Me.CreateGraphics()
     End Function
+    Private m_BorrowedGraphics As New List(Of Graphics)
 
     ' ReleaseGraphics method
     Protected Sub ReleaseGraphics(ByVal gr As Graphics) Implements IVB6ControlContainer.ReleaseGraphics
         ' This must receive a Graphics obtained from AllocateGraphics, and it must be called
         ' exactly once for each allocation.
+        If m_BorrowedGraphics.Remove(gr) Then Return
         gr.Dispose()
     End Sub
 
