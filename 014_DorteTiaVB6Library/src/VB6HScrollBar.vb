@@ -269,7 +269,7 @@ Public Class VB6HScrollBar
 
         Try
             isScrolling = True
-            Value = CShort(e.NewValue)
+            MyBase.Value = e.NewValue
             VB6EventDispatcher.Raise(Me, "Scroll")
         Finally
             isScrolling = False
