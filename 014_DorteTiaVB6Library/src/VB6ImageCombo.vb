@@ -356,9 +356,9 @@ Public Class VB6ImageCombo
       DataChanged = True
 
       ' Change is raised only while SelectedIndex still equals the value recorded by
-      ' OnSelectedIndexChanged. When it differs, this text change raises neither TextChanged nor
-      ' Change.
-      If MyBase.SelectedIndex <> Me.saveSelectedIndex Then Exit Sub
+      ' OnSelectedIndexChanged, or while no item is selected. When it differs and an item is
+      ' selected, this text change raises neither TextChanged nor Change.
+      If MyBase.SelectedIndex <> Me.saveSelectedIndex AndAlso MyBase.SelectedIndex <> -1 Then Exit Sub
 
       Me.saveSelectedIndex = MyBase.SelectedIndex
       MyBase.OnTextChanged(e)
