@@ -272,8 +272,10 @@ Public Class VB6ImageList
             If Me.UseMaskColor Then
                 bitmap3.MakeTransparent(Me.MaskColor)
             End If
-            graphics.DrawImage(bitmap2, New PointF(0.0F, 0.0F))
             graphics.DrawImage(bitmap3, New PointF(0.0F, 0.0F))
+            bitmap2.Dispose()
+            bitmap3.Dispose()
+            imageAttributes.Dispose()
             Return bitmap
         End Using
 
@@ -295,7 +297,7 @@ Public Class VB6ImageList
             Dim Index = CInt(indexOrKey)
             ' Accepted range is 0 to Count inclusive.
             If checkRange AndAlso (Index < 0 OrElse Index > imgList.ImageList.Images.Count) Then
-                Err.Raise(35600, "Index out of bounds")
+                Err.Raise(35600, , "Index out of bounds")
             End If
         Else
             Err.Raise(35603, , "Invalid key")
