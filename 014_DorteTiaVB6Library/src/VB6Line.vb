@@ -98,8 +98,10 @@ Public Class VB6Line
 				' 2 and each circle spans 2 pixels either side of the endpoint.
 				If BorderWidth >= 3 Then
 					Dim r As Single = CSng(BorderWidth / 2)
-					gr.FillEllipse(New SolidBrush(BorderColor), px1 - r, py1 - r, BorderWidth, BorderWidth)
-					gr.FillEllipse(New SolidBrush(BorderColor), px2 - r, py2 - r, BorderWidth, BorderWidth)
+					Using brush As New SolidBrush(BorderColor)
+						gr.FillEllipse(brush, px1 - r, py1 - r, BorderWidth, BorderWidth)
+						gr.FillEllipse(brush, px2 - r, py2 - r, BorderWidth, BorderWidth)
+					End Using
 				End If
 			End Using
 		End If
