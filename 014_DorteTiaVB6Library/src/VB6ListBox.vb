@@ -532,6 +532,7 @@ Public Class VB6ListBox
     ' the flag. Scroll follows Click. A bound data source is updated last, after user code has
     ' seen the new selection.
     MyBase.OnSelectedIndexChanged(e)
+    If IgnoreChangeEvent Then Exit Sub
     DataChanged = True
     VB6EventDispatcher.Raise(Me, "Click")
     CheckScroll()

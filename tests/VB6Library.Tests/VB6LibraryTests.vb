@@ -83,6 +83,26 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub ListBoxItemRemovedByCodeRaisesNoClick()
+        Dim f As New VB6Form(), lst As New VB6ListBox()
+        f.Controls.Add(lst)
+        Dim clicks As Integer, listIndex As Integer
+        AddHandler lst.Click, Sub() clicks += 1
+        AddHandler f.Shown, Sub()
+                                lst.AddItem("Door 1")
+                                lst.AddItem("Door 2")
+                                lst.ListIndex = 1
+                                lst.RemoveItem(1)
+                                listIndex = lst.ListIndex
+                                f.Close()
+                            End Sub
+        Application.Run(f)
+        ' only the ListIndex set by code clicks, as in VB6; removing the selected item does not
+        Assert.Equal(-1, listIndex)
+        Assert.Equal(1, clicks)
+    End Sub
+
+    <Fact>
     Public Sub CheckBoxRefusesAValueOutsideVB6Range()
         Using chk As New VB6CheckBox()
             Assert.Equal(380, VbErrorNumber(Sub() chk.Value = CType(5, VBRUN.CheckBoxConstants)))
