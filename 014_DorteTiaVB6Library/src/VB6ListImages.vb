@@ -170,7 +170,7 @@ Public Class VB6ListImage
 
         ' A zero hDC draws nothing.
         If hDC = 0 Then Exit Sub
-        Dim buffer As New Bitmap(Me.Picture)
+        Using buffer As New Bitmap(Me.Picture)
         ' Without UseMaskColor every style draws the picture unchanged. Transparent clears
         ' MaskColor pixels; Normal repaints them with BackColor.
         If Collection.ParentControl.UseMaskColor Then
@@ -189,6 +189,7 @@ Public Class VB6ListImage
                         0, 0, buffer.Width, buffer.Height), 0, 0, buffer.Width, buffer.Height,
                         GraphicsUnit.Pixel, imgAttributes)
                 End Using
+                imgAttributes.Dispose()
             Else
                 VB6Errors.UnsupportedMember(Me,
                     "The Draw method does not support the imlSelected and imlFocus values for the Style parameter.")
@@ -203,6 +204,7 @@ Public Class VB6ListImage
         Form.ReleaseGraphics(formGraphics)
         Using G = Graphics.FromHdc(New IntPtr(hDC))
             G.DrawImage(buffer, X, Y)
+        End Using
         End Using
 
     End Sub
