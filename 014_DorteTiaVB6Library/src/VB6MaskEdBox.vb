@@ -140,10 +140,12 @@ Public Class VB6MaskEdBox
             Return m_MaxLength
         End Get
         Set(ByVal Value As Short)
-            m_MaxLength = Value
-            ' Zero is accepted silently; any other value is reported as unsupported after it is
+            ' Zero is accepted silently; any other value is reported as unsupported and is not
             ' stored.
-            If Value = 0 Then Exit Property
+            If Value = 0 Then
+                m_MaxLength = Value
+                Exit Property
+            End If
             VB6Errors.UnsupportedMember(Me, "The MaxLength property isn't supported. This replacement property always returns 0; assigning a non-zero value to it throws an exception.")
         End Set
     End Property
@@ -367,7 +369,7 @@ Public Class VB6MaskEdBox
         Dim maskIndex As Integer
         Dim currentText As String = Me.Text
         If length > 0 Then
-            currentText = currentText.Remove(startIndex, Math.Min(length, currentText.Length - length))
+            currentText = currentText.Remove(startIndex, Math.Min(length, currentText.Length - startIndex))
         End If
         maskString = Me.Mask
         Dim textIndex As Integer = 0
@@ -1196,8 +1198,8 @@ Public Class VB6MaskEdBox
     Private Property BoundValue() As Object Implements IVB6BoundControl.BoundValue
         Get
             ' Bound values are read in the form chosen by PromptInclude.
-            If PromptInclude Then Return ClipText
-            Return GetTextWithPromptAndLiterals()
+            If PromptInclude Then Return GetTextWithPromptAndLiterals()
+            Return ClipText
         End Get
         Set(ByVal value As Object)
             ' Writes go through Text, so a value the mask rejects raises the same errors as a
