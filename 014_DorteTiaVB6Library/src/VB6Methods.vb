@@ -91,7 +91,9 @@ Public Module VB6Methods
             Return VB6Support.ByteArrayToString6(DirectCast(value, Byte()))
 
         Else
-            ' use the Str6 function for the rest
+            ' numbers and dates convert as CStr does, use the Str6 function for the rest
+            value = VB6SpecialMethods.GetDefaultMember6(Of Integer)(value)
+            If TypeOf value Is Date OrElse IsNumeric(value) Then Return CStr(value)
             Return Str6(value)
         End If
     End Function
@@ -382,6 +384,8 @@ Public Module VB6Methods
             year += 1900
         End If
 
+        If day < 1 OrElse day > DateTime.DaysInMonth(year, month) Then Return False
+
         ' if we are here then *value* is a valid date
         dateValue = New DateTime(year, month, day)
         Return True
@@ -505,8 +509,10 @@ Public Module VB6Methods
         Dim srcPtr As IntPtr
         ' Source is marshaled into an unmanaged block and read back as TDest, so fields match by
         ' position in the marshaled layout, not by name.
-        srcPtr = Marshal.AllocHGlobal(Len(source))
-        Marshal.StructureToPtr(source, srcPtr, True)
+        Dim size As Integer = Math.Max(Marshal.SizeOf(GetType(TSource)), Marshal.SizeOf(GetType(TDest)))
+        srcPtr = Marshal.AllocHGlobal(size)
+        Marshal.Copy(New Byte(size - 1) {}, 0, srcPtr, size)
+        Marshal.StructureToPtr(source, srcPtr, False)
         ' copy to the second structure
         dest = CType(Marshal.PtrToStructure(srcPtr, GetType(TDest)), TDest)
         ' free the allocated memory
@@ -846,7 +852,7 @@ Public Module VB6Methods
     End Function
     ' convert system vbUnicode and vbFromUnicode to DBCS
     Private Function StrConv6(ByVal value As Byte(), ByVal convType As VBA.VbStrConv, Optional ByVal localeID As Integer = 0) As Byte()
-        Dim result As Byte() = Nothing
+        Dim result As Byte() = value
         Dim pos As Integer = 0
         ' Two bytes are written for every input byte, so the result is twice the input length.
         If (convType And VBA.VbStrConv.vbUnicode) <> 0 Then
@@ -1050,9 +1056,9 @@ Public Module VB6Methods
         ' Any numeric value, including a string such as "1234", is taken as a process ID, not a
         ' window title.
         If IsNumeric(titleOrProcessID) Then
-            AppActivate6(CInt(titleOrProcessID), False)
+            AppActivate6(CInt(titleOrProcessID), wait)
         Else
-            AppActivate6(VB6Support.FixNullString0(titleOrProcessID), False)
+            AppActivate6(VB6Support.FixNullString0(titleOrProcessID), wait)
         End If
     End Sub
 
@@ -1396,11 +1402,13 @@ Public Module VB6Methods
             ' image loader is tried.
             Try
                 ' first try to create an icon
-                Dim ico As New Icon(memstr, 256, 256)
-                ' if this succeeds, return its bitmap image
-                Return ico.ToBitmap()
+                Using ico As New Icon(memstr, 256, 256)
+                    ' if this succeeds, return its bitmap image
+                    Return ico.ToBitmap()
+                End Using
             Catch ex As Exception
                 ' otherwise proceed below
+                memstr.Position = 0
             End Try
         End If
         ' in most cases just try and load the stream as an image
