@@ -322,7 +322,11 @@ Public Class VB6Node
 
 	Public ReadOnly Property Root As VB6Node
 		Get
-			Return Collection(1)
+			Dim node As TreeNode = [Object]
+			While node.Parent IsNot Nothing
+				node = node.Parent
+			End While
+			Return Collection.FindVB6Item(node)
 		End Get
 	End Property
 
