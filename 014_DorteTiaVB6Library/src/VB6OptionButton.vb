@@ -608,7 +608,7 @@ Public Class VB6OptionButton
                   Optional ByVal force As Boolean = True)
         ' The UseTextAlignment setter reruns SetControlImage, which recomputes MyBase.TextAlign
         ' from the stored TextAlign or from the VB6 rules.
-        MyBase.TextAlign = align
+        Me.TextAlign = align
         Me.UseTextAlignment = force
     End Sub
 
