@@ -55,7 +55,7 @@ Public Class VB6PropertyBag
             Dim mem As New MemoryStream
             Dim fmt As New BinaryFormatter
             fmt.Serialize(mem, Properties)
-            Return mem.GetBuffer
+            Return mem.ToArray
         End Get
         Set(ByVal value As Object)
             Dim buf As Byte() = TryCast(value, Byte())
