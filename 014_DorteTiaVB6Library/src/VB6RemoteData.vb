@@ -434,9 +434,9 @@ Public Class VB6RemoteData
         ' Errors are ignored for these three assignments, so a failure in any of them does not
         ' abort the open or reach ShowError.
         On Error Resume Next
-        m_Resultset.BatchSize = BatchSize
-        m_Resultset.UpdateCriteria = UpdateCriteria
-        m_Resultset.UpdateOperation = UpdateOperation
+        m_Resultset.BatchSize = m_BatchSize
+        m_Resultset.UpdateCriteria = m_UpdateCriteria
+        m_Resultset.UpdateOperation = m_UpdateOperation
 
         On Error GoTo ProcError
 
@@ -462,15 +462,15 @@ ProcError:
             System.Runtime.InteropServices.Marshal.ReleaseComObject(Resultset)
             m_Resultset = Nothing
         End If
-        If Not (Environment Is Nothing) Then
-            Environment.Close()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(Environment)
-            m_Environment = Nothing
-        End If
         If Not (Connection Is Nothing) Then
             Connection.Close()
             System.Runtime.InteropServices.Marshal.ReleaseComObject(Connection)
             Environment.rdoConnections.Remove(Connection)
+        End If
+        If Not (Environment Is Nothing) Then
+            Environment.Close()
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(Environment)
+            m_Environment = Nothing
         End If
         OnDataSourceClose()
     End Sub
@@ -594,13 +594,13 @@ ProcError:
     End Sub
     ''' <summary>
     ''' Writes the bound controls' pending edits to the current row. It does nothing when the
-    ''' resultset is not updatable, when the cursor is at BOF, or when it is at EOF with no
+    ''' resultset is not updatable, or when the cursor is at BOF or EOF with no
     ''' AddNew or Edit in progress.
     ''' </summary>
     Public Sub UpdateRow()
         If Resultset Is Nothing Then Exit Sub
         If Not (Resultset Is Nothing) AndAlso Not (Resultset.Updatable) Then Exit Sub
-        If Resultset.BOF Then Exit Sub
+        If Resultset.BOF AndAlso Resultset.EditMode = 0 Then Exit Sub
         If Resultset.EOF AndAlso Resultset.EditMode = 0 Then Exit Sub
         ' Edit is started only if some bound control has changed. Otherwise nothing is written
         ' and Update is not called.
@@ -621,6 +621,7 @@ ProcError:
                     b.DataChanged = False
                 End If
             Catch ex As Exception
+                Throw
             End Try
         Next
         ' Update runs only while an Edit or AddNew is active, which includes one started by an
