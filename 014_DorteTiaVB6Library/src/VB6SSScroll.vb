@@ -123,13 +123,13 @@ Public Class VB6SSScroll
 		' Configure maximum
 		If pnlViewport.Width > rectClient.Width - iScrollWidth Then
 			hsbBottom.Maximum = pnlViewport.Width - (rectClient.Width - iScrollWidth)
-			hsbBottom.Enabled = True
+			hsbBottom.Enabled = Not m_Locked
 		Else
 			hsbBottom.Enabled = False
 		End If
 		If pnlViewport.Height > rectClient.Height - iScrollHeight Then
 			vsbRight.Maximum = pnlViewport.Height - (rectClient.Height - iScrollHeight)
-			vsbRight.Enabled = True
+			vsbRight.Enabled = Not m_Locked
 		Else
 			vsbRight.Enabled = False
 		End If
@@ -372,6 +372,7 @@ Public Class VB6SSScroll
 			m_Locked = value
 			hsbBottom.Enabled = Not (value)
 			vsbRight.Enabled = Not (value)
+			ArrangeControls()
 		End Set
 	End Property
 
@@ -422,11 +423,11 @@ Public Class VB6SSScroll
 		Get
 			' The size is kept only as the viewport's pixel height, so a value read back can
 			' differ from the one assigned by rounding.
-			Return CInt(pnlViewport.Height * VB6Utils.UnitToPixelRatio(1, True))
+			Return CInt(pnlViewport.Height * VB6Utils.UnitToPixelRatio(1, False))
 		End Get
 		Set(ByVal value As Integer)
 			' Resizing the surface changes the scroll range, so the layout is recomputed.
-			pnlViewport.Height = CInt(value / VB6Utils.UnitToPixelRatio(1, True))
+			pnlViewport.Height = CInt(value / VB6Utils.UnitToPixelRatio(1, False))
 			ArrangeControls()
 		End Set
 	End Property
@@ -435,10 +436,10 @@ Public Class VB6SSScroll
 <System.ComponentModel.Category("Misc")> _
 	Public Property ScrollingWidth() As Integer
 		Get
-			Return CInt(pnlViewport.Width * VB6Utils.UnitToPixelRatio(1, False))
+			Return CInt(pnlViewport.Width * VB6Utils.UnitToPixelRatio(1, True))
 		End Get
 		Set(ByVal value As Integer)
-			pnlViewport.Width = CInt(value / VB6Utils.UnitToPixelRatio(1, False))
+			pnlViewport.Width = CInt(value / VB6Utils.UnitToPixelRatio(1, True))
 			ArrangeControls()
 		End Set
 	End Property
