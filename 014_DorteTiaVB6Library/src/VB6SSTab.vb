@@ -506,7 +506,7 @@ Public Class VB6SSTab
     ''' Gets or sets the alignment of the control's caption.
     ''' </summary>
     <System.ComponentModel.Category("Appearance")> _
-    <System.ComponentModel.DefaultValue(GetType(SD.StringAlignment), "0")> _
+    <System.ComponentModel.DefaultValue(GetType(SD.StringAlignment), "Center")> _
     Public Property TabCaptionAlignment() _
         As SD.StringAlignment
         Get
@@ -687,13 +687,12 @@ Public Class VB6SSTab
     <System.ComponentModel.Browsable(False)> _
     Public Property Caption() As String
         Get
-            ' SelectedIndex counts only pages now in TabPages, while the default property indexes
-            ' OriginalTabPages. The two name the same page while no earlier page is hidden. A
-            ' SelectedIndex of -1 reaches GetPage and raises the index error.
-            Return Me(CType(SelectedIndex, Short))
+            ' Tab is the index in OriginalTabPages, which the default property indexes. A Tab of
+            ' -1 reaches GetPage and raises the index error.
+            Return Me(Tab)
         End Get
         Set(ByVal Value As String)
-            Me(CType(SelectedIndex, Short)) = Functions.FilterAmpersands(Value)
+            Me(Tab) = Functions.FilterAmpersands(Value)
         End Set
     End Property
 
@@ -712,7 +711,6 @@ Public Class VB6SSTab
         End Get
         Set(ByVal Value As String)
             GetPage(index).Text = Functions.FilterAmpersands(Value)
-            GetPage(index).Text = Value
             PerformRefresh()
         End Set
     End Property
@@ -880,12 +878,12 @@ Public Class VB6SSTab
         End Get
         Set(ByVal Value As Short)
             ' Multiline follows the tab count at the moment of assignment. For example, 3 per row
-            ' with 5 tabs gives single-line tabs, and 6 per row with 5 tabs gives multi-line tabs.
+            ' with 5 tabs gives multi-line tabs, and 6 per row with 5 tabs gives single-line tabs.
             ' Later changes to Tabs do not update it.
             m_TabsPerRow = Value
             ' SSTab should set this property at design time. As a failsafe,
             ' imitate Win32 control behaviour
-            Me.Multiline = (Value > Me.Tabs)
+            Me.Multiline = (Value < Me.Tabs)
         End Set
     End Property
 
@@ -1051,6 +1049,7 @@ Public Class VB6SSTab
             Using brush As New SD.SolidBrush(textColor)
                 gr.DrawString(page.Text, Me.Font, brush, rect, sf)
             End Using
+            sf.Dispose()
         End If
     End Sub
 
