@@ -189,9 +189,9 @@ Public Class VB6SSTransition
             Me.Controls.Remove(fm)
             fm.TopLevel = True
         Else
-            ' A non-form control goes to this panel's Container, not back to the parent it had
+            ' A non-form control goes to this panel's parent, not back to the parent it had
             ' before AddControl.
-            Dim cc As ContainerControl = TryCast(Me.Container, ContainerControl)
+            Dim cc As Control = Me.Parent
             If cc Is Nothing Then Throw New ArgumentException("Argument doesn't have a valid container")
             Me.Controls.Remove(ctrl)
             cc.Controls.Add(ctrl)
