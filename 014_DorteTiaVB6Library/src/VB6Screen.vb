@@ -136,6 +136,7 @@ Public Class VB6Screen
 
                         System.Windows.Forms.Application.UseWaitCursor = False
                     Else
+                        System.Windows.Forms.Application.UseWaitCursor = False
                         For Each frm As Form In VB6SpecialMethods.ClientOpenForms
                             Dim frm6 As VB6Form = TryCast(frm, VB6Form)
                             If frm6 IsNot Nothing Then frm6.MousePointer = value
