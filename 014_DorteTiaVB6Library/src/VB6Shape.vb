@@ -258,7 +258,9 @@ Public Class VB6Shape
                     Case VBRUN.ShapeConstants.vbShapeSquare, VBRUN.ShapeConstants.vbShapeRectangle
                         gr.FillRectangle(brush, left, top, width, height)
                     Case VBRUN.ShapeConstants.vbShapeRoundedRectangle, VBRUN.ShapeConstants.vbShapeRoundedSquare
-                        gr.FillPath(brush, GetPathForRoundedRectangle(New Rectangle(left, top, width, height), CornerRadius))
+                        Using path As GraphicsPath = GetPathForRoundedRectangle(New Rectangle(left, top, width, height), CornerRadius)
+                            gr.FillPath(brush, path)
+                        End Using
                 End Select
                 ' The brush is created on every paint, so it is disposed as soon as the fill is
                 ' done.
@@ -277,7 +279,9 @@ Public Class VB6Shape
                         Case VBRUN.ShapeConstants.vbShapeSquare, VBRUN.ShapeConstants.vbShapeRectangle
                             gr.DrawRectangle(pen, left, top, width, height)
                         Case VBRUN.ShapeConstants.vbShapeRoundedRectangle, VBRUN.ShapeConstants.vbShapeRoundedSquare
-                            gr.DrawPath(pen, GetPathForRoundedRectangle(New Rectangle(left, top, width, height), CornerRadius))
+                            Using path As GraphicsPath = GetPathForRoundedRectangle(New Rectangle(left, top, width, height), CornerRadius)
+                                gr.DrawPath(pen, path)
+                            End Using
                     End Select
                 Finally
                     If Not pen Is Nothing Then pen.Dispose()
