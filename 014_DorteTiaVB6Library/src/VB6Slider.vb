@@ -107,9 +107,8 @@ Public Class VB6Slider
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
     Public Shadows Property Min As Integer
         Get
-            ' Returns the logical Min, which is the track bar's Maximum while inverted. CShort
-            ' raises an overflow if the bound lies outside the Short range.
-            Return CShort(IIF(Not MinMaxInverted, Me.Minimum, Me.Maximum))
+            ' Returns the logical Min, which is the track bar's Maximum while inverted.
+            Return CInt(IIF(Not MinMaxInverted, Me.Minimum, Me.Maximum))
         End Get
         Set(value As Integer)
             ' Pairs the new Min with the current logical Max so the inversion is recomputed from
@@ -155,8 +154,8 @@ Public Class VB6Slider
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
     Public Shadows Property Max As Integer
         Get
-            ' Returns the logical Max, the mirror of Min above, with the same Short narrowing.
-            Return CShort(IIF(Not MinMaxInverted, Me.Maximum, Me.Minimum))
+            ' Returns the logical Max, the mirror of Min above.
+            Return CInt(IIF(Not MinMaxInverted, Me.Maximum, Me.Minimum))
         End Get
         Set(value As Integer)
             SetMinMax(Min, value)
@@ -208,9 +207,9 @@ Public Class VB6Slider
     ''' </summary>
     Public ReadOnly Property GetNumTicks As Integer
         Get
-            ' Uses the logical bounds, and integer division truncates. Example: Min 0, Max 10,
-            ' TickFrequency 3 gives 3.
-            Return (Max - Min) \ TickFrequency
+            ' Uses the track bar's ascending bounds, and integer division truncates. Example: Min 0,
+            ' Max 10, TickFrequency 3 gives 3.
+            Return (Me.Maximum - Me.Minimum) \ TickFrequency
         End Get
     End Property
 
