@@ -92,6 +92,7 @@ Public Module VB6SpecialMethods
         shortName = shortName.Replace("DorteTia.", "")
 
         Dim result As Assembly = Nothing
+        SyncLock ResolvedAssemblies
         If ResolvedAssemblies.TryGetValue(shortName, result) Then
             Return result
         End If
@@ -110,10 +111,11 @@ Public Module VB6SpecialMethods
             Try
                 For Each manifestName In loadedAssembly.GetManifestResourceNames()
                     If IsDllFile(manifestName) Then
-                        ' "App.Resources.Foo.dll" splits so that the segment before the extension,
-                        ' "Foo", is compared with the short name.
+                        ' "App.Resources.Foo.dll" splits so that the name before the extension,
+                        ' "Foo" or a dotted tail such as "Foo.Bar", is compared with the short name.
                         Dim parts = manifestName.Split("."c)
-                        If parts.Length >= 2 AndAlso EqualStrings(parts(parts.Length - 2), shortName) Then
+                        Dim baseName = String.Join(".", parts, 0, Math.Max(parts.Length - 1, 0))
+                        If parts.Length >= 2 AndAlso (EqualStrings(parts(parts.Length - 2), shortName) OrElse EqualStrings(baseName, shortName) OrElse baseName.EndsWith("." & shortName, StringComparison.OrdinalIgnoreCase)) Then
                             result = AssemblyLoader.LoadFromManifestResources(loadedAssembly, manifestName)
 
                             DebugHelpers.Trace(1, "AssemblyResolve: " & e.Name & " -> " & manifestName)
@@ -135,6 +137,7 @@ Public Module VB6SpecialMethods
         ' once without rescanning.
         ResolvedAssemblies.Add(shortName, result)
         Return result
+        End SyncLock
     End Function
 
     Public Function InitializeFormChaining6(ByVal ParamArray arguments() As String) As Boolean
@@ -242,6 +245,7 @@ Public Module VB6SpecialMethods
     ''' assignability. Any other type needs an exact match, so a subclass returns False.
     ''' </summary>
     Public Function IsTypeOf6(ByVal obj As Object, ByVal type As Type) As Boolean
+        If obj Is Nothing Then Return False
         Dim objectType = obj.GetType()
         If objectType Is GetType(VB6Variant) Then
             Return IsTypeOf6(DirectCast(obj, VB6Variant).Value, type)
@@ -399,7 +403,7 @@ Public Module VB6SpecialMethods
                         Exit For
                     End If
 
-                    If args(i).GetType() IsNot args(0).GetType() Then
+                    If args(i) Is Nothing OrElse args(i).GetType() IsNot args(0).GetType() Then
                         allSameType = False
                         Exit For
                     End If
@@ -485,7 +489,7 @@ Public Module VB6SpecialMethods
             Dim otherIndices As Object() = Nothing
             Dim ind = GetIndicesArray(args, realArray.Rank, otherIndices)
             If otherIndices.Length = 0 Then
-                value = ConvertValue(value, realArray.GetType().GetElementType())
+                If realArray.GetType().GetElementType() IsNot Nothing Then value = ConvertValue(value, realArray.GetType().GetElementType())
                 If IsObject6(realArray.GetValue(ind)) Then
                     SetDefaultMember6(realArray.GetValue(ind), New Object() {value})
                 Else
@@ -604,11 +608,12 @@ Public Module VB6SpecialMethods
         Dim defMember As MemberInfo = Nothing
         ' Nothing results are cached too, so types without a default member aren't scanned again
         ' on this thread.
+        If objectType.FullName = "System.__ComObject" Then
+            Throw New ArgumentException("Default member discovery for System.__ComObject objects isn't supported.")
+        End If
         If Not DefaultMemberInfos.TryGetValue(objectType, defMember) Then
             defMember = GetDefaultMemberInfo(objectType)
             DefaultMemberInfos.Add(objectType, defMember)
-        ElseIf objectType.FullName = "System.__ComObject" Then
-            Throw New ArgumentException("Default member discovery for System.__ComObject objects isn't supported.")
         End If
         Return defMember
     End Function
