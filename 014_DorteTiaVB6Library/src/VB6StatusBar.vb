@@ -89,6 +89,7 @@ Public Class VB6StatusBar : Inherits VB6ControlWrapper : Implements IVB6CopyProp
         ' Only panels with a non-text style need the periodic refresh. An existing timer is kept
         ' rather than recreated.
         If Not needsTimer Then
+            If InnerTimer IsNot Nothing Then InnerTimer.Dispose()
             InnerTimer = Nothing
         ElseIf InnerTimer Is Nothing Then
             InnerTimer = New Timer()
