@@ -222,13 +222,16 @@ Public Module VB6Support
     ''' <returns>A Double</returns>
     ''' =========================================================================================
     Public Function Div6(ByVal num1 As Object, ByVal num2 As Object) As Double
+        Dim d1 As Double, d2 As Double
         Try
-            Return Div6(CDbl(num1), CDbl(num2))
+            d1 = CDbl(num1)
+            d2 = CDbl(num2)
         Catch ex As Exception
             VB6Errors.TypeMismatch(Nothing)
             ' Reached only if VB6Errors.TypeMismatch returns instead of throwing.
             Return 0
         End Try
+        Return Div6(d1, d2)
     End Function
 
     ''' =========================================================================================
@@ -1982,6 +1985,8 @@ Public Module VB6Support
         Return parent.Controls6
     End Function
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
     ''' =========================================================================================
     ''' <summary>
     ''' Converts a bitmap to an icon.
@@ -1995,10 +2000,12 @@ Public Module VB6Support
         Dim bitmap As Bitmap = TryCast(image, Bitmap)
         If bitmap IsNot Nothing Then
             ' GetHicon creates an unmanaged icon handle, and Icon.FromHandle does not take
-            ' ownership of it. Disposing the returned Icon therefore leaves the handle
-            ' allocated until DestroyIcon is called on it.
+            ' ownership of it. The Icon is therefore cloned into one that owns its own copy,
+            ' and the original handle is released with DestroyIcon.
             Dim hIcon As IntPtr = bitmap.GetHicon
-            Return System.Drawing.Icon.FromHandle(hIcon)
+            Dim result As Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone, Icon)
+            DestroyIcon(hIcon)
+            Return result
         Else
             ' Icons pass through unchanged, and any other value gives Nothing.
             Return TryCast(image, Icon)
