@@ -22,7 +22,7 @@ Public Class VB6SupportLibraryAttribute
    Public Sub New(ByVal rootNamespace As String)
       ' A Nothing argument is stored as "", so RootNamespace is never Nothing. The string
       ' constructor leaves DesignTimeOnly False.
-      m_RootNamespace = IIF(Not rootNamespace Is Nothing, rootNamespace, "")
+      m_RootNamespace = If(Not rootNamespace Is Nothing, rootNamespace, "")
    End Sub
    Public ReadOnly Property RootNamespace As String
       Get
