@@ -78,8 +78,8 @@ Public Class VB6TabStrip : Inherits TabControl : Implements IVB6Control, ISuppor
     ' ItemSize, for both reading and writing. The design-mode return above leaves the flag set,
     ' so in the designer those two properties never touch ItemSize.
     ObjectIsInitializing = False
-    TabFixedWidth = TabFixedWidth ' refresh
-    TabFixedHeight = TabFixedHeight ' refresh
+    TabFixedWidth = m_TabFixedWidth ' refresh
+    TabFixedHeight = m_TabFixedHeight ' refresh
   End Sub
 
   '===============================================================================================================
