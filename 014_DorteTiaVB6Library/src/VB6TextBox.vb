@@ -205,10 +205,10 @@ Public Class VB6TextBox
                 Case ScrollBarConstants.vbBoth : MyBase.ScrollBars = Windows.Forms.ScrollBars.Both
                 Case Else : VB6Errors.InvalidPropertyValue()
             End Select
-            ' Word wrap is on only when the vertical bar alone is shown. With Horizontal or
-            ' Both it is off so the horizontal bar can scroll, and with None it is off as
-            ' well.
-            MyBase.WordWrap = MyBase.ScrollBars = Windows.Forms.ScrollBars.Vertical
+            ' Word wrap is on when no horizontal bar is shown, that is with None or with the
+            ' vertical bar alone. With Horizontal or Both it is off so the horizontal bar can
+            ' scroll.
+            MyBase.WordWrap = MyBase.ScrollBars = Windows.Forms.ScrollBars.Vertical OrElse MyBase.ScrollBars = Windows.Forms.ScrollBars.None
         End Set
     End Property
 
