@@ -6,6 +6,7 @@ Imports System
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Collections.Generic
+Imports System.Linq
 Imports System.Windows.Forms
 
 Imports DorteTia.VB6Library.Internals
@@ -67,7 +68,7 @@ Public Class VB6Toolbar
                 If TypeOf button Is ToolStripDropDownButton Then
                     ' Entries of a drop-down button become ButtonMenus of its wrapped button,
                     ' in the same order.
-                    For Each buttonMenu As ToolStripMenuItem In CType(button, ToolStripDropDownButton).DropDownItems
+                    For Each buttonMenu As ToolStripMenuItem In CType(button, ToolStripDropDownButton).DropDownItems.OfType(Of ToolStripMenuItem)()
                         addedButton.ButtonMenus.Add(buttonMenu)
                     Next
                 End If
@@ -476,12 +477,14 @@ Public Class VB6Toolbar
             AddHandler netItem.MouseDown, AddressOf Button_MouseDown
             AddHandler netItem.MouseMove, AddressOf Button_MouseMove
             AddHandler netItem.MouseUp, AddressOf Button_MouseUp
+            If (TypeOf netItem Is ToolStripDropDownItem) Then AddHandler DirectCast(netItem, ToolStripDropDownItem).DropDownOpening, AddressOf Button_DropDown
 
         Else
             RemoveHandler netItem.Click, AddressOf Button_Click
             RemoveHandler netItem.MouseDown, AddressOf Button_MouseDown
             RemoveHandler netItem.MouseMove, AddressOf Button_MouseMove
             RemoveHandler netItem.MouseUp, AddressOf Button_MouseUp
+            If (TypeOf netItem Is ToolStripDropDownItem) Then RemoveHandler DirectCast(netItem, ToolStripDropDownItem).DropDownOpening, AddressOf Button_DropDown
 
         End If
     End Sub
