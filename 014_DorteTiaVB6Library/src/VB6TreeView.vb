@@ -34,8 +34,8 @@ Public Class VB6TreeView
          nodeDest.ForeColor = nodeSource.ForeColor
          nodeDest.Bold = nodeSource.Bold
          nodeDest.Checked = nodeSource.Checked
-         ' Every copied node ends up expanded, whatever its state in the source.
-         nodeDest.Expanded = True
+         ' Every copied node takes the expanded state of its source node.
+         nodeDest.Expanded = nodeSource.Expanded
          nodeDest.Tag = nodeSource.Tag
          ' Keyed by source node, so a node reached twice would make Add throw.
          nodeMapNewSource.Add(nodeSource, nodeDest)
@@ -402,6 +402,11 @@ Public Class VB6TreeView
       VB6TreeNodeEventDispatcher.Raise(Me, "Collapse", node)
    End Sub
 
+   Protected Overrides Sub OnAfterCollapse(e As TreeViewEventArgs)
+      MyBase.OnAfterCollapse(e)
+      SetNodeImage(Nodes.FindVB6Item(e.Node))
+   End Sub
+
    Protected Overrides Sub OnAfterExpand(e As TreeViewEventArgs)
       MyBase.OnAfterExpand(e)
       Dim node As VB6Node = Nodes.FindVB6Item(e.Node)
@@ -528,7 +533,9 @@ Public Class VB6TreeView
          saveMousePointer = MousePointer
          saveMouseIcon = MouseIcon
          MousePointer = MSComctlLib.MousePointerConstants.ccCustom
-         MouseIcon = System.Drawing.Icon.FromHandle(bm.GetHicon())
+         Dim hIcon As IntPtr = bm.GetHicon()
+         MouseIcon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), Icon)
+         DestroyIcon(hIcon)
       ElseIf state = MSComctlLib.DragOverConstants.ccLeave Then
          RestoreMouseCursor()
       End If
@@ -542,6 +549,8 @@ Public Class VB6TreeView
 
    Private saveMouseIcon As Object = Nothing
    Private saveMousePointer As MSComctlLib.MousePointerConstants
+
+   Private Declare Function DestroyIcon Lib "user32" (hIcon As IntPtr) As Boolean
 
    ''' <summary>
    ''' saveMouseIcon is cleared after use, while saveMousePointer keeps its last saved value.
