@@ -158,7 +158,7 @@ Public Class VB6UpDown
                 If Ctrl Is Nothing AndAlso VB6Support.FixNullString0(value) <> "" Then
                     VB6Errors.InvalidPropertyValue(Nothing)
                 End If
-            ElseIf Not TypeOf value Is Control Then
+            ElseIf value IsNot Nothing AndAlso Not TypeOf value Is Control Then
                 VB6Errors.InvalidPropertyValue(Nothing)
             End If
 
@@ -427,10 +427,10 @@ Public Class VB6UpDown
             newValue = m_RealMax
         ElseIf m_RealIncrement < 0 AndAlso newValue <= m_RealMin Then
             newValue = m_RealMin
-        ElseIf newValue Mod Increment <> 0 Then
+        ElseIf Increment <> 0 AndAlso newValue Mod Increment <> 0 Then
             ' always round to the nearest multiple of increment
             Dim delta As Integer = newValue Mod Increment
-            newValue = Functions.IIF(m_RealIncrement > 0, newValue + delta, newValue - delta)
+            newValue = Functions.IIF(m_RealIncrement > 0, newValue + ((Increment - delta) Mod Increment), newValue - delta)
         End If
         Value = newValue
     End Sub
@@ -446,7 +446,7 @@ Public Class VB6UpDown
             newValue = m_RealMin
         ElseIf m_RealIncrement < 0 AndAlso newValue >= m_RealMax Then
             newValue = m_RealMax
-        ElseIf newValue Mod Increment <> 0 Then
+        ElseIf Increment <> 0 AndAlso newValue Mod Increment <> 0 Then
             ' always round to the nearest multiple of increment
             Dim delta As Integer = newValue Mod Increment
             newValue = Functions.IIF(m_RealIncrement > 0, newValue - delta, newValue + delta)
