@@ -348,8 +348,8 @@ Partial Public Class VB6UserControl
         MyBase.OnVisibleChanged(e)
         ' m_Visible holds the last reported state, so Show and Hide are raised only on an actual
         ' change. Container is taken from the parent when the control becomes visible.
-        If Visible <> m_Visible Then
-            If Visible Then
+        If MyBase.Visible <> m_Visible Then
+            If MyBase.Visible Then
                 If MyBase.Parent IsNot Nothing Then
                     AmbientProps.Container = MyBase.Parent
                 End If
@@ -360,7 +360,7 @@ Partial Public Class VB6UserControl
                 VB6EventDispatcher.Raise(Me, "Hide")
             End If
         End If
-        m_Visible = Visible
+        m_Visible = MyBase.Visible
     End Sub
 
     Public Shadows Property Name As String Implements IVB6Component.Name
@@ -597,7 +597,7 @@ Partial Public Class VB6UserControl
     Private Function GetChildControlAtPoint(control As Control, pt As Point) As Control
         Dim child As Control = control.GetChildAtPoint(pt, GetChildAtPointSkip.Invisible Or GetChildAtPointSkip.Disabled)
         If child IsNot Nothing AndAlso child IsNot control AndAlso child.HasChildren Then
-            Dim grandChild As Control = GetChildControlAtPoint(child, pt)
+            Dim grandChild As Control = GetChildControlAtPoint(child, child.PointToClient(control.PointToScreen(pt)))
             If grandChild IsNot Nothing Then
                 child = grandChild
             End If
@@ -1179,6 +1179,7 @@ Partial Public Class VB6UserControl
             SetEventSourceType(True)
             VB6EventDispatcher.Raise(Me, eventName)
         End If
+        SetEventSourceType(False)
         VB6EventDispatcher.Raise(Me, eventName)
     End Sub
 
@@ -1961,7 +1962,7 @@ Partial Public Class VB6UserControl
         ' AutoRedraw is on. This path returns without updating CurrentX and CurrentY. A solid
         ' FillStyle turns a box into a filled box here.
         If DrawMode <> VBRUN.DrawModeConstants.vbCopyPen Then
-            If FillStyle = VBRUN.FillStyleConstants.vbFSSolid Then
+            If FillStyle = VBRUN.FillStyleConstants.vbFSSolid AndAlso (options And VBRUN.GraphicsOptions.Box) <> 0 Then
                 options = options Or VBRUN.GraphicsOptions.BoxFilled
             End If
             Dim lineColor As Color = VB6Support.FromOleColor6(color)
@@ -2010,7 +2011,7 @@ Partial Public Class VB6UserControl
         ' The dot is drawn as a line DrawWidth pixels long, converted to scale units and given as
         ' an offset from the point (Step2).
         Dim dotWidth As Single = FromPixelsX(DrawWidth, True)
-        Line(options Or VBRUN.GraphicsOptions.Step2, x, y, dotWidth, 0, color)
+        Line(options Or VBRUN.GraphicsOptions.Step2, x, y, dotWidth, 0, If(color = Integer.MinValue, Nothing, CObj(color)))
     End Sub
 
     ''' <summary>
@@ -2500,7 +2501,10 @@ Partial Public Class VB6UserControl
         If AutoRedrawGraphics IsNot Nothing Then
             Dim newRect As New Rectangle(0, 0, Math.Max(MyBase.Width, AutoRedrawRect.Width), Math.Max(MyBase.Height, AutoRedrawRect.Height))
             If newRect.Width <> AutoRedrawRect.Width OrElse newRect.Height <> AutoRedrawRect.Height Then
-                Dim newGraphics As BufferedGraphics = AutoRedrawContext.Allocate(Me.CreateGraphics(), newRect)
+                Dim newGraphics As BufferedGraphics
+                Using targetGraphics As Graphics = Me.CreateGraphics()
+                    newGraphics = AutoRedrawContext.Allocate(targetGraphics, newRect)
+                End Using
                 newGraphics.Graphics.Clear(MyBase.BackColor)
                 APIWrappers.CopyGraphics(AutoRedrawGraphics.Graphics, newGraphics.Graphics, newRect)
                 If AutoRedrawGraphics.Graphics IsNot Nothing Then
