@@ -126,11 +126,13 @@ Public Class VB6UserDocument
                 Dim img As New DRAW.Bitmap(w, h)
                 Dim p = New DRAW.Point(0, 0)
                 p = .PointToScreen(p)
-                ' Offset of the client area inside the full rendering. For example, Left 100
-                ' and Top 100 with the client origin on screen at (102, 102) give dx = dy = 2.
+                ' Offset of the client area inside the full rendering. For example, the outer
+                ' origin on screen at (100, 100) with the client origin on screen at (102, 102)
+                ' give dx = dy = 2.
                 ' A 196 × 146 client area then copies the rectangle (2, 2, 196, 146).
-                Dim dx As Integer = p.X - .Left
-                Dim dy As Integer = p.Y - .Top
+                Dim o As DRAW.Point = If(.Parent Is Nothing, .Location, .Parent.PointToScreen(.Location))
+                Dim dx As Integer = p.X - o.X
+                Dim dy As Integer = p.Y - o.Y
                 Using g = DRAW.Graphics.FromImage(img)
                     ' Only the source rectangle of b is drawn, at (0, 0) in pixel units, so
                     ' img holds just the client area.
