@@ -536,7 +536,7 @@ Public Class VB6VBControlExtender
     ''' For more information see: https://msdn.microsoft.com/library/b0te640x(v=vs.90).aspx
     ''' </remarks>
     Public Sub ZOrder(Optional position As Integer = 0)
-        InvokeExtenderSub("ZOrder")
+        InvokeExtenderSub("ZOrder", position)
     End Sub
 
     ''' <summary>
