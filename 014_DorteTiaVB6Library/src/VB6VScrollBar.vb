@@ -220,7 +220,7 @@ Public Class VB6VScrollBar
                 ' Setting Value here goes through OnValueChanged, so isScrolling must be set
                 ' first to keep Change from firing on each step.
                 isScrolling = True
-                Value = CShort(e.NewValue)
+                MyBase.Value = e.NewValue
                 VB6EventDispatcher.Raise(Me, "Scroll")
             Finally
                 isScrolling = False
