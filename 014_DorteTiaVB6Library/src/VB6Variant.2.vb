@@ -270,13 +270,13 @@ Partial Public Structure VB6Variant
     Public Shared Operator Not(ByVal var As VB6Variant) As VB6Variant
         Select Case var.VarType
             Case VariantType.Null : Return var
-            Case VariantType.Empty : Return CType(CShort(1), Short)
+            Case VariantType.Empty : Return CType(Not CShort(0), Short)
             Case VariantType.Boolean : Return Not CBool(var.Value)
             ' 255 - x is the bitwise complement of a byte and keeps the result a Byte. For
             ' example, Not 5 gives 250.
             Case VariantType.Byte : Return CType(255 - CByte(var.Value), Byte)
-            Case VariantType.Integer : Return CType(Not CShort(var.Value), Short)
-            Case VariantType.Long : Return Not CInt(var.Value)
+            Case VariantType.Integer : Return CType(Not CInt(var.Value), Integer)
+            Case VariantType.Long : Return CType(Not CLng(var.Value), Long)
             ' Fractional values are floored by ToInt32 before Not, so Not 2.7 equals Not 2, which
             ' is -3. Values outside the Int32 range raise error 6.
             Case VariantType.Single, VariantType.Double, VariantType.Currency, VariantType.Decimal : Return Not var.ToInt32()
