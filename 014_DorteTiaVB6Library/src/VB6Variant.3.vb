@@ -54,9 +54,8 @@ Partial Public Structure VB6Variant
         Return CType(CStr(var.Value) & str, VB6Variant)
       Case VariantType.Date
         If IsNumeric6(str) Then
-          ' Dots and commas are removed before conversion, so the day count comes from the digits
-          ' alone; a Date plus a non-numeric string falls through to the type mismatch.
-          str = str.Replace(".", "").Replace(",", "")
+          ' The numeric string is converted with its fraction as the day count; a Date plus a
+          ' non-numeric string falls through to the type mismatch.
           Return CType(CDate(var.Value).AddDays(CDbl(str)), VB6Variant)
         End If
       Case VariantType.Currency, VariantType.Decimal
@@ -73,9 +72,9 @@ Partial Public Structure VB6Variant
   End Operator
   Public Overloads Shared Operator +(ByVal str As String, ByVal var As VB6Variant) As VB6Variant
     str = FixNullString(str)
-    ' String plus String is handled here, so the left text stays first; passing it on to var + str
+    ' String plus String or Char is handled here, so the left text stays first; passing it on to var + str
     ' would append it after the variant's text.
-    If var.VarType = VariantType.String Then
+    If var.VarType = VariantType.String OrElse var.VarType = VariantType.Char Then
       Return CType(str & CStr(var.Value), VB6Variant)
     End If
     Return (var + str)
@@ -280,9 +279,9 @@ Partial Public Structure VB6Variant
       Case VariantType.Null
         Return var
       Case VariantType.Empty
-        ' Here Empty times a Byte stays Empty, while the wider overloads below turn Empty into a
+        ' Empty counts as zero, as in the wider overloads below, so Empty times a Byte gives a
         ' typed zero.
-        Return var
+        Return 0 * num
       Case VariantType.Short, VariantType.Boolean
         Return CShort(var.Value) * num
       Case VariantType.Byte
@@ -430,9 +429,9 @@ Partial Public Structure VB6Variant
         ' Currency subtype is lost.
         Return CDbl(CSng(CDec(var.Value)) * num)
       Case VariantType.Decimal
-        ' The Decimal value is narrowed to Single before multiplying, so digits beyond Single
-        ' precision are lost even though the result is tagged Decimal.
-        Return New VB6Variant(CSng(CDec(var.Value)) * num, VariantType.Decimal)
+        ' The multiplication is done in Decimal, so the Decimal digits are kept; CDec raises an
+        ' OverflowException for NaN, infinity or values outside the Decimal range.
+        Return New VB6Variant(CDec(var.Value) * CDec(num), VariantType.Decimal)
     End Select
     TypeMismatch(Nothing)
   End Operator
