@@ -60,7 +60,7 @@ Partial Public Structure VB6Variant
                 ' Empty times a Date gives Double 0.
                 Return CType(0R, VB6Variant)
             Case VariantType.Short, VariantType.Integer, VariantType.Single, VariantType.Double, VariantType.Currency,
-                 VariantType.String, VariantType.Boolean, VariantType.Byte, VariantType.Long
+                 VariantType.String, VariantType.Boolean, VariantType.Byte, VariantType.Long, VariantType.Date
                 ' Both operands pass through CDbl6, so the result is a Double.
                 Return CType(CDbl6(var.Value) * CDbl6(num), VB6Variant)
             Case VariantType.Decimal
