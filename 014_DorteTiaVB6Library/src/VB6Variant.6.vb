@@ -490,7 +490,7 @@ Partial Public Structure VB6Variant
         If (var.VarType = VariantType.Byte) OrElse (var.VarType = VariantType.Short) Then
             Return CShort(CShort(var) Mod num)
         Else
-            Return CShort(num Mod CShort(var))
+            Return CShort(CShort(var) Mod num)
         End If
     End Operator
 
@@ -499,7 +499,7 @@ Partial Public Structure VB6Variant
         If (var.VarType = VariantType.Byte) OrElse (var.VarType = VariantType.Short) Then
             Return CShort(num Mod CShort(var))
         Else
-            Return CShort(CShort(var) Mod num)
+            Return CShort(num Mod CShort(var))
         End If
     End Operator
 

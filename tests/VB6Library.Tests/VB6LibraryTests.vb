@@ -136,6 +136,13 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub VariantModKeepsItsOperandsInOrder()
+        Dim v As VB6Variant = 7
+        Assert.Equal(1, CInt6(v Mod CShort(3)))
+        Assert.Equal(3, CInt6(CShort(3) Mod v))
+    End Sub
+
+    <Fact>
     Public Sub FileSystemObjectWritesAndReadsATextFile()
         Dim folder = Path.Combine(Path.GetTempPath(), "vb6lib-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
