@@ -92,6 +92,7 @@ Partial Public Structure VB6Variant
             Me.Value = "(Missing Value)" & ChrW(11) & ChrW(12)
         ElseIf VB6Methods.IsError6(newValue) Then
             Type = VariantType.Error
+            Me.Value = newValue
         ElseIf TypeOf newValue Is Array Then
             '  Don't assign LBound information when copying a VB6 array.
             Type = GetVarType(newValue.GetType())
@@ -362,7 +363,7 @@ Partial Public Structure VB6Variant
                     Return (CType(sValue.CompareTo(CSng(num)), VB6Variant))
                 Else
                     Dim sValue As Single = CSng(Value)
-                    Return (CType(sValue.CompareTo(CObj(num)), VB6Variant))
+                    Return (CType(CDbl(sValue).CompareTo(num), VB6Variant))
                 End If
             Case VariantType.Double
                 Dim nValue As Double = CDbl(Value)
@@ -376,7 +377,7 @@ Partial Public Structure VB6Variant
                     Return (CType(nValue.CompareTo(CDec(num)), VB6Variant))
                 Else
                     Dim nValue As Decimal = CDec(Value)
-                    Return (CType(nValue.CompareTo(CObj(num)), VB6Variant))
+                    Return (CType(CDbl(nValue).CompareTo(num), VB6Variant))
                 End If
             Case VariantType.Object
                 ' Error, but try to convert to number.
@@ -540,18 +541,18 @@ Partial Public Structure VB6Variant
                     Case VariantType.String, VariantType.Char
                         Return CompareTo(VB6Methods.CStr6(var.GetStringValue()))
                     Case VariantType.Single
-                        Return CompareTo(CSng(var.Value))
+                        Return CompareTo(CSng(var.GetNumericValue()))
                     Case VariantType.Double, VariantType.Boolean, VariantType.Byte, VariantType.Long, VariantType.Date, VariantType.Short, VariantType.Integer
                         Return CompareTo(VB6Methods.CDbl6(var.GetNumericValue()))
                     Case VariantType.Currency, VariantType.Decimal
-                        Return CompareTo(CDec(var.Value))
+                        Return CompareTo(CDec(var.GetNumericValue()))
                     Case VariantType.Object
                         Dim other As IComparable = TryCast(Me.Value, IComparable)
                         If other IsNot Nothing Then
                             ' This needs this variant's value to implement IComparable, and it
-                            ' receives the whole variant rather than var.Value. Without
+                            ' receives var.Value. Without
                             ' IComparable, execution reaches the Type mismatch below.
-                            Return CType(other.CompareTo(var), VB6Variant)
+                            Return CType(other.CompareTo(var.Value), VB6Variant)
                         End If
                 End Select
         End Select
