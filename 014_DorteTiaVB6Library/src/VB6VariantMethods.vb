@@ -323,15 +323,12 @@ Public Module VB6VariantMethods
             ' If the parameter is just an assignable value then does not need to be boxed again in VB6Variant
             If IsReference(par1) Then
                 ' An argument that currently holds a reference-type value, such as a string,
-                ' an object or an array, receives the unwrapped Value.
-                par1 = var1.Value
+                ' an object or an array, receives the VB6Variant itself.
+                par1 = var1
             Else
                 ' An argument that currently holds a boxed value type, such as a number, a
-                ' date or a Boolean, receives the VB6Variant itself. VB6Variant is a reference
-                ' type, since TryCast is used with it. So after this assignment the argument
-                ' holds a reference, and a later call on the same argument takes the branch
-                ' above.
-                par1 = var1
+                ' date or a Boolean, receives the unwrapped Value.
+                par1 = var1.Value
             End If
         End If
     End Sub
@@ -1097,7 +1094,7 @@ Public Module VB6VariantMethods
         ' Both the MissingValue6 marker and the configured Missing6 count. This means a marker
         ' that has not yet gone through FixOptionalParameter6 is still recognised. With the
         ' defaults, Nothing and DBNull are not Missing.
-        Return MissingValue6.Equals(value) OrElse Missing6.Equals(value)
+        Return MissingValue6.Equals(value) OrElse Object.Equals(Missing6, value)
     End Function
 
 #End Region
