@@ -145,12 +145,15 @@ Public Class VB6WLCheckedList
 		' SetItemChecked raises ItemCheck again on this same control. The flag makes that nested
 		' call return right after the base handler runs.
 		ItemCheckHandlerIsRunning = True
-		Me.SetItemChecked(e.Index, e.NewValue = System.Windows.Forms.CheckState.Checked)
-		VB6ByrefShortEventDispatcher.Raise(Me, "ItemCheck", CShort(e.Index))
-		' The handler may have changed the check mark. Writing the current state back into
-		' e.NewValue makes the base control commit that state, not the one the user clicked.
-		e.NewValue = Functions.IIF(Me.GetItemChecked(e.Index), System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
-		ItemCheckHandlerIsRunning = False
+		Try
+			Me.SetItemChecked(e.Index, e.NewValue = System.Windows.Forms.CheckState.Checked)
+			VB6ByrefShortEventDispatcher.Raise(Me, "ItemCheck", CShort(e.Index))
+			' The handler may have changed the check mark. Writing the current state back into
+			' e.NewValue makes the base control commit that state, not the one the user clicked.
+			e.NewValue = Functions.IIF(Me.GetItemChecked(e.Index), System.Windows.Forms.CheckState.Checked, System.Windows.Forms.CheckState.Unchecked)
+		Finally
+			ItemCheckHandlerIsRunning = False
+		End Try
 	End Sub
 #End Region
 
@@ -409,7 +412,7 @@ Public Class VB6WLCheckedList
 				MyBase.MultiColumn = True
 				' The column width is fixed from the width at the time of setting. For example, 4
 				' columns at a width of 300 gives ColumnWidth 75.
-				MyBase.ColumnWidth = MyBase.ClientRectangle.Width \ Value
+				MyBase.ColumnWidth = Math.Max(1, MyBase.ClientRectangle.Width \ Value)
 			End If
 		End Set
 	End Property
