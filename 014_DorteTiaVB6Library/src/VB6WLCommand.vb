@@ -39,6 +39,7 @@ Public Class VB6WLCommand
     ''' </summary>
     Private m_MaskColor As Color = Transparent_Color
     Private m_UseMaskColor As Boolean
+    Private m_MaskedImage As Image
     Public Event OLEStartDrag As VB6OLEStartDragEventHandler
     Public Event OLECompleteDrag As VB6OLECompleteDragEventHandler
     Public Event OLEDragOver As VB6OLEDragOverEventHandler
@@ -168,6 +169,9 @@ SetPicture:
                     Dim tmp As New Bitmap(MyBase.Image)
                     tmp.MakeTransparent(MaskColor)
                     MyBase.Image = tmp
+                    Dim oldMasked As Image = m_MaskedImage
+                    m_MaskedImage = tmp
+                    If oldMasked IsNot Nothing Then oldMasked.Dispose()
                 End If
             End If
         End If
@@ -249,11 +253,11 @@ SetPicture:
         Get
             ' Cancel and Default work only when Parent is a VB6Form. Without one, Get returns
             ' False and Set does nothing.
-            Dim frm As VB6Form = CType(Parent, VB6Form)
+            Dim frm As VB6Form = TryCast(Parent, VB6Form)
             Return frm IsNot Nothing AndAlso frm.CancelButton Is Me
         End Get
         Set(value As Boolean)
-            Dim frm As VB6Form = CType(Parent, VB6Form)
+            Dim frm As VB6Form = TryCast(Parent, VB6Form)
             If frm IsNot Nothing Then
                 ' Setting True takes the role from any other button on the form. Setting False
                 ' clears it only if this button holds it, so another button's role is left
@@ -270,11 +274,11 @@ SetPicture:
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)>
     Public Property [Default] As Boolean
         Get
-            Dim frm As VB6Form = CType(Parent, VB6Form)
+            Dim frm As VB6Form = TryCast(Parent, VB6Form)
             Return frm IsNot Nothing AndAlso frm.AcceptButton Is Me
         End Get
         Set(value As Boolean)
-            Dim frm As VB6Form = CType(Parent, VB6Form)
+            Dim frm As VB6Form = TryCast(Parent, VB6Form)
             If frm IsNot Nothing Then
                 ' The same rules as Cancel apply here, to the form's AcceptButton.
                 If value Then
@@ -413,8 +417,9 @@ SetPicture:
     End Property
 
     Public Sub SetTextAlignment(ByVal align As ContentAlignment, Optional ByVal force As Boolean = True)
-        MyBase.TextAlign = align
+        If force Then m_TextAlign = align
         UseTextAlignment = force
+        MyBase.TextAlign = align
     End Sub
 
     <Category("Appearance"), Localizable(True)>
@@ -444,7 +449,7 @@ SetPicture:
         End Get
         Set
             m_UseMaskColor = Value
-            SetMaskColor()
+            SetControlImage()
         End Set
     End Property
 
