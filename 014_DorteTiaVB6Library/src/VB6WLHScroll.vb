@@ -120,11 +120,13 @@ Public Class VB6WLHScroll
         Minimum = newMin
         Maximum = newMax
         If oldValue < newMin Then
-            IgnoreChangeEvent = False
             Value = newMin
-        ElseIf oldValue > newMax Then
             IgnoreChangeEvent = False
+            VB6EventDispatcher.Raise(Me, "Change")
+        ElseIf oldValue > newMax Then
             Value = newMax
+            IgnoreChangeEvent = False
+            VB6EventDispatcher.Raise(Me, "Change")
         Else
             ' The flag is cleared only after this assignment, so an in-range value that is merely
             ' re-applied never raises Change.
@@ -243,7 +245,7 @@ Public Class VB6WLHScroll
         Try
             ' Stops OnValueChanged from raising Change for this assignment.
             isScrolling = True
-            Value = CShort(e.NewValue)
+            MyBase.Value = e.NewValue
             VB6EventDispatcher.Raise(Me, "Scroll")
         Finally
             isScrolling = False
@@ -253,10 +255,9 @@ Public Class VB6WLHScroll
     End Sub
 
     ''' <summary>
-    ''' Runs on every mouse move. The queued Change fires on the first move seen after the left
-    ''' button is no longer held.
+    ''' Runs on mouse release. The queued Change fires once the left button is no longer held.
     ''' </summary>
-    Private Sub Control_MouseUp(sender As Object, e As MouseEventArgs) Handles MyBase.MouseMove
+    Private Sub Control_MouseUp(sender As Object, e As MouseEventArgs) Handles MyBase.MouseUp
         If (Control.MouseButtons And MouseButtons.Left) = 0 Then
             FirePendingChange()
         End If
