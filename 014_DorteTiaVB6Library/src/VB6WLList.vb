@@ -420,10 +420,12 @@ Public Class VB6WLList
   ''' The order matters. The base SelectedIndexChanged event is raised first, then DataChanged is
   ''' marked and Click is raised. Changing the selection can bring a different item into view, so
   ''' the scroll check follows. The bound source is updated last, after the handlers have run.
-  ''' This happens for selection changes made by code as well as by the user.
+  ''' This happens for selection changes made by code as well as by the user, except while
+  ''' IgnoreChangeEvent is set, when only the base event is raised.
   ''' </summary>
   Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
     MyBase.OnSelectedIndexChanged(e)
+    If IgnoreChangeEvent Then Return
     DataChanged = True
     VB6EventDispatcher.Raise(Me, "Click")
     CheckScroll()
