@@ -738,6 +738,11 @@ Public Class VB6WLOption
     ''' The base handler runs first, so CheckedChanged handlers see the new state before the VB6
     ''' events. Tab stops are always updated; the image and Click are skipped while ResetValue runs.
     ''' </summary>
+    Protected Overrides Sub OnClick(e As System.EventArgs)
+        MyBase.OnClick(e)
+        SetCheckedState()
+    End Sub
+
     Protected Overrides Sub OnCheckedChanged(e As System.EventArgs)
         MyBase.OnCheckedChanged(e)
         EnsureTabStop()
@@ -796,7 +801,8 @@ Public Class VB6WLOption
     ''' were assigned.
     ''' </summary>
     Private Sub SetControlImage()
-        Dim buttonColor As Color = Me.BackColor
+        If Not Me.BackColor.Equals(m_AppliedBackColor) Then m_BaseBackColor = Me.BackColor
+        Dim buttonColor As Color = m_BaseBackColor
 
         If Style = MSWLess.StyleConstants.wlStandard Then
             MyBase.Appearance = System.Windows.Forms.Appearance.Normal
@@ -841,8 +847,8 @@ Public Class VB6WLOption
 
             ' A checked, enabled graphical option is drawn lighter: each channel moves halfway
             ' towards 255 using integer division. For R=100, G=150, B=200 this gives
-            ' 100+155\2=177, 150+105\2=202 and 200+55\2=227. The starting value is the current
-            ' BackColor.
+            ' 100+155\2=177, 150+105\2=202 and 200+55\2=227. The starting value is the BackColor
+            ' before any lightening.
             If Me.Enabled AndAlso Me.Checked Then
                 buttonColor = Color.FromArgb(255, Math.Min(255, buttonColor.R + (255 - buttonColor.R) \ 2),
                                            Math.Min(255, buttonColor.G + (255 - buttonColor.G) \ 2),
@@ -852,8 +858,11 @@ Public Class VB6WLOption
 
         ' In standard style this writes back the unchanged BackColor.
         MyBase.BackColor = buttonColor
+        m_AppliedBackColor = MyBase.BackColor
 
     End Sub
+    Private m_BaseBackColor As Color = System.Drawing.SystemColors.ButtonFace
+    Private m_AppliedBackColor As Color = Color.Empty
 
     Protected Overrides Sub OnEnabledChanged(e As EventArgs)
         MyBase.OnEnabledChanged(e)
@@ -906,10 +915,10 @@ Public Class VB6WLOption
     ''' you combine it with the TextAlign property, it will assume a permanent change.
     ''' </summary>
     Public Sub SetTextAlignment(ByVal align As ContentAlignment, Optional force As Boolean = True)
-        ' We need to set the base value as this property is new
-        MyBase.TextAlign = align
         ' The SetControlImage() method takes the rest of the alignment into account
         UseTextAlignment = force
+        ' We need to set the base value as this property is new
+        MyBase.TextAlign = align
     End Sub
 
 
