@@ -168,8 +168,8 @@ Public Class VB6WLText
     ''' this after storing its own field.
     ''' </summary>
     Private Sub SetBorderStyle()
-        If (Me.BorderStyle = MSWLess.BorderStyleConstants.wlFixedSingle) Then
-            MyBase.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        If (Me.BorderStyle = MSWLess.BorderStyleConstants.wlNone) Then
+            MyBase.BorderStyle = System.Windows.Forms.BorderStyle.None
         ElseIf (Me.Appearance = MSWLess.AppearanceConstants.wlFlat) Then
             MyBase.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Else
