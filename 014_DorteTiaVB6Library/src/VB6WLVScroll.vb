@@ -251,6 +251,9 @@ Public Class VB6WLVScroll
         ' important: call the base handler first
         MyBase.OnScroll(e)
 
+        ' the scroll operation is over: raise the deferred Change event
+        If e.Type = ScrollEventType.EndScroll Then FirePendingChange()
+
         ' ignore keyboard events when the current didn't change
         If e.OldValue = e.NewValue Then Exit Sub
 
@@ -260,7 +263,7 @@ Public Class VB6WLVScroll
             isScrolling = True
 
             ' first raise the Change event
-            Value = CShort(e.NewValue)
+            MyBase.Value = e.NewValue
 
             ' then raise the Scroll event
             VB6EventDispatcher.Raise(Me, "Scroll")
