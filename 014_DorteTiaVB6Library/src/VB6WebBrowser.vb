@@ -658,9 +658,8 @@ Public Class VB6WebBrowser
     Public Shadows Event StatusTextChange As VB6Events.VB6StringEventHandler
     Protected Overrides Sub OnStatusTextChanged(e As EventArgs)
         MyBase.OnStatusTextChanged(e)
-        ' Handlers get Nothing as the text argument. The current text is available from the
-        ' control's StatusText property.
-        VB6Events.VB6StringEventDispatcher.Raise(Me, "StatusTextChange", Nothing)
+        ' Handlers get the control's current StatusText as the text argument.
+        VB6Events.VB6StringEventDispatcher.Raise(Me, "StatusTextChange", Me.StatusText)
     End Sub
 
     ''' <summary>
