@@ -162,6 +162,10 @@ Public Class VB6Winsock
         Control.Bind(LocalPort, LocalIP)
     End Sub
 
+    Public Sub Bind(ByVal LocalPort As Integer, ByVal LocalIP As String)
+        Control.Bind(LocalPort, LocalIP)
+    End Sub
+
     Public Sub Close()
         Control.Close_()
     End Sub
