@@ -374,6 +374,7 @@ Public Class VB6WLCheckedList
 	End Sub
 	Protected Overrides Sub OnSelectedIndexChanged(ByVal e As System.EventArgs)
 		MyBase.OnSelectedIndexChanged(e)
+		If IgnoreChangeEvent Then Return
 		' DataChanged is set before Click is raised, so a Click handler sees the change already
 		' flagged.
 		DataChanged = True
