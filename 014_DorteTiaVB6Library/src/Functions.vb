@@ -311,7 +311,7 @@ Module Functions
          ' defValue unchanged.
          Select Case type.Name.ToLower
             Case "integer", "long", "single", "double", "byte", "decimal", "short", "int32", "int64", "int16"
-               defValue = CByte(0)
+               defValue = Convert.ChangeType(0, type)
 
             Case "boolean"
                defValue = False
