@@ -1985,8 +1985,6 @@ Public Module VB6Support
         Return parent.Controls6
     End Function
 
-    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
-
     ''' =========================================================================================
     ''' <summary>
     ''' Converts a bitmap to an icon.
@@ -2004,7 +2002,7 @@ Public Module VB6Support
             ' and the original handle is released with DestroyIcon.
             Dim hIcon As IntPtr = bitmap.GetHicon
             Dim result As Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone, Icon)
-            DestroyIcon(hIcon)
+            APIWrappers.DestroyIconHandle(hIcon)
             Return result
         Else
             ' Icons pass through unchanged, and any other value gives Nothing.

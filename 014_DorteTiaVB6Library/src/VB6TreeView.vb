@@ -535,7 +535,7 @@ Public Class VB6TreeView
          MousePointer = MSComctlLib.MousePointerConstants.ccCustom
          Dim hIcon As IntPtr = bm.GetHicon()
          MouseIcon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), Icon)
-         DestroyIcon(hIcon)
+         APIWrappers.DestroyIconHandle(hIcon)
       ElseIf state = MSComctlLib.DragOverConstants.ccLeave Then
          RestoreMouseCursor()
       End If
@@ -549,8 +549,6 @@ Public Class VB6TreeView
 
    Private saveMouseIcon As Object = Nothing
    Private saveMousePointer As MSComctlLib.MousePointerConstants
-
-   Private Declare Function DestroyIcon Lib "user32" (hIcon As IntPtr) As Boolean
 
    ''' <summary>
    ''' saveMouseIcon is cleared after use, while saveMousePointer keeps its last saved value.
