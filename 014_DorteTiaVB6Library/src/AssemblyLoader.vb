@@ -134,8 +134,6 @@ Public Class AssemblyLoader
   End Function
   Private Shared ReadOnly Property AssemblyInfos As Dictionary(Of Assembly, String)
     Get
-      ' The map is created once and shared by all threads.
-      If m_AssemblyInfos Is Nothing Then m_AssemblyInfos = New Dictionary(Of Assembly, String)
       Return m_AssemblyInfos
     End Get
   End Property
