@@ -6,7 +6,6 @@ Imports System
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Collections.Generic
-Imports System.Linq
 Imports System.Windows.Forms
 
 Imports DorteTia.VB6Library.Internals
