@@ -142,7 +142,7 @@ Public Class VB6MAPIMessages
   ''' Sets and returns a value, which determines whether you retrieve all messages, or only unread messages.
   ''' </summary>
   <System.ComponentModel.Category("Behavior")> _
-  <System.ComponentModel.DefaultValue(False)> _
+  <System.ComponentModel.DefaultValue(True)> _
   Public Property FetchUnreadOnly As Boolean
     Get
       Return Control.FetchUnreadOnly
@@ -933,7 +933,7 @@ Public Class VB6MSComm
   ''' Sets and returns the kind of handshaking used for transmitting and receiving data.
   ''' </summary>
   <System.ComponentModel.Category("Behavior")> _
-  <System.ComponentModel.DefaultValue(GetType(MSCommLib.HandshakingConstants), "0")> _
+  <System.ComponentModel.DefaultValue(GetType(MSCommLib.HandshakeConstants), "0")> _
   Public Property Handshaking As MSCommLib.HandshakeConstants
     Get
       Return Control.Handshaking
