@@ -97,7 +97,7 @@ Public Class Form1
         Next
 
 
-        If conf IsNot Nothing Then
+        If Not String.IsNullOrEmpty(conf) Then
             TextBox2.Text = conf
         Else
             TextBox2.Text = sb.ToString()
@@ -300,7 +300,10 @@ Public Class Form1
 
         If (Not myTcpServerHelper Is Nothing) Then
             Dim newStatus = myTcpServerHelper.Status
-            If newStatus <> lastStatus Then TextBox2.Text = newStatus
+            If newStatus <> lastStatus Then
+                TextBox2.Text = newStatus
+                lastStatus = newStatus
+            End If
         End If
 
         If newWindowTitle <> WindowTitle Then
@@ -404,6 +407,7 @@ Public Class Form1
                 ' blocking in Accept.
                 If (acceptTcpSocket.Poll(10000, Net.Sockets.SelectMode.SelectRead)) Then
                     ' Each accepted client replaces acceptTcpHelper.
+                    If acceptTcpHelper IsNot Nothing Then acceptTcpHelper.kill()
                     nettail = acceptTcpSocket.Accept()
                     Console.Write("Accepted...")
                     Me.BeginInvoke(Sub() Me.btnAcceptTCP.BackColor = Color.Green)
