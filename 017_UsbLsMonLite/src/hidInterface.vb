@@ -45,7 +45,18 @@ Public Class hidInterface : Implements IDisposable
         Do While slowCur IsNot Nothing
             ' result is passed ByRef to every filter, so once one sets it, later filters see True.
             If Not slowCur.Filter.ExaminePacket(dat, ofs, length, result) Then
-                slowPrv.link = slowCur.link
+                If slowPrv Is firstFilter Then
+                    If Interlocked.CompareExchange(firstFilter.link, slowCur.link, slowCur) IsNot slowCur Then
+                        ' A filter was pushed at the head meanwhile; unlink from its new predecessor.
+                        slowPrv = firstFilter.link
+                        Do While slowPrv.link IsNot slowCur
+                            slowPrv = slowPrv.link
+                        Loop
+                        slowPrv.link = slowCur.link
+                    End If
+                Else
+                    slowPrv.link = slowCur.link
+                End If
             Else
                 slowPrv = slowCur
             End If
@@ -111,6 +122,7 @@ Public Class hidInterface : Implements IDisposable
                     If rx Is Nothing OrElse rx.Length < 4 Then
                         sb.Length = 0
                         sb.Append("COMMUNICATIONS ERROR!")
+                        log.AppendLine(sb.ToString)
                         Return
                     End If
                     sb.AppendFormat("...{0}", sw.ElapsedMilliseconds)
