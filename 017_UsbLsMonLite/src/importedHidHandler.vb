@@ -98,6 +98,10 @@ Partial Public Class impH
         Dim outputReportBuffer() As Byte = Nothing
         Try
             myDeviceDetected = False
+            ' A closed stream is dropped, so SendTest does nothing until a device is open again.
+            If fileStreamDeviceData IsNot Nothing Then fileStreamDeviceData.Close()
+            fileStreamDeviceData = Nothing
+            If hidHandle IsNot Nothing Then hidHandle.Close()
             myVendorID = &H1C41
             myProductID = &H2001
 
