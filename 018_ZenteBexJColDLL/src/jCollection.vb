@@ -151,7 +151,7 @@ Public Class jCollection
         ' Any T other than Integer or String throws. [default] is used whenever the lookup
         ' yields Nothing.
         If GetType(T) = GetType(Integer) Then
-            Return CType(If(FindFirst(Of Object)(path), CType([default], Object)), T)
+            Return CType(If(FindFirst(Of jCollection)(path)?.value, CType([default], Object)), T)
         ElseIf GetType(T) = GetType(String) Then
             Return CType(If(FindFirst(Of String)(path), CType([default], Object)), T)
         Else
@@ -552,6 +552,7 @@ Public Class jCollection
         Dim tCol As New Collection, tKeys() As Object, items() As Object, thisName As String
         thisName = ""
         tRef = bindRead()
+        If tRef Is Nothing Then Return tCol
         ' tKeys and items are read from the same dictionary so they stay paired by index; ci
         ' must index both.
         tKeys = tRef.Keys()
