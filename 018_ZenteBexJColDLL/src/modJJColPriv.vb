@@ -420,7 +420,7 @@ Catch1:
                 ElseIf VarType6(aValue) = vbInteger Then
                     valsofar(i) = jjc_keyValPairOldStyle(akey, "%" & aValue)
                 ElseIf VarType6(aValue) = vbString Then
-                    valsofar(i) = jjc_keyValPairOldStyle(akey, "$" & aValue)
+                    valsofar(i) = jjc_keyValPairOldStyle(akey, "$" & stringToBlob(CStr(aValue)))
                 End If
             End If
         Next
@@ -500,7 +500,7 @@ Catch1:
     Private Function jjc_keyValPairOldStyle(key As String, value As String) As String
         Dim sbRes1 As New System.Text.StringBuilder("", 60)
         On Error GoTo Catch1
-        ' Only the key is escaped, so "=" never appears inside a key and the reader's first "="
+        ' The key is escaped, so "=" never appears inside a key and the reader's first "="
         ' after the prefix ends the key.
         sbRes1.Append("{" & stringToBlob(key) & "=" & value & "}")
         '       ^^^^^^^ necassary if total string >= 10,000 chars
