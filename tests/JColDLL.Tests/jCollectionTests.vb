@@ -29,6 +29,14 @@ Public Class jCollectionTests
     End Sub
 
     <Fact>
+    Public Sub ChildThatDoesNotExistListsNoLeaves()
+        Dim jc As New jCollection
+        jc.AddString("name", "Front door")
+
+        Assert.Equal(0, jc("TimeRest").Leaves.Count)
+    End Sub
+
+    <Fact>
     Public Sub ExportedStringImportsAsTheSameTree()
         Dim jc As New jCollection
         jc.AddString("a=b|c~", "x=y")
