@@ -52,6 +52,17 @@ Public Class jCollectionTests
     End Sub
 
     <Fact>
+    Public Sub StringValueWithATildeReadsBackUnchanged()
+        Dim jc As New jCollection
+        jc.AddString("FromName", "Ann~Lee")
+
+        Dim copy As New jCollection
+        copy.importString(jc.dumpString())
+
+        Assert.Equal("Ann~Lee", copy("FromName").st)
+    End Sub
+
+    <Fact>
     Public Sub ImportIntoAChildMergesWithWhatItHolds()
         Dim source As New jCollection
         source.AddInt("b", 2)
