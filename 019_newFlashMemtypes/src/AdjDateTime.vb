@@ -5,13 +5,13 @@ Public Module AdjDateTime
     Dim SecondsAdjustment As Double = 0
 
     Public Function AdjNow() As DateTime
-        Return DateTime.Now.AddHours(SecondsAdjustment)
+        Return DateTime.Now.AddSeconds(SecondsAdjustment)
     End Function
     Public Function Now() As DateTime
-        Return DateTime.Now.AddHours(SecondsAdjustment)
+        Return DateTime.Now.AddSeconds(SecondsAdjustment)
     End Function
     Public Function UtcNow() As DateTime
-        Return DateTime.UtcNow.AddHours(SecondsAdjustment)
+        Return DateTime.UtcNow.AddSeconds(SecondsAdjustment)
     End Function
     ''' <summary>
     ''' Logs the time before and after the change so every offset change is reported.
