@@ -20,7 +20,7 @@ Public Class clsQueue(Of T)  ' requires a queued type (every object is OK)
             Do
                 lastitm = theQueue.LastItem
                 ' Keeps seq non-negative: after 2147483647 the next seq is 0.
-                seq = (lastitm.seq + 1) And biggish_Mask
+                seq = CInt((CLng(lastitm.seq) + 1) And biggish_Mask)
             Loop While (System.Threading.Interlocked.CompareExchange(lastitm.nextItem, Me, Nothing) IsNot Nothing)
         End Sub
         Public nextItem As queueItem
