@@ -89,11 +89,12 @@ Public Class FlashConstants
                 End If
                 blocksFound(bt) = I
             End If
+            If bt < 0 OrElse bt > 4095 Then Continue For
             For J = 1 To 15
                 If dev.readByte(I, J * 16 + 1) = 255 Then
                     Dim pageId As Int32 = dev.readWord(I, J * 16 + 2)
                     If pageId = 4096 Then
-                        System.Diagnostics.Debugger.Break()
+                        If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                     End If
 
 
