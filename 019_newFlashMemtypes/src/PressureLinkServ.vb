@@ -60,6 +60,10 @@ Class CrashBox
         ff = Nothing
         bb = Nothing
         tt = Nothing
+        If tim IsNot Nothing Then
+            tim.Stop()
+            tim.Dispose()
+        End If
         tim = Nothing
     End Sub
 
