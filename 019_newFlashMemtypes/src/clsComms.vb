@@ -67,11 +67,11 @@ Friend Class clsRevSockComm
             rs = mySock
             If rs Is Nothing OrElse rs.RemoteEndPoint Is Nothing Then
                 showErrMsg("My socket disappeared!" & mySockName)
-                Exit Sub
+                Exit Try
             End If
             _commType = "IP:" & rs.RemoteEndPoint.ToString
             ' USB device names replace the remote endpoint text as the channel type.
-            If mySockName.Substring(0, 4) = "USB-" OrElse mySockName.Substring(0, 7) = "USB150-" Then
+            If mySockName.Substring(0, 4) = "USB-" OrElse mySockName.StartsWith("USB150-", System.StringComparison.Ordinal) Then
                 _commType = mySockName
             End If
             While True
@@ -171,9 +171,9 @@ Friend Class clsRevSockComm
             theRevSock.th = New Thread(AddressOf theRevSock.backgroundProc)
             theRevSock.th.IsBackground = True
             theRevSock.th.Name = "RevSockComm: " & theRevSock.commStat
-            theRevSock.th.Start()
             ' backgroundProc also sets commAlive when it begins.
             theRevSock.commAlive = True
+            theRevSock.th.Start()
             Return theRevSock
         End If
     End Function
@@ -186,7 +186,7 @@ Friend Class clsRevSockComm
 
             ' usb dev files will get started when they broadcast 
             Return mySockName.Substring(0, 4) <> "USB-" AndAlso
-            mySockName.Substring(0, 7) <> "USB150-"
+            Not mySockName.StartsWith("USB150-", System.StringComparison.Ordinal)
         End Get
     End Property
 End Class
