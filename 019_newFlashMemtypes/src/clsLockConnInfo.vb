@@ -55,7 +55,7 @@ Friend Class clsLockConnInfo
                 mNew.slotNumber = slot
                 If Interlocked.CompareExchange(Of clsLockConnInfo)(Connections(slot), mNew, Nothing) Is Nothing Then
                     showMsg(String.Format("AddSyncMem [{0} others; use index {1}]", lockCount, slot))
-                    clsTcpConn.OtherConnectionCount = slot
+                    clsTcpConn.OtherConnectionCount = lockCount
                     Return Connections(slot)
                 End If
             End If
