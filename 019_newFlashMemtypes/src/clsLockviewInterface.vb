@@ -78,6 +78,7 @@ Public Class clsLockviewInterface
                     Dim rslt As Integer
                     SyncLock (waiterForRequestAdded)
                         _interfaceOk = True
+                        ResetTimeSincePoll()
                         ' The 15 s timeout lets an idle worker refresh its poll time and notice
                         ' quitRequested.
                         While (pollsRequested <= pollsCompleted)
@@ -94,9 +95,9 @@ Public Class clsLockviewInterface
                         modGlobal.showMsg("Doing update cycle")
                         extensions.updaterBusy = True
                         rslt = thisUpdater.UpdateFromAllLocks()
-                        extensions.updaterBusy = False
                         modGlobal.showMsg(String.Format("Did update cycle--result={0}", rslt))
                     Finally
+                        extensions.updaterBusy = False
                         ' Published in Finally so waiting requesters are released even when the
                         ' update throws.
                         SyncLock (waiterForRequestCompleted)
