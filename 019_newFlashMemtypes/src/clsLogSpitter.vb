@@ -21,6 +21,7 @@ Public Class clsLogSpitter(Of T As iToLogString)
                 Threading.Thread.Sleep(100)
             End If
         End While
+        rootSock.Close()
 
     End Sub
     Public Sub ShutDown()
@@ -63,6 +64,7 @@ Public Class clsLogSpitter(Of T As iToLogString)
                             System.Threading.Thread.Sleep(100)
                         End If
                     Catch se As SocketException
+                        Exit While
                     End Try
                 End While
                 mySock.Dispose()
