@@ -49,7 +49,7 @@ Class clsMemLock
     Public Sub setupMemFormat(structInfo() As UInt16) ' Init struct from array
         Dim si As UShort
 
-        If structInfo Is Nothing OrElse structInfo.Length < 18 Then
+        If structInfo Is Nothing OrElse structInfo.Length < 16 Then
             Throw New jxErr("Struct format unspecified.")
         End If
         If structInfo(0) = 1 Then
@@ -235,9 +235,9 @@ Class clsMemLock
     Public Overloads Function Clone() As Object Implements ICloneable.Clone
         Dim L As clsMemLock = MemberwiseClone()
         If Me.pages IsNot Nothing Then
-            pages = CType(pages.Clone, memPage())
-            For i = 0 To pages.Length - 1
-                pages(i).dat = CType(pages(i).dat.Clone, Byte())
+            L.pages = CType(pages.Clone, memPage())
+            For i = 0 To L.pages.Length - 1
+                L.pages(i).dat = CType(L.pages(i).dat.Clone, Byte())
             Next
         End If
         Return L
