@@ -210,6 +210,7 @@ Friend Class clsNewFlash
         End Sub
 
         Public Sub prepWrite(ByVal size As Integer)
+            PrepRead()
             _datSt = Nothing
             ' Also creates or resizes the array: ReDim Preserve on Nothing yields a zeroed array
             ' of the given size.
@@ -628,6 +629,7 @@ Friend Class clsNewFlash
         st = TryCast(jc.doObjScalar, String)
         ' No matching row gives Nothing.
         If st Is Nothing Then Return Nothing
+        If st.Length > 0 AndAlso st(0) = "%"c Then st = st.Substring(1)
         Return Convert.FromBase64String(st)
     End Function
 
@@ -716,7 +718,7 @@ Friend Class clsNewFlash
 
 
     Public Function figureSortOrder(ByVal userNames() As String) As Integer()
-        Dim r(userNames.Length) As Integer
+        Dim r(userNames.Length - 1) As Integer
         For n As Integer = 0 To userNames.Length - 1
             r(n) = n
         Next
@@ -1216,7 +1218,7 @@ Friend Class clsNewFlash
         tSS.putB(nowTf)
         tSS.putI(lgLock.get_qi("DoorAlarm").get_qi("Ajar").get_i(0))
         tSS.putB(lgLock.get_qi("DoorAlarm").get_qi("DoorVolume").get_i(2))
-        tSS.putB(lgLock.get_qi("DoorAlarm").get_qi("DoorVolume").get_i(2))
+        tSS.putB(lgLock.get_qi("DoorAlarm").get_qi("BreakinVolume").get_i(2))
 
         nowTf = lgLock.get_qi("Galletec").get_qi("TimeSpecific").get_i(-1)
         ' TimeSpecific is minutes after midnight, 0 to 1439, stored as an hour byte and a minute
@@ -1248,11 +1250,13 @@ Friend Class clsNewFlash
             If lgLock.get_qi("NarcID").get_qi("IncidentOn").get_i(0) > 0 Then narc0 = narc0 Or 2
             If lgLock.get_qi("NarcID").get_qi("BeepMissing").get_i(0) > 0 Then narc0 = narc0 Or 4
             If lgLock.get_qi("NarcID").get_qi("FlashMissing").get_i(0) > 0 Then narc0 = narc0 Or 8
-            If lgLock.get_qi("NarcID").Contains("NarcFates") Then
-                If lgLock.get_qi("NarcID").get_qi("NarcFates").Contains("7870") Then narc1 = narc1 Or 2      ' expired
-                If lgLock.get_qi("NarcID").get_qi("NarcFates").Contains("6c73") Then narc1 = narc1 Or 4      ' lost
-                If lgLock.get_qi("NarcID").get_qi("NarcFates").Contains("6272") Then narc1 = narc1 Or 8      ' broken
-                If lgLock.get_qi("NarcID").get_qi("NarcFates").Contains("7472") Then narc1 = narc1 Or 16     ' transferred
+            ' LockView's list of active fates decides; a lock image exported without it keeps its own.
+            Dim fatesKey As String = If(lgLock.get_qi("NarcID").Contains("NarcFates"), "NarcFates", "Fates")
+            If lgLock.get_qi("NarcID").Contains(fatesKey) Then
+                If lgLock.get_qi("NarcID").get_qi(fatesKey).Contains("7870") Then narc1 = narc1 Or 2      ' expired
+                If lgLock.get_qi("NarcID").get_qi(fatesKey).Contains("6c73") Then narc1 = narc1 Or 4      ' lost
+                If lgLock.get_qi("NarcID").get_qi(fatesKey).Contains("6272") Then narc1 = narc1 Or 8      ' broken
+                If lgLock.get_qi("NarcID").get_qi(fatesKey).Contains("7472") Then narc1 = narc1 Or 16     ' transferred
             End If
         End If
         tSS.putB(narc0)
@@ -2029,7 +2033,7 @@ Friend Class clsNewFlash
             msPage = memLock.pages(&H10002).datAsReadonly
             If msPage Is Nothing Then Throw New jxErr("Can't find statparam page!")
             With New datRW(msPage)
-                jl.get_qi("verInfo").get_qi("lockParamVer").i = .getB
+                .getB()
                 .Seek(4)
                 jl.get_qi("Stat").get_qi("KeyLockoutTime").i = .getSL
                 jl.get_qi("Stat").get_qi("CardLockoutTime").i = .getSL()
@@ -2336,7 +2340,7 @@ Friend Class clsNewFlash
     Public Sub setupMemFormat(ByVal structInfo() As Byte) Implements iMemLock.setupMemFormat
         Dim mbp As Byte()
 
-        ReDim mbp(256)
+        ReDim mbp(255)
         myLayout = New memLayout(structInfo, 0)
 
         For group As Integer = 0 To 14
@@ -2355,8 +2359,8 @@ Friend Class clsNewFlash
 
     ' simple page id formation including both group & page number.  NOT the same as legacy formation (maybe same as "status" formation?)
     Function mfPageId(ByVal group As Integer, ByVal index As Integer) As Integer
-        ' For example, group 1 with index 3 gives &H1003.
-        Return group * 4096 + index
+        ' For example, group 1 with index 3 gives &H11003.
+        Return &H10000 + group * 4096 + index
     End Function
 
     Public Function diffLock(ByVal refVersion As iMemLock, ByVal ignoreLogs As Boolean) As String Implements iMemLock.diffLock
@@ -2379,8 +2383,7 @@ Friend Class clsNewFlash
             If pageIsRelevant(kvpLive.Key) Then
                 If Not refLock.pages.tryGetValue(kvpLive.Key, pgRef) Then
                     result.AppendFormat("Added: {0:X6}" & vbCrLf & vbCrLf, kvpLive.Key)
-                End If
-                If Not pgLive.pageEquals(pgRef) Then
+                ElseIf Not pgLive.pageEquals(pgRef) Then
                     result.AppendFormat("Changed: {0:X6}" & vbCrLf & _
                                         hexArr(pgLive.datAsReadonly) & vbCrLf & _
                                         hexArr(pgRef.datAsReadonly) & vbCrLf & vbCrLf, kvpLive.Key)
