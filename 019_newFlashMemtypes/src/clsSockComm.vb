@@ -491,6 +491,13 @@ Friend Class clsSockComm
 									Exit Do
 								End If
 								ct1 = mySock.Receive(inputData, inputStuff, ct1, SocketFlags.None) ' returns 0 if socket shutting down.
+								If ct1 = 0 Then
+									' Peer closed the connection: drop this socket so the outer loop reconnects.
+									Dim closedSock As Socket = mySock
+									If closedSock IsNot Nothing Then closedSock.Close()
+									mySock = Nothing
+									Exit Do
+								End If
 								inputStuff = (inputStuff + ct1) Mod inputSize
 								poll_data()
 							End If
@@ -504,6 +511,8 @@ Friend Class clsSockComm
 				Catch ex As SocketException
 					' Drops the failed socket so the outer loop creates a fresh one and
 					' reconnects.
+					Dim failedSock As Socket = mySock
+					If failedSock IsNot Nothing Then failedSock.Close()
 					mySock = Nothing
 				Catch ex As Exception
 					' Other errors are rethrown only while running; during shutdown they end the
