@@ -150,6 +150,8 @@ Friend Class clsSyncMem
                     ' Each good reply widens the window by one, up to maxStreaming; any failure
                     ' drops it back to 1.
                     If stream < msMainCom.maxStreaming Then stream += 1
+                Else
+                    processOK = False
                 End If
 
                 If Not processOK Then
@@ -234,7 +236,7 @@ Friend Class clsSyncMem
         cmds(0) = opkt
         ' The reply replaces opkt in the one-element array; communication failures throw from
         ' ExchangeCommands.
-        If ExchangeCommands(cmds, 1, reqLength) > 0 Then
+        If ExchangeCommands(cmds, 1, reqLength, msg) > 0 Then
             exchangeCommand = cmds(0)
         Else
             exchangeCommand = Nothing
@@ -1145,7 +1147,7 @@ Friend Class clsSyncMem
         End If
 
         showMsg(String.Format("Table at {0:X4} type {1:X2}", ml.lZoneStart - 1, ml.pages(ml.lZoneStart - 1).blockType))
-        showMsg("Header " & hexArr(ml.pages(ml.cZoneStart - 1).dat, 0, 128))
+        If ml.pages(ml.lZoneStart - 1).dat IsNot Nothing Then showMsg("Header " & hexArr(ml.pages(ml.lZoneStart - 1).dat, 0, 128))
 
         Dim sb As New System.Text.StringBuilder
 
@@ -1194,9 +1196,12 @@ Friend Class clsSyncMem
         '// add pages in additions record entries
         For lanPageLoop As Integer = 0 To NumRecs - 1
             If LanTabMap(lanPageLoop) = 0 Then
+                Dim freeTries As Integer = 0
                 Do ' get another free page
                     freePageIndex += 1
                     If freePageIndex >= ml.lZoneCount Then freePageIndex = 0
+                    freeTries += 1
+                    If freeTries > ml.lZoneCount Then Throw New jxErr("No free page for setup table")
                     ' Free means type 64, or 128 and up; the page becomes type 40 right below, so
                     ' it is not picked again.
                     pagetype = CInt(ml.pages(ml.lZoneStart + freePageIndex).blockType)
@@ -1625,6 +1630,7 @@ Friend Class clsSyncMem
         Dim updateKey(oldLock.numPages * 4)() As Byte
         Dim quickpage(pageSize - 1) As Byte
 
+        oldLock = oldLock.Clone
         newLock = newLock.Clone
 
 
