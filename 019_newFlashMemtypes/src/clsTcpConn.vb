@@ -119,10 +119,10 @@ Public Class clsTcpConn
                     If rdb(0) = Asc(CTRL_X) Then
                         dupfix.Length = 0
                     ElseIf rdb(0) = Asc(CTRL_BACKSLASH) Then
-                        Return
+                        Exit Try
                     ElseIf rdb(0) = 5 Then
                         sendSockString(idup + vbCrLf)
-                    ElseIf rdb(0) >= Asc(" "c) Then
+                    ElseIf rdb(0) >= Asc(" "c) AndAlso dupfix.Length < 8192 Then
                         dupfix.Append(ChrW(rdb(0)))
                     End If
                     lastByte = rdb(0)
@@ -169,6 +169,7 @@ Public Class clsTcpConn
                     If clsLockConnInfo.cleanConnections() >= clsLockConnInfo.reqMaxConnections Then
                         showErrMsg("Refused connection (overload): " + idup)
                         sendSockString(CTRL_BACKSLASH)
+                        mySock.Close()
                         mySock = Nothing
                     Else
                         If mySock IsNot Nothing AndAlso mySock.Connected Then
@@ -183,6 +184,7 @@ Public Class clsTcpConn
                     If clsLockConnInfo.cleanConnections() >= clsLockConnInfo.reqMaxConnections Then
                         showErrMsg("Refused connection (overload): " + idup)
                         sendSockString(CTRL_BACKSLASH)
+                        mySock.Close()
                         mySock = Nothing
                     Else
                         idup = "USB150-direct"
@@ -199,6 +201,7 @@ Public Class clsTcpConn
                     If clsLockConnInfo.cleanConnections() >= clsLockConnInfo.reqMaxConnections Then
                         showErrMsg("Refused connection (overload): " + idup)
                         sendSockString(CTRL_BACKSLASH)
+                        mySock.Close()
                         mySock = Nothing
                     Else
                         If mySock IsNot Nothing AndAlso mySock.Connected Then
@@ -249,7 +252,7 @@ Public Class clsTcpConn
                                     sendSockString(" " + vbBack)
                                 End If
                             ElseIf rdb(0) = Asc(CTRL_BACKSLASH) Then
-                                Return
+                                Exit Try
                             ElseIf rdb(0) = Asc(vbCr) Then
                                 Try
                                     If dupfix.Length > 0 Then
