@@ -21,7 +21,7 @@ Partial Public Class ctlTalsanixMon
             Return Me.status = other.status
         End Function
         Public Shared Operator =(one As StatInfo, other As StatInfo) As Boolean
-            Return one.status = other.status
+            Return Object.Equals(one, other)
         End Operator
         Public Shared Operator <>(one As StatInfo, other As StatInfo) As Boolean
             Return Not (one = other)
