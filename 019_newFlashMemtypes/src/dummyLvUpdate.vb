@@ -18,7 +18,7 @@ Class dummyLvUpdate
             psi.RedirectStandardOutput = True
             psi.UseShellExecute = False
             psi.CreateNoWindow = True
-            Dim lp As Process = Process.Start(psi)
+            Using lp As Process = Process.Start(psi)
             modGlobal.showEvtMsg("Launched DLL and waiting for it to finish")
             ' Each ReadLine blocks until the tool writes a line. WaitForExit is reached only after
             ' its output stream ends.
@@ -29,6 +29,7 @@ Class dummyLvUpdate
             Loop Until lp.StandardOutput.EndOfStream
             lp.WaitForExit()
             modGlobal.showEvtMsg("DLL finished")
+            End Using
         Catch ex As Exception
             modGlobal.showEvtMsg("Readline exception " + ex.ToString)
         End Try
