@@ -72,6 +72,7 @@ Class ftdiFind
                     modGlobal.showMsg("PORT PLUGGED IN " & DeviceList(i).LocId)
                     newConnectionsPending += 1
                     thr.lastLaunch = AdjDateTime.AdjNow()
+                    thr.lastComm = AdjDateTime.AdjNow()
                 Else
                     thr.lastComm = AdjDateTime.AdjNow()
                 End If
