@@ -169,9 +169,9 @@ Public Class jFlashOverview
                     ' FF.
                     Case &HFFFF
                         Dim allFF As Int32 = 255
-                        Dim dat(4095) As Byte
-                        myDevice.readBlock(block, 0, 4096, dat, 0)
-                        For I = 0 To 4096 - 1
+                        Dim dat(myDevice.blockSize - 1) As Byte
+                        myDevice.readBlock(block, 0, myDevice.blockSize, dat, 0)
+                        For I = 0 To myDevice.blockSize - 1
                             allFF = allFF And dat(I)
                         Next
                         If allFF <> 255 Then
