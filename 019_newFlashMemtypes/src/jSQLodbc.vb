@@ -139,7 +139,7 @@ Public Class jSQLodbc
         Catch
             Dim fail As New StringBuilder("Failed command: " & cmd.CommandText & vbCrLf)
             For Each pm As OdbcParameter In cmd.Parameters
-                fail.Append("->" & pm.Value.ToString & vbCrLf)
+                fail.Append("->" & Convert.ToString(pm.Value) & vbCrLf)
             Next
             showMsg("Failed command: " & fail.ToString)
             ' Rethrows the original exception after reporting the text and values used.
@@ -160,7 +160,7 @@ Public Class jSQLodbc
         Catch
             Dim fail As New StringBuilder("Failed command: " & cmd.CommandText & vbCrLf)
             For Each pm As OdbcParameter In cmd.Parameters
-                fail.Append("->" & pm.Value.ToString & vbCrLf)
+                fail.Append("->" & Convert.ToString(pm.Value) & vbCrLf)
             Next
             showMsg("Failed scalar: " & fail.ToString)
             Throw
@@ -179,7 +179,7 @@ Public Class jSQLodbc
         Catch
             Dim fail As New StringBuilder("Failed command: " & cmd.CommandText & vbCrLf)
             For Each pm As OdbcParameter In cmd.Parameters
-                fail.Append("->" & pm.Value.ToString & vbCrLf)
+                fail.Append("->" & Convert.ToString(pm.Value) & vbCrLf)
             Next
             showMsg("Failed reader: " & fail.ToString)
             Throw
@@ -233,8 +233,8 @@ Public Class jSQLodbc
                 ' or is supplied externally as a pass in.  The constructor variants will pre-select
                 If cnMine Then
                     cn.Dispose()
-                    Cmd.Dispose()
                 End If
+                Cmd.Dispose()
             End If
         End If
         ' Set even when disposing is False, so later calls do nothing.
