@@ -121,6 +121,7 @@ Class jcLock
         checkClean()
         Dim NewList As New jcLock
         NewList.myName = myName
+        NewList.lockSN = lockSN
         For Each kv As KeyValuePair(Of String, jCol) In children
             Dim st As jCol = kv.Value
             If st.myType = 1 Then
@@ -219,6 +220,7 @@ Class jcLock
                 dbRec.UpdateTime = DR(5)
             Else
                 dbRec = New LockDbRecord
+                dbRec.LockSN = lockSN
                 dbRec.WasTime = #1/1/1900#
                 dbRec.IsTime = #1/1/1900#
                 dbRec.PollTime = #1/1/1900#
@@ -241,6 +243,7 @@ Class jcLock
         Dim baseID As Double
         Dim lastID As Double
         Dim logPtr As UInteger
+        Dim newLogInfo As Boolean = False
         ' Sometimes the process gets frozen after processing a block of data. This is to prevent that from exploding
         Dim cmdCount As Integer = 0
         Const maxCmdCount As Integer = 30
@@ -269,13 +272,14 @@ Class jcLock
                     End If
                 Else
                     showEvtMsg("LOCK NOT IN LOG DB: " & hash)
+                    newLogInfo = True
                     cnt = memLock.changeSeed
                     cur = 0
                     baseID = 0
                     lastID = 0
                 End If
             End Using
-            If (lastID = 0) Then
+            If newLogInfo Then
                 showEvtMsg("CREATING LOCK IN LOG DB: " & hash)
                 SQ2.startCommand("INSERT INTO lsLockLogInfo (lockSN,changeSeed,ChangeSeedCount,baseLogId,lastLogId) VALUES (")
                 SQ2.append("@@lockSN,@@changeSeed,@@ChangeSeedCount,@@baseLogID,@@lastLogID)")
@@ -1281,7 +1285,7 @@ Class jcLock
         mwg.putB(myTz)
         mwg.putI(lgLock.qi("DoorAlarm").qi("Ajar").i(0))
         mwg.putB(lgLock.qi("DoorAlarm").qi("DoorVolume").i(2))
-        mwg.putB(lgLock.qi("DoorAlarm").qi("DoorVolume").i(2))
+        mwg.putB(lgLock.qi("DoorAlarm").qi("BreakinVolume").i(2))
 
         ' Galletec specifics
         myTz = lgLock.qi("Galletec").qi("TimeSpecific").i(-1)
@@ -1657,7 +1661,7 @@ Class jcLock
             lockStatPage = memLock.findFParamPage(1)
             If lockStatPage < 0 Then Throw (New jxErr("Can't find statparam page!"))
             Dim mr1 As New datRW(memLock.pages(lockStatPage).dat)
-            Me.qi("verInfo").qi("lockParamVer").i = mr1.getB
+            mr1.getB()
 
             mr1.Seek(4)
             Me.qi("Stat").qi("KeyLockoutTime").i = mr1.getSL
@@ -2302,7 +2306,7 @@ Class jcLock
                         Next
 
                         Dim rltm As Integer
-                        rltm = .qi("lockOpenTime").i(0)
+                        rltm = .qi("RelockTime").i(0)
                         If rltm < 0 Then rltm = &HFFFF
                         mw.putI(rltm)
                         mw.SkipOver(2)
