@@ -111,6 +111,7 @@ Friend Class jpUSB
 			' REAL allocation will go here, reserving our spot before we do USB stuff..
 			If Interlocked.CompareExchange(slotList(preferredSlot), Me, Nothing) IsNot Nothing Then Return False ' conflict: Someone hooked into this slot just as we considered it!
 
+			If mySlot >= 0 Then Interlocked.CompareExchange(slotList(mySlot), Nothing, Me)
 			mySlot = -1
 			If myUsbHandle > 0 Then CloseHandle(myUsbHandle)
 			myUsbHandle = 0
