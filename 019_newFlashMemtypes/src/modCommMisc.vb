@@ -29,13 +29,13 @@ Module modCommMisc
         Dim p(319) As Byte, d() As Byte, c As Integer, k As Integer
         ' Only lengths from 3 to 255 are encoded. The rounded-up 256 bytes make 64 quads of 5,
         ' which fill p's 320 bytes exactly.
-        If len < 3 OrElse len > 255 OrElse len > src.Length Then Return Nothing
+        If len < 3 OrElse len > 255 OrElse ofs + len > src.Length Then Return Nothing
         ' Sizes d to a multiple of 4. For example, len 6 gives 8 bytes, and the zero padding
         ' leaves the checksum unchanged.
         ReDim d(((len - 1) Or 3))
-        Array.Copy(src, d, len)
+        Array.Copy(src, ofs, d, 0, len)
         d(3) = CByte(len)
-        d(2) = src(2)
+        d(2) = src(ofs + 2)
         d(1) = cmd
         c = 255 'checksum
         For k = 1 To len - 1 '' make sure the checksum is linear... compute it in the original byte order
