@@ -392,6 +392,7 @@ Module NewUpdateForNewLocks
                                     toDoStuff = trueLockSim.dumpString
                                 Else
                                     showErrMsg("** LOGIN FAILED AFTER RECOVERY**")
+                                    Return False
                                 End If
 
                             Else
@@ -434,7 +435,7 @@ Module NewUpdateForNewLocks
                                         theSql.addParam("@@MoreData", "F=" & blobTranslators.hex4(getUI(almst, 6)) & ";")
                                         theSql.addParam("@@Flags", sbFlags.ToString)
                                         theSql.doCmd(Nothing)
-                                        If frmStart.theFrmStart.theTalsanixOk Then
+                                        If frmStart.theFrmStart.theTalsanixOk AndAlso almst.Length >= 22 Then
                                             frmStart.theFrmStart.theTalsanix.updateLock(sn, getUI(almst, 8), getUI(almst, 10), getUI(almst, 12), almst(16), getUI(almst, 6), getUI(almst, 18), getUI(almst, 20))
                                         End If
                                     End Using
