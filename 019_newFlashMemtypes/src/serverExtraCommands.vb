@@ -100,7 +100,7 @@ Class serverExtraCommands
         Catch ex As Exception
             ' Any exception ends the whole scan, so later locks are skipped and "ALL DONE!" is not
             ' printed.
-            output(reportProc, "ScanAllLocksForUnsealedBlocks exception: " + ex.ToString)
+            output(reportProc, "ScanAllLocksForUnsealedBlocks exception: {0}", ex.ToString)
         End Try
     End Sub
 End Class
