@@ -45,8 +45,8 @@ Friend Class sparseArray(Of T As Class) : Implements System.Collections.Generic.
     ''' </remarks>
     Public Sub New()
         MyBase.New()
-        ' The path for key 0 must exist, because the enumerator's first MoveNext reads
-        ' theArray(0)(0)(0) without a Nothing check.
+        ' The path for key 0 is created up front, because the enumerator's first MoveNext reads
+        ' theArray(0) without a Nothing check.
         theArray(0) = New T(0 To 15)()() {}
         theArray(0)(0) = New T(0 To 15)() {}
         theArray(0)(0)(0) = New T(0 To 15) {}
@@ -203,7 +203,7 @@ Friend Class sparseArray(Of T As Class) : Implements System.Collections.Generic.
             ' are skipped.
             Do
                 index += 1
-                If index >= theArray.Length Then
+                If theArray Is Nothing OrElse index >= theArray.Length Then
                     index = 0
                     Return False
                 ElseIf theArray(index) IsNot Nothing Then
@@ -219,7 +219,7 @@ Friend Class sparseArray(Of T As Class) : Implements System.Collections.Generic.
         ''' <remarks></remarks>
         Public Function MoveNext() As Boolean Implements System.Collections.IEnumerator.MoveNext
             Do
-                If searchNext(theArray(index0)(index1)(index2), index3) Then 'try the probable branch first
+                If searchNext(GAI(theArray(index0)(index1), index2), index3) Then 'try the probable branch first
                     Return True
                 End If
                 ' The leaf is exhausted, so the next leaf is searched from slot 0. Each failed
