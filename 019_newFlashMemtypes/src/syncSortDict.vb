@@ -85,11 +85,15 @@ Friend Class syncSortDict(Of T, U) : Implements System.Collections.Generic.IEnum
     End Function
 
     Public Function GetEnumerator() As System.Collections.Generic.IEnumerator(Of System.Collections.Generic.KeyValuePair(Of T, U)) Implements System.Collections.Generic.IEnumerable(Of System.Collections.Generic.KeyValuePair(Of T, U)).GetEnumerator
-        Return New Enumerator(theDict, CType(theDict.GetEnumerator(), IEnumerator(Of KeyValuePair(Of T, U))))
+        SyncLock theDict
+            Return New Enumerator(theDict, CType(theDict.GetEnumerator(), IEnumerator(Of KeyValuePair(Of T, U))))
+        End SyncLock
     End Function
 
     Public Function GetEnumerator1() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        Return New Enumerator(theDict, CType(theDict.GetEnumerator(), IEnumerator(Of KeyValuePair(Of T, U))))
+        SyncLock theDict
+            Return New Enumerator(theDict, CType(theDict.GetEnumerator(), IEnumerator(Of KeyValuePair(Of T, U))))
+        End SyncLock
     End Function
 
     ''' <summary>
