@@ -331,6 +331,27 @@ Public Class LockServTests
     End Sub
 
     ''' <summary>
+    ''' A classic lock whose log holds no events yet, its logs imported twice (two syncs): lsLockLogInfo
+    ''' keeps one row for it, the one the first import made.
+    ''' </summary>
+    <Fact>
+    Public Sub LockWithoutLogEventsKeepsOneLogInfoRow()
+        PointAtTestDatabase()
+        Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
+        Dim sn As String = hexArr(snb)
+        Dim lk As New clsMemLock(New UShort() {3, 4, 64, 80, 0, 1, 1, 1, 2, 1, 3, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0}, snb, New Byte(9) {})
+        Try
+            For sync As Integer = 1 To 2
+                jcLock.importMemLogs(lk, Sub()
+                                         End Sub)
+            Next
+            Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM lsLockLogInfo WHERE LockSN=@@sn", sn)))
+        Finally
+            DoSql("DELETE FROM lsLockLogInfo WHERE lockSN=@@sn", sn)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' #SALFUB scans the new locks' stored pages in the database (through the DSN's password as
     ''' LockView stores it) and counts a lock's unsealed pages: first byte not 0, 65025 at offset 2.
     ''' </summary>
