@@ -83,6 +83,8 @@ Public Class LockOptionsForm
                 DialogResult = DialogResult.Cancel
             End If
         Catch ex As Exception
+            DialogResult = DialogResult.Cancel
+            XtraMessageBox.Show(ex.Message, Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
