@@ -218,7 +218,7 @@ Namespace View.Forms
 			Dim iRecord As Incident
 
 			LView = DirectCast(sender, GridView)
-			If TypeOf e.Row Is Incident Then
+			If TypeOf e.Row Is Incident AndAlso SqlDb.Entry(DirectCast(e.Row, Incident)).State <> EntityState.Added Then
 
 				iRecord = DirectCast(e.Row, Incident)
 				' The stamp is set before saving so it is written with the rest of the row.
