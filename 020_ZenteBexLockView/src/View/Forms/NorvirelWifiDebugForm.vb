@@ -134,7 +134,9 @@ Public Class NorvirelWifiDebugForm : Inherits BaseFormTemplate
             _prog.Position = 10
 
             If Not Await Step2IsRp() Then Throw New Exception("No Norvirel module detected.")
+            _cts.Token.ThrowIfCancellationRequested()
             If Not Await Step2IsRp() Then Throw New Exception("No Norvirel module detected.")
+            _cts.Token.ThrowIfCancellationRequested()
         Catch ex As OperationCanceledException
 
         Catch ex As Exception
