@@ -174,14 +174,21 @@ Namespace View.Forms
                 Dim updateChanged As InterfaceUser = CType(e.Row, InterfaceUser)
                 updateChanged.ModifyDateTime = DateTime.Now
                 updateChanged.ModifyUser = OperatorName
-                ' The typed password is replaced by the NewCrypt result before saving, so the
+                ' A newly typed password is replaced by the NewCrypt result before saving, so the
                 ' stored column holds that output rather than the entered text.
-                updateChanged.Password = NewCrypt(updateChanged.Password)
+                Dim entry = SqlDb.Entry(updateChanged)
+                If entry.State = EntityState.Detached OrElse entry.State = EntityState.Added OrElse
+                    entry.Property("Password").IsModified Then
+                    updateChanged.Password = NewCrypt(updateChanged.Password)
+                End If
             ElseIf TypeOf e.Row Is DataRowView Then
                 Dim updateChanged As DataRowView = CType(e.Row, DataRowView)
                 updateChanged("ModifyDateTime") = DateTime.Now
                 updateChanged("ModifyUser") = OperatorName
-                updateChanged("Password") = NewCrypt(CType(updateChanged("Password"), String))
+                If Not updateChanged.Row.HasVersion(DataRowVersion.Original) OrElse
+                    Not Equals(updateChanged.Row("Password", DataRowVersion.Original), updateChanged.Row("Password")) Then
+                    updateChanged("Password") = NewCrypt(CType(updateChanged("Password"), String))
+                End If
             End If
             ' Every committed row is written straight away, after its stamps and password are set.
             SaveChanges()
