@@ -117,10 +117,16 @@ Public Class ProxilatorDecoderForm
         RemoveHandler ModTCP.ProxScanned, AddressOf ProxScanned
         ' Set in MeCreated, so it is not Nothing here.
         _userEditForm.DisableCredentialReader()
+        _userEditForm.Dispose()
+        _userEditForm = Nothing
     End Sub
 
     Private Sub EnableCredentialReader()
-        ' Each call, including the re-enable button, creates a new reader form.
+        ' Each call, including the re-enable button, replaces the previous reader form with a new one.
+        If _userEditForm IsNot Nothing Then
+            _userEditForm.DisableCredentialReader()
+            _userEditForm.Dispose()
+        End If
         _userEditForm = New eLock2_frmLockUser()
         _userEditForm.EnableCredentialReader()
     End Sub
