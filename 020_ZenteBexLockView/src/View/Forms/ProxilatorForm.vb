@@ -93,8 +93,8 @@ Namespace View.Forms
             Dim px As ProxItem = ProxHelper.ProxList.FirstOrDefault(Function(f) CObj(f.Description) Is CObj(_cardFormat.SelectedItem))
             ' With no format selected, limits and output stay as they were.
             If px Is Nothing Then Return
-            Lc.GetItemByControl(_cardNumber).Visibility = CType(CInt(_isFacilityUser.Checked), LayoutVisibility)
-            Lc.GetItemByControl(_csnButton).Parent.Visibility = CType(CInt(Not px.HasPinDecodeSupport), LayoutVisibility)
+            Lc.GetItemByControl(_cardNumber).Visibility = If(_isFacilityUser.Checked, LayoutVisibility.Never, LayoutVisibility.Always)
+            Lc.GetItemByControl(_csnButton).Parent.Visibility = If(Not px.HasPinDecodeSupport, LayoutVisibility.Never, LayoutVisibility.Always)
             _facilityCode.Properties.Increment = Decimal.One
             _facilityCode.Properties.MinValue = Decimal.Zero
             ' The range is 0 to 2^bits - 1; for example, 8 facility bits allow 0 to 255.
