@@ -213,9 +213,13 @@ Public Class RfidScannerForm
         ' paused for the life of this form and resumed only in FormClosed.
         Enabled = False
         My.Forms.frmMain.TimerPause()
+        ' Shown again after a close: SetupLayout does not run again, so the monitor that
+        ' FormClosed took off is put back here.
+        If Initialized Then AddHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
     End Sub
 
     Private Sub MeUnload(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
         My.Forms.frmMain.TimerResume()
     End Sub
 
