@@ -84,6 +84,7 @@ Namespace View.Forms
 
         Private Sub MeUnload(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
             ' The context exists only from MeShown onward and is released together with the form.
+            _feedStandard.Dispose()
             _db.Dispose()
         End Sub
 
