@@ -312,13 +312,13 @@ Namespace View.Forms.UserControls
         End Sub
 
         ''' <summary>
-        ''' The three loads run one after another on pool threads, all using the one context. Each
-        ''' DataSource is assigned after its await resumes on the calling thread.
+        ''' The three loads run one after another on the calling thread, all using the one context.
+        ''' Each DataSource is assigned as soon as its load returns.
         ''' </summary>
-        Public Async Sub LoadData()
-            _editContainer.Properties.DataSource = Await Task.Run(Of BindingList(Of ZenteBex.lvupdate.Models.ContextSQL.Container))(AddressOf GetContainers)
-            _editDrugType.Properties.DataSource = Await Task.Run(Of BindingList(Of DrugType))(AddressOf GetDrugTypes)
-            _editIncidentNumber.Properties.DataSource = Await Task.Run(Of BindingList(Of Incident))(AddressOf GetIncidents)
+        Public Sub LoadData()
+            _editContainer.Properties.DataSource = GetContainers()
+            _editDrugType.Properties.DataSource = GetDrugTypes()
+            _editIncidentNumber.Properties.DataSource = GetIncidents()
         End Sub
 
         Private ReadOnly _lc As LayoutControl
