@@ -101,7 +101,8 @@ Namespace View.Forms.UserControls
             Dim newitem = _view.IsNewItemRow(_view.FocusedRowHandle)
             _ex.ClearErrors()
             ' SN visibility is worked out again here because the serial check below depends on it.
-            _itemSn.Visibility = If(CStr(_ctrlApplyTo.EditValue) = OpOne, LayoutVisibility.Always, LayoutVisibility.Never)
+            _itemSn.Visibility = If(Not IsDBNull(_ctrlApplyTo.EditValue) AndAlso CStr(_ctrlApplyTo.EditValue) = OpOne,
+                                    LayoutVisibility.Always, LayoutVisibility.Never)
             If _itemSn.Visibility = LayoutVisibility.Always Then StrHelper.IsNothingOrEmpty(_ctrlSn.Text)
             If newitem Then
                 If StrHelper.IsNothingOrEmpty(_ctrlFile.Text) Then
