@@ -124,7 +124,7 @@ Namespace View.Forms.UserControls
 
             End If
 
-            If TypeOf _editIncidentDate.EditValue Is DBNull Then
+            If _editIncidentDate.EditValue Is Nothing OrElse TypeOf _editIncidentDate.EditValue Is DBNull Then
                 _ex.SetError(_editIncidentDate, "Date must be set.")
                 e.Cancel = True
             ElseIf CDate(_editIncidentDate.EditValue) > Now Then
