@@ -114,9 +114,6 @@ Public Class ConnTestForm
     Public Overrides Sub SetupLayout()
         TopDownFillGroupLayout.Init(Lc, _groups, Nothing, False)
         Controls.Add(Lc)
-
-        ' The monitor does not show messages raised before this line runs.
-        AddHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
     End Sub
 
     Public Overrides Sub InitOleDb()
@@ -127,15 +124,21 @@ Public Class ConnTestForm
     End Sub
 
     Public Overrides Sub ShownOleDb()
+        ' Here, not in SetupLayout, so that a page shown again after its close hook gets the
+        ' monitor back. It does not show messages raised before this line runs.
+        AddHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
     End Sub
 
     Public Overrides Sub ShownSqlDb()
+        AddHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
     End Sub
 
     Public Overrides Sub ClosedOleDb()
+        RemoveHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
     End Sub
 
     Public Overrides Sub ClosedSqlDb()
+        RemoveHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
     End Sub
 
     Public Overrides Sub SaveOleDb()
