@@ -64,9 +64,6 @@ Namespace View.Forms.Wireless
             TopDownFillGroupLayout.Init(Lc, _groups, Nothing, False)
 
             Controls.Add(Lc)
-
-            'Events
-            AddHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
         End Sub
 
         Public Overrides Sub InitOleDb()
@@ -76,15 +73,21 @@ Namespace View.Forms.Wireless
         End Sub
 
         Public Overrides Sub ShownOleDb()
+            ' Here, not in SetupLayout, so that a page shown again after its close hook gets the
+            ' monitor back. It does not show messages raised before this line runs.
+            AddHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
         End Sub
 
         Public Overrides Sub ShownSqlDb()
+            AddHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
         End Sub
 
         Public Overrides Sub ClosedOleDb()
+            RemoveHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
         End Sub
 
         Public Overrides Sub ClosedSqlDb()
+            RemoveHandler ModTCP.TcpMsg, AddressOf OnTcpMsg
         End Sub
 
         Public Overrides Sub SaveOleDb()
