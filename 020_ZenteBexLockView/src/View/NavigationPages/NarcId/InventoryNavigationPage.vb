@@ -161,7 +161,7 @@ Namespace View.NavigationPages.NarcId
                                    Where e.Deleted = False
                                    Select New NarcOverviewPartial With {
                                        .NarcType = e.NarcName,
-                                       .NarcCount = ctx.Inventories.Count(Function(f) e.Drugs.Select(Function(g) g.TagNumber).ToList.Contains(f.TagNumber) AndAlso f.Limbo = 0 AndAlso f.Tamper = 0)
+                                       .NarcCount = ctx.Inventories.Count(Function(f) e.Drugs.Any(Function(g) g.TagNumber = f.TagNumber) AndAlso f.Limbo = 0 AndAlso f.Tamper = 0)
                                    }
                     _gc1v1.ShowLoadingPanel()
                     ' The loading panel is hidden through Invoke because this lambda runs off the
@@ -176,6 +176,9 @@ Namespace View.NavigationPages.NarcId
                                                      End Function)
                 End Using
             Catch ex As Exception
+                If Not Me.IsDisposed Then
+                    _gc1v1.HideLoadingPanel()
+                End If
                 Call FormHelper.ModalMsgError(ex)
             End Try
 
