@@ -239,6 +239,7 @@ Public Class InventoryNavigationPage : Inherits DevExpress.XtraBars.Navigation.N
         ' agree. It queries JcController again for every painted cell.
         If e.Column.FieldName = "LastMemoryCheck" Then
             Dim x = DirectCast(view.GetRow(view.GetRowHandle(e.ListSourceRowIndex)), NarcGridPartial)
+            If x Is Nothing Then Return
             Dim lbl = JcController.GetLastMemoryCheck(x.LockIs)
             If lbl = 0 Then
                 e.DisplayText = ""
