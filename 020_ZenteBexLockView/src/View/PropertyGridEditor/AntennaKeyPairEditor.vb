@@ -17,7 +17,7 @@ Namespace View.PropertyGridEditor
 
         Public Overrides Function EditValue(context As ITypeDescriptorContext, provider As IServiceProvider, value As Object) As Object
             If provider IsNot Nothing Then provider.GetService(GetType(System.Windows.Forms.Design.IWindowsFormsEditorService))
-            Dim result = XtraInputBox.Show(New XtraInputBoxArgs With {.DefaultResponse = String.Join(Environment.NewLine, TryCast(value, List(Of String))), .Editor = FormHelper.PriralixMemoControl(), .Prompt = HelpText})
+            Dim result = XtraInputBox.Show(New XtraInputBoxArgs With {.DefaultResponse = String.Join(Environment.NewLine, If(TryCast(value, List(Of String)), New List(Of String)())), .Editor = FormHelper.PriralixMemoControl(), .Prompt = HelpText})
             ' Nothing means the box was cancelled, and the original value comes back unchanged.
             If result IsNot Nothing Then
                 result = CStr(result).Split(Environment.NewLine).ToList()
