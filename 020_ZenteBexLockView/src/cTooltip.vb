@@ -22,11 +22,12 @@ Public Class cTooltip
     End Sub
 
     Public Function AddTool(ByVal ctrl As Object, Optional ByVal sText As String = "") As Boolean
-        ' Any error while setting the tip is ignored.
+        ' An error while setting the tip is not raised; the result tells whether the tip was set.
         On Error Resume Next
         ' Objects that are not Controls are skipped.
         If TypeOf ctrl Is Control Then
             m_ToolTip.SetToolTip(CType(ctrl, Control), sText)
+            AddTool = (Err.Number = 0)
         End If
     End Function
 
