@@ -92,6 +92,7 @@ Public Class cTvMultiSel      '* created Jan2017
         Clear(True)
 
         nodx = GetFirstRootNode()
+        m_LastParentIdx = GetParentIndex(nodx)
         m_coltvMultisel.Add(nodx.Index, "K" & nodx.Index)
         m_tv.Nodes(nodx.Index).BackColor = SystemColors.Highlight
         nodx = nodx.Next
