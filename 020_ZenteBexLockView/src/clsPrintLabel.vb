@@ -98,7 +98,7 @@ Public Class clsPrintLabel
 
             MyBase.OnPrintPage(e)
 
-            Dim brush As SolidBrush = New SolidBrush(Color.Black)
+            Dim brush As Brush = Brushes.Black
 
             ' Items are drawn in the order they were added, so later items paint over earlier
             ' ones.
