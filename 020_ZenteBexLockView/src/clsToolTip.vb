@@ -20,6 +20,7 @@ Friend Class clsToolTip
         myTT.DrawBackground()
         myTT.DrawBorder()
         myTT.DrawText(TextFormatFlags.Default)
+        TTFont.Dispose()
 
     End Sub
 
