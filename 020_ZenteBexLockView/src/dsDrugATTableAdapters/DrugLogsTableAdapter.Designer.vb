@@ -141,13 +141,13 @@ Namespace dsDrugATTableAdapters
             Me._adapter.TableMappings.Add(tableMapping)
             Me._adapter.DeleteCommand = New Global.System.Data.SqlClient.SqlCommand()
             Me._adapter.DeleteCommand.Connection = Me.Connection
-            Me._adapter.DeleteCommand.CommandText = "DELETE FROM [Lockview5_JG_Dev].[dbo].[DrugLogs] WHERE (([ID] = ?) AND ((? = 1 AN"& _ 
-                "D [TagNumber] IS NULL) OR ([TagNumber] = ?)) AND ((? = 1 AND [IncidentNumber] IS"& _ 
-                " NULL) OR ([IncidentNumber] = ?)) AND ((? = 1 AND [LockSN] IS NULL) OR ([LockSN]"& _ 
-                " = ?)) AND ((? = 1 AND [Username] IS NULL) OR ([Username] = ?)) AND ((? = 1 AND "& _ 
-                "[TypeOfAccess] IS NULL) OR ([TypeOfAccess] = ?)) AND ((? = 1 AND [AccessCodeUsed"& _ 
-                "] IS NULL) OR ([AccessCodeUsed] = ?)) AND ((? = 1 AND [Status] IS NULL) OR ([Sta"& _ 
-                "tus] = ?)) AND ([EventDate] = ?) AND ([InsertDate] = ?))"
+            Me._adapter.DeleteCommand.CommandText = "DELETE FROM [Lockview5_JG_Dev].[dbo].[DrugLogs] WHERE (([ID] = @Original_ID) AND ((@IsNull_TagNumber = 1 AN"& _ 
+                "D [TagNumber] IS NULL) OR ([TagNumber] = @Original_TagNumber)) AND ((@IsNull_IncidentNumber = 1 AND [IncidentNumber] IS"& _ 
+                " NULL) OR ([IncidentNumber] = @Original_IncidentNumber)) AND ((@IsNull_LockSN = 1 AND [LockSN] IS NULL) OR ([LockSN]"& _ 
+                " = @Original_LockSN)) AND ((@IsNull_Username = 1 AND [Username] IS NULL) OR ([Username] = @Original_Username)) AND ((@IsNull_TypeOfAccess = 1 AND "& _ 
+                "[TypeOfAccess] IS NULL) OR ([TypeOfAccess] = @Original_TypeOfAccess)) AND ((@IsNull_AccessCodeUsed = 1 AND [AccessCodeUsed"& _ 
+                "] IS NULL) OR ([AccessCodeUsed] = @Original_AccessCodeUsed)) AND ((@IsNull_Status = 1 AND [Status] IS NULL) OR ([Sta"& _ 
+                "tus] = @Original_Status)) AND ([EventDate] = @Original_EventDate) AND ([InsertDate] = @Original_InsertDate))"
             Me._adapter.DeleteCommand.CommandType = Global.System.Data.CommandType.Text
             Me._adapter.DeleteCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("Original_ID", Global.System.Data.SqlDbType.Int, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "ID", Global.System.Data.DataRowVersion.Original, false, Nothing, "", "", ""))
             Me._adapter.DeleteCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("IsNull_TagNumber", Global.System.Data.SqlDbType.Int, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "TagNumber", Global.System.Data.DataRowVersion.Original, true, Nothing, "", "", ""))
@@ -170,7 +170,7 @@ Namespace dsDrugATTableAdapters
             Me._adapter.InsertCommand.Connection = Me.Connection
             Me._adapter.InsertCommand.CommandText = "INSERT INTO [Lockview5_JG_Dev].[dbo].[DrugLogs] ([TagNumber], [IncidentNumber], ["& _ 
                 "LockSN], [Username], [TypeOfAccess], [AccessCodeUsed], [Status], [EventDate], [I"& _ 
-                "nsertDate]) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)"
+                "nsertDate]) VALUES (@TagNumber, @IncidentNumber, @LockSN, @Username, @TypeOfAccess, @AccessCodeUsed, @Status, @EventDate, @InsertDate)"
             Me._adapter.InsertCommand.CommandType = Global.System.Data.CommandType.Text
             Me._adapter.InsertCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("TagNumber", Global.System.Data.SqlDbType.NVarChar, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "TagNumber", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
             Me._adapter.InsertCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("IncidentNumber", Global.System.Data.SqlDbType.NVarChar, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "IncidentNumber", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
@@ -183,15 +183,15 @@ Namespace dsDrugATTableAdapters
             Me._adapter.InsertCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("InsertDate", Global.System.Data.SqlDbType.DateTime, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "InsertDate", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
             Me._adapter.UpdateCommand = New Global.System.Data.SqlClient.SqlCommand()
             Me._adapter.UpdateCommand.Connection = Me.Connection
-            Me._adapter.UpdateCommand.CommandText = "UPDATE [Lockview5_JG_Dev].[dbo].[DrugLogs] SET [TagNumber] = ?, [IncidentNumber] "& _ 
-                "= ?, [LockSN] = ?, [Username] = ?, [TypeOfAccess] = ?, [AccessCodeUsed] = ?, [St"& _ 
-                "atus] = ?, [EventDate] = ?, [InsertDate] = ? WHERE (([ID] = ?) AND ((? = 1 AND ["& _ 
-                "TagNumber] IS NULL) OR ([TagNumber] = ?)) AND ((? = 1 AND [IncidentNumber] IS NUL"& _ 
-                "L) OR ([IncidentNumber] = ?)) AND ((? = 1 AND [LockSN] IS NULL) OR ([LockSN] = ?"& _ 
-                ")) AND ((? = 1 AND [Username] IS NULL) OR ([Username] = ?)) AND ((? = 1 AND [Typ"& _ 
-                "eOfAccess] IS NULL) OR ([TypeOfAccess] = ?)) AND ((? = 1 AND [AccessCodeUsed] IS"& _ 
-                " NULL) OR ([AccessCodeUsed] = ?)) AND ((? = 1 AND [Status] IS NULL) OR ([Status]"& _ 
-                " = ?)) AND ([EventDate] = ?) AND ([InsertDate] = ?))"
+            Me._adapter.UpdateCommand.CommandText = "UPDATE [Lockview5_JG_Dev].[dbo].[DrugLogs] SET [TagNumber] = @TagNumber, [IncidentNumber] "& _ 
+                "= @IncidentNumber, [LockSN] = @LockSN, [Username] = @Username, [TypeOfAccess] = @TypeOfAccess, [AccessCodeUsed] = @AccessCodeUsed, [St"& _ 
+                "atus] = @Status, [EventDate] = @EventDate, [InsertDate] = @InsertDate WHERE (([ID] = @Original_ID) AND ((@IsNull_TagNumber = 1 AND ["& _ 
+                "TagNumber] IS NULL) OR ([TagNumber] = @Original_TagNumber)) AND ((@IsNull_IncidentNumber = 1 AND [IncidentNumber] IS NUL"& _ 
+                "L) OR ([IncidentNumber] = @Original_IncidentNumber)) AND ((@IsNull_LockSN = 1 AND [LockSN] IS NULL) OR ([LockSN] = @Original_LockSN"& _ 
+                ")) AND ((@IsNull_Username = 1 AND [Username] IS NULL) OR ([Username] = @Original_Username)) AND ((@IsNull_TypeOfAccess = 1 AND [Typ"& _ 
+                "eOfAccess] IS NULL) OR ([TypeOfAccess] = @Original_TypeOfAccess)) AND ((@IsNull_AccessCodeUsed = 1 AND [AccessCodeUsed] IS"& _ 
+                " NULL) OR ([AccessCodeUsed] = @Original_AccessCodeUsed)) AND ((@IsNull_Status = 1 AND [Status] IS NULL) OR ([Status]"& _ 
+                " = @Original_Status)) AND ([EventDate] = @Original_EventDate) AND ([InsertDate] = @Original_InsertDate))"
             Me._adapter.UpdateCommand.CommandType = Global.System.Data.CommandType.Text
             Me._adapter.UpdateCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("TagNumber", Global.System.Data.SqlDbType.NVarChar, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "TagNumber", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
             Me._adapter.UpdateCommand.Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("IncidentNumber", Global.System.Data.SqlDbType.NVarChar, 0, Global.System.Data.ParameterDirection.Input, 0, 0, "IncidentNumber", Global.System.Data.DataRowVersion.Current, false, Nothing, "", "", ""))
