@@ -20,8 +20,8 @@ Partial Friend Class eLock2_frmLockUser
             ' is refilled.
             sSel = lstUserEdit.Text
 
-            ' The flag is cleared before the list is rebuilt, so a failure while filling leaves it
-            ' cleared and the list is not rebuilt again unless forced.
+            ' The flag is cleared before the list is rebuilt and set again if filling fails, so the
+            ' list is rebuilt on the next call.
             If forceRefresh Or UsersNeedRefresh Then
 
                 UsersNeedRefresh = False
@@ -34,19 +34,21 @@ Partial Friend Class eLock2_frmLockUser
                     InitPBar(rs.RecordCount, "Fill User List...")
 
                     lstUserEdit.BeginUpdate()
-                    Do While Not rs.EOF
-                        ' bFound is set only if the previous name is still among the non-deleted
-                        ' users. Otherwise, or if nothing was selected, the first item is chosen.
-                        ' An empty list leaves nothing selected.
-                        If rs.Fields("UserName").Value = sSel Then bFound = True
-                        lstUserEdit.AddItem(CStr(rs.Fields("UserName").Value))
-                        rs.MoveNext()
-                        SetPBar(lvBarStyle.Increment)
-                    Loop
+                    Try
+                        Do While Not rs.EOF
+                            ' bFound is set only if the previous name is still among the non-deleted
+                            ' users. Otherwise, or if nothing was selected, the first item is chosen.
+                            ' An empty list leaves nothing selected.
+                            If rs.Fields("UserName").Value = sSel Then bFound = True
+                            lstUserEdit.AddItem(CStr(rs.Fields("UserName").Value))
+                            rs.MoveNext()
+                            SetPBar(lvBarStyle.Increment)
+                        Loop
+                    Finally
+                        ClosePBar()
 
-                    ClosePBar()
-
-                    lstUserEdit.EndUpdate()
+                        lstUserEdit.EndUpdate()
+                    End Try
 
                     If sSel <> "" And bFound Then
                         lstUserEdit.Text = sSel
@@ -56,6 +58,7 @@ Partial Friend Class eLock2_frmLockUser
                 End Using
             End If
         Catch ex As Exception
+            UsersNeedRefresh = True
             LogThisIDE(ex)
         End Try
     End Sub
@@ -519,8 +522,8 @@ Partial Friend Class eLock2_frmLockUser
                 'the proximator wizard form to avoid the need to convert it for this form, but the 
                 'current product in place seemed efficient enough.
             Else
-                frmProxEntry.Show(vbModal)
                 frmProxEntry.chkFCUser.Checked = chkFCUser.Checked
+                frmProxEntry.Show(vbModal)
             End If
 
             'reset the form txtPIN field if the SQL global was updated
