@@ -204,6 +204,9 @@ Namespace View.NavigationPages.NarcId
 
                 End Using
             Catch ex As Exception
+                If Not Me.IsDisposed Then
+                    _gc2v1.HideLoadingPanel()
+                End If
                 Call FormHelper.ModalMsgError(ex)
             End Try
 

@@ -275,6 +275,7 @@ Public Class InventoryNavigationPage : Inherits DevExpress.XtraBars.Navigation.N
                                               End Sub)
             End Using
         Catch ex As Exception
+            FormHelper.InvokeIfNeeded(Me, Sub() _gc1v1.HideLoadingPanel())
             ex.ModalMsgError
         End Try
 
@@ -305,6 +306,7 @@ Public Class InventoryNavigationPage : Inherits DevExpress.XtraBars.Navigation.N
             End Using
 
         Catch exp As Exception
+            FormHelper.InvokeIfNeeded(Me, Sub() _gc2v1.HideLoadingPanel())
             exp.ModalMsgError
         End Try
     End Sub
