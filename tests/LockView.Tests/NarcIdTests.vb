@@ -378,6 +378,40 @@ Public Class NarcIdTests
         Assert.Contains(listed, Function(r) r.StartsWith("H-nid-2|"))
     End Sub
 
+    ''' <summary>On the ribbon's Incidents page an incident whose date the operator leaves empty is
+    ''' refused (the form stays open) and cancelled; none is saved.</summary>
+    <Fact>
+    Public Sub RibbonIncidentWithoutADateIsRefused()
+        Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'H-nid%'")
+        Dim shown As Form = Nothing, refusedStayedOpen As Boolean
+        Dim closed = ToolWindowsTests.MoreWindows("narcnav",
+            Sub()
+                RibbonPage(NarcNav(), "Incidents")
+                FindAll(NarcNav()).OfType(Of Button)().Single(Function(b) b.Visible AndAlso b.Text = "Click here to add a new row").PerformClick()
+            End Sub,
+            Function(f)
+                If Not f.Text.EndsWith(": Edit Row") Then Return False
+                If f Is shown Then
+                    refusedStayedOpen = True
+                    f.BeginInvoke(Sub() FindAll(f).OfType(Of Button)().Single(Function(b) b.Text = "Cancel").PerformClick())
+                    Return True
+                End If
+                shown = f
+                Dim ed = FindAll(f).OfType(Of DevExpress.XtraGrid.Views.Grid.EditFormUserControl)().Single()
+                Dim field = Function(n As String) CType(ed.GetType().GetField(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(ed), DevExpress.XtraEditors.BaseEdit)
+                field("_editInc").EditValue = "H-nid-3"
+                field("_editIncidentDate").EditValue = Nothing
+                field("_editDesc").EditValue = "H-nid no date"
+                f.BeginInvoke(Sub() FindAll(f).OfType(Of Button)().Single(Function(b) b.Text = "OK").PerformClick())
+                Return True
+            End Function)
+        Dim saved = CInt(Sql("SELECT COUNT(*) FROM Incidents WHERE IncidentNumber = 'H-nid-3'"))
+        Sql("DELETE FROM Incidents WHERE IncidentNumber LIKE 'H-nid%'")
+        Assert.DoesNotContain(closed, Function(s) s.Contains("rror"))
+        Assert.True(refusedStayedOpen)
+        Assert.Equal(0, saved)
+    End Sub
+
     ''' <summary>The ribbon's Box Inventory page lists the cabinet and its tags' type; Print/Export
     ''' exports the page to the Excel file the operator names.</summary>
     <Fact>
