@@ -6,6 +6,7 @@ Partial Friend Class frmDoorSwitch
 	Public frmTop As Single
 	Public frmLeft As Single
 	Private isChange As Boolean
+	Private isActivated As Boolean
 	
 	Private Sub cmdExit_Click() Handles cmdExit.Click
 		Me.Close()
@@ -62,7 +63,21 @@ Partial Friend Class frmDoorSwitch
 		isChange = True
 	End Sub
 	
+	Private Sub chkBreakin_Click() Handles chkBreakin.Click
+		isChange = True
+	End Sub
+	
+	Private Sub chkAjar_Click() Handles chkAjar.Click
+		isChange = True
+	End Sub
+	
+	Private Sub cmbDoorVolume_SelectedIndexChanged() Handles cmbDoorVolume.SelectedIndexChanged
+		isChange = True
+	End Sub
+	
 	Private Sub Form_Activate() Handles MyBase.Activate
+		If isActivated Then Exit Sub
+		isActivated = True
 		' The lower-case "n" and "-" modes hide OK, so the dialog can only be viewed and closed.
 		Select Case Me.Tag
 		Case "N"
