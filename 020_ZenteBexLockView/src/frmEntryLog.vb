@@ -297,8 +297,8 @@ Friend Class frmEntryLog
                 Dim RowHandle As Integer = gv.GetVisibleRowHandle(i)
 
                 If Not gv.IsGroupRow(RowHandle) Then
-                    sHeader = "name:" & gv.GetRowCellValue(RowHandle, sHeaderArray(0))
-                    sHeader2 = ",name:" & gv.GetRowCellValue(RowHandle, sHeaderArray(1))
+                    sHeader = "" & gv.GetRowCellValue(RowHandle, sHeaderArray(0))
+                    sHeader2 = "," & gv.GetRowCellValue(RowHandle, sHeaderArray(1))
                     sHeader3 = "," & gv.GetRowCellValue(RowHandle, sHeaderArray(2))
                     sHeader4 = "," & gv.GetRowCellValue(RowHandle, sHeaderArray(3))
                     ' For a lock the date sits at index 5 because Event Notes occupies 4. For a
@@ -492,11 +492,14 @@ Friend Class frmEntryLog
                 sSaveFilename = CommonDialog1.FileName
             End With
 
-            ' Cancel and any export failure both land in the empty Catch, so neither is reported.
+            ' Cancel and any export failure both land in the Catch; only a failure is reported.
             grdEntryLog.ExportToXls(sSaveFilename)
             ModalMsgInfo("File " & sSaveFilename & " saved.")
 
-        Catch
+        Catch ex As Exception
+            If Not ex.Message.Contains("Cancel was selected") Then
+                ModalMsgError(ex)
+            End If
         End Try
 
     End Sub
