@@ -18,7 +18,7 @@ Partial Friend Class frmExportFileType
         MyBase.ObjectIsInitializing = True
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-        OptFileTypeTextExcel = New DorteTia.VB6Library.VB6ControlArray(Of DorteTia.VB6Library.VB6OptionButton)(New DorteTia.VB6Library.VB6OptionButton() {Me.OptFileTypeTextExcel_001, Me.OptFileTypeTextExcel_000})
+        OptFileTypeTextExcel = New DorteTia.VB6Library.VB6ControlArray(Of DorteTia.VB6Library.VB6OptionButton)(New DorteTia.VB6Library.VB6OptionButton() {Me.OptFileTypeTextExcel_000, Me.OptFileTypeTextExcel_001})
         MyBase.ObjectIsInitializing = False
     End Sub
 
