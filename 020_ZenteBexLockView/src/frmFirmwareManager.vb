@@ -512,7 +512,7 @@ Partial Friend Class frmFirmwareManager
         InitializeComponent()
         Option1 = New DorteTia.VB6Library.VB6ControlArray(Of DorteTia.VB6Library.VB6OptionButton)(New DorteTia.VB6Library.VB6OptionButton() {Option1_000, Option1_001, Option1_002})
         Line1 = New DorteTia.VB6Library.VB6ControlArray(Of DorteTia.VBPowerPack.VB6LinePP)(New DorteTia.VBPowerPack.VB6LinePP() {Line1_000, Line1_001})
-        lblOpt = New DorteTia.VB6Library.VB6ControlArray(Of DorteTia.VB6Library.VB6Label)(New DorteTia.VB6Library.VB6Label() {lblOpt_001, lblOpt_002, lblOpt_000})
+        lblOpt = New DorteTia.VB6Library.VB6ControlArray(Of DorteTia.VB6Library.VB6Label)(New DorteTia.VB6Library.VB6Label() {lblOpt_000, lblOpt_001, lblOpt_002})
         Label6 = New DorteTia.VB6Library.VB6ControlArray(Of DorteTia.VB6Library.VB6Label)(New DorteTia.VB6Library.VB6Label() {Label6_000})
         Me.ObjectIsInitializing = False
     End Sub
