@@ -25,6 +25,8 @@ Friend Class frmInterfaceUser
 
         If lstUsers.Text = "" Then
             Helpers.FormHelper.ModalMsgError("You must select a user to perform this action.")
+        ElseIf UCase$(Trim$(Strings.Left(lstUsers.Text, 14))) = Admin.ToUpper() And UCase$(OperatorName) <> Admin.ToUpper() Then
+            Helpers.FormHelper.ModalMsgError("You must be logged in as Admin if you want to delete the Admin account.")
         ElseIf UCase$(Trim$(lstUsers.Text)) = UCase$(OperatorName) Then
             Helpers.FormHelper.ModalMsgError("You are currently logged in as " & OperatorName & "." & vbNewLine & "You can not delete yourself.")
         ElseIf MsgBox6("Are you sure you want to delete this user?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "Delete Confirmation") = MsgBoxResult.Yes Then
@@ -279,6 +281,9 @@ Friend Class frmInterfaceUser
                 End If
 
             End With
+
+            rsInterfaceUsers.Close()
+            rsInterfaceUsers = Nothing
 
         Catch ex As Exception
             Helpers.FormHelper.ModalMsgError(ex)
