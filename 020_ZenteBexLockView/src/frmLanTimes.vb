@@ -5,6 +5,7 @@ Imports ZenteBex.LockView.Helpers
 Friend Class frmLanTimes
     Private _changeMade As Boolean
     Private _checkClickJoined As Boolean
+    Private _valuesShown As Boolean
 
     Shared Sub New()
         VisualBasic6_Support.EnsureVB6LibraryInitialization()
@@ -80,6 +81,8 @@ connection to reactivate the lock's network communication.")
         End If
     End Sub
     Private Sub MyActivate() Handles Me.Activate
+        If _valuesShown Then Exit Sub
+        _valuesShown = True
         ShowLanTimes(Me, eLock2_frmLockUser.jcLanToBe)
         If (eLock2_frmLockUser.LockType And 4) <> 0 Then
             If Val(txtLanTimeMM(0).Text) < 0 Then
@@ -123,6 +126,7 @@ connection to reactivate the lock's network communication.")
         ' elements 1 to 3.
         MakeLanControls(Me)
         InitLanFields(Me)
+        _valuesShown = False
         Top = eLock2_frmLockUser.Top + eLock2_frmLockUser.cmdLanTimes.Top - 500
         Left = eLock2_frmLockUser.Left + eLock2_frmLockUser.cmdLanTimes.Left - 500
     End Sub
