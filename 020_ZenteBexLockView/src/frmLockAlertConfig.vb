@@ -9,6 +9,7 @@ Imports ZenteBex.lvupdate
 ''' </summary>
 Friend Class frmLockAlertConfig
     Private bChangesMade As Boolean
+    Private sBaseCaption As String
     Private cTT As cTooltip = New cTooltip
     Private jcAlertsToBe As ZenteBex.JColDLL.jCollection = New JColDLL.jCollection
     Private jcAlertsIs As ZenteBex.JColDLL.jCollection = New JColDLL.jCollection
@@ -114,7 +115,8 @@ Friend Class frmLockAlertConfig
         Me.Close()
     End Sub
     Private Sub InitFormVals()
-        Me.Caption = Me.Caption & " of " & GetLockName(CStr(Me.Tag), True)
+        If sBaseCaption Is Nothing Then sBaseCaption = Me.Caption
+        Me.Caption = sBaseCaption & " of " & GetLockName(CStr(Me.Tag), True)
 
         ShowMyAlertsObject(Me, jcAlertsToBe)
         'now, set global/custom radio buttons
