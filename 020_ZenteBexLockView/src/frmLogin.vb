@@ -15,6 +15,7 @@ Partial Friend Class frmLogin
 
 #Region "Variables"
     Private _prevDsn As String = ""
+    Private _dsnConnectAttempted As Boolean = False
     Public ReadOnly Lss As LockServService = LockServService.Instance
     Public lblLabels As VB6ControlArray(Of VB6Label)
 #End Region
@@ -75,6 +76,7 @@ Partial Friend Class frmLogin
 
                 ' The ini file is written before connecting. On failure, FormUnload writes the
                 ' previous DSN back.
+                _dsnConnectAttempted = True
                 SetIni("DSN", Dsn)
                 If ConnectToNewDsn(Dsn) Then
 
@@ -247,6 +249,7 @@ Partial Friend Class frmLogin
 
         bForceExit = False ' The form is not closed by the cancel button
         ApprovedDsn = False ' DSN entry is not yet complete
+        _dsnConnectAttempted = False
 
         Call GetDsnsIntoBox(cmbDSNs)
         ' The previous DSN is saved before Dsn is overwritten from the ini file or Tag. FormUnload
@@ -357,8 +360,10 @@ Partial Friend Class frmLogin
                 Else
                     Dsn = _prevDsn
                     SetIni("DSN", Dsn)
-                    ModalMsgError("Failed to connect to the DSN you selected;" & vbCrLf &
-                                      "Connection to the original DSN was reestablished.")
+                    If _dsnConnectAttempted Then
+                        ModalMsgError("Failed to connect to the DSN you selected;" & vbCrLf &
+                                          "Connection to the original DSN was reestablished.")
+                    End If
                 End If
             Else
                 If Tag = "" Then
