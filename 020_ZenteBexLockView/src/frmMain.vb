@@ -753,7 +753,8 @@ Partial Friend Class frmMain
 
     ''' <summary>
     ''' Removes every comma from each LockLocation, e.g. "Bldg 1, Room 2" becomes "Bldg 1 Room 2",
-    ''' and writes back only changed rows. Any error ends the pass silently.
+    ''' and writes back only changed rows. A failed update skips that row; any other error ends the
+    ''' pass silently.
     ''' </summary>
     Sub DoKillCommas()
         On Error GoTo KillCommasError
@@ -771,7 +772,7 @@ Partial Friend Class frmMain
             Dim bChanged As Boolean
 
             bChanged = False
-            lockLoc = rs.Fields.Item("LockLocation").Value
+            lockLoc = rs.Fields.Item("LockLocation").Value & ""
             Pos = InStr(1, lockLoc, ",")
             While Pos > 0
                 lockLoc = Strings.Left(lockLoc, Pos - 1) & Mid(lockLoc, Pos + 1)
@@ -781,9 +782,11 @@ Partial Friend Class frmMain
                 Pos = InStr(Pos, lockLoc, ",")
             End While
 
+            On Error Resume Next
             If bChanged Then _
                 db.ExecuteSqlNonQuery("UPDATE Locks SET LockLocation = '" & Replace(lockLoc, "'", "''") & "'" &
                                       " WHERE LockSN = '" & Replace(rs.Fields.Item("LockSN").Value & "", "'", "''") & "'")
+            On Error GoTo KillCommasError
 
             rs.MoveNext()
         End While
@@ -805,6 +808,7 @@ KillCommasError:
         Try
             CommonDialog1.InitDir = GetAppPath()
             CommonDialog1.ShowOpen()
+            If String.IsNullOrEmpty(CommonDialog1.FileName) Then Exit Sub
             clsSysParamUtil.SetRegistry("Background Path", CommonDialog1.FileName)
             mnuShowBackground.Checked = True
             clsSysParamUtil.SetRegistry("Show Background", "True")
@@ -1114,10 +1118,10 @@ KillCommasError:
                     CType(SettingsHelper.DbGet("NotifyInterval", CStr(15)), Integer)
             If interval < 10 Then
                 interval = 10
-                SettingsHelper.DbGet("NotifyInterval", CStr(interval))
+                SettingsHelper.DbSet("NotifyInterval", CStr(interval))
             ElseIf interval > 60 Then
                 interval = 60
-                SettingsHelper.DbGet("NotifyInterval", CStr(interval))
+                SettingsHelper.DbSet("NotifyInterval", CStr(interval))
             End If
             ' In tmrUpdate ticks: the default 15 gives 29 ticks, 14.5 s at 500 ms. The clamp keeps
             ' the value used within 19 to 119 ticks.
