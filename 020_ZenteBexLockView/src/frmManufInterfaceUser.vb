@@ -112,6 +112,13 @@ Partial Friend Class frmManufInterfaceUser
 			sqlSentence = "SELECT * FROM MfrAdminUsers WHERE UserName = '" & Replace(Trim(Strings.Left(lstUsers.Text, 14)), "'", "''") & "'"
 			m_Rs.Open(sqlSentence, db, ADOCursorTypeEnum.adOpenStatic, ADOLockTypeEnum.adLockReadOnly)
 		End If
+		If m_Rs.EOF Then
+			m_Rs.Close()
+			m_Rs = Nothing
+			MsgBox6("The selected user no longer exists.", MsgBoxStyle.Exclamation)
+			Update_ListBox()
+			Exit Sub
+		End If
 		framChangeUser.Caption = "Edit User"
 		lstUsers.Enabled = False
 		cmdAddUser.Enabled = False
@@ -126,6 +133,7 @@ Partial Friend Class frmManufInterfaceUser
 		txtUserName.Text = m_Rs.Fields("UserName").Value
 		txtPassword1.Text = m_Rs.Fields("Password").Value
 		txtPassword2.Text = m_Rs.Fields("Password").Value
+		bChangedPassword = False
 		txtPassword1.SetFocus()
 		m_Rs.Close()
 		m_Rs = Nothing
