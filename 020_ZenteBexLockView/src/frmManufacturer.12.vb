@@ -223,8 +223,9 @@ bye:
 
     Private Sub ConfigPerNarcState()
 
-        Me.cmdLatchConfig.Visible = Not Product.IsNarcId
+        Me.cmdLatchConfig.Visible = Product Is Nothing OrElse Not Product.IsNarcId
         Me.chkNoLowBatUnlk.Visible = (Not Product Is Nothing) AndAlso Product.HasLowBattProtection
+        If Product Is Nothing Then Exit Sub
 
         lblRadioType.Visible = Not Product.IsNarcId
         cmbRadioType.Visible = Not Product.IsNarcId
@@ -303,11 +304,13 @@ bye:
             Dim fieldName As String = err.Key
             Select Case fieldName ' /* Set fieldName as the name of the control in the case statement below */
                 Case "cmbPresets"
-                    framPresets.CreateGraphics.DrawRectangle(
-                        New Pen(Color.Red, 2), New Rectangle(cmbPresets.Location.X - 2,
+                    Using gfx As Graphics = framPresets.CreateGraphics, redPen As New Pen(Color.Red, 2)
+                        gfx.DrawRectangle(
+                        redPen, New Rectangle(cmbPresets.Location.X - 2,
                                                              cmbPresets.Location.Y - 2,
                                                              cmbPresets.Bounds.Width + 4,
                                                              cmbPresets.Bounds.Height + 4))
+                    End Using
             End Select
         Next
     End Sub
