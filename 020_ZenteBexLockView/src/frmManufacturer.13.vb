@@ -30,7 +30,7 @@ Partial Friend Class frmManufacturer
         ''' Nothing converts to False, and the other flag lookups here do the same.
         ''' </summary>
         Public Function IsHubLock() As Boolean
-            Return ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.IsHub
+            Return If(ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.IsHub, False)
         End Function
 
         ''' <summary>
@@ -42,22 +42,22 @@ Partial Friend Class frmManufacturer
         End Function
 
         Public Function IsFlexLion() As Boolean
-            Return ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.IsFlexLion
+            Return If(ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.IsFlexLion, False)
         End Function
 
         Public Function IsMetro() As Boolean
-            Return ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.IsMetro
+            Return If(ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.IsMetro, False)
         End Function
 
         Public Function IsNarc() As Boolean
-            Return ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.IsNarcId
+            Return If(ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.IsNarcId, False)
         End Function
 
         ''' <summary>
         ''' A missing product makes the lifted comparison Nothing, which returns as False.
         ''' </summary>
         Public Function Is150series() As Boolean
-            Return ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.Type = LockType.Pro150
+            Return If(ProductHelper.LockProducts.FirstOrDefault(Function(e) e.Ssn = Ssn)?.Type = LockType.Pro150, False)
         End Function
 
         Public Sub New(desc As String, theSsn As String)
