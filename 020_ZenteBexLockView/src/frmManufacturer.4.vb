@@ -155,8 +155,8 @@ Partial Friend Class frmManufacturer
       Dim db1 As ADOConnection = New ADOConnection()
       Dim db2 As ADOConnection = New ADOConnection()
       Try
-         ' The counter is Int16, so a source with more than 32767 rows raises an overflow.
-         Dim pass As Int16 = 0
+         ' The counter is Integer, so it can count every row of a large source.
+         Dim pass As Integer = 0
          dlgDatabase.Filter = "Microsoft Access Database (*.mdb)|*.mdb"
          dlgDatabase.FileName = "*.mdb"
          dlgDatabase.DialogTitle = "Please select the source database:"
