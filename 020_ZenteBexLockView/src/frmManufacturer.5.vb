@@ -360,6 +360,7 @@ Partial Friend Class frmManufacturer
         Exit Sub
 
 cmdSave_Click_Err:
+        FileClose6(1)
         ' Error 32755 ends the save without a message; any other error reports Save Failed.
         If Err.Number <> 32755 Then
             FormHelper.ModalMsgError("Save Failed!" & vbNewLine & vbNewLine & Err.Description)
@@ -588,11 +589,11 @@ cmdSave_Click_Err:
 
         If Product.IsHub Then
             ' The FW flag is read as hex, so "0010" gives 16 and sets the hub bit &H10. A hub
-            ' product needs both this bit and a Multilatch LatchFunc, while non-hub products
-            ' always pass.
+            ' product needs this bit and a Multilatch LatchFunc to agree, either both or neither,
+            ' while non-hub products always pass.
             Dim flagIsHub As Boolean = CBool(CLng("&H" & txtFWFlag.Text) And &H10L)
             Dim latchIsHub As Boolean = LatchToBe.Contains("LatchFunc") AndAlso LatchToBe.qi("LatchFunc").Contains("Multilatch")
-            Return flagIsHub AndAlso latchIsHub
+            Return flagIsHub = latchIsHub
         Else
             Return True
         End If
