@@ -86,15 +86,15 @@ Partial Friend Class frmManufacturer
                 If Val(txtOpenTime.Text) = 0 Then
                     JC.qi("LockOpenTime").i = -1
                 Else
-                    JC.qi("LockOpenTime").i = CInt(txtOpenTime.Text)
+                    JC.qi("LockOpenTime").i = CInt(Val(txtOpenTime.Text))
                 End If
                 JC.qi("UseCanOpen").i = 0
                 JC.qi("NoPinReq").i = CInt(chkNoPIN.Value)
                 JC.qi("PassageMode").i = CInt(chkLockPassage.Value)
-                ' CInt on raw text throws on a non-numeric tilt time, unlike the Val-based fields.
+                ' Val turns an empty or non-numeric tilt time into 0, like the other Val-based fields.
                 ' Any exception reaches the outer Catch after HardDeleteLock has already run, and
                 ' False is returned without the Locks row being written again.
-                JC.AddInt("TiltAlarmTime", CInt(Me.txtTiltAlarmTime.Text))
+                JC.AddInt("TiltAlarmTime", CInt(Val(Me.txtTiltAlarmTime.Text)))
                 JC.AddInt("LockOnShake", CInt(Me.chkLockOnShake.Value))
                 SqlDb.AddColValForInsertUpdate("AudioVolume", Me.cmbVolume.Text, True, qCols, qVals)
                 SqlDb.AddColValForInsertUpdate("TiltSensitivity", Me.cmbTilt.Text, True, qCols, qVals)
@@ -314,15 +314,15 @@ Partial Friend Class frmManufacturer
     End Function
 
     Private Sub ProgramLan()
-        NetType = ""
-        frmManufNetwMod.Show(1, Nothing)
+        Do
+            NetType = ""
+            frmManufNetwMod.Show(1, Nothing)
+        Loop Until NetType = "w" OrElse NetType = "e"
 
         If NetType = "w" Then
             frmNetwModuleConfig.Tag = "Wireless," & GetPresetID(cmbPresets.Text)
         ElseIf NetType = "e" Then
             frmNetwModuleConfig.Tag = "Ethernet," & GetPresetID(cmbPresets.Text)
-        Else
-            ProgramLan()
         End If
         ' The default cursor is shown while the modal dialogs are open, and the wait cursor is put
         ' back at the end.
@@ -523,11 +523,13 @@ Partial Friend Class frmManufacturer
                 End Select ' Case UploadState
             Loop
             ClosePBar()
+            DecrKillUSBTimer()
             Return TransfersComplete
         Else
             ' If M2 cannot be sent, a T message is sent and the method returns False before any
             ' waiting.
             SendTCPmsg("T", "", Nothing, 15)
+            DecrKillUSBTimer()
             Return False
         End If
     End Function
