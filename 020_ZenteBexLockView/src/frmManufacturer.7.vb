@@ -43,9 +43,9 @@ Partial Friend Class frmManufacturer
             Dim sql As String = ""
             Dim tSql As String = ""
             Dim FRB As String = ""
-            ' The setup code is cut to 14 characters and tagged with its type. For example, a
-            ' Pushbutton code "123456789012345" is stored as "12345678901234PB". Any other type
-            ' keeps the full text plus "MS".
+            ' The setup code is cut to 14 characters (a Proxcard code to 16, as ValidCred allows)
+            ' and tagged with its type. For example, a Pushbutton code "123456789012345" is stored
+            ' as "12345678901234PB". Any other type keeps the full text plus "MS".
             If cmbFRC.Text = "Pushbutton" Then
                 FRB = Microsoft.VisualBasic.Left(txtFRC.Text, 14) & "PB"
             ElseIf cmbFRC.Text = "Barcode" Then
@@ -622,6 +622,7 @@ Partial Friend Class frmManufacturer
             Else
                 Dim conn As New ADOConnection()
                 If ConnectToConfigDb(view, conn) Then
+                    Try
                     ' _view changes only after the configuration DB connects, so a failed connect
                     ' leaves the current view in place.
                     _view = view
@@ -649,8 +650,10 @@ Partial Friend Class frmManufacturer
                         sql = SelectFromPresets
                     End If
                     ShowConfigs(conn, sql)
-                    conn.Close()
-                    conn = Nothing
+                    Finally
+                        conn.Close()
+                        conn = Nothing
+                    End Try
                 End If
             End If
         Catch ex As Exception
