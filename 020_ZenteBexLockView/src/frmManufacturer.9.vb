@@ -224,9 +224,6 @@ Partial Friend Class frmManufacturer
             lblStatus.Caption = "Saving Configuration..."
             lblStatus.Refresh()
 
-            ' archive any preset with the same name
-            _dbPresets.ExecuteSqlNonQuery(String.Format("UPDATE Presets SET Archived = 1 WHERE PresetName= '{0}'", sqlName))
-
             ' Pickup Lock Dialog info
             obj.AddInt("LockIndex", cmbLocks.SelectedIndex)
             obj.AddInt("RadioType", cmbRadioType.ListIndex)
@@ -341,8 +338,8 @@ Partial Friend Class frmManufacturer
             AddColValForInsertUpdate("el2Family", 0, True, cols, vals)
 
             AddColValForInsertUpdate("chkLockOut", lockOutChk, True, cols, vals, True)    '05-13-2020
-            ' The inserted row is always the active one. Older rows with this name were archived
-            ' above.
+            ' The inserted row is always the active one. Older rows with this name are archived
+            ' just before the insert.
             AddColValForInsertUpdate("Archived", False, True, cols, vals, True)           '03-31-2010
             AddColValForInsertUpdate("Random", False, True, cols, vals, True)
             AddColValForInsertUpdate("MKS", False, True, cols, vals, True)
@@ -351,6 +348,9 @@ Partial Friend Class frmManufacturer
             AddColValForInsertUpdate("AddUsers", chkAddUsers.Checked, True, cols, vals, True)
             AddColValForInsertUpdate("AdjustTime", chkAdjustTime.Checked, True, cols, vals, True)
             AddColValForInsertUpdate("DateModified", Now, True, cols, vals, True)
+
+            ' archive any preset with the same name
+            _dbPresets.ExecuteSqlNonQuery(String.Format("UPDATE Presets SET Archived = 1 WHERE PresetName= '{0}'", sqlName))
 
             scratch = String.Format("INSERT INTO Presets ({0}) VALUES({1})", cols, vals)
             _dbPresets.ExecuteSqlNonQuery(scratch)
@@ -500,6 +500,7 @@ Partial Friend Class frmManufacturer
         Dim sTmp As String, sTmp2 As String, sBcPass As String
         Dim i As Integer
         Dim scrapBarSn As String = "", FindPinLength As Integer
+        Dim badChecksum As Boolean = False
 
         Try
 
@@ -514,6 +515,7 @@ Partial Friend Class frmManufacturer
             '  with the E4 change (from E3)).
             If DoChecksum(Mid(sTmp, 3)) <> Strings.Left(sTmp, 2) Then
                 ModalMsgError("Invalid bar code checksum.  Please try scanning it again.")
+                badChecksum = True
                 txtSN.SetFocus()
                 Exit Sub
             End If
@@ -629,9 +631,9 @@ Partial Friend Class frmManufacturer
         Catch ex As Exception
             ModalMsgError(ex)
         Finally
-            ' Finally also runs after the Exit Sub on a bad checksum, so focus always ends on
-            ' cmdSaveRecord, whatever focus was set before.
-            cmdSaveRecord.SetFocus()
+            ' Finally also runs after the Exit Sub on a bad checksum; focus then stays on
+            ' txtSN, otherwise it ends on cmdSaveRecord.
+            If Not badChecksum Then cmdSaveRecord.SetFocus()
         End Try
 
     End Sub
