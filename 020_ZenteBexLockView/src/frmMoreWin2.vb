@@ -98,16 +98,17 @@ Partial Friend Class frmMoreWin2
             ' Raising here jumps to PROC_ERR, so a failed connection is reported in a message box.
             Err.Raise(4444, "ShowSNResults", "Unable to open BCP Database")
         End If
-        cnDB.Close()
 
 PROC_EXIT:
         On Error Resume Next
+        cnDB.Close()
         cnDB = Nothing
         Exit Sub
 
 PROC_ERR:
         MsgBox6("Error " & Err.Number & " " & Err.Description & " in ShowSNResult", MsgBoxStyle.Exclamation, "OOPS")
-        GoTo PROC_EXIT
+        ' Resume ends the error handling, so On Error Resume Next covers the close there.
+        Resume PROC_EXIT
 
     End Sub
 
