@@ -105,7 +105,10 @@ Partial Friend Class frmMsgRecipConfig
             If answer = MsgBoxResult.Cancel Then
                 Return False
             End If
-            If answer = MsgBoxResult.Yes AndAlso ValidateForm() Then
+            If answer = MsgBoxResult.Yes Then
+                If Not ValidateForm() Then
+                    Return False
+                End If
                 SaveRecip()
             End If
         End If
