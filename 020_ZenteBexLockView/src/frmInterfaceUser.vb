@@ -74,6 +74,7 @@ Friend Class frmInterfaceUser
                     txtUserName.Text = .Fields("Username").Value
                     txtPassword1.Text = .Fields("Password").Value
                     txtPassword2.Text = .Fields("Password").Value
+                    _changedPassword = False
                     LookUpEdit1.EditValue = .Fields("Acl").Value
 
                     Call EnableForm()
