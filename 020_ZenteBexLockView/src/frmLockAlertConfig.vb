@@ -9,6 +9,7 @@ Imports ZenteBex.lvupdate
 ''' </summary>
 Friend Class frmLockAlertConfig
     Private bChangesMade As Boolean
+    Private bActivated As Boolean
     Private sBaseCaption As String
     Private cTT As cTooltip = New cTooltip
     Private jcAlertsToBe As ZenteBex.JColDLL.jCollection = New JColDLL.jCollection
@@ -155,9 +156,10 @@ Friend Class frmLockAlertConfig
         fraOverdue.Visible = bShow
     End Sub
     Private Sub Form_Activate() Handles MyBase.Activate
+        ' Loads the stored alerts once, so a later activation keeps the user's edits.
+        If bActivated Then Exit Sub
+        bActivated = True
         On Error GoTo ErrorHandler
-        ' Runs on every activation and reloads the stored alerts, which replaces any in-memory
-        ' edits.
         jcAlertsIs = GetLockAlertsObject(CStr(Me.Tag))
         jcAlertsToBe = jcAlertsIs.clone
         ' Temperature visibility is read from a checkbox on eLock2_frmLockUser, so that form must
