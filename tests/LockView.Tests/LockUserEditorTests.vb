@@ -339,6 +339,29 @@ Public Class LockUserEditorTests
         Assert.Equal("True|True|True|90|3|False", shown)
     End Sub
 
+    <Fact>
+    Public Sub DoorSwitchExitStillAsksAfterOkRefusedTheAjarPeriod()
+        SeedLock()
+        Dim closed = InEditor(Sub(f)
+                                  SelectLock(f, True)
+                                  f.cmdDoorSwitch.PerformClick()
+                                  f.cmdLockOK.PerformClick()
+                              End Sub,
+                              Windows(Of frmDoorSwitch)(
+                                  Sub(d)
+                                      Activate(d)
+                                      ClickBox(d.chkAuxSwitch)
+                                      ClickBox(d.chkAjar)
+                                      d.cmdOK.PerformClick()
+                                      ' The error box closed, the dialog is active again.
+                                      Activate(d)
+                                      d.cmdExit.PerformClick()
+                                  End Sub))
+
+        Assert.Contains(closed, Function(t) t.Contains("did not enter a valid Ajar period"))
+        Assert.Contains(closed, Function(t) t.Contains("You have made changes; do you want to lose these changes?"))
+    End Sub
+
     ''' <summary>A cabinet with a display whose network is on (its serial number's state byte 02).</summary>
     Private Const NetSN As String = "7730270200000004", NetName As String = "H-lockuser L4"
 
@@ -384,6 +407,26 @@ Public Class LockUserEditorTests
         Assert.Contains(closed, Function(t) t.Contains("Update Interval cannot be 00:00."))
         Assert.Equal(9000, Jco(NetSN).qi("LanTimes").qi("SuccessRepeat").ii(0))
         Assert.Equal("02|30|False", shown)
+    End Sub
+
+    <Fact>
+    Public Sub NetworkTimesTypedStayWhenTheWindowIsActivatedAgain()
+        SeedNetLock()
+        InEditor(Sub(f)
+                     SelectLock(f, True, NetName)
+                     f.cmdLanTimes.PerformClick()
+                     f.cmdLockOK.PerformClick()
+                 End Sub,
+                 Windows(Of frmLanTimes)(
+                     Sub(l)
+                         Activate(l)
+                         l.txtLanTimeHH(0).Text = "02" : l.txtLanTimeMM(0).Text = "30"
+                         ' The operator looks at another window and comes back.
+                         Deactivate(l) : Activate(l)
+                         l.cmdOK.PerformClick()
+                     End Sub))
+
+        Assert.Equal(9000, Jco(NetSN).qi("LanTimes").qi("SuccessRepeat").ii(0))
     End Sub
 
     <Fact>
@@ -447,6 +490,27 @@ Public Class LockUserEditorTests
         Dim al = Jco().qi("Alerts")
         Assert.Equal({0, 3}, {al.qi("Global").ii(1), al.qi("BattAlert").ii(0)})
         Assert.Equal("True|True", shown)
+    End Sub
+
+    <Fact>
+    Public Sub LockAlertsEditedStayWhenTheWindowIsActivatedAgain()
+        SeedLock()
+        InEditor(Sub(f)
+                     SelectLock(f, False)
+                     f.cmdAlertSetup.PerformClick()
+                 End Sub,
+                 Windows(Of frmLockAlertConfig)(
+                     Sub(a)
+                         Activate(a)
+                         a.optGlobal(1).Value = True
+                         MouseUp(a.optGlobal(1))
+                         a.chkLowBat.Checked = True
+                         Deactivate(a) : Activate(a)
+                         a.cmdSave.PerformClick()
+                     End Sub))
+
+        Dim al = Jco().qi("Alerts")
+        Assert.Equal({0, 3}, {al.qi("Global").ii(1), al.qi("BattAlert").ii(0)})
     End Sub
 
     <Fact>
