@@ -84,6 +84,32 @@ Public Class OperatorAndSettingsTests
         Assert.True(CheckCrypt("Edit-pw1", CStr(Sql("SELECT Password FROM InterfaceUsers WHERE Username = @p0", name))))
     End Sub
 
+    <Fact>
+    Public Sub AnOperatorOtherThanAdminCannotDeleteTheAdminAccount()
+        Sql("DELETE FROM InterfaceUsers WHERE Username = 'Admin'; INSERT INTO InterfaceUsers (Username, Password, Acl) VALUES ('Admin', @p0, 0)", NewCrypt("Admin-pw1"))
+        Try
+            Dim closed = LockViewSession.WithModalsClosed(Sub()
+                                                              Dim m = LogIn()
+                                                              m.mnuInterfaceUserEditor.PerformClick()
+                                                              Dim ed = Application.OpenForms.OfType(Of frmInterfaceUser)().Single()
+                                                              ed.lstUsers.ListIndex = Enumerable.Range(0, ed.lstUsers.ListCount).First(Function(i) Trim(ed.lstUsers.List(CShort(i))) = "Admin")
+                                                              ed.cmdDelUser.PerformClick()
+                                                              ed.cmdClose.PerformClick()
+                                                              m.Close()
+                                                          End Sub,
+                                                          Function(f)
+                                                              If f.Text <> "Delete Confirmation" Then Return False
+                                                              Click(f, "Yes")
+                                                              Return True
+                                                          End Function)
+
+            Assert.Contains(closed, Function(s) s.Contains("You must be logged in as Admin if you want to delete the Admin account."))
+            Assert.Equal(1, CInt(Sql("SELECT COUNT(*) FROM InterfaceUsers WHERE Username = 'Admin'")))
+        Finally
+            Sql("DELETE FROM InterfaceUsers WHERE Username = 'Admin'")
+        End Try
+    End Sub
+
     ''' <summary>Logs in on the server install (the machine LockServ runs on: Config.ini's
     ''' InstalledAs=SERVER, which login reads into IsInstalledAsServer; set here in this process only,
     ''' as the file is shared), opens Settings from the menu and hands the window to work (once);
