@@ -405,6 +405,31 @@ Public Class ManufacturingTests
                      Rows("ConfigDSN", "SELECT PresetName, Description, Archived FROM Presets WHERE PresetName LIKE 'H-mfg%' ORDER BY ID"))
     End Sub
 
+    <Fact>
+    Public Sub AConfigurationSavedOverWithAnEmptyMinutesBoxStaysListed()
+        MakeDatabases()
+        Answering("OK to replace configuration", "Yes")
+        Answering("Save as:", "H-mfg-A")
+        Dim listed As String() = Nothing
+        Dim closed = InScreen(Sub(mf)
+                                  mf.cmdAdminLogin.PerformClick()
+                                  For Each emptied In {False, True}
+                                      If emptied Then mf.cmbPresets.ListIndex = CShort(Enumerable.Range(0, mf.cmbPresets.ListCount).First(Function(i) mf.cmbPresets.List(CShort(i)) = "H-mfg-A"))
+                                      mf.cmdSaveOrEditPreset.PerformClick()
+                                      mf.txtFWFlag.Text = "0000"
+                                      mf.cmbFRC.Text = "Pushbutton"
+                                      mf.txtFRC.Text = "12345678"
+                                      mf.cmbCustomer.Text = "H-mfg Co"
+                                      If emptied Then mf.txtSuccessRepeat.Text = ""
+                                      mf.cmdSaveOrEditPreset.PerformClick()
+                                  Next
+                                  listed = Enumerable.Range(0, mf.cmbPresets.ListCount).Select(Function(i) mf.cmbPresets.List(CShort(i))).ToArray()
+                              End Sub, AdminLogsIn())
+
+        Assert.Equal({"None Selected", "H-mfg-A"}, listed)
+        Assert.Equal({"H-mfg-A|False"}, Rows("ConfigDSN", "SELECT PresetName, Archived FROM Presets WHERE PresetName LIKE 'H-mfg%' ORDER BY ID"))
+    End Sub
+
     ''' <summary>View Database lists the lock records with their dates, and filters and sorts them.</summary>
     <Fact>
     Public Sub ViewDatabaseListsTheRecordsWithTheirDatesAndFiltersThem()
