@@ -441,7 +441,7 @@ PortAssignmentCanceled:
                 End If
             End If
         End If
-        OptionsOpen = False
+        If Cancel = 0 Then OptionsOpen = False
     End Sub
     Private Sub Form_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Unload6(Me)
