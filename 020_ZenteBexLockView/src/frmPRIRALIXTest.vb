@@ -40,13 +40,13 @@ Public Class frmPRIRALIXTest
         EnableButton(1, True)
         Select Case testLT
             Case 8
+                SetVisibleControls(2)
                 lbl1.Text = "Button (re)starts test process..."
                 lbl1b.Text = "Click this button BEFORE first connecting a lock under test."
                 btn1.Text = "Click before connecting lock..."
                 lbl2.Text = "Button ends the test process..."
                 lbl2b.Text = "Click this button to abort testing."
                 btn2.Text = "End Test Process"
-                SetVisibleControls(1)
             Case Else
                 SetVisibleControls(0)
         End Select
@@ -144,8 +144,8 @@ Public Class frmPRIRALIXTest
                     Loop
             End Select
         Catch ex As Exception
-            ' Any exception in a wait counts as an abort, so the caller gets False.
-            bAbort = True
+            ' Any exception in a wait is passed on to the caller with its details.
+            Throw
         Finally
             ' Runs on every exit path: stops log processing, clears the status text and hides
             ' Abort.
