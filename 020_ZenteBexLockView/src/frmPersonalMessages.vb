@@ -305,10 +305,12 @@ Partial Friend Class frmPersonalMessages
                     ' matching the filter in FillMsgList.
                     ExecuteSqlNonQuery(db, String.Format("INSERT INTO LockUserReminders (LockSN, ReminderID, UserID) VALUES('{0}',{1},{2})", Replace(_lsn, "'", "''"), iRemID, glbUserID))
                     ' The count rises only after both inserts succeed. A failure here is logged,
-                    ' not shown, and the save still finishes.
+                    ' taken back out of the character count, and shown, and the save stops.
                     UpdateMsgCnt(1)
                 Catch ex As Exception
                     LogThisIDE("Saving Reminder: " & ex.ToString, "", True, "ERROR")
+                    If Not MsgExpired() Then lblCurrCharCnt.Caption = Val(lblCurrCharCnt.Caption) - Len6(txtFullMsg.Text)
+                    Throw
                 End Try
             Else
                 sql = String.Format("UPDATE Reminders SET {0} WHERE ReminderID = {1}", cols, iRemID)
@@ -404,7 +406,7 @@ Partial Friend Class frmPersonalMessages
     End Function
 
     Private Sub Form_Load() Handles MyBase.Load
-        Dim rs As ADORecordset = New ADORecordset, iLen As Short
+        Dim rs As ADORecordset = New ADORecordset, iLen As Integer
         glbUserID = 0
         _lsn = ""
         iLen = 0
@@ -588,6 +590,7 @@ FormLoadError:
                     End If
                 End If
             End If
+            rs.Close()
         Catch ex As Exception
             ModalMsgError(ex)
         End Try
