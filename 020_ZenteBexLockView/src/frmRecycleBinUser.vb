@@ -131,6 +131,7 @@ Friend Class frmRecycleBinUser
       Me.txtProxCardRB.Text = ""
       Me.txtBarcodeRB.Text = ""
       Me.txtMagstripeRB.Text = ""
+      Me.txtCACRB.Text = ""
       With rsTmp
         Me.txtUserNameRB.Text = .Fields("UserName").Value
 
@@ -149,6 +150,7 @@ Friend Class frmRecycleBinUser
         ' Without both a type and a PIN there is nothing to mask, so the credential boxes cleared
         ' above stay empty.
         If IsNull6(.Fields("PINType").Value) Or IsNull6(.Fields("PIN").Value) Then
+          rsTmp.Close()
           Exit Sub
         End If
 
@@ -250,6 +252,7 @@ Friend Class frmRecycleBinUser
     txtBarcodeRB.Text = ""
     txtMagstripeRB.Text = ""
     txtProxCardRB.Text = ""
+    txtCACRB.Text = ""
     rsTmp.Open("SELECT Username FROM UserDef WHERE Deleted = 1", db)
     Do While Not rsTmp.EOF
       lstUserEditRB.AddItem(rsTmp.Fields("UserName").Value)
