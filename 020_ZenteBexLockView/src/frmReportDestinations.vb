@@ -182,6 +182,8 @@ Friend Class frmReportDestinations
                 LoadCmbDest()
             Catch ex As Exception
                 LogThisIDE(ex)
+                ModalMsgError(ex)
+                LoadCmbDest()
             End Try
         End If
     End Sub
@@ -324,14 +326,19 @@ Friend Class frmReportDestinations
                 db,
                 ADOCursorTypeEnum.adOpenStatic,
                 ADOLockTypeEnum.adLockReadOnly)
-        If rs.EOF Then Return False
+        If rs.EOF Then
+            rs.Close()
+            Return False
+        End If
         ' HowOld is the number of seconds since RepDue. For example, a row due 45 seconds ago
         ' gives 45 > 30, so it is deleted and a new test is allowed. At exactly 30 the test still
         ' counts as pending.
         If rs.Fields("HowOld").Value > 30 Then
             ExecuteSqlNonQuery(db, "DELETE FROM ReportDef WHERE RepID=" & rs.Fields("RepID").Value)
+            rs.Close()
             Return False
         End If
+        rs.Close()
         Return True
     End Function
 
@@ -345,7 +352,7 @@ Friend Class frmReportDestinations
         lblType.Caption = "eReport by email"
         lblDest.Caption = "Email address:"
         txtDest.Text = ""
-        txtDest.Locked = False
+        txtDest.Locked = Not cmdSave.Visible
     End Sub
 
     Private Sub optFolder_Click() Handles optFolder.Click
@@ -354,7 +361,7 @@ Friend Class frmReportDestinations
         lblType.Caption = "eReport to network folder"
         lblDest.Caption = "Network Path:"
         txtDest.Text = ""
-        txtDest.Locked = False
+        txtDest.Locked = Not cmdSave.Visible
     End Sub
 
 
