@@ -40,6 +40,7 @@ Friend Class frmRouteTestMsg
         adoRSDevice.Open("SELECT DeviceType FROM RecipDevice WHERE RecipID=" & Val(Tag) & " AND DeviceActive='True'", db, ADOCursorTypeEnum.adOpenStatic, ADOLockTypeEnum.adLockReadOnly, -1)
 
         If adoRSDevice.EOF Then
+            adoRSDevice.Close()
             MsgBox6("Edit this user if you want active devices available for testing.", MsgBoxStyle.OkOnly, "This User Has No Active Devices")
             Unload6(Me)
             Exit Sub
@@ -67,6 +68,8 @@ Friend Class frmRouteTestMsg
 
             adoRSDevice.MoveNext()
         Loop
+
+        adoRSDevice.Close()
 
     End Sub
 	
