@@ -238,8 +238,8 @@ Friend Class frmSSIDlist
             ' Errors here are only logged, so the user sees only an unchanged status.
             lNumSSIDs = ParseVal(str, ValType.Lng, 3, 4)
 
-            ' The count is only checked for range. It does not bound the loop, which runs on the
-            ' string length alone.
+            ' The count is checked for range, and together with the string length it bounds the
+            ' loop.
             If lNumSSIDs > 11 Or lNumSSIDs < 0 Then
                 LogThisIDE("Invalid SSID count: " & lNumSSIDs)
                 ModalMsgInfo("Module did not return a valid SSID response. Please try again.")
@@ -257,7 +257,7 @@ Friend Class frmSSIDlist
             ' Each record is 46 characters and the first ends at position 49. A 141-character
             ' string gives i = 49, 95 and 141, so three entries, with lPos = 11, 57 and 103. A
             ' string shorter than 49 adds nothing but still reports "Finished".
-            For i As Long = 49 To str.Length Step 46
+            For i As Long = 49 To Math.Min(CLng(str.Length), 3 + lNumSSIDs * 46) Step 46
 
                 sTemp = "" ' reset each time
 
