@@ -6,7 +6,11 @@ Partial Public Class frmScanParams
 #Region "Validation"
     Private Sub txtAntPwr_Validating(sender As Object, e As CancelEventArgs) Handles txtAntPwr.Validating
         ' CDbl throws on empty or non-numeric text. The range matches the 0 - 31.5 dBm label.
-        If CDbl(sender.Text) < 0.0 OrElse CDbl(sender.Text) > 31.5 Then e.Cancel = True
+        Try
+            If CDbl(sender.Text) < 0.0 OrElse CDbl(sender.Text) > 31.5 Then e.Cancel = True
+        Catch ex As Exception
+            e.Cancel = True
+        End Try
     End Sub
 
     Private Sub txtTagPop_Validating(sender As Object, e As CancelEventArgs) Handles txtTagPop.Validating
@@ -163,7 +167,7 @@ Partial Public Class frmScanParams
     End Sub
 
     Private Sub txtScanMin_Validating(sender As Object, e As CancelEventArgs) Handles txtScanMin.Validating
-        ' Runs before the range check. CInt throws on empty text in any of the three boxes.
+        ' Runs before the range check. Empty text in any of the three boxes is left to the range checks.
         EnsureMaxIsMax()
         If Not IsTxtValWithin(sender, 5, 255) Then
             e.Cancel = True
@@ -178,8 +182,16 @@ Partial Public Class frmScanParams
     End Sub
 
     Private Sub EnsureMaxIsMax()
-        If CInt(txtScanMin.Text) > CInt(txtScanMax.Text) Then txtScanMin.Text = txtScanMax.Text
-        If CInt(txtScanAfterTag.Text) > CInt(txtScanMax.Text) Then txtScanAfterTag.Text = txtScanMax.Text
+        Try
+            If CInt(txtScanMin.Text) > CInt(txtScanMax.Text) Then txtScanMin.Text = txtScanMax.Text
+        Catch ex As Exception
+            'non-numeric text is rejected by that box's own range check
+        End Try
+        Try
+            If CInt(txtScanAfterTag.Text) > CInt(txtScanMax.Text) Then txtScanAfterTag.Text = txtScanMax.Text
+        Catch ex As Exception
+            'non-numeric text is rejected by that box's own range check
+        End Try
 
     End Sub
 
