@@ -253,6 +253,7 @@ asknocal:
     End If
     If Mid(sResult, 6, 2) <> "FC" Then
       sResult = "Error Response"
+      FormHelper.ModalMsgError("The calibration note was not saved to the lock.")
     End If
 
   End Sub
@@ -592,6 +593,12 @@ asknocal:
       maxTarget = 2.0
     End If
     sTarget = InputBox6("Applied Temperature " & sTempUnit & ":", "Enter Exact Applied Temperature", txtTarget(idx).Text, -1, -1)
+    If sTarget = "" Then
+      EnableCmdTarget(True)
+      cmdTarget(idx).Enabled = True
+      tmrLiveTemp.Interval = 500
+      Exit Sub
+    End If
     If Abs6(Val(txtTarget(idx).Text) - Val(sTarget)) > maxTarget Then
       FormHelper.ModalMsgError("The difference between the applied temperature and the" & vbNewLine & "target temperature cannot exceed " & maxTarget & " degrees.")
       EnableCmdTarget(True)
@@ -617,13 +624,13 @@ asknocal:
       iApplTemp = CInt(ConvertTempFromTo(CType(sTarget, Single), "F", "C") * 100) + 27315
     End If
 
-    ' iReindex is indexed by the button that was clicked here, while PointsOK sorts it by rank.
-    ' The two readings agree for the 1- and 2-point cases.
-    If iReindex(idx) = 0 Then 'LOW temperature, based on iReindex array storing where the lowest temperature index is, in this case it's 0
+    ' iReindex is indexed by rank, as PointsOK sorts it, so the rank holding the clicked button is
+    ' looked up here.
+    If iReindex(0) = idx Then 'LOW temperature, based on iReindex array storing where the lowest temperature index is, in this case it's 0
       iRawLow = iRawAvg
       iTargetKLow = iApplTemp
       XLog("RawLow: " & iRawLow, "", "DEBUG")
-    ElseIf iReindex(idx) = 1 Then 'MID temperature, based on iReindex array storing where the lowest temperature index is, can be 1 or 2
+    ElseIf iReindex(1) = idx Then 'MID temperature, based on iReindex array storing where the lowest temperature index is, can be 1 or 2
       iRawMid = iRawAvg
       iTargetKMid = iApplTemp
       XLog("RawMid: " & iRawMid, "", "DEBUG")
