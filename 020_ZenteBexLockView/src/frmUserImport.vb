@@ -114,7 +114,7 @@ L0:
     Private Sub DoCsvImport()
         'IN: XLS Data must be entered as text to avoid ugly floating-point conversions
 
-        Dim saUserVals() As String
+        Dim saUserVals() As String = {""}
         Dim iSkipped As Integer
 
         Const CREATEUSER As Integer = 10
@@ -163,7 +163,7 @@ EH1:
         If 6 = MsgBox6(Err.Number & Err.Description & vbCrLf & vbCrLf & "Error occurred processing Username " & saUserVals(0) & vbCrLf & "Shall we go on with the remaining users?", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, "Unhandled Error in DoCsvImport") Then
             LogThis("ERROR " & Err.Number & Err.Description & "; SKIPPED username " & saUserVals(0) & ", continuing DoCsvImport")
             iSkipped += 1
-            GoTo NextRow
+            Resume NextRow
         End If
 EH2:
         On Error Resume Next 'In case of early death...
@@ -192,6 +192,7 @@ EH2:
             If Not SetConnObject(GetDsnName(DsnType.Import), adoCn) Then Throw New DataException("Aborted following failure to connect to Access DB")
             sTmp = "SELECT * FROM UserDef"
             'Open rsAccess for bulk import
+            Try
             Using rsAccess As ADORecordset = adoCn.ExecuteQuery(sTmp)
                 Do Until rsAccess.EOF Or DoAbort
                     Try
@@ -207,7 +208,7 @@ EH2:
                                     'Set DTRID's
                                     If rsAccess.Fields.Item("DTRID").Value > 0 Then
                                         sTmp = $"SELECT * FROM DayTimeRestrictions WHERE DTRID = {rsAccess.Fields.Item("DTRID").Value}"
-                                        Using rs As ADORecordset = db.ExecuteQuery(sTmp)
+                                        Using rs As ADORecordset = adoCn.ExecuteQuery(sTmp)
                                             If Not rs.EOF Then
                                                 sCols = ""
                                                 sVals = ""
@@ -250,8 +251,10 @@ EH2:
                         rsAccess.MoveNext()
                     End Try
                 Loop
-                adoCn.Close()
             End Using
+            Finally
+                adoCn.Close()
+            End Try
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Fatal Import Error")
             LogThisIDE(ex)
