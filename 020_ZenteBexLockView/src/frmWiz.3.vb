@@ -350,6 +350,8 @@ L_ExitPoint:
         Exit Sub
 
 ErrHand:
+        tvNoAccess.EndUpdate()
+        tvAccess.EndUpdate()
         EnableAccessControls()
         LogThisIDE("In Wiz:ShowAccessToSelectedNode: " & Err.Number & " " & Err.Description)
         GoTo L_ExitPoint
