@@ -50,7 +50,7 @@ Partial Class frmWiz
                     ' selects index 0, and stored 0 gives -1, meaning no second latch.
                     cmb(0).ListIndex = jcIs.get_qi("LatchFunc").get_qi("Latch1").ii(1) - 1
 
-                    cmb(1).ListIndex = jcIs.get_qi("LatchFunc").get_qi("Latch2").ii(1) - 1
+                    cmb(1).ListIndex = jcIs.get_qi("LatchFunc").get_qi("Latch2").ii(0) - 1
 
                     If cmb(1).ListIndex >= 0 Then
                         chkDualLatch.Checked = True
