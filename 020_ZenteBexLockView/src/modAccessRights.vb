@@ -71,7 +71,10 @@ Public Module modAccessRights
 		Try
 			Dim sql As String = ""
 			Dim index As Integer
-            Dim sLockOverflows = GetLockNamesOverflowWithAdd(GetRsLocksWhereGroupHasAccess(gid), arr)
+            Dim sLockOverflows As String
+            Using rsGroupLocks As ADORecordset = GetRsLocksWhereGroupHasAccess(gid)
+                sLockOverflows = GetLockNamesOverflowWithAdd(rsGroupLocks, arr)
+            End Using
 
             If sLockOverflows <> "" Then
                 FormHelper.ModalMsgInfo("These lock(s) would exceed maximum user capacity:" & vbNewLine & sLockOverflows)
@@ -199,6 +202,7 @@ Public Module modAccessRights
         Dim lstLockOverflows As New List(Of String)
 
         With rs
+            If .EOF Then Return ""
             .MoveFirst()
             InitPBar(.RecordCount, "Adding group user access to " & .RecordCount & " locks.")
 
@@ -599,8 +603,10 @@ Public Module modAccessRights
 
 					If jcDiff.Contains("Multilatch") = True Then
                         For Each c As JColDLL.jCollection In jcDiff.qi("Multilatch").Nodes()
-                            ' Multilatch diff nodes are named "L" plus the latch number, and Mid
-                            ' drops the "L". Example: "L17" gives 17.
+                            ' Latch diff nodes are named "L" plus the latch number, and Mid
+                            ' drops the "L". Example: "L17" gives 17. Other nodes such as
+                            ' OpenMode carry no latch number and are skipped.
+                            If Not IsNumeric(Mid(c.name, 2)) Then Continue For
                             LatchNum = Mid(c.name, 2)
                             If c.Contains("Active") = True Then
                                 changeFlag = True
@@ -756,7 +762,7 @@ Public Module modAccessRights
 
                 Dim lsn = GetLsnFromName(GetNameFromNode(ndeSelected))
 
-                If IsMetro(lsn) Then patchFlag = 1
+                patchFlag = If(IsMetro(lsn), 1, 0)
 
                 If NodeIsLatch(ndeSelected) Then
                     'Create SQL to add access by UserID, lsn, latchID
@@ -791,7 +797,7 @@ Public Module modAccessRights
             sql = $"UPDATE {table} SET PinType = PinType + 'BA' WHERE LockSN IN(SELECT LockSN FROM Locks WHERE Reader_XBA=1)"
             db.ExecuteSqlNonQuery(sql)
 
-            sql = $"UPDATE {table} SET PinType = PinType + 'FC' WHERE LockSN IN(SELECT LockSN FROM Locks WHERE Reader_PRX=1)"
+            sql = $"UPDATE {table} SET PinType = PinType + 'FC' WHERE AcceptFCU = 1 AND LockSN IN(SELECT LockSN FROM Locks WHERE Reader_PRX=1)"
             db.ExecuteSqlNonQuery(sql)
 
             Return PatchDb.TableExists(table, db)
@@ -1105,7 +1111,7 @@ Public Module modAccessRights
         Catch ex As Exception
             FormHelper.ModalMsgError(ex)
         Finally
-            db.ExecuteSqlNonQuery("DROP TABLE " & tableName)
+            If PatchDb.TableExists(tableName, db) Then db.ExecuteSqlNonQuery("DROP TABLE " & tableName)
         End Try
     End Sub
 
@@ -1793,8 +1799,9 @@ Public Module modAccessRights
         Dim params As New AccessParams
         Dim rs As New ADORecordset
 
+        If bShowAccessIsRunning = True Then Exit Sub
+
         Try
-            If bShowAccessIsRunning = True Then Exit Sub
 
 			Application.UseWaitCursor = True
 			bShowAccessIsRunning = True
@@ -1948,8 +1955,9 @@ Public Module modAccessRights
 		Dim sql As String = ""
 		Dim mm As New lvupdate.clsUpdate
 
+        If bShowAccessIsRunning = True Then Exit Sub
+
 		Try
-            If bShowAccessIsRunning = True Then Exit Sub
             bShowAccessIsRunning = True
 
 			Application.UseWaitCursor = True
@@ -2262,6 +2270,8 @@ Public Module modAccessRights
 	End Function
 
 	Sub ShowAccessToLock(lockname As String, tvAccess As VB6TreeView, tvNoAccess As VB6TreeView)
+		If (bShowAccessIsRunning = True) Then Exit Sub
+
 		Try
 
 			Dim item As String = ""
@@ -2271,8 +2281,6 @@ Public Module modAccessRights
 			Dim params As New AccessParams
 			Dim colInUsers As Integer
 			Dim sql As String = ""
-
-			If (bShowAccessIsRunning = True) Then Exit Sub
 
             bShowAccessIsRunning = True
 			tvAccess.LineStyle = TreeLineStyleConstants.tvwTreeLines
