@@ -182,6 +182,7 @@ Module modAlerts
         Dim jcLock As New jCollection
         Dim sSql As String = ""
         Dim iStatusID As Integer
+        Dim bRsOpen As Boolean = False
 
         On Error GoTo HandleErr
 
@@ -189,6 +190,7 @@ Module modAlerts
         ' doubled for the SQL literal.
         sSql = String.Format("SELECT TOP 1 StatusID FROM LockStatus WHERE LockSN='{0}' AND Status<>'NARC' ORDER BY StatusID DESC", Replace(sSN, "'", "''"))
         rs = db.ExecuteQuery(sSql)
+        bRsOpen = True
         If Not rs.EOF Then
 
             iStatusID = rs.Fields("StatusID").Value
@@ -214,6 +216,7 @@ Module modAlerts
         End If
 
         rs.Close()
+        bRsOpen = False
         rs = Nothing
         jcLock.ZAP()
         jcLock = Nothing
@@ -228,6 +231,7 @@ HandleErr:
         ' lock overdue.
         sSql = "UPDATE LockStatus SET OverdueTime = DATEADD(yy,25,InsertDate) WHERE StatusID=" & iStatusID
         Call db.ExecuteSqlNonQuery(sSql)
+        If bRsOpen Then rs.Close()
 
     End Sub
 
@@ -305,6 +309,7 @@ HandleErr:
             If jcAlert("Alerts")("BattAlert").ii(0) = 0 Then
                 .chkLowBat.Checked = False
             Else
+                .cmbBatteryState.ListIndex = jcAlert("Alerts")("BattAlert").ii(0) - 1
                 .chkLowBat.Checked = True
             End If
 
