@@ -66,13 +66,14 @@ Module modBrowseForNetworkFolder
                 ' A computer has no file-system path, so its display name is returned with "\\" in
                 ' front, e.g. "SERVER" becomes "\\SERVER".
                 If SHGetPathFromIDList(pidl, lpBuffer) <> NOERROR Then
-                    Return TrimNull(lpBuffer)
+                    lpBuffer = TrimNull(lpBuffer)
                 Else
-                    Return "\\" & bi.pszDisplayName
+                    lpBuffer = "\\" & TrimNull(bi.pszDisplayName)
                 End If
-            Else
-                CoTaskMemFree(pidl)
             End If
+            CoTaskMemFree(pidl)
+            CoTaskMemFree(bi.pidlRoot)
+            Return lpBuffer
         End If
         Return ""
 
