@@ -31,7 +31,7 @@ Module modDSN
                 End If
             End If
 
-            If path <> "" Then
+            If path <> "" AndAlso File.Exists(path) Then
                 ' The connection is bound by DSN name, not by file path.
                 Return SqlDb.SetConnObject(GetDsnName(type), conn)
             Else
