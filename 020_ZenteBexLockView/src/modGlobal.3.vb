@@ -72,8 +72,8 @@ Partial Public Module modGlobal
             ' The stored value is in minutes. Integer division drops any leftover seconds.
             jc.qi("Galletec").qi("TimeSpecific").i = GetSecsFromHhMm(CStr(CObj(frm).txtTSALhrs.Text), CStr(CObj(frm).txtTSALmins.Text), CShort(CObj(frm).cmbAMPM.ListIndex)) \ 60
         End If
-        ' CInt throws on empty or non-numeric text.
-        jc.qi("Galletec").qi("RelockWarn").i = CInt(CObj(frm).txtRelockWarn.Text)
+        ' Val reads empty or non-numeric text as 0.
+        jc.qi("Galletec").qi("RelockWarn").i = CInt(Val(CObj(frm).txtRelockWarn.Text))
     End Sub
 
     ''' <summary>
@@ -322,6 +322,7 @@ Partial Public Module modGlobal
             Dim dbrs As New ADORecordset
             Dim sSql$ = $"SELECT PinBased FROM UserDef WHERE UserID = {uid}"
             dbrs = db.ExecuteQuery(sSql)
+            Try
             ' This must run before AccessRights is changed, while the user's active rights still
             ' identify the affected locks.
             SetUpdateTimeOfAffectedLockSNs($"SELECT DISTINCT LockSN FROM AccessRights WHERE Deleted = 0 AND UserID = {uid}")
@@ -341,7 +342,9 @@ Partial Public Module modGlobal
                     ReassessRedFlags(sDualsToReassess)
                 End If
             End If
+            Finally
             dbrs.Close()
+            End Try
         Catch ex As Exception
             LogThisIDE(ex)
         End Try
