@@ -217,6 +217,7 @@ Partial Public Module modGlobal
             End If
         Catch ex As Exception
             LogThisIDE(ex)
+            Return False
         End Try
         Return True
     End Function
@@ -241,6 +242,7 @@ Partial Public Module modGlobal
             Return True
         Catch ex As Exception
             FormHelper.ModalMsgError(ex)
+            Return False
         End Try
         Return True
     End Function
