@@ -163,7 +163,7 @@ Module modNetwModuleComm
 
             Loop
             If success Then
-                LogThisIDE("Successfully connected to RP radio on attempt: " & nRetries, "", True, "INFO")
+                LogThisIDE("Successfully connected to RP radio on attempt: " & (nRetries - 1), "", True, "INFO")
             Else
                 Throw New Exception("Failed to connect to RP radio.")
             End If
