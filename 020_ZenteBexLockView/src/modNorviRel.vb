@@ -506,7 +506,9 @@ SendEmpty:
             LogThisIDE(String.Format("RP Error: {0}", str), , , CmdError)
             ' Position 6 is the first character after the five letters of "ERROR". The bytes from
             ' there on are read as a little-endian number.
-            Return ParseVal(str, ValType.Lng, 6)
+            ' A reply with no nonzero code after the text still counts as an error, as -1.
+            Dim errNum As Long = CLng(ParseVal(str, ValType.Lng, 6))
+            Return If(errNum = 0, -1, errNum)
         End If
     End Function
 
@@ -785,6 +787,8 @@ SendEmpty:
                         SendStatus("Programming Successful")
                     End If
 
+                Else
+                    Throw New Exception("SetBlock LanIsProgrammed = False")
                 End If
 
             Else
@@ -1283,13 +1287,15 @@ SendEmpty:
 
             If fGood Then
 
-                If SendTCPmsg(cmd, match) Then ok = True Else Throw New Exception(cmd)
+                If SendTCPmsg(cmd, match) Then ok = True
 
             End If
 
             'leave_either_way...
 
             If getExclusive Then SendModeRequest("M0", ExclusiveLsn)
+
+            If fGood AndAlso Not ok Then Throw New Exception(cmd)
 
             Return ok
 
