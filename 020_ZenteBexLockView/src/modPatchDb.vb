@@ -116,6 +116,7 @@ err_:
         Exit Function
 err_:
         LogThisIDE("Error in ColumnDefaultExistsAccess: " & Err().Number & " " & Err().Description, "DbUpdate", True)
+        If newdb IsNot Nothing Then newdb.Close()
     End Function
 
     Public Function ColumnDefaultExistsSQL(sColumn As String, sTable As String) As Boolean
@@ -224,9 +225,9 @@ err_:
                 Catch tmpErr As Exception
                     LogThisIDE("Could not DROP CONSTRAINT FK_Containers_Drugs...", , True)
                 End Try
-                ' WITH CHECK tests existing rows, so a ContainerID that is not in Containers makes
-                ' this fail. Deleting a container later sets its ContainerID to NULL.
-                ExecuteSqlNonQuery(db, "ALTER TABLE Drugs WITH CHECK ADD CONSTRAINT FK_Containers_Drugs FOREIGN KEY(ContainerID) REFERENCES Containers (ID) ON DELETE SET NULL")
+                ' WITH NOCHECK skips existing rows, so a ContainerID that is not in Containers does
+                ' not make this fail. Deleting a container later sets its ContainerID to NULL.
+                ExecuteSqlNonQuery(db, "ALTER TABLE Drugs WITH NOCHECK ADD CONSTRAINT FK_Containers_Drugs FOREIGN KEY(ContainerID) REFERENCES Containers (ID) ON DELETE SET NULL")
                 ExecuteSqlNonQuery(db, "ALTER TABLE Drugs CHECK CONSTRAINT FK_Containers_Drugs")
             End If
             Return True
