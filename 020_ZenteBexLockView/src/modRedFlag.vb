@@ -93,9 +93,14 @@ Module modRedFlag
                 If Not IsNull6(rs.Fields("MiscObj").Value) Then
 
                     mjc.importString(rs.Fields("MiscObj").Value)
-                    If mjc.qi("RedFlag").ii(0) = 1 Then Return rs.Fields("DualPIN").Value
+                    If mjc.qi("RedFlag").ii(0) = 1 Then
+                        Dim dual As String = rs.Fields("DualPIN").Value
+                        rs.Close()
+                        Return dual
+                    End If
                 End If
             End If
+            rs.Close()
 
         Catch ex As Exception
             LogThisIDE(ex)
@@ -115,9 +120,14 @@ Module modRedFlag
                 If Not IsNull6(rs.Fields("MiscObj").Value) Then
 
                     mjc.importString(rs.Fields("MiscObj").Value)
-                    If mjc.qi("RedFlag").ii(0) = 1 Then Return rs.Fields("DualPIN").Value
+                    If mjc.qi("RedFlag").ii(0) = 1 Then
+                        Dim dual As String = rs.Fields("DualPIN").Value
+                        rs.Close()
+                        Return dual
+                    End If
                 End If
             End If
+            rs.Close()
 
         Catch ex As Exception
             LogThisIDE(ex)
@@ -259,10 +269,10 @@ Module modRedFlag
                         End While
                         rs2.Close()
                     Else
-                        ' Only the first row returned is checked for a flag to clear.
-                        sql = String.Format("SELECT UserName, MiscObj FROM UserDef WHERE DualPin='{0}'", rs.Fields("DualPIN").Value)
+                        ' The count's filter finds the one active user holding this dual.
+                        sql = String.Format("SELECT UserName, MiscObj FROM UserDef WHERE DualPin='{0}'", rs.Fields("DualPIN").Value) & " AND " & where & " AND Deleted=0"
                         rs2 = db.ExecuteQuery(sql)
-                        If Not IsNull6(rs2.Fields("MiscObj").Value) Then
+                        If Not rs2.EOF AndAlso Not IsNull6(rs2.Fields("MiscObj").Value) Then
                             jc.ZAP()
                             jc.importString(rs2.Fields("MiscObj").Value)
                             If jc.qi("RedFlag").ii(0) = 1 Then RedFlagUser(rs2.Fields("UserName").Value, False)
