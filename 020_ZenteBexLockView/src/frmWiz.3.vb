@@ -414,6 +414,7 @@ ErrHand:
 L_ExitPoint:
         Exit Sub
 ErrHand:
+        tvLeft.EndUpdate()
         LogThisIDE("In Wiz:FillTvLeft: " & Err.Number & " " & Err.Description)
         GoTo L_ExitPoint
 
