@@ -75,7 +75,7 @@ Partial Public Module modGlobal
 
                     Else 'old school
                         Dim latchid1 As Integer = LatchToBe.qi("LatchFunc").qi("Latch1").ii(1)
-                        Dim latchid2 As Integer = LatchToBe.qi("LatchFunc").qi("Latch2").ii(1)
+                        Dim latchid2 As Integer = LatchToBe.qi("LatchFunc").qi("Latch2").ii(0)
                         Select Case latchid1
                             Case 1, 2 'Either GCK or Servo Lock first in Lock Mode 1
                                 hard12 = True
