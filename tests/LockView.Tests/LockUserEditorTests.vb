@@ -514,6 +514,32 @@ Public Class LockUserEditorTests
     End Sub
 
     <Fact>
+    Public Sub LockAlertsStoredBatteryLevelIsKeptWhenSavedAgain()
+        SeedLock()
+        ' The lock's own alerts hold a low battery alert at the first level (stored 1).
+        Dim j = Jco()
+        j.qi("Alerts").qi("Global").i = 0
+        j.qi("Alerts").qi("BattAlert").i = 1
+        Sql("UPDATE Locks SET JCObject = @p0 WHERE LockSN = @p1", j.dumpString(), LockSN)
+        Dim shown As Integer = -1
+        InEditor(Sub(f)
+                     SelectLock(f, False)
+                     f.cmdAlertSetup.PerformClick()
+                 End Sub,
+                 Windows(Of frmLockAlertConfig)(
+                     Sub(a)
+                         Activate(a)
+                         shown = a.cmbBatteryState.ListIndex
+                         ' Another alert is changed and saved; the battery level stays.
+                         a.chkBreakin.Checked = Not a.chkBreakin.Checked
+                         a.cmdSave.PerformClick()
+                     End Sub))
+
+        Assert.Equal(0, shown)
+        Assert.Equal(1, Jco().qi("Alerts").qi("BattAlert").ii(0))
+    End Sub
+
+    <Fact>
     Public Sub PersonalMessagesOfAUserAndOfALockAreStoredAndListed()
         Const sn = "7730610000000005", name = "H-lockuser L5"
         SeedLock(sn, name)
