@@ -231,6 +231,52 @@ Public Class MoreWindowsCodesTests
     End Sub
 
     <Fact>
+    Public Sub CancelledAppliedTemperatureOffersThePointAgain()
+        Dim stage = 0, deadline As Date
+        Dim prompts As New List(Of Form)
+        WithClassicLocks(&H27, 1,
+            Sub(locks)
+                Dim closed = RunCodesWithLockServ({"TEMPCAL"},
+                    Function(f)
+                        Dim tc = TryCast(f, frmTempCalibrator)
+                        If tc IsNot Nothing Then
+                            If FirstSeen(tc) Then
+                                deadline = Now.AddSeconds(90)
+                                tc.optCalPoints(0).Value = True
+                                Later(tc, AddressOf tc.cmdAccept.PerformClick)
+                            ElseIf stage = 0 AndAlso tc.fraCalControls.Visible AndAlso tc.rtbCurrTemp.Text <> "" Then
+                                stage = 1
+                                Later(tc, AddressOf tc.cmdTarget(0).PerformClick)
+                            ElseIf stage = 1 AndAlso prompts.Count = 1 AndAlso tc.cmdTarget(0).Enabled Then
+                                ' The applied temperature was cancelled: the point is offered again.
+                                stage = 2
+                                Later(tc, AddressOf tc.cmdTarget(0).PerformClick)
+                            ElseIf stage = 2 AndAlso tc.cmdSave.Visible Then
+                                stage = 3
+                                Later(tc, AddressOf tc.cmdSave.PerformClick)
+                            ElseIf stage >= 0 AndAlso stage < 3 AndAlso Now > deadline Then
+                                stage = -1
+                                Later(tc, AddressOf tc.Close)
+                            End If
+                            Return True
+                        End If
+                        Dim text = Said(f)
+                        If f.Text = "Enter Exact Applied Temperature" Then
+                            If Not prompts.Contains(f) Then prompts.Add(f)
+                            Return Reply(f, If(prompts.IndexOf(f) = 0, "Cancel", "OK"))
+                        End If
+                        If text.Contains("not indicating temperature 'Stable'") OrElse text.Contains("It is unusual") OrElse text.Contains("Do you want to exit") Then Return Reply(f, "Yes")
+                        If text.Contains("add a note") Then Return Reply(f, "No")
+                        Return False
+                    End Function,
+                    Sub() WaitForLocks(locks))
+                Assert.Equal(3, stage)
+                Assert.Contains(closed, Function(s) s.Contains("Lock has been successfully calibrated."))
+                Assert.Equal(27315, locks(0).K100)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TwoLocksOnUsbAreOfferedInTheLockSelection()
         Dim listed As String() = Nothing, picked As String = Nothing, sns As String() = Nothing
         WithClassicLocks(&H27, 2,
