@@ -15,8 +15,10 @@ Public Module ADOExtension
         ' connection string.
         If ZenteBex.lvupdate.Models.ContextSQL.OrmGlobal.IsTesting Then
 
-            conn = New ADOConnection(ADOLibraryKind.Microsoft, ZenteBex.lvupdate.Models.ContextSQL.OrmGlobal.ConnectionString)
-            conn.Open()
+            Using tc As New ADOConnection(ADOLibraryKind.Microsoft, ZenteBex.lvupdate.Models.ContextSQL.OrmGlobal.ConnectionString)
+                tc.Open()
+                Return tc.Execute(sql)
+            End Using
 
         End If
 
@@ -41,10 +43,11 @@ Public Module ADOExtension
     Public Sub ExecuteSqlNonQuery(conn As ADOConnection, sql As String)
         If ZenteBex.lvupdate.Models.ContextSQL.OrmGlobal.IsTesting Then
             ' In test runs the statement goes through SqlClient, and conn is ignored.
-            Dim gatekeeperDb As New SqlConnection(ZenteBex.lvupdate.Models.ContextSQL.OrmGlobal.ConnectionString)
-            gatekeeperDb.Open()
-            Using c As New SqlCommand(sql, gatekeeperDb)
-                c.ExecuteNonQuery()
+            Using gatekeeperDb As New SqlConnection(ZenteBex.lvupdate.Models.ContextSQL.OrmGlobal.ConnectionString)
+                gatekeeperDb.Open()
+                Using c As New SqlCommand(sql, gatekeeperDb)
+                    c.ExecuteNonQuery()
+                End Using
             End Using
         ElseIf conn.State = 1 Then
             ' Runs on the ODBC connection underneath the open ADO connection.
