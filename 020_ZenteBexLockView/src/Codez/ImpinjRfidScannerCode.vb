@@ -21,7 +21,7 @@ Public Class ImpinjRfidScannerCode : Implements ICode
 
     Public ReadOnly Property Description As String Implements ICode.Description
         Get
-            Return MoreWindowsForm.GetFormName(frmScanParams)
+            Return String.Format("Opens ""{0}"" form.", Label)
         End Get
     End Property
 
