@@ -499,8 +499,8 @@ Public Module FormHelper
         myData.MainView = New GridView(myData)
         Dim myView = DirectCast(myData.MainView, GridView)
         myData.UseEmbeddedNavigator = True
-        myView.OptionsBehavior.AllowAddRows = True
-        myView.OptionsBehavior.AllowDeleteRows = True
+        myView.OptionsBehavior.AllowAddRows = DefaultBoolean.True
+        myView.OptionsBehavior.AllowDeleteRows = DefaultBoolean.True
         myView.OptionsBehavior.Editable = True
         ' In EditForm mode rows are edited in a separate form. The next setting saves pending
         ' changes, without asking, when the focused row moves.
