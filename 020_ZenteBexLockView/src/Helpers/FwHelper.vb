@@ -79,7 +79,7 @@ Public Module FwHelper
                 .FwDateString = $"{Trim(parts(1).Replace(fromParenthesis, ""))} ({fwDateRaw.ToString("MMM dd yyyy")})",
                 .FwDate = CDate(fwDateRaw.ToString("yyyy-MM-dd HH:mm:ss")),
                 .FwDateRaw = fwDateRaw,
-                .BootVersion = parts.ElementAt(3),
+                .BootVersion = str.Substring(m.Index + m.Length).Trim().Split(" "c)(0),
                 .FwType = type,
                 .IsValid = True
             }
