@@ -57,9 +57,8 @@ Class LockServTask
 
         Dim NewTcpObject As TcpObject = CType(result.AsyncState, TcpObject)
         ' Must be ended with the same IAsyncResult that BeginAccept handed to this callback.
-        Dim Handler As Socket = TcpSocket.EndAccept(result)
-
         Dim rLength As Integer
+        Dim Handler As Socket = TcpSocket.EndAccept(NewTcpObject.Buffer, rLength, result)
 
         Dim cRequest As String = Encoding.ASCII.GetString(NewTcpObject.Buffer, 0, rLength)
 
@@ -84,12 +83,21 @@ Class LockServTask
 
         Dim NewObject As TcpObject = CType(result.AsyncState, TcpObject)
         ' EndReceive returns 0 when the peer has shut down its side.
-        Dim rLength As Integer = NewObject.WorkSocket.EndReceive(result)
+        Dim rLength As Integer
+        Try
+            rLength = NewObject.WorkSocket.EndReceive(result)
+        Catch ex As SocketException
+            NewObject.WorkSocket.Close()
+            Return
+        End Try
 
         If (rLength > 0) Then
             Dim cMessage As String = Encoding.ASCII.GetString(NewObject.Buffer, 0, rLength)
             Console.WriteLine(String.Format("{0} ({1} bytes)", cMessage, rLength))
 
+            NewObject.WorkSocket.BeginReceive(NewObject.Buffer, 0, CInt(NewObject.BufferSize), SocketFlags.None, New AsyncCallback(AddressOf BeginReceiveCallback), NewObject)
+        Else
+            NewObject.WorkSocket.Close()
         End If
 
     End Sub
