@@ -18,7 +18,7 @@ Public Class ImpinjFsGs704
     ''' <summary>
     ''' Antenna and power pairs use keys starting at 10, two consecutive keys per pair.
     ''' </summary>
-    Private Const ScanPairsFwIndexMin = 10, ScanPairsFwIndexMax = 23
+    Private Const ScanPairsFwIndexMin = 10, ScanPairsFwIndexMax = 25
     ''' <summary>
     ''' This is False on every new instance, so decoding and cloning can set the min and max scan
     ''' times in any order.
@@ -195,12 +195,12 @@ Public Class ImpinjFsGs704
                 valueRaw = str.Substring(0, 4)
                 value = valueRaw.FromHexString()
 
-                ' For keys 10 to 23, the first key of each pair carries the antenna and the next
+                ' For keys 10 to 25, the first key of each pair carries the antenna and the next
                 ' carries the power. For example, keys 10 and 11 carrying 1 and 2200 give
                 ' "1,2200".
                 Dim isInScanPairsRange = key >= ScanPairsFwIndexMin AndAlso key <= ScanPairsFwIndexMax
-                ' Key 4 counts as recognized, so it is neither stored nor kept in Extra.
-                Dim isRecognized = key >= 0 AndAlso key <= 7
+                ' Key 4 is not recognized, so it is kept in Extra.
+                Dim isRecognized = key >= 0 AndAlso key <= 7 AndAlso key <> 4
 
                 Select Case key
                     Case 0
