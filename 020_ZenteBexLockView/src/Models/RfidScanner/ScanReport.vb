@@ -66,7 +66,7 @@ Public Class ScanReport
         For Each item In ReportItems
             ' A field that does not fit in Original is skipped, so a short report prints only its
             ' leading fields.
-            If Original.Length < item.Offset + item.Length Then
+            If Original Is Nothing OrElse Original.Length < item.Offset + item.Length Then
                 Continue For
             End If
             Dim str As String = Original.Substring(item.Offset, item.Length)
