@@ -6,6 +6,10 @@ Imports System.Data.Entity
 Public Class ORMBcpConfiguration
     Inherits System.Data.Entity.DbConfiguration
 
+    Public Sub New()
+        DbContextConfiguration()
+    End Sub
+
     Public Sub DbContextConfiguration()
         MyBase.SetDatabaseInitializer(Of ORMBcp)(New System.Data.Entity.CreateDatabaseIfNotExists(Of ORMBcp)())
         MyBase.SetProviderServices("System.Data.SqlClient", System.Data.Entity.SqlServer.SqlProviderServices.Instance)
