@@ -14,9 +14,11 @@ Module PatchDb
             End Try
          Else
             Dim myCriteria = Array6(Empty6, Empty6, table)
-            If conn.OpenSchema(ADOSchemaEnum.adSchemaTables, myCriteria).RecordCount > 0 Then
-               Return True
-            End If
+            Using schemaRs As ADORecordset = conn.OpenSchema(ADOSchemaEnum.adSchemaTables, myCriteria)
+               If schemaRs.RecordCount > 0 Then
+                  Return True
+               End If
+            End Using
          End If
       Catch ex As Exception
          LogThisIDE(ex)
@@ -82,9 +84,11 @@ Module PatchDb
 
          tmpdb = VisualBasic6_Support.dao_DBEngine_DefInstance.OpenDatabase(db.DefaultDatabase & ".mdb", False, False, "MS Access;PWD=" & GetPassword())
 
-         cdefault = tmpdb.TableDefs(table).Fields(col).DefaultValue
-
-         tmpdb.Close()
+         Try
+            cdefault = tmpdb.TableDefs(table).Fields(col).DefaultValue
+         Finally
+            tmpdb.Close()
+         End Try
 
       Catch ex As Exception
          LogThisIDE(ex)
@@ -100,12 +104,16 @@ Module PatchDb
 
          adors = db.OpenSchema(ADOSchemaEnum.adSchemaColumns, Criteria)
 
-         If Not adors.EOF Then
-            If Not IsNull6(adors.Fields("COLUMN_HASDEFAULT").Value) Then
-               ColumnDefaultExistsSql = CBool(adors.Fields("COLUMN_HASDEFAULT").Value)
-               Exit Function
+         Try
+            If Not adors.EOF Then
+               If Not IsNull6(adors.Fields("COLUMN_HASDEFAULT").Value) Then
+                  ColumnDefaultExistsSql = CBool(adors.Fields("COLUMN_HASDEFAULT").Value)
+                  Exit Function
+               End If
             End If
-         End If
+         Finally
+            adors.Close()
+         End Try
       Catch ex As Exception
          LogThisIDE(ex)
       End Try
