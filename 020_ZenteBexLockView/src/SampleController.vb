@@ -9,8 +9,8 @@ Public Class SampleController
             .LockSN = "1232"
         }
 
-        ' Errors only show in a message box and are not rethrown, so callers get 0 even when the
-        ' save fails.
+        ' Errors show in a message box and are then rethrown, so callers get 0 only when the
+        ' save succeeds.
         Try
             Using ctx As New ContextSql
                 ctx.zTmpARs.Add(t)
@@ -18,6 +18,7 @@ Public Class SampleController
             End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+            Throw
         End Try
 
         Return 0
