@@ -11,12 +11,13 @@ Public Class Recipe
 End Class
 
 ''' <summary>
-''' Cts and Tcs are created once per instance and shared by every retry of the step.
+''' Cts is created once per instance and shared by every retry of the step; Tcs is renewed for
+''' a retry after a failed response.
 ''' </summary>
 Public Class RecipeStep
 
     Public ReadOnly Cts As New CancellationTokenSource()
-    Public ReadOnly Tcs As New TaskCompletionSource(Of String)()
+    Public Tcs As New TaskCompletionSource(Of String)()
 
     Private _cmd As String
 
@@ -99,12 +100,14 @@ Public NotInheritable Class RecipeProcessorService
     ''' Only steps still queued are cancelled. The step being processed was already dequeued.
     ''' </summary>
     Public Sub Abort()
-        For Each step0 In Queue
+        SyncLock Synchro
+            For Each step0 In Queue
 
-            ' -> (а) Для шагов в очереди
-            step0.Cts.Cancel() ' -> Сработает прерывание Delay и все последующие шаги также прервутся (см. if (cancellationToken.IsCancellationRequested))...
+                ' -> (а) Для шагов в очереди
+                step0.Cts.Cancel() ' -> Сработает прерывание Delay и все последующие шаги также прервутся (см. if (cancellationToken.IsCancellationRequested))...
 
-        Next
+            Next
+        End SyncLock
     End Sub
 
     Private Sub OnTcpMsg(arg As TcpEvent)
@@ -126,7 +129,7 @@ Public NotInheritable Class RecipeProcessorService
         ElseIf Not String.IsNullOrWhiteSpace(_currentStep.FailRegex) AndAlso
                _currentStep.IsFailResponse(response) Then
 
-            _currentStep.Tcs.SetException(New Exception("Failed response."))
+            _currentStep.Tcs.TrySetException(New Exception("Failed response."))
 
         ElseIf String.IsNullOrWhiteSpace(_currentStep.SuccessRegex) AndAlso
                String.IsNullOrWhiteSpace(_currentStep.FailRegex) Then
@@ -171,6 +174,7 @@ Public NotInheritable Class RecipeProcessorService
             If Not String.IsNullOrWhiteSpace(ingredient.SuccessRegex) Then
                 Dim completedTask = Await Task.WhenAny(ingredient.Tcs.Task, timeout)
                 If completedTask Is ingredient.Tcs.Task Then
+                    Await ingredient.Tcs.Task
                     success = True
                 Else
                     Throw New Exception("Timeout")
@@ -190,15 +194,16 @@ Public NotInheritable Class RecipeProcessorService
         ' RetryCurrent is never reset, so a reused step keeps its count.
         If Not success AndAlso ingredient.RetryMax > 0 AndAlso ingredient.RetryCurrent < ingredient.RetryMax Then
             ingredient.RetryCurrent += 1
+            If ingredient.Tcs.Task.IsFaulted Then ingredient.Tcs = New TaskCompletionSource(Of String)()
             Await ProcessIngredientsAsync(ingredient, ingredient.Cts.Token)
         End If
     End Function
 
     Private Async Function Process() As Task(Of Boolean)
-        Me._isRunning = True
         While Me.Queue.Count > 0
             SyncLock Me.Synchro
                 Me._currentStep = Me.Queue.Dequeue()
+                Me._isRunning = True
             End SyncLock
             ' Steps run strictly one at a time, so OnTcpMsg matches replies against the awaited
             ' step.
