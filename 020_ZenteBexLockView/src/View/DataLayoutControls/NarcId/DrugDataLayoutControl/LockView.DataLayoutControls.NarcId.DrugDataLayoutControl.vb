@@ -11,6 +11,7 @@ Public Class DrugDataLayoutControl
     Public Sub New()
         Dim source = New Windows.Forms.BindingSource
         source.DataSource = GetType(Person)
+        Me.DataSource = source
 
         ' RetrieveFields generates layout items from the control's current DataSource.
         RetrieveFields()
