@@ -104,9 +104,10 @@ Public Class NarcIdContainersDialog
     ''' Gets all containers and treats as semi-static data
     ''' </summary>
     Private Async Sub LoadData()
-        ' The query runs on the thread pool. Await resumes on the UI thread before DataSource is
-        ' assigned.
-        _dg1.DataSource = Await Task.Run(Function() ContainersController.GetAsBinding(_dbContext))
+        ' Yields so the caller continues, then runs the query on the UI thread, the only thread
+        ' that uses the context.
+        Await Task.Yield()
+        _dg1.DataSource = Await ContainersController.GetAsBinding(_dbContext)
 
         _dg1.UseEmbeddedNavigator = True
     End Sub
