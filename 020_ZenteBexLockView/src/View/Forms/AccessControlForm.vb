@@ -61,6 +61,7 @@ Namespace View.Forms
         End Sub
 
         Public Overrides Sub InitSqlDb()
+            _closed = False
             SqlDb = New ContextSql
         End Sub
 
@@ -73,9 +74,10 @@ Namespace View.Forms
         End Sub
 
         ''' <summary>
-        ''' The context is disposed when the form closes. No load can run after this point.
+        ''' The context is disposed when the form closes. A load still awaiting at this point ends without updating the form.
         ''' </summary>
         Public Overrides Sub ClosedSqlDb()
+            _closed = True
             SqlDb.Dispose()
             Bm.Dispose()
         End Sub
@@ -153,14 +155,23 @@ Namespace View.Forms
             ' The user list is disabled from here until loading ends, so the selection that
             ' LoadAccessRights reads stays the same throughout the load.
             FormHelper.InvokeIfNeeded(Me, AddressOf AccessControlFormLoadingBegin)
+            _selectedItem = sender.SelectedItem
 
             ' Ar has to be filled before either tree loads, because LoadAccessNo and LoadAccessYes
             ' both filter latches by the latch IDs in Ar.
-            Ar = Await Task.Run(AddressOf LoadAccessRights)
-            AssignDataSource(_ctrlNo, Await Task.Run(AddressOf LoadAccessNo))
-            AssignDataSource(_ctrlYes, Await Task.Run(AddressOf LoadAccessYes))
-
-            FormHelper.InvokeIfNeeded(Me, AddressOf AccessControlFormLoadingEnd)
+            Try
+                Ar = Await Task.Run(AddressOf LoadAccessRights)
+                AssignDataSource(_ctrlNo, Await Task.Run(AddressOf LoadAccessNo))
+                AssignDataSource(_ctrlYes, Await Task.Run(AddressOf LoadAccessYes))
+            Catch ex As Exception
+                If Not _closed Then
+                    XtraMessageBox.Show(Me, ex.Message, Title)
+                End If
+            Finally
+                If Not _closed Then
+                    FormHelper.InvokeIfNeeded(Me, AddressOf AccessControlFormLoadingEnd)
+                End If
+            End Try
 
         End Sub
 
@@ -177,12 +188,13 @@ Namespace View.Forms
         End Sub
 
         Friend Ar As New List(Of AccessRight)
+        Private _selectedItem As Object
+        Private _closed As Boolean
 
         Private Async Function LoadAccessRights() As Task(Of List(Of AccessRight))
             ' Returns Nothing instead of throwing if the selected item is not a UserDef.
-            Dim usr = TryCast(_ctrlUsers.SelectedItem, UserDef)
-            Await SqlDb.AccessRights.Where(Function(e) e.UserID = usr.UserID).LoadAsync
-            Return SqlDb.AccessRights.Local.ToList
+            Dim usr = TryCast(_selectedItem, UserDef)
+            Return Await SqlDb.AccessRights.Where(Function(e) e.UserID = usr.UserID).ToListAsync
         End Function
 
         Private Async Function LoadUsers() As Task(Of List(Of UserDef))
@@ -197,14 +209,13 @@ Namespace View.Forms
             ' These are the serial numbers of locks named in any of the user's rights. They limit
             ' which locks the query loads.
             Dim snns = Ar.Select(Function(e) e.LockSN).Distinct.ToList
-            Await SqlDb.Locks _
+            ' The query runs without tracking, so this load gets its own Lock objects holding
+            ' only the rows this query returned.
+            Dim lks = Await SqlDb.Locks.AsNoTracking() _
                 .Include(Function(e) e.Latches) _
                 .Where(Function(e) snns.Contains(e.LockSN)) _
                 .OrderBy(Function(e) e.LockName) _
-                .LoadAsync()
-            ' Local holds every Lock this context has tracked, including those loaded by earlier
-            ' queries, not only the rows this query returned.
-            Dim lks = SqlDb.Locks.Local.ToList
+                .ToListAsync()
             For Each lk In lks
                 ' Each lock's Latches collection is replaced with only the latches the user holds
                 ' a right for, so the tree shows granted latches under their lock.
@@ -216,8 +227,7 @@ Namespace View.Forms
         End Function
         Private Async Function LoadAccessNo() As Task(Of List(Of Lock))
             Dim lids = Ar.Select(Function(e) e.LatchID).Distinct.ToList
-            Await SqlDb.Locks.Include(Function(e) e.Latches).OrderBy(Function(e) e.LockName).LoadAsync()
-            Dim lks = SqlDb.Locks.Local.ToList
+            Dim lks = Await SqlDb.Locks.AsNoTracking().Include(Function(e) e.Latches).OrderBy(Function(e) e.LockName).ToListAsync()
             For Each lk In lks
                 ' Only the latches with no right for this user are kept. A lock whose latches are
                 ' all granted still appears here, with no children.
