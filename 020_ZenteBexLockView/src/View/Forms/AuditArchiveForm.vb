@@ -154,7 +154,6 @@ Namespace View.Forms
             Else
                 DataLoadSql()
             End If
-            _gc1v1.ClearSelection()
         End Sub
 
         Private Sub LogDelete()
@@ -205,7 +204,7 @@ Namespace View.Forms
 
         Private Async Sub DataLoadSql() 'NOTE: Breaks .NET standards
             Dim dbs = _db.
-                EntryLogHistories
+                EntryLogHistories.Where(Function(h) h.Archived = True)
             FormHelper.InvokeIfNeeded(Me, Sub() _gc1v1.ShowLoadingPanel())
             ' Task.Run unwraps the inner task, so infos is the loaded list and not a task.
             Dim infos = Await Task.Run(Function() dbs.ToListAsync)
@@ -214,6 +213,7 @@ Namespace View.Forms
             FormHelper.InvokeIfNeeded(Me, Sub()
                                               _gc1v1.HideLoadingPanel()
                                               _gc1.DataSource = infos
+                                              _gc1v1.ClearSelection()
                                               PaintButtons()
                                           End Sub)
         End Sub
@@ -234,6 +234,7 @@ Namespace View.Forms
             FormHelper.InvokeIfNeeded(Me, Sub()
                                               _gc1v1.HideLoadingPanel()
                                               _gc1.DataSource = infos
+                                              _gc1v1.ClearSelection()
 
                                               PaintButtons()
                                           End Sub)
