@@ -57,6 +57,7 @@ Namespace View.Forms.Auth
       Private Sub MeLoad(sender As Object, e As EventArgs) Handles MyBase.Load
          ' Reset on every load so the countdown always starts again at 5.
          _ctx = 0
+         _lbl.Text = String.Format(_text, 5 - _ctx)
          _timer.Start()
          AddHandler _timer.Tick, AddressOf Tick
       End Sub
