@@ -134,7 +134,7 @@ Public Class BcpSpecialFunctionsForm : Inherits BaseFormTemplate
     ' Settings are written only on OK; a modal dialog closed with the close box also returns
     ' Cancel.
     If DialogResult <> DialogResult.Cancel Then
-      clsSysParamUtil.SetIni("BCPPrinter", CStr(_ctrlPrinter.EditValue))
+      clsSysParamUtil.SetRegistry("BCPPrinter", CStr(_ctrlPrinter.EditValue))
       clsSysParamUtil.SetIni("PRINTERDPI_X", CStr(_ctrlHdpi.EditValue))
       clsSysParamUtil.SetIni("PRINTERDPI_Y", CStr(_ctrlVdpi.EditValue))
     End If
@@ -143,7 +143,7 @@ Public Class BcpSpecialFunctionsForm : Inherits BaseFormTemplate
   Private Sub OnSnKeyUp(sender As Object, e As KeyEventArgs)
     ' The lookup runs only on Enter and only after the length check in OnSnValueChanged has
     ' passed.
-    If e.KeyCode <> Keys.Enter OrElse
+    If e.KeyCode <> Keys.Enter OrElse _db Is Nothing OrElse
        Ex.GetControlsWithError(DXErrorProvider.ErrorType.Critical).Contains(_ctrlTxSn) Then
       Exit Sub
     End If
