@@ -156,10 +156,12 @@ Namespace View.Forms
                     .Caption = "Update",
                     .FieldName = "ApplyTo",
                     .ColumnEdit = New RepositoryItemLookUpEdit With {
-                        .DataSource = New Dictionary(Of String, String) From {
+                        .DataSource = (New Dictionary(Of String, String) From {
                             {OpAll, "All"},
                             {OpNone, "None"}
-                        }
+                        }).ToList(),
+                        .ValueMember = "Key",
+                        .DisplayMember = "Value"
                         },
                     .Visible = True
                 }
