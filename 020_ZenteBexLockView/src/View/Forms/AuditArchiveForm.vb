@@ -63,8 +63,8 @@ Namespace View.Forms
             Controls.Add(Lc)
 
             _gc1v1.OptionsBehavior.Editable = False
-            _gc1v1.OptionsBehavior.AllowAddRows = False
-            _gc1v1.OptionsBehavior.AllowDeleteRows = True
+            _gc1v1.OptionsBehavior.AllowAddRows = DevExpress.Utils.DefaultBoolean.False
+            _gc1v1.OptionsBehavior.AllowDeleteRows = DevExpress.Utils.DefaultBoolean.True
 
             ' Multi-select lets several logs be deleted in one confirmation.
             _gc1v1.OptionsSelection.MultiSelect = True

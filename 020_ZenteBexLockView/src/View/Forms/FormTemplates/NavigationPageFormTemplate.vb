@@ -92,8 +92,8 @@ Namespace View.Forms.FormTemplates
                     Optional editingMode As GridEditingMode = DevExpress.XtraGrid.Views.Grid.GridEditingMode.EditFormInplace
             )
             With gv
-                .OptionsBehavior.AllowAddRows = True
-                .OptionsBehavior.AllowDeleteRows = True
+                .OptionsBehavior.AllowAddRows = DevExpress.Utils.DefaultBoolean.True
+                .OptionsBehavior.AllowDeleteRows = DevExpress.Utils.DefaultBoolean.True
                 .OptionsBehavior.Editable = True
                 .OptionsBehavior.EditingMode = editingMode
                 .OptionsEditForm.ActionOnModifiedRowChange = DevExpress.XtraGrid.Views.Grid.EditFormModifiedAction.Cancel
