@@ -164,4 +164,37 @@ Public Class WizardsAndMoreTests
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM EntryLogHistory WHERE SessionID = @p0", "H-wiz-S1")))
         Assert.Equal(0, CInt(Sql("SELECT COUNT(*) FROM EntryLog WHERE SessionID = @p0", "H-wiz-S1")))
     End Sub
+
+    ''' <summary>Read/Write Lock's View Archive lists the archived sessions, not the current ones
+    ''' (which the Audit Trail page lists and its Delete there would remove).</summary>
+    <Fact>
+    Public Sub ReadWriteArchiveListsOnlyArchivedSessions()
+        Sql("DELETE FROM EntryLogHistory WHERE SessionID IN (@p0, @p1)", "H-wiz-S1", "H-wiz-S2")
+        Sql("INSERT INTO EntryLogHistory (SessionID, LastNumber, DateTimeRead, Archived, LockSN, LockName) VALUES (@p0, 1, GETDATE(), 0, 'H-wiz-SN', 'H-wiz-lock'), (@p1, 1, GETDATE(), 1, 'H-wiz-SN', 'H-wiz-archived')", "H-wiz-S1", "H-wiz-S2")
+        Dim listed As List(Of String) = Nothing
+        Try
+            LockViewSession.WithModalsClosed(
+                Sub()
+                    Dim m = LogIn()
+                    m.mnuReadWriteLock.PerformClick()
+                    Dim rw = Application.OpenForms.OfType(Of eLock2_frmReadWrite)().Single()
+                    rw.SSTab1.Tab = 2                                        ' the Audit Trail page
+                    rw.cmdViewArchive.PerformClick()
+                    Dim archive = Application.OpenForms.OfType(Of Global.ZenteBex.LockView.View.Forms.AuditArchiveForm)().Single()
+                    Dim gc = CType(archive.GetType().GetField("_gc1", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(archive), DevExpress.XtraGrid.GridControl)
+                    Dim until = Now.AddSeconds(30)
+                    While gc.DataSource Is Nothing AndAlso Now < until
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(100)
+                    End While
+                    listed = NarcIdTests.Rows(gc)
+                    archive.Close()
+                    m.Close()
+                End Sub)
+        Finally
+            Sql("DELETE FROM EntryLogHistory WHERE SessionID IN (@p0, @p1)", "H-wiz-S1", "H-wiz-S2")
+        End Try
+        Assert.Contains(listed, Function(s) s.StartsWith("H-wiz-archived|"))
+        Assert.DoesNotContain(listed, Function(s) s.StartsWith("H-wiz-lock|"))
+    End Sub
 End Class
