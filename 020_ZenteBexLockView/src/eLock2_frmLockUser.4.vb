@@ -16,6 +16,7 @@ Partial Friend Class eLock2_frmLockUser
 	Inherits DorteTia.VB6Library.VB6Form
 	
 	Private Sub cmdGroupOK_Click() Handles cmdGroupOK.Click
+        Dim dbLockHeld As Boolean = False
         Try
             Dim DOW As String = ""
             Dim GroupID As Integer
@@ -34,6 +35,7 @@ Partial Friend Class eLock2_frmLockUser
                     EnableGroupTabForEdit(True)
                     Return
                 End If
+                dbLockHeld = True
 
                 If optNoRes.Value Then
                     For FromDaCol = 0 To 6
@@ -101,6 +103,7 @@ Partial Friend Class eLock2_frmLockUser
                 End If
 
                 SqlDb.DropDbLock("")
+                dbLockHeld = False
 
                 GroupsRefresh()
             End If
@@ -108,6 +111,8 @@ Partial Friend Class eLock2_frmLockUser
         Catch ex As Exception
             FormHelper.ModalMsgError(ex)
 
+        Finally
+            If dbLockHeld Then SqlDb.DropDbLock("")
         End Try
     End Sub
 
@@ -289,7 +294,7 @@ Partial Friend Class eLock2_frmLockUser
                         End If
 
                         If (_product IsNot Nothing) AndAlso _product.HasAlarmWarning Then
-                            jcLanNow.qi("Galletec").qi("RelockWarn").i = CInt(txtNugentOrSRVRelockWarning.Text)
+                            jcLanNow.qi("Galletec").qi("RelockWarn").i = CInt(Val(txtNugentOrSRVRelockWarning.Text))
                         Else
                             ' Without alarm warning support the whole Galletec node is dropped,
                             ' not just RelockWarn.
