@@ -113,6 +113,7 @@ Partial Friend Class eLock2_frmLockUser
                 ' On failure the exception skips the update of CurrentGroupID/CurrentDTRID below,
                 ' so the next save sees the same difference and retries.
                 If Not SqlDb.GetDbLock("", True) Then Throw New ReadOnlyException("Unable to GetDbLock()")
+                Try
 
                 ' The old group is left before the new one is joined; the held DB lock is
                 ' refreshed after each step. A CurrentGroupID of 0 means no group to leave.
@@ -136,7 +137,9 @@ Partial Friend Class eLock2_frmLockUser
                     LogThisIDE("END: AddUsersToGroup", "", True, "ERROR")
                 End If
 
-                SqlDb.DropDbLock("")
+                Finally
+                    SqlDb.DropDbLock("")
+                End Try
             End If
 
             'satisfy condition where Dtr is removed from user
