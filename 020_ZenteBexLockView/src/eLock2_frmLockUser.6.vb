@@ -787,7 +787,6 @@ Partial Class eLock2_frmLockUser
         Else
             jc("LanTimes")("SuccessRepeat").i = SRhh * 3600
         End If
-        jc("LanTimes")("SuccessRepeat").i = SRhh * 3600
 
         ' Minutes are stored as seconds: an RRmm of 5 gives 300.
         jc("LanTimes")("RetryRepeat").i = RRmm * 60
