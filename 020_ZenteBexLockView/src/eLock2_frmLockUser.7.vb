@@ -76,6 +76,7 @@ Partial Friend Class eLock2_frmLockUser
                 ShowNodeInAccessLabels(node)
                 tvNoAccess.BeginUpdate()
                 tvAccess.BeginUpdate()
+                Try
                 ClearArTrees()
                 name = modAccessRights.GetNameFromNode(node, False)
                 FillLblAccessDescr(Strings.Left(node.Key, 1), name)
@@ -94,8 +95,10 @@ Partial Friend Class eLock2_frmLockUser
                     Case "G"
                         ShowAccessToGroup(name, tvAccess, tvNoAccess)
                 End Select
+                Finally
                 tvNoAccess.EndUpdate()
                 tvAccess.EndUpdate()
+                End Try
             End If
             tvLeft.SetFocus()
         Catch ex As Exception
@@ -618,7 +621,7 @@ Partial Friend Class eLock2_frmLockUser
 
     Private Sub btnAdv_Click() Handles btnAdv.Click
         Dim jc As jCollection = LocksController.GetJcObject(txtLockSN.Text)
-        Dim frm As New LockOptionsForm(_product, jc, txtLockSN.Text)
+        Using frm As New LockOptionsForm(_product, jc, txtLockSN.Text)
 
         ' The lock is saved and pushed only when the options dialog returns OK.
         _subFormOpen = True
@@ -628,6 +631,7 @@ Partial Friend Class eLock2_frmLockUser
             DoSaveLockCleanup()
             UpdateConnectedLock(False, 12)
         End If
+        End Using
     End Sub
 
 End Class
