@@ -563,7 +563,7 @@ Partial Friend Class eLock2_frmReadWrite
                             ' before each search keeps a name that sits earlier in the set from
                             ' being missed.
                             Deletedrs.MoveFirst()
-                            Deletedrs.Find("Username='" & lblU(i).Caption & "'")
+                            Deletedrs.Find("Username='" & Replace(lblU(i).Caption, "'", "''") & "'")
 
                             If Not Deletedrs.EOF Then
                                 ' This runs last, so grey for a deleted user replaces any mismatch
