@@ -569,9 +569,9 @@ Partial Friend Class eLock2_frmReadWrite
     'This function is only called when a user has clicked on a different lock listview item.
     Private Function SetMyLockTypeByte(ByVal [byte] As Byte) As Boolean
         Dim isDiffLock As Boolean = False
-        ' Tests for any shared bit, not equality. Types 6 and 2 count as the same and keep their
-        ' LAN times. Two zero types count as different.
-        If _lockType And [byte] Then                   'Switching to the same lock type?
+        ' Tests for equality. Only the same type keeps its LAN times; two zero types count as
+        ' the same.
+        If _lockType = [byte] Then                   'Switching to the same lock type?
         Else
             isDiffLock = True
 
@@ -579,7 +579,7 @@ Partial Friend Class eLock2_frmReadWrite
             SetDefaultLanTimesValues([byte])           'No, SetDefaultLanTimesValues will alter the valid table
         End If
 
-        ' Stored in both cases. The result is True only when the old and new types share no bit.
+        ' Stored in both cases. The result is True only when the old and new types differ.
         _lockType = [byte]
         Return isDiffLock
     End Function
