@@ -121,9 +121,11 @@ Partial Friend Class eLock2_frmReadWrite
 
             End If
 
-            lblLockDate.Caption = ShowDate(CDate(rs.Fields("PollTime").Value), True, True)
-            jc.importString(CType(rs.Fields("LockWas").Value, String)) 'get LockWas(ly) from jco 
+            Dim pollTime As Object = rs.Fields("PollTime").Value
+            Dim lockWas As Object = rs.Fields("LockWas").Value
             rs.Close()
+            lblLockDate.Caption = ShowDate(CDate(pollTime), True, True)
+            jc.importString(CType(lockWas, String)) 'get LockWas(ly) from jco 
 
             ' "NA (NA)" is used when the lock reported no RomVersion.
             fwString = FormatFwVersionMfrPerSsn(jc.qi("VerInfo").qi("RomVersion").sst("NA (NA)"), _selectedLsn)
@@ -342,11 +344,11 @@ Partial Friend Class eLock2_frmReadWrite
                     db, 3, 1)
 
 
-            lblSystemDate.Caption = ShowDate(CDate(rs.Fields("ServTime").Value), True, True)
-
             ' This throws to reach the Catch, which shows the error. The Finally block still
             ' closes the recordset and releases the collection.
             If rs.EOF Then Throw New Exception("No record for lock SN " & _selectedLsn)
+
+            lblSystemDate.Caption = ShowDate(CDate(rs.Fields("ServTime").Value), True, True)
 
             jc.importString(CType(rs.Fields("JCObject").Value, String)) 'get JCObject from db record
 
