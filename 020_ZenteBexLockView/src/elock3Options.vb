@@ -84,8 +84,8 @@ Partial Friend Class elock3Options
       ' Parameters, Validate the values, Save the changes to the Proxy Object.
       Dim status As Boolean = ValidateTemp(Me)
 
-      ' The save runs when validation returns True or when an edit was recorded.
-      If status Or _changesMade Then
+      ' The save runs only when validation returns True.
+      If status Then
 
         ' save all the values from the form controls to the selected jcObject
         SaveFrmTempConfigToLockObject(Me, _selectedObject)
@@ -220,6 +220,8 @@ Partial Friend Class elock3Options
 
       End If
 
+      rsLoad.Close()
+
     Catch ex As Exception
       FormHelper.ModalMsgError(ex)
     Finally
@@ -238,9 +240,10 @@ Partial Friend Class elock3Options
   Private Sub optC_Click() Handles optC.Click
 
     Dim updater As New lvupdate.clsUpdate
-    ' An empty or lone "-" box makes the conversion to Single throw.
-    txtMin.Text = updater.FormatToTenths(ConvertTempFromTo(CType(txtMin.Text, Single), "F", "C"))
-    txtMax.Text = updater.FormatToTenths(ConvertTempFromTo(CType(txtMax.Text, Single), "F", "C"))
+    ' An empty or lone "-" box is left unconverted.
+    Dim minVal, maxVal As Single
+    If Single.TryParse(txtMin.Text, minVal) Then txtMin.Text = updater.FormatToTenths(ConvertTempFromTo(minVal, "F", "C"))
+    If Single.TryParse(txtMax.Text, maxVal) Then txtMax.Text = updater.FormatToTenths(ConvertTempFromTo(maxVal, "F", "C"))
     _changesMade = True
     updater = Nothing
 
@@ -249,8 +252,9 @@ Partial Friend Class elock3Options
   Private Sub optF_Click() Handles optF.Click
 
     Dim updater As New lvupdate.clsUpdate
-    txtMin.Text = updater.FormatToTenths(ConvertTempFromTo(CType(txtMin.Text, Single), "C", "F"))
-    txtMax.Text = updater.FormatToTenths(ConvertTempFromTo(CType(txtMax.Text, Single), "C", "F"))
+    Dim minVal, maxVal As Single
+    If Single.TryParse(txtMin.Text, minVal) Then txtMin.Text = updater.FormatToTenths(ConvertTempFromTo(minVal, "C", "F"))
+    If Single.TryParse(txtMax.Text, maxVal) Then txtMax.Text = updater.FormatToTenths(ConvertTempFromTo(maxVal, "C", "F"))
     _changesMade = True
     updater = Nothing
 
