@@ -1280,6 +1280,8 @@ Finish:
     ClosePBar()
 
     FileClose6(1)
+    rsEL.Close()
+    rsTL.Close()
     If bFilePrompt Then MsgBox6("File " & FileName & " saved.", MsgBoxStyle.Information, "Save Successful!")
     SaveTextFile = FileName
     Exit Function
@@ -1290,6 +1292,8 @@ L3:
         On Error Resume Next
         ClosePBar()
         FileClose6(1)
+        rsEL.Close()
+        rsTL.Close()
     Else
         SaveTextFile = ""
         Exit Function
