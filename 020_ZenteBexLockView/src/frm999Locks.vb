@@ -64,8 +64,10 @@ Partial Friend Class frm999Locks
             rs.Open("SELECT COUNT(LockName) FROM LOCKS WHERE Lockname LIKE '" & Replace(Me.txtPrefix.Text, "'", "''") & "%'",
                     db, ADOCursorTypeEnum.adOpenStatic, ADOLockTypeEnum.adLockReadOnly, -1)
             If rs.Fields(0).Value > 0 Then
+                rs.Close()
                 MsgBox6("Choose another prefix; this one already exists in the DB!")
             Else
+                rs.Close()
                 Return True
             End If
         End If
