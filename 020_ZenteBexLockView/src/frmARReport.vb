@@ -32,6 +32,7 @@ Friend Class frmARReport
     End Enum
 
     Private cTVMS As cTvMultiSel
+    Private bModeApplied As Boolean
 
     Shared Sub New()
         VisualBasic6_Support.EnsureVB6LibraryInitialization()
@@ -148,6 +149,7 @@ Friend Class frmARReport
 
 CreateReport_Error:
         Me.Cursor = Cursors.Default
+        If tmpFile IsNot Nothing Then tmpFile.Close()
         MsgBox6("In CreateReport: " & Err.Number & " " & Err.Description, MsgBoxStyle.OkOnly, "Create Report Error")
     End Sub
 
@@ -321,7 +323,11 @@ CreateReport_Error:
         Return retVal
 
 FillLockFileLineAry_Error:
+        ClosePBar()
         MsgBox6("In FillLockFileLineAry: " & Err.Number & " " & Err.Description, MsgBoxStyle.OkOnly, "Create Report Error")
+        On Error Resume Next
+        rsAR.Close()
+        retVal = -1
         Return retVal
     End Function
 
@@ -445,8 +451,9 @@ FillLockFileLineAry_Error:
 
 FillUserFileLineAry_Error:
 
+        ClosePBar()
         MsgBox6("In FillUserFileLineAry: " & Err.Number & " " & Err.Description, MsgBoxStyle.OkOnly, "Create Report Error")
-        FillUserFileLineAry = 0
+        FillUserFileLineAry = -1
         Exit Function
 
         Resume Next
@@ -471,6 +478,8 @@ FillUserFileLineAry_Error:
 
     Private Sub Form_Activate() Handles MyBase.Activate
         ' A Tag of "U" starts in user mode, and anything else starts in lock mode.
+        If bModeApplied Then Exit Sub
+        bModeApplied = True
         If Me.Tag = "U" Then
             optU.Value = True
         Else
