@@ -124,8 +124,11 @@ Friend Class frmAddNewDSN
 
         Dim startInfo As New Diagnostics.ProcessStartInfo
         startInfo.FileName = "CreateAccessODBC"
-        ' The form closes even when this fails, and sAddedNewDSN keeps the name.
-        If Not CreateAccessODBC(sAddedNewDSN, txtFilename.Text) Then MessageBox.Show("Failed to Create ODBC Entry for the DSN", "Sorry...")
+        ' The form closes even when this fails, and sAddedNewDSN is then cleared.
+        If Not CreateAccessODBC(sAddedNewDSN, txtFilename.Text) Then
+            MessageBox.Show("Failed to Create ODBC Entry for the DSN", "Sorry...")
+            sAddedNewDSN = ""
+        End If
 
         Unload6(Me)
     End Sub
