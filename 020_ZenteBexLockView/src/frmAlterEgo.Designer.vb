@@ -73,7 +73,7 @@ Partial Class frmAlterEgo
         Me.cmdHelp.Name = "cmdHelp"
         Me.cmdHelp.Size = New System.Drawing.Size(76, 26)
         Me.cmdHelp.Location = New System.Drawing.Point(20, 276)
-        Me.AcceptButton = Me.cmdHelp
+        Me.AcceptButton = Me.cmdOK
         Me.cmdHelp.Caption = "Help"
         Me.cmdHelp.TabIndex = 18
         Me.cmdHelp.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
