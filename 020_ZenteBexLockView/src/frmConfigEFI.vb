@@ -46,7 +46,7 @@ Friend Class frmConfigEFI
             End If
 
         Catch ex As Exception
-
+            LogThisIDE(ex)
         End Try
         Return False
 
