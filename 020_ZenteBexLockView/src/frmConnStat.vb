@@ -457,11 +457,17 @@ ExitWithFail:
         Else
 
             Response = FormatTag(CType(Tag, String))        'returns "MAC: 00:aa:bb:cc:dd:ee"
-            Dim Colon As Short = InStr(1, Response, ":")
-            Response = Mid(Response, Colon - 2, 17)
+            Dim macMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(Response, "[0-9A-Fa-f]{2}(:[0-9A-Fa-f]{2}){5}")
 
-            Call ShowMAC(Response)
-            Call SaveMacToJcObject(Response)
+            If macMatch.Success Then
+                Response = macMatch.Value
+                Call ShowMAC(Response)
+                Call SaveMacToJcObject(Response)
+            Else
+                lblStatus.ForeColor = Color.Red
+                lblStatus.Caption = "Failed to get MAC"
+                txtMAC.Text = MsgQuestions
+            End If
 
         End If
 
