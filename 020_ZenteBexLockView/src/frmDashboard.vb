@@ -45,15 +45,15 @@ Partial Class frmDashboard
         End If
         lstIn.Enabled = False
         ' Slot 0 takes the header and slots 1 to iRow take the visible rows. With 5 visible rows
-        ' the array has 7 slots and the last stays unset.
-        ReDim aryCsvLine(iRow + 1)
+        ' the array has 6 slots.
+        ReDim aryCsvLine(iRow)
         For iCol = 0 To lstIn.Columns.Count - 1
             ' Pixel width times twips per pixel is compared with SKIP_WIDTH. At 15 twips per pixel
             ' (96 DPI) any column at least 1 pixel wide passes, so only the zero-width hidden
             ' column is left out.
             If (lstIn.Columns.Item(iCol).Width * Screen6.TwipsPerPixelX) > SKIP_WIDTH Then
-                ' Captions and cells are joined without quoting. A comma inside a value becomes an
-                ' extra field here and in the text report, which splits on commas again.
+                ' Captions are joined without quoting. Cells holding a comma or quote are quoted,
+                ' and the text report splits the fields with the same quoting rules.
                 aryCsvLine(0) = aryCsvLine(0) & lstIn.Columns(iCol).Caption & ","
             End If
         Next iCol
@@ -61,13 +61,16 @@ Partial Class frmDashboard
         ' length is -1, Left throws, and errorHandler reports the failure.
         aryCsvLine(0) = Strings.Left(aryCsvLine(0), Len6(aryCsvLine(0)) - 1)
         iCurrentLine = 1
-        ' The walk starts at the top visible node and follows NextVisibleNode, so only rows
+        ' The walk starts at the first visible node and follows NextVisibleNode, so only rows
         ' passing the current filter are exported, in display order.
-        iRow = lstIn.TopVisibleNodeIndex
+        iRow = 0
+        Do While Not lstIn.Nodes(iRow).Visible
+            iRow = iRow + 1
+        Loop
         Do While iRow >= 0
             For iCol = 0 To lstIn.Columns.Count - 1
                 If (lstIn.Columns.Item(iCol).Width * Screen6.TwipsPerPixelX) > SKIP_WIDTH Then
-                    aryCsvLine(iCurrentLine) = aryCsvLine(iCurrentLine) & lstIn.Nodes(iRow).GetDisplayText(iCol) & ","
+                    aryCsvLine(iCurrentLine) = aryCsvLine(iCurrentLine) & CsvField(lstIn.Nodes(iRow).GetDisplayText(iCol)) & ","
                 End If
             Next iCol
             aryCsvLine(iCurrentLine) = Strings.Left(aryCsvLine(iCurrentLine), Len6(aryCsvLine(iCurrentLine)) - 1)
@@ -86,6 +89,22 @@ errorHandler:
         MsgBox6("In ExlistToCsvAry: " & Err.Number & " " & Err.Description, vbExclamation, "Report Generation Failed!")
         lstIn.Enabled = True
         Exit Function
+    End Function
+
+    Private Function CsvField(ByVal sIn As String) As String
+        If InStr(sIn, ",") > 0 OrElse InStr(sIn, """") > 0 Then
+            Return """" & Replace(sIn, """", """""") & """"
+        End If
+        Return sIn
+    End Function
+
+    Private Function SplitCsvLine(ByVal sLine As String) As String()
+        Using parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(New System.IO.StringReader(sLine))
+            parser.SetDelimiters(",")
+            parser.HasFieldsEnclosedInQuotes = True
+            parser.TrimWhiteSpace = False
+            Return parser.ReadFields()
+        End Using
     End Function
 
     Private Sub ShowCsvFileFromCsvAry()
@@ -143,7 +162,7 @@ HandleErr:
         RecOutFil.WriteLine(DataOut)
         RecOutFil.WriteLine("")
         For iRow = 0 To UBound6(aryCsvLine)
-            hdr = Split6(aryCsvLine(iRow), ",")
+            hdr = SplitCsvLine(aryCsvLine(iRow))
             iMaxCol = UBound6(hdr)
             printbuf.Append("|")
             For iCol = 0 To iMaxCol
@@ -197,7 +216,7 @@ HandleErr:
         iColKept = (iColAllVal \ REPORT_MAX_WIDTH_CHARS)
         iColAllVal = 0
         For iCol = 0 To iColAll - 1
-            If lstIn.Columns.Item(iCol).Width > SKIP_WIDTH Then
+            If (lstIn.Columns.Item(iCol).Width * Screen6.TwipsPerPixelX) > SKIP_WIDTH Then
                 ' Slots are filled in kept-column order. That order must match the fields
                 ' ExlistToCsvAry wrote, because ShowTxtFileFromCsvAry looks widths up by field
                 ' position.
@@ -549,6 +568,7 @@ HandleErr:
         Dim v As New ZenteBex.JColDLL.jCollection
         Dim sqlText As String
         Dim lastSelectedIdx As Integer = -1
+        Dim bUpdating As Boolean = False
 
         On Error GoTo HandleErr
 
@@ -563,6 +583,7 @@ HandleErr:
         rsLS = db.ExecuteQuery(sqlText)
         iColMax = list.Columns.Count - 1
         list.BeginUpdate()
+        bUpdating = True
         Do Until rsLS.EOF
             v.ZAP()
             v.importString(rsLS.Fields!JCObject.Value)
@@ -613,6 +634,9 @@ HandleErr:
 HandleErr:
         MsgBox6(Err.Number & " " & Err.Description, vbExclamation, "Error Filling Data Grid!")
         LogThisIDE("In FillData: " & Err.Number & " " & Err.Description, "", True, "ERROR")
+        On Error Resume Next
+        If bUpdating Then list.EndUpdate()
+        rsLS.Close()
     End Sub
 
 
@@ -637,10 +661,10 @@ HandleErr:
 
         End Select
         Dim sSafeLSN As String = Replace(sLSN, "'", "''")
-        ' Each table contributes at most one row, and the outer ORDER BY puts the higher StatusID
-        ' first. An index outside 0 to 4 leaves flgs empty, the SQL ends in AND, and the query
-        ' fails to "ERROR".
-        Dim sqlText As String = $"(SELECT TOP 1 InsertDate, OverdueTime, StatusID FROM LockStatus WHERE LockSN='{sSafeLSN}' AND Status<>'NARC' AND {flgs}) UNION (SELECT TOP 1 InsertDate, OverdueTime, StatusID FROM LockStatusArchive WHERE LockSN='{sSafeLSN}' AND Status<>'NARC' AND {flgs}) ORDER BY StatusID DESC"
+        ' Both tables contribute their matching rows, and the outer ORDER BY puts the highest
+        ' StatusID first. An index outside 0 to 4 leaves flgs empty, the SQL ends in AND, and the
+        ' query fails to "ERROR".
+        Dim sqlText As String = $"(SELECT InsertDate, OverdueTime, StatusID FROM LockStatus WHERE LockSN='{sSafeLSN}' AND Status<>'NARC' AND {flgs}) UNION (SELECT InsertDate, OverdueTime, StatusID FROM LockStatusArchive WHERE LockSN='{sSafeLSN}' AND Status<>'NARC' AND {flgs}) ORDER BY StatusID DESC"
         Using rs1 = db.ExecuteQuery(sqlText)
 
             ' Every path in this block returns, so HandleErr is reached only through an error.
@@ -699,6 +723,8 @@ HandleErr:
         Return lastFound
 errorHandler:
         LogThisIDE("In GetLastNote: " & Err.Number & " " & Err.Description, "", True, "ERROR")
+        On Error Resume Next
+        rs.Close()
         Return "ERROR"
     End Function
 
@@ -836,6 +862,7 @@ errorHandler:
         Exit Sub
 errorHandler:
         Me.Cursor = Cursors.Default
+        bMidFill = False
         MsgBox6(Err.Number & " " & Err.Description, vbExclamation, "In FillList")
         LogThisIDE("In FillList:  " & Err.Number & " " & Err.Description, "", True, "ERROR")
         Exit Sub
@@ -966,9 +993,9 @@ errorHandler:
             sLastSelected = lstEx(Index).GetRow(idx)(0)
             lstEx(Index).Appearance.FocusedRow.ForeColor = System.Drawing.SystemColors.Window      'LEAVE IT IN, IT BREAKS OTHERWISE!!!
             If lstEx(Index).GetRow(idx)(statCol) = "NO" Then
-                lstEx(Index).Appearance.FocusedRow.BackColor = System.Drawing.Color.FromArgb(187)
+                lstEx(Index).Appearance.FocusedRow.BackColor = System.Drawing.ColorTranslator.FromOle(187)
             Else
-                lstEx(Index).Appearance.FocusedRow.BackColor = System.Drawing.Color.FromArgb(48640)
+                lstEx(Index).Appearance.FocusedRow.BackColor = System.Drawing.ColorTranslator.FromOle(48640)
             End If
             If Index = 0 Then                   'TEMPERATURE GRAPH
                 ' Index 6 is the last non-compliance column of list 0. "Never" or the no-data
