@@ -287,10 +287,12 @@ Partial Friend Class frmDayTime
             End If
 
         Catch ex As Exception
-            ' If the query returns no row or a field cannot be read, the exception is only logged.
-            ' By then the screen is cleared and PendingGroupID already holds the new group, while
-            ' PendingDTRID keeps its earlier value.
+            ' If the query returns no row or a field cannot be read, the exception is logged, the
+            ' node is unchecked again, no group is left pending and the user is told.
             LogThisIDE(ex)
+            LockUserForm.PendingGroupID = 0
+            e.Node.Checked = False
+            Helpers.FormHelper.ModalMsgError("The hours for this group could not be loaded.")
         End Try
 
     End Sub
