@@ -86,8 +86,8 @@ Partial Friend Class frmDayTime
             ' is treated the same way.
             If GroupSelect = "" Then
                 Msg = "You must check one group from the list!"
-            ElseIf FormHelper.ModalYesNo(String.Format("If you proceed, " & LockUserForm.txtUserName.Text & " will only have " &
-                    "access to locks to which group " & GroupSelect & " has access, and only at the times defined by this " & "group." & vbCrLf & vbCrLf & "Do you want to proceed?")) <> DialogResult.Yes Then
+            ElseIf FormHelper.ModalYesNo(String.Format("If you proceed, {0} will only have " &
+                    "access to locks to which group {1} has access, and only at the times defined by this " & "group." & vbCrLf & vbCrLf & "Do you want to proceed?", LockUserForm.txtUserName.Text, GroupSelect)) <> DialogResult.Yes Then
                 Msg = "Changes have not been stored."
             End If
 
