@@ -239,8 +239,8 @@ Partial Friend Class frmMsgRecipConfig
 	End Sub
 
 	''' <summary>
-	''' Exit Function before any Return hands back the Boolean default, so only the final Return
-	''' False and the Return True after a caught error set the result explicitly.
+	''' Exit Function hands back the Boolean default False. Any difference from the stored rows
+	''' returns True, as does a caught error.
 	''' </summary>
 	Private Function FormChanged() As Boolean
 		Dim rs1 As New ADORecordset
@@ -255,13 +255,13 @@ Partial Friend Class frmMsgRecipConfig
 					 ADOCursorTypeEnum.adOpenStatic, ADOLockTypeEnum.adLockReadOnly)
 
 			With rs1
-				If .EOF Then Exit Function
+				If .EOF Then .Close() : Exit Function
 
-				If Trim$(txtRecipName.Text) <> .Fields("RecipName").Value Then Exit Function
-				If optLevel(CShort(.Fields("NotifyLevel").Value) - 1).Value = False Then Exit Function
-				If (chkGlobal.Value = VBRUN.CheckBoxConstants.vbChecked) <> .Fields("Global").Value Then Exit Function
-				If Trim$(rtbNotes.Text) <> .Fields("Notes").Value Then Exit Function
-				If .Fields("Availability").Value <> MakeAvailableString() Then Exit Function
+				If Trim$(txtRecipName.Text) <> .Fields("RecipName").Value Then .Close() : Return True
+				If optLevel(CShort(.Fields("NotifyLevel").Value) - 1).Value = False Then .Close() : Return True
+				If (chkGlobal.Value = VBRUN.CheckBoxConstants.vbChecked) <> .Fields("Global").Value Then .Close() : Return True
+				If Trim$(rtbNotes.Text) <> .Fields("Notes").Value Then .Close() : Return True
+				If .Fields("Availability").Value <> MakeAvailableString() Then .Close() : Return True
 				.Close()
 			End With
 			rs1 = Nothing
@@ -274,24 +274,24 @@ Partial Friend Class frmMsgRecipConfig
 				Select Case UCase(rs2.Fields("DeviceType").Value)
 					Case "Email".ToUpper
 						If chkEmail.Value <> act Or
-							txtEmail.Text <> rs2.Fields("DeviceNumber").Value Then Exit Function
+							txtEmail.Text <> rs2.Fields("DeviceNumber").Value Then rs2.Close() : Return True
 						' The bits record which stored channels were seen: 1 Email, 2 SMS, 4 Vox1,
 						' 8 Vox2. For example, rows for Email and Vox2 give chk = 9.
 						chk = CByte(chk Or 1)
 
 					Case "SMS".ToUpper
 						If chkSMS.Value <> act Or
-							txtSMSnum.Text <> Mid$(rs2.Fields("DeviceNumber").Value, 2) Then Exit Function
+							txtSMSnum.Text <> Mid$(rs2.Fields("DeviceNumber").Value, 2) Then rs2.Close() : Return True
 						chk = CByte(chk Or 2)
 
 					Case "Vox1".ToUpper
 						If chkVoice1.Value <> act Or
-							txtVoiceNum1.Text <> Mid$(rs2.Fields("DeviceNumber").Value, 2) Then Exit Function
+							txtVoiceNum1.Text <> Mid$(rs2.Fields("DeviceNumber").Value, 2) Then rs2.Close() : Return True
 						chk = CByte(chk Or 4)
 
 					Case "Vox2".ToUpper
 						If chkVoice2.Value <> act Or
-							txtVoiceNum2.Text <> Mid$(rs2.Fields("DeviceNumber").Value, 2) Then Exit Function
+							txtVoiceNum2.Text <> Mid$(rs2.Fields("DeviceNumber").Value, 2) Then rs2.Close() : Return True
 						chk = CByte(chk Or 8)
 				End Select
 				rs2.MoveNext()
@@ -300,10 +300,10 @@ Partial Friend Class frmMsgRecipConfig
 			rs2 = Nothing
 
 			' make sure all 4 were handled-otherwise, something's changed
-			If (chk And 1) = 0 Then If Trim$(txtEmail.Text) <> "" Then Exit Function
-			If (chk And 2) = 0 Then If Trim$(txtSMSnum.Text) <> "" Then Exit Function
-			If (chk And 4) = 0 Then If Trim$(txtVoiceNum1.Text) <> "" Then Exit Function
-			If (chk And 8) = 0 Then If Trim$(txtVoiceNum2.Text) <> "" Then Exit Function
+			If (chk And 1) = 0 Then If Trim$(txtEmail.Text) <> "" Then Return True
+			If (chk And 2) = 0 Then If Trim$(txtSMSnum.Text) <> "" Then Return True
+			If (chk And 4) = 0 Then If Trim$(txtVoiceNum1.Text) <> "" Then Return True
+			If (chk And 8) = 0 Then If Trim$(txtVoiceNum2.Text) <> "" Then Return True
 
 			Return False
 		Catch ex As Exception
@@ -352,6 +352,7 @@ Partial Friend Class frmMsgRecipConfig
 				rs.MoveNext()
 			Loop
 		End If
+		rs.Close()
 
 		' Clears the selection that adding items leaves on the first row. The Count check keeps
 		' SelectedItem from being read on an empty list.
