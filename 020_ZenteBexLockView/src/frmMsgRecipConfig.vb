@@ -263,7 +263,7 @@ Partial Friend Class frmMsgRecipConfig
                         ' PM. Past midnight it wraps: 1320 + 180 = 1500, minus 1440 gives 60,
                         ' shown as 01:00 AM.
                         tempSHour = CShort(Mid(times, intPlace + 6, 4)) + intAccessVal
-                        If tempSHour > 1440 Then tempSHour = tempSHour - 1440
+                        If tempSHour >= 1440 Then tempSHour = tempSHour - 1440
                         tempIHour = CShort(tempSHour \ 60)
                         remMin = CShort(tempSHour Mod 60)
                         If tempIHour > 11 Then
