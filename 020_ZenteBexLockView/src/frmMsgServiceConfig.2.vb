@@ -258,7 +258,7 @@ Partial Friend Class frmMsgServiceConfig
                 ' Walks the list from last to first. Each Find restarts at the first record, and
                 ' EOF afterwards means the item has no row for this report.
                 Do While i > 0
-                    rst.Find(String.Format("Lockname = '{0}'", lstLocks.List(i - 1)), 0, ADOSearchDirectionEnum.adSearchForward, CType(ADOBookmarkEnum.adBookmarkFirst, Object))
+                    rst.Find(String.Format("Lockname = '{0}'", CStr(lstLocks.List(i - 1)).Replace("'", "''")), 0, ADOSearchDirectionEnum.adSearchForward, CType(ADOBookmarkEnum.adBookmarkFirst, Object))
                     If Not rst.EOF Then
                         lstLocks.Selected(i - 1) = True
                     End If
