@@ -202,7 +202,13 @@ Partial Friend Class frmMsgServiceConfig
                         ' the month's last day. Example: 10 April, TargetDay 31 (dayFound 32),
                         ' maxDay 30, gap 20, giving 30 April.
                         If dayFound > maxDay Then gap = maxDay - tmDayOrDOW
-                        tm2 = DateAdd6("d", gap, tm1)
+                        If gap = 0 AndAlso afterNow Then
+                            ' Clamped to today and the hour has passed, so use the target day of
+                            ' next month, again clamped to that month's last day.
+                            tm2 = DateSerial(Year(tm1), Month(tm1) + 1, Math.Min(dayFound, DateAndTime.Day(DateSerial(Year(tm1), Month(tm1) + 2, 0))))
+                        Else
+                            tm2 = DateAdd6("d", gap, tm1)
+                        End If
                     End If
                 End If
                 ' tm2 holds only a date at this point, so adding TargetTime hours gives the due
