@@ -188,6 +188,7 @@ Partial Friend Class frmMsgServiceConfig
 
                 rs.MoveNext()
             End While
+            rs.Close()
 
         Catch ex As Exception
             ModalMsgError(ex)
@@ -443,7 +444,7 @@ Partial Friend Class frmMsgServiceConfig
                     item = CStr(rs.Fields.Item("RecipName").Value())
                     If CBool(rs.Fields.Item("Global").Value()) Then item = item + " *Global"
                     ' The name column is padded to 40 characters, e.g. "Bob" (3) gets 37 spaces.
-                    s = item & Space(38 - item.Length + 2)
+                    s = item & Space(Math.Max(0, 38 - item.Length + 2))
 
                     rsDev.Open("SELECT DeviceType FROM RecipDevice WHERE DeviceActive=1 AND RecipID=" & rs.Fields.Item("RecipID").Value(), db, ADOCursorTypeEnum.adOpenStatic, ADOLockTypeEnum.adLockReadOnly)
                     devices.Clear()
@@ -465,7 +466,7 @@ Partial Friend Class frmMsgServiceConfig
                     item = String.Join(",", devices)
                     ' The device column ends at character 63. For example, with s at 40 and item
                     ' "SMS,Email" (9), it adds 61-49+2 = 14 spaces.
-                    s = s & item & Space(61 - (s.Length + item.Length) + 2)
+                    s = s & item & Space(Math.Max(0, 61 - (s.Length + item.Length) + 2))
 
                     ' first make a string to PRESENT the contact data on the screen                    
                     notifyof = MakeNotifyOfList(CStr(rs.Fields.Item("NotifyOf").Value()))
@@ -482,6 +483,7 @@ Partial Friend Class frmMsgServiceConfig
                     rs.MoveNext()
                 End While
             End If
+            rs.Close()
         Catch ex As Exception
             ModalMsgError(ex)
         End Try
