@@ -2296,7 +2296,7 @@ Partial Friend Class frmMsgServiceConfig
 		'
 		'frmMsgServiceConfig
 		'
-		Me.AcceptButton = Me.cmdCancel
+		Me.AcceptButton = Me.cmdSave
 		Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
 		Me.BorderStyle = DorteTia.VB6Library.VBRUN.FormBorderStyleConstants.vbFixedDialog
