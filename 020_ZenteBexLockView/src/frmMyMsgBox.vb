@@ -46,7 +46,7 @@ Partial Friend Class frmMyMsgBox
     Private Sub DoShowNoMore()
         If chkNoMore.Checked Then
             ' This runs only for Yes/OK, and only when the box is checked.
-            Db.ExecuteSqlNonQuery("DELETE FROM DbKeys WHERE DbKeyValue like '%" & Replace(Caption, "'", "''") & "'")
+            Db.ExecuteSqlNonQuery("DELETE FROM DbKeys WHERE DbKeyName <> 'DbAlertMsgBox' AND DbKeyValue like '%" & Replace(Caption, "'", "''") & "'")
         End If
     End Sub
     '> Called from: cmd_Click
@@ -103,9 +103,9 @@ Partial Friend Class frmMyMsgBox
 
             ' set Yes/no command buttons, Btn 1 is the only button: center it:
             If CInt(msgParams(1)) = 2 Then 'vbyesno
-                cmd(2).Caption = "Cancel"
-                cmd(2).Visible = True
-                cmd(2).Left = (Me.Width - cmd(2).Width) \ 2
+                cmd(1).Caption = "Cancel"
+                cmd(1).Visible = True
+                cmd(1).Left = (Me.Width - cmd(1).Width) \ 2
             Else
                 cmd(0).Caption = "OK"
                 cmd(0).Visible = True
