@@ -249,7 +249,13 @@ Partial Public Class frmNarcId
         Handles _
         GridViewContainers.ValidateRow
 
-        Dim aka As String = (TryCast(sender, GridView).GetRowCellValue(e.RowHandle, GridContainersName)).Trim
+        Dim aka As String = Convert.ToString(TryCast(sender, GridView).GetRowCellValue(e.RowHandle, GridContainersName)).Trim
+        Dim editedRow = TryCast(TryCast(sender, GridView).GetRow(e.RowHandle), ZenteBex.lvupdate.Models.ContextSQL.Container)
+        If editedRow IsNot Nothing Then
+            Dim entry = _dbContext.Entry(editedRow)
+            If entry.State <> EntityState.Added AndAlso entry.State <> EntityState.Detached AndAlso
+                Convert.ToString(entry.OriginalValues("ContainerName")).Trim = aka Then Return
+        End If
 
         ' A separate context checks only saved rows, not pending changes held in _dbContext. Any
         ' saved container with the trimmed name makes the row invalid.
@@ -289,6 +295,7 @@ Partial Public Class frmNarcId
         Next
         ' Deleting from the highest handle down keeps the remaining handles valid. For rows 2 and
         ' 5, deleting 2 first would shift row 5 to 4.
+        indexList.Sort()
         indexList.Reverse()
 
         Dim msg = $"Delete {String.Join(", ", dList)}?"
