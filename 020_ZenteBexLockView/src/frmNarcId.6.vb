@@ -29,9 +29,9 @@ Partial Public Class frmNarcId
 
             gcDrugTagEditor.DataSource = _bsDrugs
 
-            ' This Async Sub returns at its first Await, so the lookup editors are attached after
-            ' the drug types and containers finish loading.
-            AddLookupColumnsDrugTag()
+            ' Awaited so the lookup editors are attached once the drug types and containers finish
+            ' loading.
+            Await AddLookupColumnsDrugTag()
             HideColumn("Deleted", gvDrugTagEditor)
             HideColumn("EPC", gvDrugTagEditor)
 
@@ -52,7 +52,7 @@ Partial Public Class frmNarcId
         End Try
     End Sub
 
-    Private Async Sub AddLookupColumnsDrugTag()
+    Private Async Function AddLookupColumnsDrugTag() As Task
         Dim rilueDrugType = New RepositoryItemLookUpEdit
         With rilueDrugType
             .ReadOnly = True
@@ -83,7 +83,7 @@ Partial Public Class frmNarcId
         gvDrugTagEditor.Columns("ContainerID").ColumnEdit = rilueContainer
         gvDrugTagEditor.Columns("ContainerID").Caption = "Container"
 
-    End Sub
+    End Function
 
     Private Async Sub CommitDrugChanges()
         Try
