@@ -32,7 +32,7 @@ Public Class frmNarcIdDrugBatchEdit
                 ' An empty lookup converts to 0, so only a positive container ID changes anything.
                 If containerID > 0 Then
                     containerEnt = _dbContext.Containers.Find(containerID)
-                    If drug.Container IsNot Nothing Then
+                    If drug.Container Is Nothing Then
                         drug.ContainerID = containerID
                     Else
                         If drug.ContainerID = containerID Then
