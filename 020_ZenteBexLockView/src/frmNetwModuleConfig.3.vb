@@ -232,6 +232,8 @@ Partial Friend Class frmNetwModuleConfig
 
         Catch ex As Exception
             ModalMsgError(ex)
+        Finally
+            If tmpstr IsNot Nothing Then tmpstr.Close()
         End Try
 
     End Function
@@ -298,9 +300,13 @@ Partial Friend Class frmNetwModuleConfig
                             Exit Do
                         Else    'FormatFileToString
                             ' -----------------------------------------[invalid format]
+                            stream.Close()
+                            stream = Nothing
                             cdlg1.FileName = ""
                         End If   'FormatFileToString
                     Else   'AtEndOfStream
+                        stream.Close()
+                        stream = Nothing
                         MsgBox6("The file you selected is empty! Please select a PEM formatted file.", MsgBoxStyle.Exclamation, "EMPTY File")
                         cdlg1.FileName = ""
                     End If   'AtEndOfStream
@@ -316,6 +322,7 @@ Partial Friend Class frmNetwModuleConfig
         Exit Function
 
 EH:
+        If stream IsNot Nothing Then stream.Close()
         If Err.Number <> 32755 Then   'cancel button pushed
             MsgBox6(Err.Number & " " & Err.Description, MsgBoxStyle.Exclamation, "In LoadCertFile")
         End If   'Err.Number
@@ -388,8 +395,10 @@ EH:
 
                 ElseIf GetCertAction(certitem) = CertActionType.catClearCert Then
                     SQLstr = String.Format("UPDATE LANMRU SET {0} = '', {1} = ''  WHERE RecordType = '{2}'", tmpFext, tmpCext, _mruRecType)
+                Else
+                    SQLstr = ""
                 End If   'GetCertAction
-                db.ExecuteSqlNonQuery(SQLstr)
+                If SQLstr <> "" Then db.ExecuteSqlNonQuery(SQLstr)
             Next idx   'num certs
 
         Catch ex As Exception
