@@ -161,8 +161,8 @@ Partial Friend Class frmNetwModuleConfig
             Return ParseVal(response, ValType.Ascii, 3, 0)
         End If
 
-        ' On an error response the raw response text is returned instead of an empty string.
-        Return response
+        ' On an error response an empty string is returned.
+        Return ""
     End Function
 
     Private Sub DoUpgradeFW()
@@ -232,7 +232,7 @@ Partial Friend Class frmNetwModuleConfig
                            $"The update process may take several minutes to complete.{Environment.NewLine}" &
                            $"{Environment.NewLine}Would you like to update this module's firmware now?"
 
-                        If ((FormHelper.ModalMsgInfo(fwString)) = Windows.Forms.DialogResult.Yes) Then
+                        If ((FormHelper.ModalYesNo(fwString)) = Windows.Forms.DialogResult.Yes) Then
                             UpdateConnOneFW()
                         End If
 
