@@ -59,11 +59,12 @@ Partial Friend Class frmNetwModuleConfig
                     If iLast >= 0 Then 'save greatest response level
                         iCount = 0
                         iRfuResponseLevel = 0
-                        ' SetRfuLevel overwrites the level for every line it recognises, so the
-                        ' last recognised line sets the final value. Lines it does not recognise
-                        ' leave the level as it was.
+                        ' Each line is rated on its own and the greatest level is kept. Lines
+                        ' SetRfuLevel does not recognise rate 0.
                         While iCount <= iLast
-                            Call SetRfuLevel(sSplit(iCount), iRfuResponseLevel)
+                            Dim iLineLevel As Short = 0
+                            Call SetRfuLevel(sSplit(iCount), iLineLevel)
+                            If iLineLevel > iRfuResponseLevel Then iRfuResponseLevel = iLineLevel
                             iCount += 1
                         End While
                         LogThis("   iRfuResponseLevel set to " & iRfuResponseLevel)
@@ -274,8 +275,8 @@ L5:
     End Sub
 
     Private Sub ShowMostRecentConfig()
+        Dim rs As New ADORecordset
         Try
-            Dim rs As New ADORecordset
             Dim sSecurityType As String = ""
             Dim iIdx As Short
             Dim jcol As New jCollection
@@ -343,7 +344,7 @@ L5:
                             ' recordset still holds the old value. The next read takes the first
                             ' branch, and the domain remains only inside the username shown here.
                             db.ExecuteSqlNonQuery("UPDATE LANMRU SET RadiusDomain='' WHERE RecordType='" & Replace(_mruRecType, "'", "''") & "'")
-                            txtRadiusUname.Text = (rs.Fields.Item("RadiusDomain").Value & " \" & rs.Fields.Item("RadiusUname").Value)
+                            txtRadiusUname.Text = (rs.Fields.Item("RadiusDomain").Value & "\" & rs.Fields.Item("RadiusUname").Value)
                         End If
                         txtRadiusUPW.Text = decodeString(rs.Fields.Item("RadiusUPW").Value & vbNullString)
                         'When the radius authentication connection spans across ethernet cable, then you need a valid certificate loading on the Lock.
@@ -404,6 +405,7 @@ L5:
             lblDisplayInfo.Caption = "ERROR Retrieving Settings"
             FormHelper.ModalMsgError(ex)
         Finally
+            If rs.State <> 0 Then rs.Close()
             EnableForm(True)
         End Try
     End Sub
