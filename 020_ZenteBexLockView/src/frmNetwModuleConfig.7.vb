@@ -568,6 +568,8 @@ Partial Friend Class frmNetwModuleConfig
                             Else
                                 optSecuritytype(4).Value = True     '2=WPA2
                             End If
+                        Else
+                            msg &= vbCrLf & "Failed at command " & aryParam(rptr)
                         End If
                     Else
                         msg &= vbCrLf & "Failed to complete command " & aryParam(rptr)
