@@ -157,7 +157,7 @@ Partial Friend Class frmNetwModuleConfig
         Dim ret As Boolean
         Dim strLen As Short = CShort(Len6(str))
 
-        Do While i < strLen And Not ret 'IE *****19**
+        Do While i <= strLen And Not ret 'IE *****19**
             If Mid(str, i, 1) <> "*" Then
                 ret = True
             End If
