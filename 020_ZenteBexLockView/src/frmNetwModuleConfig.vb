@@ -73,7 +73,10 @@ Partial Friend Class frmNetwModuleConfig : Inherits VB6Form
                     If Val(txtSubIP(i).Text) > 253 Then
                         Throw New Exception("The last byte of the Subnet Mask cannot be greater than 253.")
                     End If
-                ElseIf i > 1 AndAlso txtSubIP(i - 1).Text < txtSubIP(i).Text Then
+                    If Val(txtSubIP(i - 1).Text) < Val(txtSubIP(i).Text) Then
+                        Throw New Exception("A lesser byte cannot precede a larger byte in the Subnet Mask.")
+                    End If
+                ElseIf i > 1 AndAlso Val(txtSubIP(i - 1).Text) < Val(txtSubIP(i).Text) Then
                     Throw New Exception("A lesser byte cannot precede a larger byte in the Subnet Mask.")
                 End If
                 If Val(txtSubIP(i).Text) > 0 And Val(txtSubIP(i).Text) < 255 Then
