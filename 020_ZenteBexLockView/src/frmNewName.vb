@@ -11,6 +11,7 @@ Inherits VB6Form
     Dim _sumOfHeights As Integer
     Dim _heightScale As Integer
     Dim _visibleHeight As Integer
+    Dim _rowsLoaded As Boolean
 
     ''' <summary>
     ''' The VB6 library is initialized before any instance of this form is built.
@@ -55,11 +56,11 @@ Inherits VB6Form
             txtNewName(0).Text = Trim(txtNewName(0).Text)
             While i < txtNewName.Count And saveOk
                 txtNewName(i).Text = Trim(txtNewName(i).Text)
-                j = i - 1
+                j = 0
 
                 If txtNewName(i).Text <> "" Then
 
-                    ' Each non-blank name is compared with the name in the row directly above it.
+                    ' Each non-blank name is compared with the names in all rows above it.
                     While j < i And saveOk
                         If txtNewName(i).Text = txtNewName(j).Text Then
                             ModalMsgError("You have duplicate entries; please correct the situation.")
@@ -81,8 +82,8 @@ Inherits VB6Form
                     i = i + 1
                 End While
             Else
-                ' On a duplicate the inner loop exits before j advances, so j is the row above the
-                ' duplicate. For example, if rows 2 and 3 match, j is 2 and focus goes to row 2.
+                ' On a duplicate the inner loop exits before j advances, so j is the earlier row with
+                ' the same name. For example, if rows 1 and 3 match, j is 1 and focus goes to row 1.
                 i = j
             End If
 
@@ -113,10 +114,10 @@ Inherits VB6Form
                 RefreshFrmRwTab("1")
                 RefreshFrmLuTab("")
                 ModalMsgInfo("User name update(s) were successful.")
+                Unload6(Me)
             End If
         Catch ex As Exception
             ModalMsgError(ex)
-        Finally
             Unload6(Me)
         End Try
     End Sub
@@ -132,7 +133,7 @@ Inherits VB6Form
             While i < txtNewName.Count And saveOk
                 txtNewName(i).Text = Trim(txtNewName(i).Text)
                 If txtNewName(i).Text <> "" Then
-                    j = i - 1
+                    j = 0
                     While j < i And saveOk
                         If txtNewName(i).Text = txtNewName(j).Text Then
                             ModalMsgError("You have duplicate entries; please correct the situation.")
@@ -152,7 +153,7 @@ Inherits VB6Form
                     i = i + 1
                 End While
             Else
-                ' On a duplicate, j is the row above the duplicate, and that row gets focus.
+                ' On a duplicate, j is the earlier row with the same name, and that row gets focus.
                 i = j
 
             End If
@@ -202,6 +203,7 @@ Inherits VB6Form
 
         Catch ex As Exception
             LogThisIDE(ex)
+            ModalMsgError(ex)
         Finally
             ' This releases the last lockSN used, or "" if no row was renamed.
             DropDbLock(lockSN)
@@ -257,6 +259,8 @@ Inherits VB6Form
         Dim i As Short
 
         Try
+            If _rowsLoaded Then Exit Sub
+            _rowsLoaded = True
             If Me.Tag = "User" Then
                 ' Placeholder names start with '$'. Deleted users are excluded.
                 sqlStr = "SELECT * FROM UserDef WHERE UserName LIKE '$%' AND DELETED=0"
