@@ -10,6 +10,7 @@ Partial Friend Class frmNotesReqd
     Private lSumOfHeights As Integer
     Private lMyHeightScaleHeightDiff As Integer
     Private lVisibleHeight As Integer
+    Private bRowsLoaded As Boolean
     ''' <summary>
     ''' Vertical distance between rows, in the form's scale units. For example, 4 rows give a
     ''' picture height of 7200.
@@ -91,6 +92,8 @@ L0:
         Dim rs As New ADORecordset
         Dim sSQL As String = ""
         On Error GoTo L0
+        If bRowsLoaded Then Exit Sub
+        bRowsLoaded = True
 
         Dim iRecCnt As Integer
 
