@@ -269,6 +269,44 @@ Public Class NarcIdTests
         Assert.Contains(listed, Function(r) r.Contains(TagA))
     End Sub
 
+    ''' <summary>Batch Edit with a container chosen for drugs that have another one: each change is
+    ''' asked before it is saved.</summary>
+    <Fact>
+    Public Sub BatchEditAsksBeforeItChangesADrugsContainer()
+        PutInDrugs()
+        Sql("DELETE FROM Containers WHERE ContainerName LIKE 'H-nid box%'; INSERT INTO Containers (ContainerName, Deleted) VALUES ('H-nid box 1', 0), ('H-nid box 2', 0)")
+        Dim box1 = CInt(Sql("SELECT ID FROM Containers WHERE ContainerName = 'H-nid box 1'")), box2 = CInt(Sql("SELECT ID FROM Containers WHERE ContainerName = 'H-nid box 2'"))
+        Sql("UPDATE Drugs SET ContainerID = @p0 WHERE TagNumber IN (@p1, @p2)", box1, TagA, TagB)
+        Dim done = False, ticks = 0
+        Try
+            Dim closed = InNarcId(Sub(f)
+                                      f.btnBatchEdit.PerformClick()
+                                      Pump(1)
+                                  End Sub,
+                                  Function(x)
+                                      Dim b = TryCast(x, frmNarcIdDrugBatchEdit)
+                                      If b Is Nothing Then Return False
+                                      ticks += 1
+                                      If ticks > 20 Then b.Close()
+                                      If done OrElse b.gvDrugs.LocateByValue("TagNumber", TagB) < 0 Then Return True
+                                      done = True
+                                      Dim grid = FindAll(b.gcDrugs).OfType(Of DataGridView)().Single()
+                                      grid.ClearSelection()
+                                      For Each t In {TagA, TagB}
+                                          grid.Rows(b.gvDrugs.LocateByValue("TagNumber", t)).Selected = True
+                                      Next
+                                      b.ctrlContainer.EditValue = box2
+                                      b.BeginInvoke(Sub() b.btnOk.PerformClick())
+                                      Return True
+                                  End Function)
+            Assert.Equal(2, closed.Where(Function(s) s.Contains("Do you want to change 'container'") AndAlso s.Contains("from 'H-nid box 1' to 'H-nid box 2'")).Count())
+            Assert.Equal(2, CInt(Sql("SELECT COUNT(*) FROM Drugs WHERE TagNumber IN (@p0, @p1) AND ContainerID = @p2", TagA, TagB, box2)))
+        Finally
+            TakeOutDrugs()
+            Sql("DELETE FROM Containers WHERE ContainerName LIKE 'H-nid box%'")
+        End Try
+    End Sub
+
     ''' <summary>The Last Known Location link lists the selected drug's logs with the cabinet's place.</summary>
     <Fact>
     Public Sub LastKnownLocationListsTheDrugsLogs()
