@@ -90,6 +90,52 @@ Public Class NotifierSettingsTests
         Assert.DoesNotContain(listed.Split(CChar(vbLf)), Function(s) s.StartsWith("H-n "))
     End Sub
 
+    ''' <summary>The operator opens a responder with Edit, changes its name and clicks Close: LockView
+    ''' asks whether to save the change (No keeps the stored name).</summary>
+    <Fact>
+    Public Sub ResponderRenamedAndClosedIsAskedToSave()
+        Sql("DELETE FROM Recipients WHERE RecipName LIKE @n", "H-notify edit%")
+        Dim id = CInt(Sql("INSERT INTO Recipients (RecipName, Availability, Notes, NotifyLevel, NotifyOf) VALUES (@n, '', '', 1, ''); SELECT @@IDENTITY", "H-notify edit"))
+        Dim stage = 0, asked = False
+        Try
+            LockViewSession.WithModalsClosed(
+                Sub()
+                    Dim m = LogIn()
+                    m.mnuAlert.PerformClick()
+                    m.Close()
+                End Sub,
+                Function(f)
+                    Dim cfg = TryCast(f, frmMsgServiceConfig)
+                    If cfg IsNot Nothing Then
+                        If Activated(cfg) Then Return True
+                        If stage = 0 Then
+                            stage = 1
+                            cfg.lstRecipients.ListIndex = Enumerable.Range(0, cfg.lstRecipients.ListCount).First(Function(i) cfg.lstRecipients.ItemData(i) = id)
+                            ClickLater(cfg, cfg.cmdEditResponder)
+                        End If
+                        If stage = 2 AndAlso Not Application.OpenForms.OfType(Of frmMsgRecipConfig)().Any() Then stage = 3 : ClickLater(cfg, cfg.cmdExit)
+                        Return True
+                    End If
+                    Dim rc = TryCast(f, frmMsgRecipConfig)
+                    If rc IsNot Nothing Then
+                        If Activated(rc) Then Return True
+                        If stage = 1 Then stage = 2 : rc.txtRecipName.Text = "H-notify edited" : ClickLater(rc, rc.cmdClose)
+                        Return True
+                    End If
+                    If stage = 2 AndAlso f.Text = "Save Before Exit?" Then
+                        If Not asked Then asked = True : ClickLater(f, f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No"))
+                        Return True
+                    End If
+                    Return False
+                End Function)
+            Assert.Equal(3, stage)
+            Assert.True(asked)
+            Assert.Equal("H-notify edit", Sql("SELECT RecipName FROM Recipients WHERE RecipID = @n", CStr(id)))
+        Finally
+            Sql("DELETE FROM Recipients WHERE RecipName LIKE @n", "H-notify edit%")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SmtpServerIsSavedWithoutAnSmsProvider()
         ' The providers as an installed database holds them: the rows of the program's schema script.
