@@ -90,50 +90,71 @@ Public Class NotifierSettingsTests
         Assert.DoesNotContain(listed.Split(CChar(vbLf)), Function(s) s.StartsWith("H-n "))
     End Sub
 
+    ''' <summary>Opens the Notifier settings, selects the responder id, clicks Edit, runs work in its window
+    ''' and clicks Close (a save question answered No); then Exit. Returns whether the question came.</summary>
+    Private Function EditResponder(id As Integer, work As Action(Of frmMsgRecipConfig)) As Boolean
+        Dim stage = 0, asked = False
+        LockViewSession.WithModalsClosed(
+            Sub()
+                Dim m = LogIn()
+                m.mnuAlert.PerformClick()
+                m.Close()
+            End Sub,
+            Function(f)
+                Dim cfg = TryCast(f, frmMsgServiceConfig)
+                If cfg IsNot Nothing Then
+                    If Activated(cfg) Then Return True
+                    If stage = 0 Then
+                        stage = 1
+                        cfg.lstRecipients.ListIndex = Enumerable.Range(0, cfg.lstRecipients.ListCount).First(Function(i) cfg.lstRecipients.ItemData(i) = id)
+                        ClickLater(cfg, cfg.cmdEditResponder)
+                    End If
+                    If stage = 2 AndAlso Not Application.OpenForms.OfType(Of frmMsgRecipConfig)().Any() Then stage = 3 : ClickLater(cfg, cfg.cmdExit)
+                    Return True
+                End If
+                Dim rc = TryCast(f, frmMsgRecipConfig)
+                If rc IsNot Nothing Then
+                    If Activated(rc) Then Return True
+                    If stage = 1 Then stage = 2 : work(rc) : ClickLater(rc, rc.cmdClose)
+                    Return True
+                End If
+                If stage = 2 AndAlso f.Text = "Save Before Exit?" Then
+                    If Not asked Then asked = True : ClickLater(f, f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No"))
+                    Return True
+                End If
+                Return False
+            End Function)
+        Assert.Equal(3, stage)
+        Return asked
+    End Function
+
     ''' <summary>The operator opens a responder with Edit, changes its name and clicks Close: LockView
     ''' asks whether to save the change (No keeps the stored name).</summary>
     <Fact>
     Public Sub ResponderRenamedAndClosedIsAskedToSave()
         Sql("DELETE FROM Recipients WHERE RecipName LIKE @n", "H-notify edit%")
         Dim id = CInt(Sql("INSERT INTO Recipients (RecipName, Availability, Notes, NotifyLevel, NotifyOf) VALUES (@n, '', '', 1, ''); SELECT @@IDENTITY", "H-notify edit"))
-        Dim stage = 0, asked = False
         Try
-            LockViewSession.WithModalsClosed(
-                Sub()
-                    Dim m = LogIn()
-                    m.mnuAlert.PerformClick()
-                    m.Close()
-                End Sub,
-                Function(f)
-                    Dim cfg = TryCast(f, frmMsgServiceConfig)
-                    If cfg IsNot Nothing Then
-                        If Activated(cfg) Then Return True
-                        If stage = 0 Then
-                            stage = 1
-                            cfg.lstRecipients.ListIndex = Enumerable.Range(0, cfg.lstRecipients.ListCount).First(Function(i) cfg.lstRecipients.ItemData(i) = id)
-                            ClickLater(cfg, cfg.cmdEditResponder)
-                        End If
-                        If stage = 2 AndAlso Not Application.OpenForms.OfType(Of frmMsgRecipConfig)().Any() Then stage = 3 : ClickLater(cfg, cfg.cmdExit)
-                        Return True
-                    End If
-                    Dim rc = TryCast(f, frmMsgRecipConfig)
-                    If rc IsNot Nothing Then
-                        If Activated(rc) Then Return True
-                        If stage = 1 Then stage = 2 : rc.txtRecipName.Text = "H-notify edited" : ClickLater(rc, rc.cmdClose)
-                        Return True
-                    End If
-                    If stage = 2 AndAlso f.Text = "Save Before Exit?" Then
-                        If Not asked Then asked = True : ClickLater(f, f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "No"))
-                        Return True
-                    End If
-                    Return False
-                End Function)
-            Assert.Equal(3, stage)
-            Assert.True(asked)
+            Assert.True(EditResponder(id, Sub(rc) rc.txtRecipName.Text = "H-notify edited"))
             Assert.Equal("H-notify edit", Sql("SELECT RecipName FROM Recipients WHERE RecipID = @n", CStr(id)))
         Finally
             Sql("DELETE FROM Recipients WHERE RecipName LIKE @n", "H-notify edit%")
         End Try
+    End Sub
+
+    ''' <summary>A responder available on Sundays from 10:00 PM for 120 minutes, opened with Edit: the day
+    ''' ends at 12:00 AM (midnight).</summary>
+    <Fact>
+    Public Sub ResponderAvailableUntilMidnightShowsTwelveAm()
+        Sql("DELETE FROM Recipients WHERE RecipName LIKE @n", "H-notify edit%")
+        Dim id = CInt(Sql("INSERT INTO Recipients (RecipName, Availability, Notes, NotifyLevel, NotifyOf) VALUES (@n, 'D022000120D100001440D200001440D300001440D400001440D500001440D600001440', '', 1, ''); SELECT @@IDENTITY", "H-notify edit"))
+        Dim shown As String = Nothing
+        Try
+            EditResponder(id, Sub(rc) shown = rc.txtFromTime(0).Text & "-" & rc.txtToTime(0).Text)
+        Finally
+            Sql("DELETE FROM Recipients WHERE RecipName LIKE @n", "H-notify edit%")
+        End Try
+        Assert.Equal("10:00 PM-12:00 AM", shown)
     End Sub
 
     <Fact>
