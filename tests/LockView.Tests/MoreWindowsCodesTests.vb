@@ -23,11 +23,25 @@ Public Class MoreWindowsCodesTests
     ''' after the timer tick that found its window (a tick does not run inside another).</summary>
     Private Shared Sub ClickLater(f As Form, text As String)
         Dim b = AllControls(f).OfType(Of ButtonBase)().First(Function(x) x.Text.Replace("&", "") = text)
-        f.BeginInvoke(New Action(Sub() CObj(b).PerformClick()))
+        Later(f, Sub() CObj(b).PerformClick())
     End Sub
 
+    ''' <summary>Runs work on the message loop once the window takes input: while a modal window is
+    ''' over it (a message that a lock's sync puts up) it is disabled and a click on it is lost, so
+    ''' that message is closed first, as a user closes it before clicking on.</summary>
     Private Shared Sub Later(f As Form, work As Action)
-        f.BeginInvoke(work)
+        f.BeginInvoke(New Action(Sub()
+                                     If f.Enabled Then
+                                         work()
+                                         Return
+                                     End If
+                                     Dim t As New Timer With {.Interval = 200}
+                                     AddHandler t.Tick, Sub()
+                                                            t.Dispose()
+                                                            If Not f.IsDisposed Then Later(f, work)
+                                                        End Sub
+                                     t.Start()
+                                 End Sub))
     End Sub
 
     ''' <summary>The text a message box or an input box shows.</summary>
