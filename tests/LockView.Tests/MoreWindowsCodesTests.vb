@@ -143,12 +143,14 @@ Public Class MoreWindowsCodesTests
             "H-mwin-u2,Bo Two,H-mwin Co,774411,PIN,,,,Y,N,",
             "H-mwin-u3,Cy Three,H-mwin Co,12,PIN,,,,N,N,"})
         Dim messages As New List(Of String)
-        Dim browsed As Boolean
+        Dim browsed, denied As Boolean
         Dim closed = RunCodes({"XLTODB"},
             Function(f)
+                ' The queued message comes on frmMain's timer, its first pass or one 5.5 s on.
+                If f.Text = "Lock User Add Denied" Then denied = True : Return False
                 Dim ui = TryCast(f, frmUserImport)
                 If ui IsNot Nothing Then
-                    If FirstSeen(ui) Then Later(ui, AddressOf ui.cmdBrowse.PerformClick)
+                    If denied AndAlso FirstSeen(ui) Then Later(ui, AddressOf ui.cmdBrowse.PerformClick)
                     If Not browsed AndAlso ui.txtFilePathName.Text <> "" Then browsed = True : Later(ui, AddressOf ui.cmdOK.PerformClick)
                     Return True
                 End If
