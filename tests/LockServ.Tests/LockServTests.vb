@@ -530,16 +530,26 @@ Public Class LockServTests
                 Dim n As Integer = polls()
                 WaitFor(Function() polls() > n + 1, 60, msgs, seen)
                 ' Stored under the lock's database lock, as LockView's editor stores it (a sync's update of
-                ' the database from the lock holds it meanwhile).
+                ' the database from the lock holds it meanwhile), and stored again, as a user saves again, when
+                ' a sync that had found the lock unchanged wrote the lock's old value over it: lvupdate drops
+                ' LockServ's database lock before its finishing update takes its own.
                 Dim upd As New ZenteBex.lvupdate.clsUpdate
-                WaitFor(Function() upd.GetDbLock(ZenteBex.lvupdate.DBLOwner.LUPD_LOCKVIEW, sn), 30, msgs, seen)
-                Dim jc As New jCol
-                jc.ImportString(CStr(Scalar("SELECT JCObject FROM Locks WHERE LockSN=@@sn", sn)))
-                jc.qi("LockOpenTime").i = 12
-                DoSql("UPDATE Locks SET JCObject=@@p1 WHERE LockSN=@@sn", sn, jc.dumpString)
-                DoSql("UPDATE lsLocks SET UpdateTime=GETDATE() WHERE LockSN=@@sn AND RecordType=1", sn)
-                upd.DropDbLock(ZenteBex.lvupdate.DBLOwner.LUPD_LOCKVIEW, sn)
-                WaitFor(Function() ViewerLines("As read from lock").Contains("LockOpenTime = 12"), 120, msgs, seen)
+                Dim stored As Func(Of jCol) = Function()
+                                                  Dim jc As New jCol
+                                                  jc.ImportString(CStr(Scalar("SELECT JCObject FROM Locks WHERE LockSN=@@sn", sn)))
+                                                  Return jc
+                                              End Function
+                Dim shown As Func(Of Boolean) = Function() ViewerLines("As read from lock").Contains("LockOpenTime = 12")
+                Dim until As DateTime = DateTime.Now.AddSeconds(120)
+                Do
+                    WaitFor(Function() upd.GetDbLock(ZenteBex.lvupdate.DBLOwner.LUPD_LOCKVIEW, sn), 30, msgs, seen)
+                    Dim jc As jCol = stored()
+                    jc.qi("LockOpenTime").i = 12
+                    DoSql("UPDATE Locks SET JCObject=@@p1 WHERE LockSN=@@sn", sn, jc.dumpString)
+                    DoSql("UPDATE lsLocks SET UpdateTime=GETDATE() WHERE LockSN=@@sn AND RecordType=1", sn)
+                    upd.DropDbLock(ZenteBex.lvupdate.DBLOwner.LUPD_LOCKVIEW, sn)
+                    WaitFor(Function() shown() OrElse stored().qi("LockOpenTime").i <> 12, CInt(Math.Max(0, (until - DateTime.Now).TotalSeconds)), msgs, seen)
+                Loop Until shown() OrElse DateTime.Now > until
             End Sub)
         Assert.True(ViewerLines("As read from lock").Contains("LockOpenTime = 12"), "LockServ: " & seen.ToString)
         Assert.InRange(polls(), 4, Integer.MaxValue)
