@@ -12,6 +12,7 @@ Public Class ServerFixture
         probe.Start()
         Port = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
+        LockServTests.PointAtTestDatabase()
         Dim shown As New ManualResetEventSlim
         Dim t As New Thread(Sub()
                                 Dim f As New frmStart() With {.tcpPort = Port}
@@ -100,8 +101,10 @@ Public Class LockServTests
     ''' The DSN LockView5-Main as setup registers it (stubs/SqlServer/setup.sh with unixODBC, the SQL
     ''' Server stand-in on 127.0.0.1,14330, database LockView) and as LockView keeps it: its details in
     ''' the registry, its name and encoded password in Config.ini. 022's update reaches it through ODBC.
+    ''' Set once, before LockServ starts, as an install sets it: LockServ's threads read them all along,
+    ''' and under Mono a write of Config.ini while one of them reads it fails (a sharing violation).
     ''' </summary>
-    Private Shared Sub PointAtTestDatabase()
+    Friend Shared Sub PointAtTestDatabase()
         Using k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources")
             k.SetValue("LockView5-Main", "SQL Server")
         End Using
@@ -256,7 +259,6 @@ Public Class LockServTests
     ''' </summary>
     <Fact>
     Public Sub LockImageFromTheDatabaseShowsInTheQuerier()
-        PointAtTestDatabase()
         Dim sn As String = "00112233445566" & Guid.NewGuid.ToString("N").Substring(0, 2).ToUpper
         Dim pg As New clsNewFlash.memPage
         pg.setDat(Enumerable.Range(0, 64).Select(Function(i) CByte(i * 3 And 255)).ToArray)
@@ -291,7 +293,6 @@ Public Class LockServTests
     ''' </summary>
     <Fact>
     Public Sub ClassicLockLogsGoIntoTheDatabase()
-        PointAtTestDatabase()
         Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
         Dim sn As String = hexArr(snb)
         Dim lk As New clsMemLock(New UShort() {3, 4, 64, 80, 0, 1, 1, 1, 2, 1, 3, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0}, snb, New Byte(9) {})
@@ -336,7 +337,6 @@ Public Class LockServTests
     ''' </summary>
     <Fact>
     Public Sub LockWithoutLogEventsKeepsOneLogInfoRow()
-        PointAtTestDatabase()
         Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
         Dim sn As String = hexArr(snb)
         Dim lk As New clsMemLock(New UShort() {3, 4, 64, 80, 0, 1, 1, 1, 2, 1, 3, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0}, snb, New Byte(9) {})
@@ -357,7 +357,6 @@ Public Class LockServTests
     ''' </summary>
     <Fact>
     Public Sub SalfubScansTheStoredLocks()
-        PointAtTestDatabase()
         Dim sn As String = "00AA1133445566" & Guid.NewGuid.ToString("N").Substring(0, 2).ToUpper
         Try
             For Each page In {&H20000, &H20001, &H20002}
@@ -384,7 +383,6 @@ Public Class LockServTests
     ''' </summary>
     <Fact>
     Public Sub FirmwareIsTheNewestStoredForAllLocks()
-        PointAtTestDatabase()
         Dim hw As String = "T" & Guid.NewGuid.ToString("N").Substring(0, 10)
         Dim rows = {(#1/1/2020#, "code 2020", ""), (#6/1/2021#, "code 2021", ""), (#1/1/2022#, "code for one lock", "0011223344556677"), (#1/1/2023#, "halted code", "Halted")}
         Try
@@ -457,7 +455,6 @@ Public Class LockServTests
     ''' </summary>
     <Fact>
     Public Sub ClassicLockBehindTheUsbRelayIsSynced()
-        PointAtTestDatabase()
         Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
         snb(2) = &H31 ' a 150 cabinet lock
         Dim sn As String = hexArr(snb)
@@ -493,7 +490,6 @@ Public Class LockServTests
     ''' </summary>
     <Fact>
     Public Sub LateAnswerEndsOnlyThatSync()
-        PointAtTestDatabase()
         Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
         snb(2) = &H31
         Dim msgs As New clsQueue(Of String).reader(msgQueue)
@@ -516,7 +512,6 @@ Public Class LockServTests
     ''' </summary>
     <Fact>
     Public Sub SyncViewersAreOneATitleAndShowTheNewestLock()
-        PointAtTestDatabase()
         Dim snb As Byte() = Guid.NewGuid.ToByteArray.Take(8).ToArray
         snb(2) = &H31
         Dim sn As String = hexArr(snb)
