@@ -414,8 +414,8 @@ Module modTemperature
 
         jc1.AddInt("AlarmVolume", CInt(form.cmbAlVolume.ListIndex))
         ' Minutes are stored as seconds, so "5" becomes 300. The fill code divides by 60 again.
-        jc1.AddInt("AlarmDelay", CInt(form.txtAlDelay.Text) * 60)
-        jc1.AddInt("AlarmTime", CInt(form.txtAlTime.Text) * 60)
+        jc1.AddInt("AlarmDelay", CInt(CSng(form.txtAlDelay.Text) * 60))
+        jc1.AddInt("AlarmTime", CInt(CSng(form.txtAlTime.Text) * 60))
         jc1.AddInt("LogFreqIn", GetSecsFromHhMm(form.txtLogfInHH.Text, form.txtLogfInMM.Text, 2))
         jc1.AddInt("LogFreqOut", GetSecsFromHhMm(form.txtLogfOutHH.Text, form.txtLogfOutMM.Text, 2))
 
