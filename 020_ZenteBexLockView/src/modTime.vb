@@ -21,18 +21,19 @@ Public Module modTime
         GetTZbiasFromName = ZenteBex.lvupdate.modTime.GetTzBiasFromName(name)
     End Function
     Function GetTzNameArray() As String()
-        Dim regKey = Registry.LocalMachine.OpenSubKey(WindowsTimezonesSubkey)
-        If regKey Is Nothing Then
-            ' No Windows time zone keys (Mono): this system's zones, named as Windows names its own,
-            ' e.g. "(UTC-05:00) America/New_York".
-            Return TimeZoneInfo.GetSystemTimeZones().Select(Function(z) $"(UTC{If(z.BaseUtcOffset = TimeSpan.Zero, "", If(z.BaseUtcOffset < TimeSpan.Zero, "-", "+") & z.BaseUtcOffset.ToString("hh\:mm"))}) {z.Id}").
+        Using regKey = Registry.LocalMachine.OpenSubKey(WindowsTimezonesSubkey)
+            If regKey Is Nothing Then
+                ' No Windows time zone keys (Mono): this system's zones, named as Windows names its own,
+                ' e.g. "(UTC-05:00) America/New_York".
+                Return TimeZoneInfo.GetSystemTimeZones().Select(Function(z) $"(UTC{If(z.BaseUtcOffset = TimeSpan.Zero, "", If(z.BaseUtcOffset < TimeSpan.Zero, "-", "+") & z.BaseUtcOffset.ToString("hh\:mm"))}) {z.Id}").
+                    OrderBy(Function(tzName) GetTZbiasFromName(tzName)).ToArray()
+            End If
+            Dim subKeyNames = regKey.GetSubKeyNames()
+            Return subKeyNames.Select(Function(key) clsSysParamUtil.GetTzNameFromRegKey(WindowsTimezonesSubkey, key)). _
+                Where(Function(tzName) Not String.IsNullOrWhiteSpace(tzName)). _
+                Select(Function(tzName) tzName.Replace("'", "_")). _
                 OrderBy(Function(tzName) GetTZbiasFromName(tzName)).ToArray()
-        End If
-        Dim subKeyNames = regKey.GetSubKeyNames()
-        Return subKeyNames.Select(Function(key) clsSysParamUtil.GetTzNameFromRegKey(WindowsTimezonesSubkey, key)). _
-            Where(Function(tzName) Not String.IsNullOrWhiteSpace(tzName)). _
-            Select(Function(tzName) tzName.Replace("'", "_")). _
-            OrderBy(Function(tzName) GetTZbiasFromName(tzName)).ToArray()
+        End Using
     End Function
     <Obsolete("Since 5.6.8")>
     Public Sub SetDefaultTimeZone()
