@@ -56,8 +56,8 @@ Module modWiz
     Public iPinLen As Short
 
     ''' <summary>
-    ''' Inserts or updates the Locks row keyed by LockSN. Errors are logged and swallowed, so the
-    ''' caller cannot tell whether the save happened.
+    ''' Inserts or updates the Locks row keyed by LockSN. Errors are logged and then passed on to
+    ''' the caller.
     ''' </summary>
     Public Sub SaveLock(ByVal jc As JColDLL.jCollection, ByVal jcDb As JColDLL.jCollection, ByVal iWasTempLock As Short)
 
@@ -180,6 +180,7 @@ Module modWiz
 
         Catch ex As Exception
             LogThisIDE(ex)
+            Throw
         End Try
 
     End Sub
