@@ -123,6 +123,7 @@ Public Module SqlDb
             End If
             Return success
         Catch ex As Exception
+            ClosePBar()
             LogThisIDE(ex)
             If fail Then FormHelper.ModalMsgError("An error occurred while obtaining a database lock. Please try again later.")
         Finally
