@@ -290,6 +290,7 @@ Namespace Models.ContextSQL
         ''' pair twice fails on insert.
         ''' </summary>
         Protected Overrides Sub OnModelCreating(ByVal modelBuilder As DbModelBuilder)
+            modelBuilder.Conventions.Add(New DataTypePropertyAttributeConvention())
             ' FK Relationships 
             modelBuilder.Entity(Of AccessRight)() _
                   .HasRequired(Function(e) e.Latch) _
