@@ -62,7 +62,7 @@ Public Class lsLog
     <Key, Column(Order:=4), StringLength(50)> Public Property eventWhat As String
     <Key, Column(Order:=5), StringLength(20)> Public Property eventActor As String
     <Key, Column(Order:=6), StringLength(20)> Public Property eventTarget As String
-    <Key, Column(Order:=7)> Public Property eventMore As String
+    <Column(Order:=7)> Public Property eventMore As String
     ''' <summary>
     ''' Ready is a key column too, so changing it means deleting and re-inserting the row.
     ''' </summary>
