@@ -359,7 +359,7 @@ Partial Public Class clsUpdate
                 Xlog($"CFU-SyncLockSlots done in {watch.ElapsedMilliseconds.ToString}ms ")
 
                 If Not LockIsCurrent(lsn) Then
-                    Xlog(String.Format("CFU-LockIsCurrent-FALSE", lsn))
+                    Xlog(String.Format("CFU-LockIsCurrent-FALSE ({0})", lsn))
                     DropDbLockLVU(MyDbOwner, lsn)
                     Return True
                 End If
@@ -421,10 +421,15 @@ Partial Public Class clsUpdate
     ''' </summary>
     Private Sub DoCfuFalseFinalize(ByVal cfpo As Object)
         Dim params As CfuParamsOnFalse = DirectCast(cfpo, CfuParamsOnFalse)
-        ApplyImageToDb(params.Lsn, params.JcIs, MakeLockObjectFromTables(params.Lsn), params.PullFromGroups, False)
-        RefreshDbLockLVU(MyDbOwner)
-        FinalizeLockUpdate(params.Lsn, params.LockIs, params.JcIs)
-        DropDbLockLVU(MyDbOwner, params.Lsn)
+        Try
+            ApplyImageToDb(params.Lsn, params.JcIs, MakeLockObjectFromTables(params.Lsn), params.PullFromGroups, False)
+            RefreshDbLockLVU(MyDbOwner)
+            FinalizeLockUpdate(params.Lsn, params.LockIs, params.JcIs)
+        Catch ex As Exception
+            LogThisIDE_LVU(ex)
+        Finally
+            DropDbLockLVU(MyDbOwner, params.Lsn)
+        End Try
     End Sub
 
     ''' <summary>
@@ -718,6 +723,7 @@ Partial Public Class clsUpdate
                                         existingLatches.Add(New Tuple(Of Integer)(existingLatchesRS.Fields("UserID").Value))
                                         existingLatchesRS.MoveNext()
                                     Loop
+                                    existingLatchesRS.Close()
 
                                     Dim undeleteArCommands As New List(Of String)
                                     Dim lineItemFragments As New List(Of String)
@@ -813,7 +819,7 @@ Partial Public Class clsUpdate
             ' the next call.
             sbEfiLog.Clear()
             execTimer.Stop()
-            Xlog($"GiveAllLUAccess processing time: {execTimer.Elapsed.Seconds} seconds")
+            Xlog($"GiveAllLUAccess processing time: {execTimer.Elapsed.TotalSeconds} seconds")
             SettingsHelper.DbDel("ImportProgress")
         End Try
     End Function
@@ -1096,6 +1102,7 @@ Partial Public Class clsUpdate
                         AutoArchiveLogs()
                     Catch ex As Exception
                         LogThisIDE_LVU(ex)
+                        DropLogLock()
                         Return 4442
                     End Try
                 End If
@@ -1226,7 +1233,7 @@ Partial Public Class clsUpdate
                     CodeStr = ProxCardFormat.F42BI
                 Case "48"
                     CodeStr = ProxCardFormat.F48
-                Case "48i"
+                Case "48I"
                     CodeStr = ProxCardFormat.F48
                     readerType = ProxReaderType.IsProxInterface
 

@@ -36,6 +36,13 @@ Public Class CsvImportTests
     End Sub
 
     <Fact>
+    Public Sub InterfaceReaderFormatGivesTheInterfaceReadersProxcode()
+        Dim v = upd.SetValsCsv("card2,Card Two,Acme,,,100,12345,48i,N,N,")
+        Assert.Equal("0", v(10))
+        Assert.Equal(upd.GenerateProxcode("100", "12345", ProxCardFormat.F48, ProxReaderType.IsProxInterface), crypt.DecryptCred(v(3)))
+    End Sub
+
+    <Fact>
     Public Sub AllUsersGetAccessToEveryActiveLatch()
         LvuDb.Exec("DELETE FROM AccessRights")
         LvuDb.Exec("DELETE FROM Latch")
