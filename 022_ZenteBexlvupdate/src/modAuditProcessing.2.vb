@@ -25,6 +25,7 @@ Partial Public Module modAuditProcessing
         ' first non-matching record is left current for the caller.
         Do While Not rs.EOF AndAlso rs.Fields("eventWhat").Value = "SV1B" AndAlso rs.Fields("eventMore").Value.Substring(0, 2) = "02" AndAlso rs.Fields("eventMore").Value.Substring(3, 1) = vault
             Try
+                logId = rs.Fields("eventID").Value
                 Dim eventPacket As String = CStr(rs.Fields("eventMore").Value)
                 Dim evDate As Date = GetTimeFromUtcWithAppliedOffset(CDate(rs.Fields(ColVirtualOccured).Value), offset)
 
@@ -81,6 +82,7 @@ Partial Public Module modAuditProcessing
         Try
             Using ctx = New ContextSql()
                 Dim lsRx = ctx.Inventories.Include(Function(e) e.Fate).Include(Function(e) e.Drug).Where(Function(e) e.LockSN = lsn AndAlso e.LocalID = narcLocalID).ToList
+                If lsRx.Count = 0 Then Return False
                 For Each inv In lsRx
                     Dim tamper As Boolean = (flags And 2) <> 0
                     ' In the state byte, bit 1 set means the tag is in the safe and bit 2 set
@@ -270,10 +272,10 @@ Partial Public Module modAuditProcessing
     Private Function NarcHasLaterLastSeenDate(tag As String, ByVal [date] As DateTime, lsn As String) As Boolean
         ' The one-second margin keeps the entry being checked, whose LastSeenDate may equal the
         ' argument, from counting itself. With 10:00:00.4 passed in, only entries for this tag in
-        ' the same safe seen after 10:00:01.4 count.
+        ' any safe seen after 10:00:01.4 count.
         Dim laterDate As DateTime = [date].AddSeconds(1)
         Using ctx = New ContextSql
-            Return ctx.Inventories.Count(Function(e) e.TagNumber = tag AndAlso e.LockSN = lsn AndAlso e.LastSeenDate > laterDate) > 0
+            Return ctx.Inventories.Count(Function(e) e.TagNumber = tag AndAlso e.LastSeenDate > laterDate) > 0
         End Using
     End Function
 

@@ -40,9 +40,9 @@ Public Class LogProcessingTests
         Assert.Equal("D007D107", LvuDb.Scalar("SELECT Readings FROM TempLog WHERE LockSN = ?", Lsn))
     End Sub
 
-    Private Sub AddNarcLog(id As Integer, more As String)
+    Private Sub AddNarcLog(id As Integer, more As String, Optional safe As String = Lsn)
         LvuDb.Exec("INSERT INTO lsLog (lockSN, changeSeed, eventID, eventWhen, eventWhat, eventActor, eventTarget, eventMore, Ready) VALUES (?, 7, ?, DATEADD(s, ?, GETDATE()), 'SV1B', ?, '', ?, 1)",
-                   Lsn, id, id, crypt.EncryptCredType("1111", "EA"), more)
+                   safe, id, id, crypt.EncryptCredType("1111", "EA"), more)
     End Sub
 
     ''' <summary>Sub type 01 (drug added to the safe): LocalID, then the tag's EPC.</summary>
@@ -79,6 +79,25 @@ Public Class LogProcessingTests
         Assert.Equal("Broken", LvuDb.Scalar("SELECT Flags FROM LockStatus WHERE LockSN = ? AND Status = 'NARC'", Lsn))
         Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM Incidents WHERE IncidentNumber = 'INC42'")))
         Assert.Equal(0, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM Drugs WHERE Active = 1")))
+    End Sub
+
+    <Fact>
+    Public Sub FateFromTheSafeANarcWasMovedFromIsIgnored()
+        For Each t In {"DrugLogs", "Inventories", "Drugs", "LockStatus", "Fates"}
+            LvuDb.Exec("DELETE FROM " & t)
+        Next
+        LvuDb.Exec("INSERT INTO Fates (Code, Description, Active, Deleted) VALUES ('0002', 'Broken', 1, 0)")
+        Const OtherSafe As String = "LVU0310000000003"
+        LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, PollTime, UpdateTime) VALUES (1, ?, '*', GETDATE(), GETDATE(), GETDATE())", OtherSafe)
+        LvuDb.Exec("INSERT INTO Locks (LockSN, JCObject, LockName, LockType, DrawerAlarm, LatchConfig, AudioVolume, TiltSensitivity, Voltage, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (?, '*', 'Side Door', 'U', 0, 0, 50, 50, 0, 1, 0, 0, 0, 0)", OtherSafe)
+        ' The narc is stocked in this safe, then seen in the other one; this safe then reports a fate for it.
+        AddNarcLog(1, NarcAdded("0001", "030004D2"))
+        AddNarcLog(5, NarcAdded("0005", "030004D2"), OtherSafe)
+        Assert.Equal(0, upd.ProcessLogs())
+        AddNarcLog(6, "04000001" & "0002")
+        Assert.Equal(0, upd.ProcessLogs())
+        Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM Drugs WHERE TagNumber = 'Morphine-3-1234' AND Active = 1")))
+        Assert.Equal(0, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM LockStatus WHERE Status = 'NARC'")))
     End Sub
 
     <Fact>
