@@ -370,7 +370,7 @@ Partial Public Module modAuditProcessing
             If logStatus = "0A" OrElse logStatus = "09" Then
                 sTypeAccess = "NETWORK"
 
-            ElseIf logStatus = "1B" Then
+            ElseIf logStatus = "1B" OrElse logStatus = "1B*" Then
                 ' Access Code supplied when responding to Safe request to agree to take possession of Narc
                 sUser = _narcUsername
                 sTypeAccess = _narcTypeOfAccess
