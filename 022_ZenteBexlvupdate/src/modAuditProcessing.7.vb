@@ -444,7 +444,7 @@ errtrap:
         Else
             iIVal = iOldVal - iIVal
         End If
-        sIHex = Hex(iIVal)
+        sIHex = Hex(iIVal).PadLeft(4, "0"c)
         ' Little-endianize the answer.
         InterpRevHex = Right$(sIHex, 2) & Left$(sIHex, 2)
     End Function
