@@ -44,8 +44,9 @@ Partial Public Module modAuditProcessing
                     If m > RdgPeriod Then
                         n = m
                         Dim idx As Short = m \ RdgPeriod - 1
+                        Dim firstRdg As String = Left(p, 4)
                         Do While n > RdgPeriod
-                            p = InterpRevHex(Right(TempData, 4), Left(p, 4), idx / (m \ RdgPeriod)) & p
+                            p = InterpRevHex(Right(TempData, 4), firstRdg, idx / (m \ RdgPeriod)) & p
                             n = n - RdgPeriod
                             idx = idx - 1
                         Loop
@@ -244,10 +245,11 @@ Public Module Db
     Public Sub ExecuteSqlNonQuery(sql As String)
         Try
             If Models.ContextSQL.OrmGlobal.IsTesting Then
-                Dim cn As New SqlClient.SqlConnection(Models.ContextSQL.OrmGlobal.ConnectionString)
-                cn.Open()
-                Using cmd = New SqlClient.SqlCommand(sql, cn)
-                    cmd.ExecuteNonQuery()
+                Using cn As New SqlClient.SqlConnection(Models.ContextSQL.OrmGlobal.ConnectionString)
+                    cn.Open()
+                    Using cmd = New SqlClient.SqlCommand(sql, cn)
+                        cmd.ExecuteNonQuery()
+                    End Using
                 End Using
             Else
                 Using cn = GetNewDbConn()

@@ -40,6 +40,22 @@ Public Class LogProcessingTests
         Assert.Equal("D007D107", LvuDb.Scalar("SELECT Readings FROM TempLog WHERE LockSN = ?", Lsn))
     End Sub
 
+    <Fact>
+    Public Sub ReadingsMissingBetweenTwoLogsAreFilledInBetweenTheirEnds()
+        LvuDb.Exec("DELETE FROM TempLog")
+        ' Both logs reported at a time whose 15-second count ends a block of 256, so time byte F0 is
+        ' 240 counts (60 minutes) after time byte 00: the second log's reading comes three 15-minute
+        ' periods after the first log's last one, and the two readings between are filled in.
+        Dim reported = #1/1/2000#.AddSeconds((213000L * 256 + 255) * 15)
+        For Each l In {New Object() {1, "003CD007D107"}, New Object() {2, "F03CDA07DB07"}}
+            LvuDb.Exec("INSERT INTO lsLog (lockSN, changeSeed, eventID, eventWhen, eventWhat, eventActor, eventTarget, eventMore, Ready) VALUES (?, 7, ?, ?, '08', '', '', ?, 1)",
+                       Lsn, l(0), reported, l(1))
+        Next
+        Assert.Equal(0, upd.ProcessLogs())
+        ' 2001 (D107) to 2010 (DA07): a third of the way is 2004, two thirds 2007.
+        Assert.Equal("D007D107D407D707DA07DB07", LvuDb.Scalar("SELECT Readings FROM TempLog WHERE LockSN = ?", Lsn))
+    End Sub
+
     Private Sub AddNarcLog(id As Integer, more As String, Optional safe As String = Lsn)
         LvuDb.Exec("INSERT INTO lsLog (lockSN, changeSeed, eventID, eventWhen, eventWhat, eventActor, eventTarget, eventMore, Ready) VALUES (?, 7, ?, DATEADD(s, ?, GETDATE()), 'SV1B', ?, '', ?, 1)",
                    safe, id, id, crypt.EncryptCredType("1111", "EA"), more)
