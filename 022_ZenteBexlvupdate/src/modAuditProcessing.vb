@@ -256,7 +256,7 @@ Partial Public Module modAuditProcessing
                 dict.Add(localId, NarcInventoryTransition.AddedPresent)
 
                 If Not NarcHasLaterLastSeenDate(tagMgr.TagId, occurred, lsn) Then
-                    ' Nothing fails this test, so the tag is registered as a new drug.
+                    ' A tag not seen later in another safe is registered here.
                     If TypeOf drug Is Drug Then
                         status = If(drug.Active, "Added to Safe Inventory", "Added to Safe Inventory, Narc Re-Activated")
                         ' The drug was loaded by a context that is already disposed. Marking
@@ -285,6 +285,8 @@ Partial Public Module modAuditProcessing
                             ctx.SaveChanges()
                         End Using
                     End If
+                Else
+                    status = "Added to Safe Inventory"
                 End If
 
                 InsertNarcLog(tagMgr.TagId, "", occurred, lsn, status, GetLockNameByLsn(lsn))
