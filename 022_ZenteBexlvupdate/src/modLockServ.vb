@@ -391,7 +391,7 @@ Module modLockServ
                                             ' The DB second PIN, when one is set, takes the place
                                             ' of the PIN the lock sent.
                                             If dualPin <> "" Then pin = dualPin
-                                            AddUserToUsersObject(uname, jcuja, slot)
+                                            AddUserToUsersObject(uname, jcuja, slot, pin)
                                             If jcuj.Contains("CanOpen") Then
                                                 ' The lock's CanOpen is kept but cleared for
                                                 ' inactive latches. Without one, the user gets
@@ -888,6 +888,7 @@ Err_PreProcessUserAdds:
                     .MoveNext()
                 End While
                 RefreshDbLockLVU(MyDbOwner)
+                .Close()
             End With
         Catch ex As Exception
             LogThisIDE_LVU(ex)
@@ -2160,6 +2161,8 @@ Err_PreProcessUserAdds:
             jcTemp2.importString(rs.Fields("JCObject").Value)
             If IsNothing(jcTemp2) Then Throw New Exception("jcTEMP is Nothing in MLOFT on jcObject: " & rs.Fields("JCObject").Value)
             If IsNothing(jcLock) Then Throw New Exception("jcLock is Nothing in MLOFT")
+            rs.Close()
+            rs = Nothing
             ' Global alerts apply when the stored object has no Alerts or its Global flag is 1
             ' (the default).
             If Not jcTemp2.Contains("Alerts") OrElse jcTemp2.qi("Alerts").qi("Global").ii(1) = 1 Then
@@ -2503,6 +2506,7 @@ Err_PreProcessUserAdds:
                     rs.MoveNext()
                 End While
             End If
+            rs.Close()
         Catch ex As Exception
             LogThisIDE_LVU(ex)
         End Try
@@ -2675,6 +2679,7 @@ Err_PreProcessUserAdds:
                     fields = String.Format("{0},{1}F,{1}T", fields, day)
                     vals = vals & ",'No Restrictions','No Restrictions'"
                 Next
+                fields = Mid(fields, 2) : vals = Mid(vals, 2)
                 ExecuteSqlNonQuery(String.Format("INSERT INTO DayTimeRestrictions ({0}) VALUES({1})", fields, vals))
                 Dim dtid As Object = GetSqlScalar("SELECT MAX(DTRID) FROM DayTimeRestrictions")
                 ExecuteSqlNonQuery(String.Format("UPDATE UserDef SET DTRID = {0} WHERE UserID = {1}", dtid, uid))
@@ -2742,6 +2747,7 @@ Err_PreProcessUserAdds:
                     End If
                 Next
             End If
+            rs.Close()
         Catch ex As Exception
             LogThisIDE_LVU(ex)
         End Try
@@ -2806,6 +2812,7 @@ Err_PreProcessUserAdds:
                 jcT.qi("Reminders").qi(remKey).AddString("SnapVSegs", rs.Fields("RemSegs").Value)
                 rs.MoveNext()
             End While
+            rs.Close()
             Return jcT.clone
         Catch ex As Exception
             LogThisIDE_LVU(ex)
