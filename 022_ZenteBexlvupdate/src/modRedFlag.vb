@@ -42,6 +42,7 @@ Public Sub RedFlagUser(name As String, Optional setFlag As Boolean = True)
     End If
     modLockServ.HandleUserPermissionChange(rds("UserID").Value, name, "")
     End If
+    rds.Close
     ' An empty message means the flag was cleared or no user matched the name; both log as
     ' CLEARED.
     If logMsg = "" Then logMsg = " : RedFlag CLEARED for " & name
@@ -84,7 +85,7 @@ Public Sub ReassessRedFlags(Optional str As String = "")
       Loop
       rds2.Close
     Else
-      rds2=Db.ExecuteSqlRS("SELECT UserName, MiscObj FROM UserDef WHERE DualPin='" & Replace(CStr(rds("DualPIN").Value & ""), "'", "''") & "'")
+      rds2=Db.ExecuteSqlRS("SELECT UserName, MiscObj FROM UserDef WHERE DualPin='" & Replace(CStr(rds("DualPIN").Value & ""), "'", "''") & "' AND Deleted=0")
       If not IsNull6(rds2("MiscObj").Value) Then
         JC.ZAP
         JC.importString(rds2("MiscObj").value)
@@ -99,6 +100,7 @@ Public Sub ReassessRedFlags(Optional str As String = "")
     rds.MoveNext
     RefreshDbLockLVU(MyDbOwner)
     Loop
+    rds.Close
     'clean up the user defs that are not pin based or not active
     rds2=Db.ExecuteSqlRS("SELECT UserName, MiscObj FROM UserDef WHERE (PinBased=0 OR Deleted=1) AND MiscObj IS NOT NULL")
     Do while not rds2.eof
@@ -110,6 +112,7 @@ Public Sub ReassessRedFlags(Optional str As String = "")
     rds2.Movenext
     RefreshDbLockLVU(MyDbOwner)
     Loop
+    rds2.Close
 
   Catch ex As Exception
     LogThisIDE_LVU(ex)
