@@ -218,10 +218,10 @@ hell:
         'check if user count is less than or equal to the limit defined above
         'open file as text stream
         csvFile = inFile.OpenAsTextStream(Scripting.IOMode.ForReading, Scripting.Tristate.TristateFalse)
-        csvFile.ReadAll()
+        Dim sContent As String = csvFile.ReadAll()
 
-        'check line count against predefined user limit--1 for header row and 1 for the line after the last
-        If (csvFile.Line - 2) <= IMPORT_USERLIMIT Then
+        'check line count against predefined user limit--1 for header row and 1 for the line after a final line break
+        If (csvFile.Line - If(sContent.EndsWith(vbLf) OrElse sContent.EndsWith(vbCr), 2, 1)) <= IMPORT_USERLIMIT Then
             returnBool = True
         End If
 
@@ -253,13 +253,15 @@ hell:
         On Error GoTo hell
         Dim returnBool As Boolean = False
         Dim strSplit() As String
+        Dim tsHead As VB6TextStream = Nothing
 
         'see if the first line contains the expected format:
         ' 11 columns with CREDENTIAL** as the fourth one
 
         'read the first line of the file
-        strSplit = Split6(testFile.OpenAsTextStream(Scripting.IOMode.ForReading, _
-                                                    Scripting.Tristate.TristateFalse).ReadLine, ",", -1, CompareMethod.Binary)
+        tsHead = testFile.OpenAsTextStream(Scripting.IOMode.ForReading, _
+                                                    Scripting.Tristate.TristateFalse)
+        strSplit = Split6(tsHead.ReadLine, ",", -1, CompareMethod.Binary)
 
         'check number of columns
         If UBound6(strSplit, 1) = 10 Then
@@ -269,6 +271,8 @@ hell:
         End If
 overout:
         On Error Resume Next
+        tsHead.Close()
+        tsHead = Nothing
         Return returnBool
 
 hell:
@@ -345,8 +349,14 @@ CleanUp:
 
         ' The yyMMdd_HHmmss prefix keeps a file name that is dropped again on a later run distinct
         ' in the target folder. For example, emp.csv becomes ImportArchive\yyMMdd_HHmmss_emp.csv.
+        Err.Clear()
         inFile.Move(sDestination & DateTime.Now.ToString("yyMMdd_HHmmss") & "_" & inFile.Name)
-        EFILog("  File " & inFile.Name & " has been moved to " & sDestination)
+        If Err.Number = 0 Then
+            EFILog("  File " & inFile.Name & " has been moved to " & sDestination)
+        Else
+            EFILog("  File " & inFile.Name & " could not be moved to " & sDestination & ": " & Err.Number & " " & Err.Description)
+            NoteImportError(ImportErrType.UNDEFINED_ERROR)
+        End If
 
         'cleanup
         testFSO = Nothing
