@@ -28,6 +28,8 @@ Module modTemperature
     ''' </summary>
     Function ConvertTempFromTo(ByVal dInTemp As Single, ByVal sFrom As String, ByVal sTo As String) As Single
 
+        If sFrom = sTo Then Return dInTemp
+
         If sFrom = "K" Then
             If sTo = "C" Then
                 Return (dInTemp - 273.15)
