@@ -9,10 +9,14 @@ Public Class LogProcessingTests
         For Each t In {"EntryLog", "EntryLogHistory", "lsLog", "lsLockLogInfo", "AccessRights", "Latch", "Locks", "UserDef", "lsLocks"}
             LvuDb.Exec("DELETE FROM " & t)
         Next
-        LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, PollTime, UpdateTime) VALUES (1, ?, '*', GETDATE(), GETDATE(), GETDATE())", Lsn)
-        LvuDb.Exec("INSERT INTO Locks (LockSN, JCObject, LockName, LockType, DrawerAlarm, LatchConfig, AudioVolume, TiltSensitivity, Voltage, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (?, '*', 'Back Door', 'U', 0, 0, 50, 50, 0, 1, 0, 0, 0, 0)", Lsn)
+        AddSafe(Lsn, "Back Door")
         LvuDb.Exec("INSERT INTO UserDef (DTRID, UserName, PIN, PINType, FullName, Company, PassageMode, SuperLevel, PINbased, DualPIN, CreateDateTime, CreateUser, Deleted) " &
                    "VALUES (0, 'ann', ?, 'EA', 'Ann', 'Acme', 0, 1, 1, '', GETDATE(), 'test', 0)", crypt.EncryptCredType("1111", "EA"))
+    End Sub
+
+    Private Shared Sub AddSafe(sn As String, name As String)
+        LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, PollTime, UpdateTime) VALUES (1, ?, '*', GETDATE(), GETDATE(), GETDATE())", sn)
+        LvuDb.Exec("INSERT INTO Locks (LockSN, JCObject, LockName, LockType, DrawerAlarm, LatchConfig, AudioVolume, TiltSensitivity, Voltage, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (?, '*', ?, 'U', 0, 0, 50, 50, 0, 1, 0, 0, 0, 0)", sn, name)
     End Sub
 
     Private Sub AddLog(id As Integer, what As String, actor As String, more As String)
@@ -104,8 +108,7 @@ Public Class LogProcessingTests
         Next
         LvuDb.Exec("INSERT INTO Fates (Code, Description, Active, Deleted) VALUES ('0002', 'Broken', 1, 0)")
         Const OtherSafe As String = "LVU0310000000003"
-        LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, PollTime, UpdateTime) VALUES (1, ?, '*', GETDATE(), GETDATE(), GETDATE())", OtherSafe)
-        LvuDb.Exec("INSERT INTO Locks (LockSN, JCObject, LockName, LockType, DrawerAlarm, LatchConfig, AudioVolume, TiltSensitivity, Voltage, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (?, '*', 'Side Door', 'U', 0, 0, 50, 50, 0, 1, 0, 0, 0, 0)", OtherSafe)
+        AddSafe(OtherSafe, "Side Door")
         ' The narc is stocked in this safe, then seen in the other one; this safe then reports a fate for it.
         AddNarcLog(1, NarcAdded("0001", "030004D2"))
         AddNarcLog(5, NarcAdded("0005", "030004D2"), OtherSafe)
