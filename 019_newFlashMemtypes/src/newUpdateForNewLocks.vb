@@ -535,14 +535,14 @@ Module NewUpdateForNewLocks
                                 myConnection.WriteChangesToLock(outLock)
 
                                 myConnection.ReadFromLock()
-                                Dim lkasjc = myConnection._theLock.ExportToJcLock()
-                                vcAddList(resultCol, "As read back", lkasjc)
+                                Dim readBackAsJc = myConnection._theLock.ExportToJcLock()
+                                vcAddList(resultCol, "As read back", readBackAsJc)
 
                                 frmWait.updateMsg("Notifying of updates")
 
-                                NotifyOfUpdateComplete(sn, lkasjc.dumpString)
+                                NotifyOfUpdateComplete(sn, readBackAsJc.dumpString)
 
-                                trueLockSim = lkasjc
+                                trueLockSim = readBackAsJc
                             Else
                                 showMsg("No further action required on " & sn)
                             End If
