@@ -96,7 +96,6 @@ Class jcLock
     End Function
 
     Public Shared Function stringToCred(st As String, lockPW() As Byte) As Byte()
-        Dim ret As Byte()
         Dim tmp() As Byte = Nothing
 
         If (st Is Nothing) OrElse (st.Length <> 17 And st.Length <> 19) Then Return Nothing
@@ -106,8 +105,7 @@ Class jcLock
             skipjack_decrypt(tmp, 0, HexToArr("4265726E616465747465"), 0)
             tmp = encryptedCredential(lockPW, tmp)
         End If
-        ret = tmp
-        Return ret
+        Return tmp
     End Function
 
     Public Shared Function CredToString(cred() As Byte, lockPW() As Byte) As String
@@ -1698,7 +1696,6 @@ Class jcLock
 
 
     Public Shared Function stringToPin(st As String, cred() As Byte, lockPW() As Byte) As Byte()
-        Dim ret As Byte()
         Dim tmp(9) As Byte
         Dim tmp2() As Byte = Nothing
         If (st Is Nothing) OrElse (st.Length <> 17) Then Return Nothing
@@ -1713,8 +1710,7 @@ Class jcLock
             tmp2(8) = 2
             tmp2 = encryptedCredential(lockPW, tmp2)
         End If
-        ret = tmp2
-        Return ret
+        Return tmp2
     End Function
 
     Public Shared Function pinToString(ipin() As Byte, cred() As Byte, lockPW() As Byte) As String
