@@ -990,7 +990,7 @@ Friend Class clsSyncMem
             For wa As Integer = 0 To wx - 1 Step 3
                 Array.Copy(getBlockGroup(wa + 0), 8, lockPage, 0, 176)
                 Array.Copy(getBlockGroup(wa + 1), 8, lockPage, 176, 176)
-                Array.Copy(getBlockGroup(wa + 2), 8, lockPage, 528 - 176, 176)
+                Array.Copy(getBlockGroup(wa + 2), 8, lockPage, pageSize - 176, 176)
 
                 newLock.importPageBytes(lockPage, 0, getUI(getBlockGroup(wa), 4))
             Next wa
@@ -1358,14 +1358,14 @@ Friend Class clsSyncMem
                 newPage(updateI).iparam = 0
                 newPage(updateI).param1 = upgPList(updateI) And &H7F
                 newPage(updateI).writeCount = 0
-                Array.Copy(code, updateI * 512, newPage(updateI).dat, 0, dataSize)
+                Array.Copy(code, updateI * dataSize, newPage(updateI).dat, 0, dataSize)
             ElseIf upgPList(updateI) >= 2 Then
                 newPage(updateI).blockType = &H3D
                 newPage(updateI).iparam = 0
                 newPage(updateI).param1 = 0
                 newPage(updateI).writeCount = 0
 
-                Array.Copy(code, updateI * 512, newPage(updateI).dat, 0, dataSize)
+                Array.Copy(code, updateI * dataSize, newPage(updateI).dat, 0, dataSize)
             ElseIf upgPList(updateI) = 1 Then
 
 
@@ -1473,14 +1473,14 @@ Friend Class clsSyncMem
                 newPage(updateI).iparam = 0
                 newPage(updateI).param1 = upgPList(updateI) And &H7F
                 newPage(updateI).writeCount = 0
-                Array.Copy(code, updateI * 512, newPage(updateI).dat, 0, dataSize)
+                Array.Copy(code, updateI * dataSize, newPage(updateI).dat, 0, dataSize)
             ElseIf upgPList(updateI) >= 2 Then
                 newPage(updateI).blockType = &H3D
                 newPage(updateI).iparam = 0
                 newPage(updateI).param1 = 0
                 newPage(updateI).writeCount = 0
 
-                Array.Copy(code, updateI * 512, newPage(updateI).dat, 0, dataSize)
+                Array.Copy(code, updateI * dataSize, newPage(updateI).dat, 0, dataSize)
             ElseIf upgPList(updateI) = 1 Then
 
 
