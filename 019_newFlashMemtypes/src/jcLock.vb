@@ -1462,7 +1462,7 @@ Class jcLock
                                     showErrMsg(String.Format("Sub-page value invalid: {0:X4}", begRef))
                                 Else
                                     br = New datRW(memLock.pages(begRef).dat, begOfs)
-                                    br = New datRW(memLock.pages(begRef).dat, CInt(br.getUI))
+                                    br = New datRW(memLock.pages(begRef).dat, br.getUI)
                                     Do
                                         Dim nTime As String
                                         Dim ofs As Integer
