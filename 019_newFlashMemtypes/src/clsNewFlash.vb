@@ -1020,8 +1020,8 @@ Friend Class clsNewFlash
                 ' The stat record is 16 bytes: 0-3 LockoutTime, 4-7 LastAccess, 8 BadTries, the
                 ' rest zero.
                 Dim userStat As New datRW(slotUserRecDat)
-                userStat.putL(CInt(slotUser.get_qi("Stat").get_qi("LockoutTime").get_i(0)))
-                userStat.putL(CInt(slotUser.get_qi("Stat").get_qi("LastAccess").get_i(0)))
+                userStat.putL(slotUser.get_qi("Stat").get_qi("LockoutTime").get_i(0))
+                userStat.putL(slotUser.get_qi("Stat").get_qi("LastAccess").get_i(0))
                 userStat.putB(slotUser.get_qi("Stat").get_qi("BadTries").get_i(0))
 
                 slotUser = Nothing
@@ -1097,7 +1097,7 @@ Friend Class clsNewFlash
 
 
         tSS.putB(nowTf)
-        nowTf = CInt(lgLock.get_qi("TiltSens").get_i(0))
+        nowTf = lgLock.get_qi("TiltSens").get_i(0)
         ' Scales 0-99 onto 0-8 with rounding; for example, 50 gives CInt(4.04) = 4. Export
         ' multiplies by 12.375, so 4 reads back as 50 and 8 as 99.
         nowTf = CInt(nowTf / 99 * 8)
@@ -1113,7 +1113,7 @@ Friend Class clsNewFlash
         tSS.SkipOver(1)
 
         If lgLock.Contains("LatchFunc") Then
-            nowTf = (CInt(lgLock.get_qi("LatchFunc").get_qi("Latch1").get_i(1)) And 15) + 16 * (CInt(lgLock.get_qi("LatchFunc").get_qi("Latch2").get_i(0)) And 15)
+            nowTf = (lgLock.get_qi("LatchFunc").get_qi("Latch1").get_i(1) And 15) + 16 * (lgLock.get_qi("LatchFunc").get_qi("Latch2").get_i(0) And 15)
             tSS.putB(nowTf)
         Else
             tSS.SkipOver(1)
