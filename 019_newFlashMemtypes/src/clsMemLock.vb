@@ -670,7 +670,7 @@ Class clsMemLock
     ''' Scans forward from the page after currentpage, wrapping inside the log zone, and checks at
     ''' most lZoneCount pages, so the start page itself is checked last.
     ''' </summary>
-    Public Function prevFreebiePage(currentpage As Integer) As Integer
+    Public Function nextFreebiePage(currentpage As Integer) As Integer
         Dim j As Integer = lZoneCount
         Do
             currentpage += 1
@@ -681,7 +681,7 @@ Class clsMemLock
         Return plNowhere
     End Function
     ''' <summary>
-    ''' Same scan as prevFreebiePage but blockType 64 also counts as available; throws when nothing
+    ''' Same scan as nextFreebiePage but blockType 64 also counts as available; throws when nothing
     ''' is found.
     ''' </summary>
     Public Function nextAvailPage(currentPage As Integer) As Integer
