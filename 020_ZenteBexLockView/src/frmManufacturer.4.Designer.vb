@@ -504,7 +504,7 @@ Partial Class frmManufacturer
         Me.chkLockPassage.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.chkLockPassage.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.chkLockPassage.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.chkLockPassage.Location = New System.Drawing.Point(164, DortatroDefaultArylockIndex)
+        Me.chkLockPassage.Location = New System.Drawing.Point(164, 16)
         Me.chkLockPassage.Name = "chkLockPassage"
         Me.chkLockPassage.Size = New System.Drawing.Size(79, 17)
         Me.chkLockPassage.TabIndex = 141
@@ -520,7 +520,7 @@ Partial Class frmManufacturer
         Me.lblOpenTime.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lblOpenTime.Location = New System.Drawing.Point(4, 18)
         Me.lblOpenTime.Name = "lblOpenTime"
-        Me.lblOpenTime.Size = New System.Drawing.Size(102, ElockDefaultArylockIndex)
+        Me.lblOpenTime.Size = New System.Drawing.Size(102, 13)
         Me.lblOpenTime.TabIndex = 144
         Me.lblOpenTime.Text = "Open Time (sec):"
         Me.lblOpenTime.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -649,7 +649,7 @@ Partial Class frmManufacturer
         Me.lblLCD.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lblLCD.Location = New System.Drawing.Point(0, 6)
         Me.lblLCD.Name = "lblLCD"
-        Me.lblLCD.Size = New System.Drawing.Size(107, ElockDefaultArylockIndex)
+        Me.lblLCD.Size = New System.Drawing.Size(107, 13)
         Me.lblLCD.TabIndex = 123
         Me.lblLCD.Text = "LCD Mode:"
         Me.lblLCD.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -661,7 +661,7 @@ Partial Class frmManufacturer
         Me.lblBeep.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lblBeep.Location = New System.Drawing.Point(0, 32)
         Me.lblBeep.Name = "lblBeep"
-        Me.lblBeep.Size = New System.Drawing.Size(107, ElockDefaultArylockIndex)
+        Me.lblBeep.Size = New System.Drawing.Size(107, 13)
         Me.lblBeep.TabIndex = 122
         Me.lblBeep.Text = "Keypress Volume:"
         Me.lblBeep.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -717,7 +717,7 @@ Partial Class frmManufacturer
         Me.opt6V.Enabled = False
         Me.opt6V.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.opt6V.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.opt6V.Location = New System.Drawing.Point(9, DortatroDefaultArylockIndex)
+        Me.opt6V.Location = New System.Drawing.Point(9, 16)
         Me.opt6V.Name = "opt6V"
         Me.opt6V.Size = New System.Drawing.Size(65, 17)
         Me.opt6V.TabIndex = 117
@@ -762,7 +762,7 @@ Partial Class frmManufacturer
         Me.lbl18.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lbl18.Location = New System.Drawing.Point(6, 4)
         Me.lbl18.Name = "lbl18"
-        Me.lbl18.Size = New System.Drawing.Size(93, ElockDefaultArylockIndex)
+        Me.lbl18.Size = New System.Drawing.Size(93, 13)
         Me.lbl18.TabIndex = 118
         Me.lbl18.Text = "Lock Voltage:"
         Me.lbl18.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -814,9 +814,9 @@ Partial Class frmManufacturer
         Me.lblRadioType.BackColor = System.Drawing.SystemColors.Control
         Me.lblRadioType.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblRadioType.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.lblRadioType.Location = New System.Drawing.Point(DortatroDefaultArylockIndex, 125)
+        Me.lblRadioType.Location = New System.Drawing.Point(16, 125)
         Me.lblRadioType.Name = "lblRadioType"
-        Me.lblRadioType.Size = New System.Drawing.Size(77, ElockDefaultArylockIndex)
+        Me.lblRadioType.Size = New System.Drawing.Size(77, 13)
         Me.lblRadioType.TabIndex = 137
         Me.lblRadioType.Text = "Radio Type:"
         '
@@ -904,7 +904,7 @@ Partial Class frmManufacturer
         Me.lblUpdateInterval.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lblUpdateInterval.Location = New System.Drawing.Point(9, 36)
         Me.lblUpdateInterval.Name = "lblUpdateInterval"
-        Me.lblUpdateInterval.Size = New System.Drawing.Size(107, ElockDefaultArylockIndex)
+        Me.lblUpdateInterval.Size = New System.Drawing.Size(107, 13)
         Me.lblUpdateInterval.TabIndex = 105
         Me.lblUpdateInterval.Text = "Update Interval:"
         '
@@ -916,7 +916,7 @@ Partial Class frmManufacturer
         Me.Label101.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label101.Location = New System.Drawing.Point(172, 98)
         Me.Label101.Name = "Label101"
-        Me.Label101.Size = New System.Drawing.Size(53, ElockDefaultArylockIndex)
+        Me.Label101.Size = New System.Drawing.Size(53, 13)
         Me.Label101.TabIndex = 104
         Me.Label101.Text = "minutes"
         '
@@ -927,7 +927,7 @@ Partial Class frmManufacturer
         Me.lblRetryInterval.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lblRetryInterval.Location = New System.Drawing.Point(9, 58)
         Me.lblRetryInterval.Name = "lblRetryInterval"
-        Me.lblRetryInterval.Size = New System.Drawing.Size(107, ElockDefaultArylockIndex)
+        Me.lblRetryInterval.Size = New System.Drawing.Size(107, 13)
         Me.lblRetryInterval.TabIndex = 103
         Me.lblRetryInterval.Text = "Retry Interval:"
         '
@@ -939,7 +939,7 @@ Partial Class frmManufacturer
         Me.Label102_000.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label102_000.Location = New System.Drawing.Point(172, 56)
         Me.Label102_000.Name = "Label102_000"
-        Me.Label102_000.Size = New System.Drawing.Size(53, ElockDefaultArylockIndex)
+        Me.Label102_000.Size = New System.Drawing.Size(53, 13)
         Me.Label102_000.TabIndex = 102
         Me.Label102_000.Text = "minutes"
         '
@@ -950,7 +950,7 @@ Partial Class frmManufacturer
         Me.lblRetryCount.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lblRetryCount.Location = New System.Drawing.Point(9, 78)
         Me.lblRetryCount.Name = "lblRetryCount"
-        Me.lblRetryCount.Size = New System.Drawing.Size(107, ElockDefaultArylockIndex)
+        Me.lblRetryCount.Size = New System.Drawing.Size(107, 13)
         Me.lblRetryCount.TabIndex = 101
         Me.lblRetryCount.Text = "Retry Count:"
         '
@@ -961,7 +961,7 @@ Partial Class frmManufacturer
         Me.lblFailureInterval.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lblFailureInterval.Location = New System.Drawing.Point(9, 98)
         Me.lblFailureInterval.Name = "lblFailureInterval"
-        Me.lblFailureInterval.Size = New System.Drawing.Size(107, ElockDefaultArylockIndex)
+        Me.lblFailureInterval.Size = New System.Drawing.Size(107, 13)
         Me.lblFailureInterval.TabIndex = 100
         Me.lblFailureInterval.Text = "Failure Interval:"
         '
@@ -973,7 +973,7 @@ Partial Class frmManufacturer
         Me.Label104.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label104.Location = New System.Drawing.Point(172, 36)
         Me.Label104.Name = "Label104"
-        Me.Label104.Size = New System.Drawing.Size(53, ElockDefaultArylockIndex)
+        Me.Label104.Size = New System.Drawing.Size(53, 13)
         Me.Label104.TabIndex = 99
         Me.Label104.Text = "minutes"
         '
@@ -985,7 +985,7 @@ Partial Class frmManufacturer
         Me.lblTimeS_001.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lblTimeS_001.Location = New System.Drawing.Point(172, 78)
         Me.lblTimeS_001.Name = "lblTimeS_001"
-        Me.lblTimeS_001.Size = New System.Drawing.Size(60, ElockDefaultArylockIndex)
+        Me.lblTimeS_001.Size = New System.Drawing.Size(60, 13)
         Me.lblTimeS_001.TabIndex = 98
         Me.lblTimeS_001.Text = "attempts"
         '
@@ -1105,7 +1105,7 @@ Partial Class frmManufacturer
         Me.Label5.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label5.Location = New System.Drawing.Point(0, 2)
         Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(96, ElockDefaultArylockIndex)
+        Me.Label5.Size = New System.Drawing.Size(96, 13)
         Me.Label5.TabIndex = 108
         Me.Label5.Text = "Tilt Alarm Time:"
         Me.Label5.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -1142,7 +1142,7 @@ Partial Class frmManufacturer
         Me.Label21.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label21.Location = New System.Drawing.Point(78, 8)
         Me.Label21.Name = "Label21"
-        Me.Label21.Size = New System.Drawing.Size(87, ElockDefaultArylockIndex)
+        Me.Label21.Size = New System.Drawing.Size(87, 13)
         Me.Label21.TabIndex = 34
         Me.Label21.Text = "Audio Volume:"
         Me.Label21.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -1156,7 +1156,7 @@ Partial Class frmManufacturer
         Me.Label20.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label20.Location = New System.Drawing.Point(70, 40)
         Me.Label20.Name = "Label20"
-        Me.Label20.Size = New System.Drawing.Size(91, ElockDefaultArylockIndex)
+        Me.Label20.Size = New System.Drawing.Size(91, 13)
         Me.Label20.TabIndex = 33
         Me.Label20.Text = "Tilt Sensitivity:"
         Me.Label20.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -1204,7 +1204,7 @@ Partial Class frmManufacturer
         'cmbPresets
         '
         Me.cmbPresets.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.cmbPresets.Location = New System.Drawing.Point(12, DortatroDefaultArylockIndex)
+        Me.cmbPresets.Location = New System.Drawing.Point(12, 16)
         Me.cmbPresets.Name = "cmbPresets"
         Me.cmbPresets.Size = New System.Drawing.Size(165, 21)
         Me.cmbPresets.TabIndex = 55
@@ -1258,9 +1258,9 @@ Partial Class frmManufacturer
         Me.lblDateModified.BackColor = System.Drawing.SystemColors.Control
         Me.lblDateModified.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblDateModified.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.lblDateModified.Location = New System.Drawing.Point(DortatroDefaultArylockIndex, 132)
+        Me.lblDateModified.Location = New System.Drawing.Point(16, 132)
         Me.lblDateModified.Name = "lblDateModified"
-        Me.lblDateModified.Size = New System.Drawing.Size(101, ElockDefaultArylockIndex)
+        Me.lblDateModified.Size = New System.Drawing.Size(101, 13)
         Me.lblDateModified.TabIndex = 54
         Me.lblDateModified.Text = "Date Modified:"
         '
@@ -1269,9 +1269,9 @@ Partial Class frmManufacturer
         Me.lblDescription.BackColor = System.Drawing.SystemColors.Control
         Me.lblDescription.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblDescription.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.lblDescription.Location = New System.Drawing.Point(DortatroDefaultArylockIndex, 40)
+        Me.lblDescription.Location = New System.Drawing.Point(16, 40)
         Me.lblDescription.Name = "lblDescription"
-        Me.lblDescription.Size = New System.Drawing.Size(145, ElockDefaultArylockIndex)
+        Me.lblDescription.Size = New System.Drawing.Size(145, 13)
         Me.lblDescription.TabIndex = 53
         Me.lblDescription.Text = "Description / Notes:"
         '
@@ -1375,7 +1375,7 @@ Partial Class frmManufacturer
         Me.mpm_oldWay.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.mpm_oldWay.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.mpm_oldWay.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.mpm_oldWay.Location = New System.Drawing.Point(8, DortatroDefaultArylockIndex)
+        Me.mpm_oldWay.Location = New System.Drawing.Point(8, 16)
         Me.mpm_oldWay.Name = "mpm_oldWay"
         Me.mpm_oldWay.Size = New System.Drawing.Size(15, 17)
         Me.mpm_oldWay.TabIndex = 40
@@ -1390,7 +1390,7 @@ Partial Class frmManufacturer
         Me.Label55.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label55.Location = New System.Drawing.Point(26, 48)
         Me.Label55.Name = "Label55"
-        Me.Label55.Size = New System.Drawing.Size(53, ElockDefaultArylockIndex)
+        Me.Label55.Size = New System.Drawing.Size(53, 13)
         Me.Label55.TabIndex = 90
         Me.Label55.Text = "Custom:"
         '
@@ -1402,7 +1402,7 @@ Partial Class frmManufacturer
         Me.Label54.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label54.Location = New System.Drawing.Point(26, 32)
         Me.Label54.Name = "Label54"
-        Me.Label54.Size = New System.Drawing.Size(58, ElockDefaultArylockIndex)
+        Me.Label54.Size = New System.Drawing.Size(58, 13)
         Me.Label54.TabIndex = 89
         Me.Label54.Text = "New Way"
         '
@@ -1412,9 +1412,9 @@ Partial Class frmManufacturer
         Me.Label53.Enabled = False
         Me.Label53.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label53.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Label53.Location = New System.Drawing.Point(26, DortatroDefaultArylockIndex)
+        Me.Label53.Location = New System.Drawing.Point(26, 16)
         Me.Label53.Name = "Label53"
-        Me.Label53.Size = New System.Drawing.Size(57, ElockDefaultArylockIndex)
+        Me.Label53.Size = New System.Drawing.Size(57, 13)
         Me.Label53.TabIndex = 88
         Me.Label53.Text = "Old Way"
         '
@@ -1426,7 +1426,7 @@ Partial Class frmManufacturer
         Me.Label51.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label51.Location = New System.Drawing.Point(46, 0)
         Me.Label51.Name = "Label51"
-        Me.Label51.Size = New System.Drawing.Size(68, ElockDefaultArylockIndex)
+        Me.Label51.Size = New System.Drawing.Size(68, 13)
         Me.Label51.TabIndex = 87
         Me.Label51.Text = "Print Mode"
         '
@@ -1558,7 +1558,7 @@ Partial Class frmManufacturer
         '
         Me.txtFRC.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtFRC.Location = New System.Drawing.Point(106, 96)
-        Me.txtFRC.MaxLength = DortatroDefaultArylockIndex
+        Me.txtFRC.MaxLength = 16
         Me.txtFRC.Name = "txtFRC"
         Me.txtFRC.Size = New System.Drawing.Size(129, 21)
         Me.txtFRC.TabIndex = 2
@@ -1567,7 +1567,7 @@ Partial Class frmManufacturer
         '
         Me.txtUC.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtUC.Location = New System.Drawing.Point(106, 70)
-        Me.txtUC.MaxLength = DortatroDefaultArylockIndex
+        Me.txtUC.MaxLength = 16
         Me.txtUC.Name = "txtUC"
         Me.txtUC.ReadOnly = True
         Me.txtUC.Size = New System.Drawing.Size(129, 21)
@@ -1603,7 +1603,7 @@ Partial Class frmManufacturer
         Me.Label6.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label6.Location = New System.Drawing.Point(382, 102)
         Me.Label6.Name = "Label6"
-        Me.Label6.Size = New System.Drawing.Size(59, ElockDefaultArylockIndex)
+        Me.Label6.Size = New System.Drawing.Size(59, 13)
         Me.Label6.TabIndex = 133
         Me.Label6.Text = "FW Flag"
         Me.Label6.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -1615,7 +1615,7 @@ Partial Class frmManufacturer
         Me.Label12_001.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label12_001.Location = New System.Drawing.Point(234, 268)
         Me.Label12_001.Name = "Label12_001"
-        Me.Label12_001.Size = New System.Drawing.Size(89, ElockDefaultArylockIndex)
+        Me.Label12_001.Size = New System.Drawing.Size(89, 13)
         Me.Label12_001.TabIndex = 113
         Me.Label12_001.Text = "After Save:"
         Me.Label12_001.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -1655,7 +1655,7 @@ Partial Class frmManufacturer
         Me.Label44.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label44.Location = New System.Drawing.Point(232, 398)
         Me.Label44.Name = "Label44"
-        Me.Label44.Size = New System.Drawing.Size(75, ElockDefaultArylockIndex)
+        Me.Label44.Size = New System.Drawing.Size(75, 13)
         Me.Label44.TabIndex = 86
         Me.Label44.Text = "Adjust Time"
         Me.Label44.Visible = False
@@ -1668,7 +1668,7 @@ Partial Class frmManufacturer
         Me.Label43.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label43.Location = New System.Drawing.Point(232, 372)
         Me.Label43.Name = "Label43"
-        Me.Label43.Size = New System.Drawing.Size(64, ElockDefaultArylockIndex)
+        Me.Label43.Size = New System.Drawing.Size(64, 13)
         Me.Label43.TabIndex = 85
         Me.Label43.Text = "Add Users"
         '
@@ -1679,7 +1679,7 @@ Partial Class frmManufacturer
         Me.Label42.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label42.Location = New System.Drawing.Point(232, 344)
         Me.Label42.Name = "Label42"
-        Me.Label42.Size = New System.Drawing.Size(77, ElockDefaultArylockIndex)
+        Me.Label42.Size = New System.Drawing.Size(77, 13)
         Me.Label42.TabIndex = 84
         Me.Label42.Text = "Print Label"
         '
@@ -1699,7 +1699,7 @@ Partial Class frmManufacturer
         Me.Label25.BackColor = System.Drawing.SystemColors.Control
         Me.Label25.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label25.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Label25.Location = New System.Drawing.Point(DortatroDefaultArylockIndex, 316)
+        Me.Label25.Location = New System.Drawing.Point(16, 316)
         Me.Label25.Name = "Label25"
         Me.Label25.Size = New System.Drawing.Size(89, 17)
         Me.Label25.TabIndex = 45
@@ -1713,7 +1713,7 @@ Partial Class frmManufacturer
         Me.lblLockOut.ForeColor = System.Drawing.SystemColors.ControlText
         Me.lblLockOut.Location = New System.Drawing.Point(450, 236)
         Me.lblLockOut.Name = "lblLockOut"
-        Me.lblLockOut.Size = New System.Drawing.Size(55, ElockDefaultArylockIndex)
+        Me.lblLockOut.Size = New System.Drawing.Size(55, 13)
         Me.lblLockOut.TabIndex = 27
         Me.lblLockOut.Text = "Lockout:"
         Me.lblLockOut.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -1726,7 +1726,7 @@ Partial Class frmManufacturer
         Me.Label11.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label11.Location = New System.Drawing.Point(44, 4)
         Me.Label11.Name = "Label11"
-        Me.Label11.Size = New System.Drawing.Size(284, ElockDefaultArylockIndex)
+        Me.Label11.Size = New System.Drawing.Size(284, 13)
         Me.Label11.TabIndex = 26
         Me.Label11.Text = "Place the cursor in the Serial Number box before scanning"
         Me.Label11.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -1764,7 +1764,7 @@ Partial Class frmManufacturer
         Me.Label15.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label15.Location = New System.Drawing.Point(454, 266)
         Me.Label15.Name = "Label15"
-        Me.Label15.Size = New System.Drawing.Size(92, ElockDefaultArylockIndex)
+        Me.Label15.Size = New System.Drawing.Size(92, 13)
         Me.Label15.TabIndex = 19
         Me.Label15.Text = "Customer Ship:"
         Me.Label15.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -1801,8 +1801,8 @@ Partial Class frmManufacturer
         Me.Label12_000.ForeColor = System.Drawing.SystemColors.ControlText
         Me.Label12_000.Location = New System.Drawing.Point(70, 268)
         Me.Label12_000.Name = "Label12_000"
-        Me.Label12_000.Size = New System.Drawing.Size(127, ElockDefaultArylockIndex)
-        Me.Label12_000.TabIndex = DortatroDefaultArylockIndex
+        Me.Label12_000.Size = New System.Drawing.Size(127, 13)
+        Me.Label12_000.TabIndex = 16
         Me.Label12_000.Text = "Firmware:      Current:"
         Me.Label12_000.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
@@ -1838,7 +1838,7 @@ Partial Class frmManufacturer
         Me.lblFRC.Location = New System.Drawing.Point(7, 102)
         Me.lblFRC.Name = "lblFRC"
         Me.lblFRC.Size = New System.Drawing.Size(93, 15)
-        Me.lblFRC.TabIndex = ElockDefaultArylockIndex
+        Me.lblFRC.TabIndex = 13
         Me.lblFRC.Text = "Setup Code:"
         Me.lblFRC.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
