@@ -267,7 +267,7 @@ Back2LoopItemsOnLabel:
             ' each with 3 wide and 7 narrow elements. The narrow width is at least 1 pixel, and
             ' the wide width Cibm takes what is left. For example, with Inz 400 and NarrowWide 1:
             ' Inz becomes 400 - 27*7 = 211, Cibm = 211 \ 81 = 2, and BarWidth = 81*2 + 189 = 351.
-            NarrowWide = Inz \ (ElockDefaultArylockIndex * (NumW + 2))
+            NarrowWide = Inz \ (13 * (NumW + 2))
             If NarrowWide < 1 Then NarrowWide = 1
             Inz = Inz - (NarrowWide * ((NumW + 2) * 7))
             Cibm = Inz \ ((NumW + 2) * 3)
@@ -449,12 +449,12 @@ Back2LoopItemsOnLabel:
             End If
 
             Printer6.CurrentX = x
-            ' Pushbutton and barcode codes show 2 characters from ElockDefaultArylockIndex; the
+            ' Pushbutton and barcode codes show 2 characters from position 13; the
             ' others show 4.
             If FRCCode = "PB" Or FRCCode = "IB" Then
-                Printer6.PrintLine("Setup Cd " & Mid(txtFRC.Text, 1, 4) & " " & Mid(txtFRC.Text, 5, 4) & " " & Mid(txtFRC.Text, 9, 4) & " " & Mid(txtFRC.Text, ElockDefaultArylockIndex, 2) & "   " & FRCCode)
+                Printer6.PrintLine("Setup Cd " & Mid(txtFRC.Text, 1, 4) & " " & Mid(txtFRC.Text, 5, 4) & " " & Mid(txtFRC.Text, 9, 4) & " " & Mid(txtFRC.Text, 13, 2) & "   " & FRCCode)
             Else
-                Printer6.PrintLine("Setup Cd " & Mid(txtFRC.Text, 1, 4) & " " & Mid(txtFRC.Text, 5, 4) & " " & Mid(txtFRC.Text, 9, 4) & " " & Mid(txtFRC.Text, ElockDefaultArylockIndex, 4) & " " & FRCCode)
+                Printer6.PrintLine("Setup Cd " & Mid(txtFRC.Text, 1, 4) & " " & Mid(txtFRC.Text, 5, 4) & " " & Mid(txtFRC.Text, 9, 4) & " " & Mid(txtFRC.Text, 13, 4) & " " & FRCCode)
             End If
 
             Printer6.CurrentX = x
@@ -505,9 +505,9 @@ Back2LoopItemsOnLabel:
                 Printer6.CurrentY = YinchToPix(0.69)
                 Printer6.CurrentX = x
                 If FRCCode = "PB" Or FRCCode = "IB" Then
-                    Printer6.PrintLine("Setup Cd " & Mid(txtFRC.Text, 1, 4) & " " & Mid(txtFRC.Text, 5, 4) & " " & Mid(txtFRC.Text, 9, 4) & " " & Mid(txtFRC.Text, ElockDefaultArylockIndex, 2) & "   " & FRCCode)
+                    Printer6.PrintLine("Setup Cd " & Mid(txtFRC.Text, 1, 4) & " " & Mid(txtFRC.Text, 5, 4) & " " & Mid(txtFRC.Text, 9, 4) & " " & Mid(txtFRC.Text, 13, 2) & "   " & FRCCode)
                 Else
-                    Printer6.PrintLine("Setup Cd " & Mid(txtFRC.Text, 1, 4) & " " & Mid(txtFRC.Text, 5, 4) & " " & Mid(txtFRC.Text, 9, 4) & " " & Mid(txtFRC.Text, ElockDefaultArylockIndex, 4) & " " & FRCCode)
+                    Printer6.PrintLine("Setup Cd " & Mid(txtFRC.Text, 1, 4) & " " & Mid(txtFRC.Text, 5, 4) & " " & Mid(txtFRC.Text, 9, 4) & " " & Mid(txtFRC.Text, 13, 4) & " " & FRCCode)
                 End If
 
             End If
@@ -530,7 +530,7 @@ Back2LoopItemsOnLabel:
             ' code, seed plus "0", then the dates. The suffixes "00", "PB"/"IB"/"MS"/"PX" and "0"
             ' are appended after CryptBarCode runs, so they are added to the value that
             ' CryptBarCode leaves in s, and only when the token holds "e".
-            s = PadString(sSerNum, DortatroDefaultArylockIndex, "F", 0)
+            s = PadString(sSerNum, 16, "F", 0)
             If InStr(WhatNext, "e") <> 0 Then
                 CryptBarCode(s, sCryptPassword, 0)
             End If
@@ -550,7 +550,7 @@ Back2LoopItemsOnLabel:
                 s = s & "00"
             End If
             BarPattern = BarPattern & "," & s
-            s = PadString(txtFRC.Text, DortatroDefaultArylockIndex, "F", 0)
+            s = PadString(txtFRC.Text, 16, "F", 0)
             If InStr(WhatNext, "e") <> 0 Then
                 CryptBarCode(s, sCryptPassword, 0)
             End If
@@ -617,9 +617,9 @@ Back2LoopItemsOnLabel:
             End If
 
             ' Firmware date followed by manufacture date gives up to 16 digits, which is then
-            ' padded with "0" to DortatroDefaultArylockIndex. When both dates are empty, the field
+            ' padded with "0" to 16. When both dates are empty, the field
             ' is padding only.
-            s = PadString(s, DortatroDefaultArylockIndex, "0", 1)
+            s = PadString(s, 16, "0", 1)
             If InStr(WhatNext, "e") <> 0 Then
                 CryptBarCode(s, sCryptPassword, 0)
             End If

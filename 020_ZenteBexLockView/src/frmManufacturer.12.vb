@@ -33,7 +33,7 @@ Partial Friend Class frmManufacturer
             Dim r As Short
             Dim ae As Short, k As Short
 
-            Dim sb(DortatroDefaultArylockIndex - 1) As Short
+            Dim sb(16 - 1) As Short
             sb(0) = &H96S
             sb(1) = &H9S
             sb(2) = &HBBS
@@ -47,11 +47,11 @@ Partial Friend Class frmManufacturer
             sb(10) = &HAS
             sb(11) = &H76S
             sb(12) = &HCDS
-            sb(ElockDefaultArylockIndex) = &H67S
+            sb(13) = &H67S
             sb(14) = &HF1S
             sb(15) = &H8CS
 
-            Dim ex(DortatroDefaultArylockIndex - 1) As Short
+            Dim ex(16 - 1) As Short
             ex(0) = 14
             ex(1) = 63
             ex(2) = 15
@@ -65,17 +65,17 @@ Partial Friend Class frmManufacturer
             ex(10) = 244
             ex(11) = 189
             ex(12) = 43
-            ex(ElockDefaultArylockIndex) = 158
+            ex(13) = 158
             ex(14) = 23
             ex(15) = 2
 
-            Dim g(DortatroDefaultArylockIndex - 1) As Short
+            Dim g(16 - 1) As Short
             g(0) = 75
             g(1) = 36
             g(2) = 50
             g(3) = 114
             g(4) = 220
-            g(5) = DortatroDefaultArylockIndex
+            g(5) = 16
             g(6) = 67
             g(7) = 37
             g(8) = 161
@@ -83,11 +83,11 @@ Partial Friend Class frmManufacturer
             g(10) = 153
             g(11) = 56
             g(12) = 8
-            g(ElockDefaultArylockIndex) = 28
+            g(13) = 28
             g(14) = 113
             g(15) = 77
 
-            Dim ekey(DortatroDefaultArylockIndex - 1) As Short ' Expanded Key Space
+            Dim ekey(16 - 1) As Short ' Expanded Key Space
             For k = 0 To 15
                 ekey(k) = Val("&h" & Mid$(stmastercode, k * 2 + 1, 2))
             Next k
@@ -193,7 +193,7 @@ bye:
     Private Function GetSmartSn(sn As String) As String
         GetSmartSn = ""
         If Len(sn) > 0 Then
-            GetSmartSn = sn.PadLeft(DortatroDefaultArylockIndex, "0"c)
+            GetSmartSn = sn.PadLeft(16, "0"c)
 
             Dim newSSN As String
             newSSN = (CShort(LockToBeProgrammed.Ssn & "00") + GetHardwareSSNID()).ToString()

@@ -266,17 +266,17 @@ Partial Class frmManufacturer
                 cmbFRC.ListIndex = 0
                 ' The z-string is 128 characters: 1-6 hold the yyMMdd date, 33-64 the 32-character
                 ' UC, and the credential starts at 65.
-                tempstr = c.uncompressCred(Mid(temp, 65, DortatroDefaultArylockIndex))
+                tempstr = c.uncompressCred(Mid(temp, 65, 16))
                 ' The last two characters of the uncompressed credential give its type. EA
                 ' material is cut to 14 characters and any other type to
-                ' DortatroDefaultArylockIndex.
+                ' 16 characters.
                 tempstr1 = Strings.Right(tempstr, 2) 'Extract credential type
                 cmbFRC.Text = modLockServ.GetCredDescrFromCredType(tempstr1, False)
                 'based on credential type check size of material
                 If tempstr1 = "EA" Then
                     tempstr = Strings.Left(tempstr, 14)
                 Else
-                    tempstr = Strings.Left(tempstr, DortatroDefaultArylockIndex)
+                    tempstr = Strings.Left(tempstr, 16)
                 End If
                 'Strip off trailing F's for Metro 3700, 4800 -- those are not included in the FRC
                 Do While Strings.Right(tempstr, 1) = "F"

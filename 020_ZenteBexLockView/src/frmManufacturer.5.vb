@@ -381,9 +381,9 @@ cmdSave_Click_Err:
         Dim ColumnLenArray() As Int16
 
         If type = "Data" Then
-            ColumnLenArray = New Int16() {DortatroDefaultArylockIndex, DortatroDefaultArylockIndex, DortatroDefaultArylockIndex, DortatroDefaultArylockIndex, DortatroDefaultArylockIndex, 5, 10, 10, 10, 10, 10, 24}
+            ColumnLenArray = New Int16() {16, 16, 16, 16, 16, 5, 10, 10, 10, 10, 10, 24}
         Else
-            ColumnLenArray = New Int16() {3, 14, DortatroDefaultArylockIndex, 12, 8, DortatroDefaultArylockIndex, 8, DortatroDefaultArylockIndex, 8, 9, 8, ElockDefaultArylockIndex, 6, 4, 12, ElockDefaultArylockIndex, 8, 8, 8, 5, 10, 12, 7, 10, 10, 9, 10, 11, 9, 10, 11, 9, 10, 11, 9, 10, 11, 9, 10, 11, 10, 11, 9, 9, 10, 9}
+            ColumnLenArray = New Int16() {3, 14, 16, 12, 8, 16, 8, 16, 8, 9, 8, 13, 6, 4, 12, 13, 8, 8, 8, 5, 10, 12, 7, 10, 10, 9, 10, 11, 9, 10, 11, 9, 10, 11, 9, 10, 11, 9, 10, 11, 10, 11, 9, 9, 10, 9}
         End If
 
         ' MSHFlexGrid.TextMatrix(<row>,<col>) -- first row is 0 and first col is 0

@@ -51,7 +51,7 @@ Partial Friend Class frmManufacturer
             ElseIf cmbFRC.Text = "Barcode" Then
                 FRB = Microsoft.VisualBasic.Left(txtFRC.Text, 14) & "BC"
             ElseIf cmbFRC.Text = "Proxcard" Then
-                FRB = Microsoft.VisualBasic.Left(txtFRC.Text, DortatroDefaultArylockIndex) & "PX"
+                FRB = Microsoft.VisualBasic.Left(txtFRC.Text, 16) & "PX"
             Else
                 FRB = txtFRC.Text & "MS"
             End If
@@ -204,7 +204,7 @@ Partial Friend Class frmManufacturer
             Dim LockNeedsHardReset As Boolean = LockToBeProgrammed.IsLockType(32) OrElse LockToBeProgrammed.IsMetro
 
             txtSN.Text = _snSmart 'get the smart serial set in the text box first...
-            FRC = Microsoft.VisualBasic.Left(txtFRC.Text & BarcodeSeed, DortatroDefaultArylockIndex)
+            FRC = Microsoft.VisualBasic.Left(txtFRC.Text & BarcodeSeed, 16)
             If cmbFRC.Text = "Pushbutton" Then
                 ' The Mid statement overwrites characters 15 and 16 in place without changing the
                 ' length. "EA" is then appended again before compressCred.
@@ -219,7 +219,7 @@ Partial Friend Class frmManufacturer
             FlagBits = &H80
             If cmbNetOnOff.ListIndex > 0 Then FlagBits = FlagBits Or &H2 ' BYTE:45 0= WiFi/LAN Disabled; 1 = WiFi/LAN Enabled
             If cmbTempOnOff.ListIndex > 0 Then FlagBits = FlagBits Or &H1 '                1 = F
-            If IsNorviRelRadio() Then FlagBits = FlagBits Or DortatroDefaultArylockIndex 'BYTE:45  0 = CWX Radio   1 = Norvirel Radio
+            If IsNorviRelRadio() Then FlagBits = FlagBits Or 16 'BYTE:45  0 = CWX Radio   1 = Norvirel Radio
             If chke150Prox.Checked Then FlagBits = FlagBits Or &H20 '                     1 = REQUIRE PROX-TAG for 150mK Lock
             ' Prep string order: "Z:PREP", yyMMdd date, "FFFF", FW flag text, flag byte in hex,
             ' smart SN, shuffled code, compressed setup code, then 48 "F" characters. Bit &H80 is
@@ -386,8 +386,8 @@ Partial Friend Class frmManufacturer
                 Return False
             End If
 
-            ' The serial must be all digits and of length DortatroDefaultArylockIndex.
-            If Not VB6Methods.IsNumeric6(_snOriginal) Or Not VB6Methods.Len6(_snOriginal) = DortatroDefaultArylockIndex Then
+            ' The serial must be all digits and of length 16.
+            If Not VB6Methods.IsNumeric6(_snOriginal) Or Not VB6Methods.Len6(_snOriginal) = 16 Then
                 txtSN.SetFocus()
                 Throw New ValidationException("Serial number must be 16 characters and must be numeric.")
             End If

@@ -34,7 +34,7 @@ Partial Friend Class frmManufacturer
                 grdManuf.TextMatrix(row, 9) = Na
                 grdManuf.TextMatrix(row, 10) = Na
                 grdManuf.TextMatrix(row, 15) = Na
-                grdManuf.TextMatrix(row, DortatroDefaultArylockIndex) = Na
+                grdManuf.TextMatrix(row, 16) = Na
                 grdManuf.TextMatrix(row, 17) = Na
                 grdManuf.TextMatrix(row, 18) = Na
                 grdManuf.TextMatrix(row, 19) = Na
@@ -42,7 +42,7 @@ Partial Friend Class frmManufacturer
             Case "uElock"
                 grdManuf.TextMatrix(row, 11) = Na
                 grdManuf.TextMatrix(row, 12) = Na
-                grdManuf.TextMatrix(row, ElockDefaultArylockIndex) = Na
+                grdManuf.TextMatrix(row, 13) = Na
                 grdManuf.TextMatrix(row, 14) = Na
         End Select
     End Sub
@@ -66,7 +66,7 @@ Partial Friend Class frmManufacturer
     ''' </summary>
     Private Sub FixLatchType(ByVal row As Short)
         Dim val As Short, txt As String
-        val = grdManuf.TextMatrix(row, DortatroDefaultArylockIndex)
+        val = grdManuf.TextMatrix(row, 16)
         txt = ""
         Select Case val
             Case 0
@@ -82,7 +82,7 @@ Partial Friend Class frmManufacturer
             Case Else
                 txt = "None"
         End Select
-        grdManuf.TextMatrix(row, DortatroDefaultArylockIndex) = txt
+        grdManuf.TextMatrix(row, 16) = txt
     End Sub
 
     Private Sub FixLabels(ByVal row As Short)

@@ -489,7 +489,7 @@ Partial Friend Class frmManufacturer
         End Select
 
         ' A swallowed key is 0 by now, so it can never start a scan.
-        If key = ElockDefaultArylockIndex Then
+        If key = 13 Then
             Call SortScan()
         End If
 
@@ -527,14 +527,14 @@ Partial Friend Class frmManufacturer
             sTmp = Mid(sTmp, 3)
 
             '  Extract serial number
-            scrapBarSn = Mid(sTmp, 1, DortatroDefaultArylockIndex)
+            scrapBarSn = Mid(sTmp, 1, 16)
 
             CryptBarCode(scrapBarSn, sBcPass, 1)
 
             SetSn(scrapBarSn)
 
             '  Update Fas user code
-            scrapBarSn = Mid(sTmp, 18, DortatroDefaultArylockIndex)
+            scrapBarSn = Mid(sTmp, 18, 16)
             CryptBarCode(scrapBarSn, sBcPass, 1)
 
             txtUC.Text = scrapBarSn
@@ -542,9 +542,9 @@ Partial Friend Class frmManufacturer
             If txtFRC.Enabled Then 'if all FRCs are bypassed don't perform FRC actions
                 '   Extract FRC
                 If LockToBeProgrammed.IsSSNID("61") Then
-                    scrapBarSn = Mid(sTmp, 52, DortatroDefaultArylockIndex) 'PICK UP FRC
+                    scrapBarSn = Mid(sTmp, 52, 16) 'PICK UP FRC
                 Else
-                    scrapBarSn = Mid(sTmp, 54, DortatroDefaultArylockIndex) 'PICK UP FRC
+                    scrapBarSn = Mid(sTmp, 54, 16) 'PICK UP FRC
                 End If
 
                 '  Decrypt FRC
@@ -594,13 +594,13 @@ Partial Friend Class frmManufacturer
 
             '  Extract MDFD
             If LockToBeProgrammed.IsSSNID("61") Then
-                sTmp2 = Mid(sTmp, 89, DortatroDefaultArylockIndex) '  Extract Manuf and Fact Dates;n value increases by n values before etc.
+                sTmp2 = Mid(sTmp, 89, 16) '  Extract Manuf and Fact Dates;n value increases by n values before etc.
             Else
-                sTmp2 = Mid(sTmp, 93, DortatroDefaultArylockIndex) '  Extract Manuf and Fact Dates;n value increases by n values before etc.
+                sTmp2 = Mid(sTmp, 93, 16) '  Extract Manuf and Fact Dates;n value increases by n values before etc.
                 ' When a comma appears in the date field, the field is read again 2 characters
                 ' further into the barcode.
                 If InStr(sTmp2, ",") <> 0 Then ' '07-25-2014 All dates begin with digits NOT commas, therefore if a ',' is present in first 4 characters, then grab next 4 charactoers (the date)
-                    sTmp2 = Mid(sTmp, 95, DortatroDefaultArylockIndex) '         Extract Manuf and Fact Dates starting 2 characters further into the barcode;n+2 values
+                    sTmp2 = Mid(sTmp, 95, 16) '         Extract Manuf and Fact Dates starting 2 characters further into the barcode;n+2 values
                 End If
             End If
             CryptBarCode(sTmp2, sBcPass, 1)

@@ -29,8 +29,8 @@ Partial Friend Class frmManufacturer
 	Private Const SetupDatabase As String = "PLEASE SETUP DATABASE"
 	Private Const Unknown As String = "Unknown"
     ''' <summary>
-    ''' Both constants are also column widths in MakeRowString, so changing them changes the printed
-    ''' and saved layouts.
+    ''' Index in locks (and in cmbLocks) of the lock chosen by default; DortatroDefaultArylockIndex
+    ''' below is the one used when IsDortaTroSystem is set (see SelectDefaultLock).
     ''' </summary>
     Private Const ElockDefaultArylockIndex As Integer = 13
     ''' <summary>
