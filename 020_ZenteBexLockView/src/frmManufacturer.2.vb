@@ -274,7 +274,7 @@ Partial Friend Class frmManufacturer
                 If Not HasBootloader("AMEF") Then
                     Throw New Exception("AMEF")
                 End If
-            ElseIf Product.Type = DortatroDefaultArylockIndex Then
+            ElseIf Product.Type = LockTypes.Enterprise Then
                 If Product.IsFlexLion Then
                     If Not HasBootloader("SRVF") Then
                         Throw New Exception("SRVF")

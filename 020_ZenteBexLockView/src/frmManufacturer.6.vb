@@ -276,7 +276,7 @@ Partial Friend Class frmManufacturer
     ''' </summary>
     Private Function GetAlphaLockType() As String
         If LockToBeProgrammed.IsLockType(2) Then Return "A"
-        If LockToBeProgrammed.IsLockType(DortatroDefaultArylockIndex) Then Return "C"
+        If LockToBeProgrammed.IsLockType(16) Then Return "C"
         If LockToBeProgrammed.IsLockType(32) Then Return "B"
         If LockToBeProgrammed.IsLockType(1) Then Return "U"
         If LockToBeProgrammed.IsLockType(8) Then Return "O"

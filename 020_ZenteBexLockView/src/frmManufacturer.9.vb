@@ -720,7 +720,7 @@ Partial Friend Class frmManufacturer
             ' The checks run in a fixed order and the first match wins, so reordering them changes
             ' the result for a lock that matches more than one type.
             If LockToBeProgrammed.IsLockType(2) Then Return "GALLETEC"
-            If LockToBeProgrammed.IsLockType(DortatroDefaultArylockIndex) Then Return "CABINET"
+            If LockToBeProgrammed.IsLockType(16) Then Return "CABINET"
             If LockToBeProgrammed.IsLockType(32) Then Return "E150"    '08-26-2013: Add e150 to here too
             If LockToBeProgrammed.IsLockType(1) Then Return "ELOCK"
             If LockToBeProgrammed.IsLockType(8) Then Return "OEM"
