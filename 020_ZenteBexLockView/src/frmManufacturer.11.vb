@@ -340,10 +340,10 @@ Back2LoopItemsOnLabel:
             Printer6.FontBold = True
 
             Dim zBarPat = Strings.Right(sSerNum, 12)
-            Dim sth = txtFRC.Text
+            Dim setupCode = txtFRC.Text
 
             Dim BarPattern1 = modManufacture.BuildI2of5Pattern(zBarPat)
-            Dim BarPattern2 = modManufacture.BuildI2of5Pattern(sth)
+            Dim BarPattern2 = modManufacture.BuildI2of5Pattern(setupCode)
 
             ' Centering uses the length of the pattern string as its width.
             y = XCenter - CInt(BarPattern1.Length / 2)
@@ -371,8 +371,8 @@ Back2LoopItemsOnLabel:
             Printer6.CurrentX = XCenter - (Printer6.TextWidth("Setup Code") / 2)
             Printer6.PrintLine("Setup Code")
 
-            Printer6.CurrentX = XCenter - (Printer6.TextWidth(sth) / 2)
-            Printer6.PrintLine(sth)
+            Printer6.CurrentX = XCenter - (Printer6.TextWidth(setupCode) / 2)
+            Printer6.PrintLine(setupCode)
 
             StartTop = Printer6.CurrentY
             BarHeight = StartTop + YinchToPix(0.227)
