@@ -15,7 +15,7 @@ Partial Friend Class frmMsgServiceConfig
     Private Sub SaveReportLockDestNarc()
         Try
             Dim locksn As String = ""
-            Dim dat2a As String = ""
+            Dim nextStart As String = ""
             'edit an ereport- calc nextstarttime for any added locks or narcs
             Dim sql As String = "SELECT RepID, RepTypesFormats, RepFreq, RepDue FROM ReportDef " +
                                 $"WHERE RepTitle='{Replace(txtReportTitle.Text, "'", "''")}'"
@@ -26,13 +26,13 @@ Partial Friend Class frmMsgServiceConfig
                         ' Back off one period from RepDue, so new rows start one day, week or
                         ' month before the next due run. Example: daily, RepDue 10 March 08:00,
                         ' start 9 March 08:00.
-                        dat2a = SqlDb.DateToStringForDb(DateAdd(DateInterval.Day, -1, rs.Fields!RepDue.Value))
+                        nextStart = SqlDb.DateToStringForDb(DateAdd(DateInterval.Day, -1, rs.Fields!RepDue.Value))
                     ElseIf rs.Fields!RepFreq.Value = 1 Then
-                        dat2a = SqlDb.DateToStringForDb(DateAdd(DateInterval.Day, -7, rs.Fields!RepDue.Value))
+                        nextStart = SqlDb.DateToStringForDb(DateAdd(DateInterval.Day, -7, rs.Fields!RepDue.Value))
                     Else
                         ' RepFreq 0 is daily, 1 is weekly, and anything else is treated as
                         ' monthly, matching SetReportDueDate.
-                        dat2a = SqlDb.DateToStringForDb(DateAdd(DateInterval.Month, -1, CDate(rs.Fields!RepDue.Value)))
+                        nextStart = SqlDb.DateToStringForDb(DateAdd(DateInterval.Month, -1, CDate(rs.Fields!RepDue.Value)))
                     End If
 
                     Dim idx As Integer = lstLocks.ListCount
@@ -43,11 +43,11 @@ Partial Friend Class frmMsgServiceConfig
                             ' start times unless _resetNextStartTime is set.
                             If Utility.GetSqlScalar($"SELECT COUNT(RepID) FROM ReportLock WHERE RepID={repID} AND LockSN = '{locksn}'") = 0 Then
                                 db.ExecuteSqlNonQuery(
-                                    $"INSERT INTO ReportLock (RepID, LockSN, NextStartTimeAudit, NextStartTimeTemp) VALUES({repID},'{locksn}','{dat2a}','{dat2a}')")
+                                    $"INSERT INTO ReportLock (RepID, LockSN, NextStartTimeAudit, NextStartTimeTemp) VALUES({repID},'{locksn}','{nextStart}','{nextStart}')")
                             ElseIf _resetNextStartTime Then
                                 'rebuilding reportLock for this repid- so don't need to check for a narc lock
                                 db.ExecuteSqlNonQuery(
-                                    $"UPDATE ReportLock SET NextStartTimeAudit='{dat2a}', NextStartTimeTemp='{dat2a}'" +
+                                    $"UPDATE ReportLock SET NextStartTimeAudit='{nextStart}', NextStartTimeTemp='{nextStart}'" +
                                     $" WHERE RepID={repID} AND LockSN = '{locksn}'")
                             End If
                         Else
@@ -63,10 +63,10 @@ Partial Friend Class frmMsgServiceConfig
                         If Utility.GetSqlScalar($"SELECT COUNT(RepID) FROM ReportNarc WHERE RepID={repID}") = 0 Then
                             db.ExecuteSqlNonQuery(
                                 $"INSERT INTO ReportNarc (RepID, NextStartTimeUnusualUse, NextStartTimeUnaccountedFor, ExpirationNotice)" +
-                                $" VALUES({repID},'{dat2a}','{dat2a}',{spinDaysNotice.Value})")
+                                $" VALUES({repID},'{nextStart}','{nextStart}',{spinDaysNotice.Value})")
                         ElseIf _resetNextStartTime Then
                             db.ExecuteSqlNonQuery(
-                                $"UPDATE ReportNarc SET NextStartTimeUnusualUse='{dat2a}', NextStartTimeUnaccountedFor='{dat2a}', ExpirationNotice={spinDaysNotice.Value}" +
+                                $"UPDATE ReportNarc SET NextStartTimeUnusualUse='{nextStart}', NextStartTimeUnaccountedFor='{nextStart}', ExpirationNotice={spinDaysNotice.Value}" +
                                 $" WHERE RepID={repID}")
                         End If
                     Else
