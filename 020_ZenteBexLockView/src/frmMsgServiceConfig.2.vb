@@ -147,7 +147,7 @@ Partial Friend Class frmMsgServiceConfig
         Dim repID As Integer
         Dim sFormat As Integer
         Dim i As Integer
-        Dim nNpt As Date
+        Dim localNow As Date
         Dim dbTime As Date
         Dim tzDiff As Short
 
@@ -184,9 +184,9 @@ Partial Friend Class frmMsgServiceConfig
 
                         ' Handle Time Zones
                         dbTime = GetServerTime()
-                        nNpt = Now
-                        tzDiff = CShort(VB6VariantMethods.DateDiff6("h", nNpt, dbTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
-                        tzDiff = CShort(DateDiff(DateInterval.Hour, nNpt, dbTime))
+                        localNow = Now
+                        tzDiff = CShort(VB6VariantMethods.DateDiff6("h", localNow, dbTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
+                        tzDiff = CShort(DateDiff(DateInterval.Hour, localNow, dbTime))
                         ' TargetTime is stored as an hour on the database server's clock;
                         ' subtracting the whole-hour gap gives local time. Example: server 3 hours
                         ' ahead, stored 9 gives 6 (6 AM); stored 1 gives -2, wrapped to 22 (10
@@ -605,10 +605,10 @@ Partial Friend Class frmMsgServiceConfig
         repHour = cmbTOD.ListIndex
 
         Dim dbTime As Date = GetServerTime()
-        Dim nNpt As Date = Now
+        Dim localNow As Date = Now
         ' DateDiff counts hour boundaries crossed, so the gap is in whole hours. Minutes in the
         ' gap are dropped.
-        Dim tzDiff As Short = CShort(VB6VariantMethods.DateDiff6("h", nNpt, dbTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
+        Dim tzDiff As Short = CShort(VB6VariantMethods.DateDiff6("h", localNow, dbTime, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))
         ' Inverse of the conversion in ShowReport: the local hour picked in cmbTOD is shifted onto
         ' the server's clock before storing. Example: 10 PM local (22) with the server 3 hours
         ' ahead gives 25, wrapped to 1. Both places must stay in step, or a saved report shows up
