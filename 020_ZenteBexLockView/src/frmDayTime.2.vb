@@ -130,8 +130,8 @@ Partial Friend Class frmDayTime
 
     Private Sub frmDayTime_Load() Handles MyBase.Load
         Const cSub = "frmDayTime_Load"
-        Dim dx As Boolean
-        Dim Glp As String = ""
+        Dim groupMatched As Boolean
+        Dim matchedGroupName As String = ""
 
         Try
             ' These copies are taken once at load, so later changes on the user form do not reach
@@ -149,12 +149,12 @@ Partial Friend Class frmDayTime
                     haveGroups = True
                     Do While Not rs.EOF
                         lstGroups.Nodes.Add(Nothing, MSComctlLib.TreeRelationshipConstants.tvwNext, Nothing, rs.Fields("Groupname").Value)
-                        ' dx is set only when some group's ID equals PendingGroupID, so 0 never
+                        ' groupMatched is set only when some group's ID equals PendingGroupID, so 0 never
                         ' matches unless a group has that ID.
                         If rs.Fields("GroupID").Value = LockUserForm.PendingGroupID Then
-                            dx = True
+                            groupMatched = True
                             Me.optGroup.Value = True
-                            Glp = rs.Fields("Groupname").Value
+                            matchedGroupName = rs.Fields("Groupname").Value
 
                         End If
                         rs.MoveNext()
@@ -163,13 +163,13 @@ Partial Friend Class frmDayTime
             End Using
 
             ' A matching group takes precedence, and the stored DTRID row is not read at all.
-            If dx Then
+            If groupMatched Then
 
                 For Each gr As VB6Node In Me.lstGroups.Nodes
 
                     ' The group was matched by ID but its node is found by name, so when names
                     ' repeat the first node with that name is checked.
-                    If gr.Text = Glp Then
+                    If gr.Text = matchedGroupName Then
                         gr.Checked = True
                         Exit For
                     End If
