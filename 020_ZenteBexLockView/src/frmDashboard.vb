@@ -869,9 +869,9 @@ errorHandler:
     End Sub
 
     Private Sub Form_Activate() Handles MyBase.Activate
-        Static zn As Boolean
-        If Not zn Then
-            zn = True
+        Static bActivated As Boolean
+        If Not bActivated Then
+            bActivated = True
             ' The first list is filled before the refresh setting is read, so the timer starts
             ' only after the initial fill.
             Call SSTab1_Click(0)                             'FILL LIST ON STARTUP

@@ -231,14 +231,14 @@ Partial Friend Class frmDayTime
     End Sub
 
 
-    Private zo As Boolean
+    Private bActivated As Boolean
     Private Sub Form_Activate() Handles Me.Activate
         Const cSub = "Form_Activate"
 
         Try
-            ' zo makes the caption run only on the first Activate.
-            If zo Then Exit Sub
-            zo = True
+            ' bActivated makes the caption run only on the first Activate.
+            If bActivated Then Exit Sub
+            bActivated = True
 
             ' With an empty user name, the caption falls back to the generic title.
             If LockUserForm.txtUserName.Text <> "" Then
