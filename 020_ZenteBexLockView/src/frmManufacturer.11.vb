@@ -254,7 +254,7 @@ Back2LoopItemsOnLabel:
 
             ' Each character of BarPattern indexes BonDefault, so only the digits 0-9 can be
             ' encoded. When Val and CDbl disagree, the pattern falls back to "00".
-            BarPattern = CStr(PadString(Strings.Right(sSerNum, 12), 25, "0", 0))
+            BarPattern = PadString(Strings.Right(sSerNum, 12), 25, "0", 0)
             If Val(BarPattern) <> CDbl(BarPattern) Then
                 MsgBox6("Ser# Must be a number!")
                 BarPattern = "00"
