@@ -653,8 +653,7 @@ Partial Friend Class frmMsgServiceConfig
     Private Sub UpdateGlobalAlertLocks()
         Try
             ' Get the Array of Locks affected (real time) (We use a real time array because we WILL remove a lock as soon as we get it set.)
-            Dim SN As String = "SELECT LockSN FROM Locks WHERE CHARINDEX('{Global=%1}',jcObject) > 0"
-            SetUpdateTimeOfAffectedLockSNs(SN)
+            SetUpdateTimeOfAffectedLockSNs("SELECT LockSN FROM Locks WHERE CHARINDEX('{Global=%1}',jcObject) > 0")
         Catch ex As Exception
             ' Failures here are only logged, so the global alert save still completes without an
             ' error dialog.
