@@ -227,7 +227,6 @@ Partial Friend Class frmProxEntry
         End If
     End Sub
 
-    'FB3251 - memory leaks in wizard and locks
     Private Sub txtFacilityCode_KeyPress(ByRef Key As Short) Handles txtFacilityCode.KeyPress
         ' Rejects any key that would make the text non-numeric, except backspace (8). For example,
         ' "12" followed by "a" is dropped.
