@@ -34,8 +34,7 @@ Partial Friend Class frmNetwModuleConfig
         While iLooper < SelectedIdx
             LogThis("Sending: " & aryParam(iLooper))
             Dim sParam As String = AssembleWirelessCommand(iLooper, False)
-            Dim DeliMatching As String = "%Z"
-            If Not SendTCPmsg(sParam, DeliMatching, Nothing, 15) Then
+            If Not SendTCPmsg(sParam, "%Z", Nothing, 15) Then
                 GoTo L5
             Else
                 If aryParam(iLooper) = "RFU" Then
@@ -99,8 +98,7 @@ L0:
                     ' that FillFWArray rebuilt, and stops early on success.
                     While iUpdateTimeout < 35 And Not bFWup_Status
                         Dim sParam1 As String = AssembleWirelessCommand(0, False)
-                        Dim DeliMatching1 As String = "%Z"
-                        SendTCPmsg(sParam1, DeliMatching1, Nothing, 15)
+                        SendTCPmsg(sParam1, "%Z", Nothing, 15)
                         If GoodResponse(Me, "I/", CShort(aryWaitFor(0))) Then
                             sRFUresponse = HexToString(Mid(Me.Tag, 20))
                             LogThis("   Response #" & iUpdateTimeout & " to %Z: " & sRFUresponse)
@@ -537,9 +535,8 @@ L5:
                 Throw New Exception("Failed to SendCommandArrayToLanxV1Ethernet")
             End If
 
-            Dim DeliMatching As String = "%Z"
             Dim sParam As String = "Z:B27E0000050B500A390D"
-            If Not SendTCPmsg(sParam, DeliMatching, Nothing, 15) Then
+            If Not SendTCPmsg(sParam, "%Z", Nothing, 15) Then
                 Throw New Exception("Failed to 'Save and Exit'")
             Else
                 ' After the save, the module prints its full parameter list, so this waits up to
