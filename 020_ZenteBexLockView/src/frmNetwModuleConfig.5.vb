@@ -33,8 +33,7 @@ Partial Friend Class frmNetwModuleConfig
         modGlobal.InitPBar(SelectedIdx, "")
         While iLooper < SelectedIdx
             LogThis("Sending: " & aryParam(iLooper))
-            Dim sParam As String = AssembleWirelessCommand(iLooper, False)
-            If Not SendTCPmsg(sParam, "%Z", Nothing, 15) Then
+            If Not SendTCPmsg(AssembleWirelessCommand(iLooper, False), "%Z", Nothing, 15) Then
                 GoTo L5
             Else
                 If aryParam(iLooper) = "RFU" Then
@@ -97,8 +96,7 @@ L0:
                     ' The loop polls at most 35 times. Each pass resends command 0 of the array
                     ' that FillFWArray rebuilt, and stops early on success.
                     While iUpdateTimeout < 35 And Not bFWup_Status
-                        Dim sParam1 As String = AssembleWirelessCommand(0, False)
-                        SendTCPmsg(sParam1, "%Z", Nothing, 15)
+                        SendTCPmsg(AssembleWirelessCommand(0, False), "%Z", Nothing, 15)
                         If GoodResponse(Me, "I/", CShort(aryWaitFor(0))) Then
                             sRFUresponse = HexToString(Mid(Me.Tag, 20))
                             LogThis("   Response #" & iUpdateTimeout & " to %Z: " & sRFUresponse)
@@ -535,8 +533,7 @@ L5:
                 Throw New Exception("Failed to SendCommandArrayToLanxV1Ethernet")
             End If
 
-            Dim sParam As String = "Z:B27E0000050B500A390D"
-            If Not SendTCPmsg(sParam, "%Z", Nothing, 15) Then
+            If Not SendTCPmsg("Z:B27E0000050B500A390D", "%Z", Nothing, 15) Then
                 Throw New Exception("Failed to 'Save and Exit'")
             Else
                 ' After the save, the module prints its full parameter list, so this waits up to
