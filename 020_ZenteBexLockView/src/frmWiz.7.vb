@@ -140,13 +140,13 @@ Partial Friend Class frmWiz
                 End If
 
             Case "DoorAlarm"
-                If CType(chkBreakin, System.Windows.Forms.CheckBox).Checked Then
+                If chkBreakin.Checked Then
                     jcIs.qi("DoorAlarm").qi("BreakIn").i = 1
                 Else
                     jcIs.qi("DoorAlarm").qi("BreakIn").i = 0
 
                 End If
-                If CType(chkAjar, System.Windows.Forms.CheckBox).Checked Then
+                If chkAjar.Checked Then
                     ' txtAjar must hold a number whenever chkAjar is checked. CInt of empty or
                     ' non-numeric text raises an error here.
                     jcIs.qi("DoorAlarm").qi("Ajar").i = CInt(txtAjar.Text)
@@ -376,9 +376,9 @@ Partial Friend Class frmWiz
             ' All Day takes priority over Set Time. With neither box checked, the day gets
             ' "00000000". In "00001440", 1440 is 24*60, the number of minutes in a day. Keys run
             ' from D0 to D6.
-            If CType(chkAllDay(iDayIdx), System.Windows.Forms.CheckBox).Checked Then
+            If chkAllDay(iDayIdx).Checked Then
                 jcIs.qi("TimeRest").qi("D" & CStr(iDayIdx)).st = "00001440"
-            ElseIf CType(chkSetTime(iDayIdx), System.Windows.Forms.CheckBox).Checked = False Then
+            ElseIf chkSetTime(iDayIdx).Checked = False Then
                 jcIs.qi("TimeRest").qi("D" & CStr(iDayIdx)).st = "00000000"
             Else
                 jcIs.qi("TimeRest").qi("D" & CStr(iDayIdx)).st = MakeAccessString(txtFromTime(iDayIdx).Text, txtToTime(iDayIdx).Text)
