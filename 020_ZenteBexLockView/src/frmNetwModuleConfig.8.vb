@@ -126,12 +126,12 @@ Partial Friend Class frmNetwModuleConfig
         modNetwModuleComm.FillArray("DIP", txtIP(1).Text & "." & txtIP(2).Text & "." & txtIP(3).Text & "." & txtIP(4).Text)
 
         'these are not optional -- 0.0.0.0 if not set
-        If CBool(chkGateway.Checked) Then
+        If chkGateway.Checked Then
             modNetwModuleComm.FillArray("IPG", txtGIP(1).Text & "." & txtGIP(2).Text & "." & txtGIP(3).Text & "." & txtGIP(4).Text)
         Else
             modNetwModuleComm.FillArray("IPG", "0.0.0.0")
         End If
-        If CBool(chkSubnet.Checked) Then
+        If chkSubnet.Checked Then
             modNetwModuleComm.FillArray("SNET", txtSubIP(1).Text & "." & txtSubIP(2).Text & "." & txtSubIP(3).Text & "." & txtSubIP(4).Text)
         Else
             modNetwModuleComm.FillArray("SNET", "0.0.0.0")
@@ -260,12 +260,12 @@ Partial Friend Class frmNetwModuleConfig
 
 
         'these are not optional -- 0.0.0.0 if not set
-        If CBool(chkGateway.Checked) Then
+        If chkGateway.Checked Then
             modNetwModuleComm.FillArray("IPG", txtGIP(1).Text & "." & txtGIP(2).Text & "." & txtGIP(3).Text & "." & txtGIP(4).Text)
         Else
             modNetwModuleComm.FillArray("IPG", "0.0.0.0")
         End If
-        If CBool(chkSubnet.Checked) Then
+        If chkSubnet.Checked Then
             modNetwModuleComm.FillArray("SNET", txtSubIP(1).Text & "." & txtSubIP(2).Text & "." & txtSubIP(3).Text & "." & txtSubIP(4).Text)
         Else
             modNetwModuleComm.FillArray("SNET", "0.0.0.0")
