@@ -222,7 +222,7 @@ Partial Public Class frmNarcId
     Private Sub gvNarcBoxInventory_MasterRowExpanded(sender As Object, e As CustomMasterRowEventArgs) Handles _
         gvNarcBoxInventory.MasterRowExpanded
         ' Hides the LockSN column of the first detail level each time a master row is expanded.
-        CType(DirectCast(gvNarcBoxInventory.GetDetailView(e.RowHandle, 0), GridView).Columns("LockSN"), GridColumn).VisibleIndex = -1
+        DirectCast(gvNarcBoxInventory.GetDetailView(e.RowHandle, 0), GridView).Columns("LockSN").VisibleIndex = -1
     End Sub
 
     Private Sub gvNarcBoxInventory_CustomColumnDisplayText(sender As Object, e As CustomColumnDisplayTextEventArgs) _
