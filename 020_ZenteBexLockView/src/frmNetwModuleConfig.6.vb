@@ -79,7 +79,7 @@ Partial Friend Class frmNetwModuleConfig
                         End If
                     Else
                         Dim curSecurityTypeIdx = GetSelectedOptionIndex(optSecuritytype)
-                        Dim securityTypeFromSaveToCert = SaveCertsToModule(CShort(curSecurityTypeIdx))
+                        Dim securityTypeFromSaveToCert = SaveCertsToModule(curSecurityTypeIdx)
 
                         ' A negative result from SaveCertsToModule means failure. 0 selects the
                         ' WSEC command set and any other value selects WST.
