@@ -78,8 +78,7 @@ Partial Friend Class frmNetwModuleConfig
                             lblDisplayInfo.Text = "ERROR - Save Failed (RP)"
                         End If
                     Else
-                        Dim curSecurityTypeIdx = GetSelectedOptionIndex(optSecuritytype)
-                        Dim securityTypeFromSaveToCert = SaveCertsToModule(curSecurityTypeIdx)
+                        Dim securityTypeFromSaveToCert = SaveCertsToModule(GetSelectedOptionIndex(optSecuritytype))
 
                         ' A negative result from SaveCertsToModule means failure. 0 selects the
                         ' WSEC command set and any other value selects WST.
