@@ -119,8 +119,7 @@ Public Class frmNarcIdDrugBatchEdit
     ''' Any answer other than No counts as consent.
     ''' </summary>
     Private Function ChangeConfirm(ByVal drug As Drug, what As String, from As String, ByVal [to] As String) As Boolean
-        Dim result As DialogResult = FormHelper.ModalYesNo($"Do you want to change '{what}' in '{drug.TagNumber}' from '{from}' to '{[to]}'?")
-        Return Not result = Windows.Forms.DialogResult.No
+        Return Not FormHelper.ModalYesNo($"Do you want to change '{what}' in '{drug.TagNumber}' from '{from}' to '{[to]}'?") = Windows.Forms.DialogResult.No
     End Function
 
     Private Sub frmNarcIdDrugBatchEdit_Shown(sender As Object, e As EventArgs) Handles Me.Shown
