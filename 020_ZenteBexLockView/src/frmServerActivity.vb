@@ -96,8 +96,7 @@ Friend Class frmServerActivity
     End Sub
 
     Private Sub Form_Load() Handles Me.Load
-        Dim s As String = ZenteBex.lvupdate.Helpers.SettingsHelper.DbGet("MRUIpPort", "")
-        Tag = s
+        Tag = ZenteBex.lvupdate.Helpers.SettingsHelper.DbGet("MRUIpPort", "")
     End Sub
 
     Private Sub Form_Unload(ByRef Cancel As Short) Handles Me.Unload
