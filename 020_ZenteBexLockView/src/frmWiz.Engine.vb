@@ -1,7 +1,7 @@
 ''' <summary>
-''' The code wizard's page engine, written from its callers (the first commit lacks it): shows a
-''' panel of Panels by name from its FrameName, Header, Footer, ControlQty and ControlDefinition,
-''' moves on to the next one, and answers the event buttons cmdEvent 0 Exit, 1 Back, 2 Next, 3 Save.
+''' The code wizard's page engine: shows a panel of Panels by name from its FrameName, Header,
+''' Footer, ControlQty and ControlDefinition, moves on to the next one, and answers the event
+''' buttons cmdEvent 0 Exit, 1 Back, 2 Next, 3 Save.
 ''' </summary>
 Partial Friend Class frmWiz
 
