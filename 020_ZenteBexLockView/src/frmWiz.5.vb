@@ -350,7 +350,7 @@ Partial Class frmWiz
                 End If
 
             Case "SuperYN"
-                If jcIs.get_qi("AccessLevel").ii(1) = 9 Then
+                If jcIs.get_qi("AccessLevel").ii(CredLevel) = 9 Then
                     sIs = sThisLUname & " is currently set as a supervisor"
                 Else
                     sIs = sThisLUname & " is not currently set as a supervisor"

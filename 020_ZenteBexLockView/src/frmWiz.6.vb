@@ -206,7 +206,7 @@ Partial Friend Class frmWiz
                 If bYesClicked Then
                     jcIs.qi("AccessLevel").i = 9
                 Else
-                    jcIs.qi("AccessLevel").i = 1
+                    jcIs.qi("AccessLevel").i = CredLevel
                 End If
             Case "SpecialYN"
                 If Not bYesClicked Then
