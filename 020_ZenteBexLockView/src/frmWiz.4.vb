@@ -244,7 +244,7 @@ Partial Friend Class frmWiz
         AddSummaryLine(iIdx, sDescr, sVal, bShowCmdEdit, 6)
 
         ' This line is hidden when latch2Mode is 2 and for lock type "A".
-        If jcIs.qi("LatchFunc").qi("latch2Mode").ii(0) <> 2 And jcLvDbIs.qi("LockType").st <> "A" Then
+        If jcIs.qi("LatchFunc").qi("latch2Mode").ii(0) <> PINorFIREopen And jcLvDbIs.qi("LockType").st <> "A" Then
 
             sDescr = "2nd PIN Not Required"
             If jcIs.qi("NoPinReq").ii(0) Then

@@ -143,7 +143,7 @@ Partial Class frmWiz
                 Else
                     rtbFoot.Text = rtbFoot.Text & vbCrLf & "      Temperature- The lock can monitor and log temperature (default OFF)"
                 End If
-                If Not (jcIs.get_qi("LatchFunc").get_qi("latch2Mode").ii(0) = 2) And jcLvDbIs.get_qi("LockType").st <> "A" Then
+                If Not (jcIs.get_qi("LatchFunc").get_qi("latch2Mode").ii(0) = PINorFIREopen) And jcLvDbIs.get_qi("LockType").st <> "A" Then
                     rtbFoot.Text = rtbFoot.Text & vbCrLf & "      Dual Credential Not Required- A second PIN is not required to open this lock (default FALSE)"
                 End If
             Case "TempLockYN"
@@ -198,7 +198,7 @@ Partial Class frmWiz
             Case "NoPinReqYN"
                 ' This skip condition must stay in step with the Dual Credential line added on the
                 ' SpecialYN page.
-                If jcIs.get_qi("LatchFunc").get_qi("latch2Mode").ii(0) = 2 Or jcLvDbIs.get_qi("LockType").st = "A" Then
+                If jcIs.get_qi("LatchFunc").get_qi("latch2Mode").ii(0) = PINorFIREopen Or jcLvDbIs.get_qi("LockType").st = "A" Then
                     bAutoClicked = True
                     cmdYN_Click(1)
                     'clicks Next
