@@ -27,63 +27,63 @@ Partial Friend Class eLock2_frmReadWrite
         ' Each lock/database label pair is compared by exact caption text, and both labels of a
         ' differing pair get the same colour.
         If Not lblLTiltAlarmTime.Caption = lblDTiltAlarmTime.Caption Then
-            lblLTiltAlarmTime.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDTiltAlarmTime.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLTiltAlarmTime.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDTiltAlarmTime.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblLLockOnShake.Caption = lblDLockOnShake.Caption Then
-            lblLLockOnShake.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDLockOnShake.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLLockOnShake.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDLockOnShake.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblLAlarm.Caption = lblDAlarm.Caption Then
-            lblLAlarm.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDAlarm.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLAlarm.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDAlarm.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblLLANTimes.Caption = lblDLANTimes.Caption Then
-            lblLLANTimes.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDLANTimes.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLLANTimes.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDLANTimes.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblLTilt.Caption = lblDTilt.Caption Then
-            lblLTilt.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDTilt.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLTilt.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDTilt.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblLCAC.Caption = lblDCAC.Caption Then
-            lblLCAC.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDCAC.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLCAC.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDCAC.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblLVolume.Caption = lblDVolume.Caption Then
-            lblLVolume.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDVolume.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLVolume.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDVolume.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblCT.Caption = lblDCT.Caption Then
-            lblCT.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDCT.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblCT.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDCT.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblLT.Caption = lblDLT.Caption Then
-            lblLT.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDLT.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLT.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDLT.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblOT.Caption = lblDOT.Caption Then
-            lblOT.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDOT.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblOT.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDOT.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblPM.Caption = lblDPM.Caption Then
-            lblPM.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDPM.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblPM.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDPM.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblNP.Caption = lblDNP.Caption Then
-            lblNP.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDNP.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblNP.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDNP.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         ' Only the first two characters of the two version captions are compared, so "12a" and
@@ -92,11 +92,11 @@ Partial Friend Class eLock2_frmReadWrite
         ' back to black here.
         If Not (Strings.Left(lblLV.Caption, 2) = Strings.Left(lblDLV.Caption, 2)) Then
             If Strings.Right(lblLV.Caption, 1) = "*" Then
-                lblLV.ForeColor = System.Drawing.Color.FromArgb(CType(192, Integer))
-                lblDLV.ForeColor = System.Drawing.Color.FromArgb(CType(192, Integer))
+                lblLV.ForeColor = System.Drawing.Color.FromArgb(192)
+                lblDLV.ForeColor = System.Drawing.Color.FromArgb(192)
             Else
-                lblLV.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-                lblDLV.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+                lblLV.ForeColor = System.Drawing.Color.FromArgb(12582912)
+                lblDLV.ForeColor = System.Drawing.Color.FromArgb(12582912)
             End If
         Else
             lblLV.ForeColor = System.Drawing.Color.Black
@@ -104,33 +104,33 @@ Partial Friend Class eLock2_frmReadWrite
         End If
 
         If Not lblLK.Caption = lblDLK.Caption Then
-            lblLK.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDLK.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLK.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDLK.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblLatch.Caption = lblDLatch.Caption Then
-            lblLatch.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDLatch.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLatch.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDLatch.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblLowBatt.Caption = lblDLowBatt.Caption Then
-            lblLowBatt.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDLowBatt.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblLowBatt.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDLowBatt.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblPwrSave.Caption = lblDPwrSave.Caption Then
-            lblPwrSave.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDPwrSave.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblPwrSave.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDPwrSave.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblSwitchYN.Caption = lblDSwitchYN.Caption Then
-            lblSwitchYN.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDSwitchYN.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblSwitchYN.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDSwitchYN.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
         If Not lblSwAlarm.Caption = lblDSwAlarm.Caption Then
-            lblSwAlarm.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
-            lblDSwAlarm.ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+            lblSwAlarm.ForeColor = System.Drawing.Color.FromArgb(12582912)
+            lblDSwAlarm.ForeColor = System.Drawing.Color.FromArgb(12582912)
         End If
 
     End Sub
@@ -515,11 +515,11 @@ Partial Friend Class eLock2_frmReadWrite
                 ' The Tag values hold each side's Rest. A difference colours the database side
                 ' with 33023, and also the lock side when the database slot is blank.
                 If lblRU(si).Tag <> lblU(si).Tag Then
-                    lblRU(si).ForeColor = System.Drawing.Color.FromArgb(CType(33023, Integer))
-                    lblRAT(si).ForeColor = System.Drawing.Color.FromArgb(CType(33023, Integer))
+                    lblRU(si).ForeColor = System.Drawing.Color.FromArgb(33023)
+                    lblRAT(si).ForeColor = System.Drawing.Color.FromArgb(33023)
                     If lblRU(si).Caption = Blank Then
-                        lblU(si).ForeColor = System.Drawing.Color.FromArgb(CType(33023, Integer))
-                        lblAT(si).ForeColor = System.Drawing.Color.FromArgb(CType(33023, Integer))
+                        lblU(si).ForeColor = System.Drawing.Color.FromArgb(33023)
+                        lblAT(si).ForeColor = System.Drawing.Color.FromArgb(33023)
                     End If
                 End If
 
@@ -527,29 +527,29 @@ Partial Friend Class eLock2_frmReadWrite
                 If lblRU(si).Caption.ToUpper <> lblU(si).Caption.ToUpper Then
                     ' Names are compared case-insensitively. This can overwrite the 33023 colour
                     ' set above on the lock name.
-                    lblU(si).ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+                    lblU(si).ForeColor = System.Drawing.Color.FromArgb(12582912)
                 End If
 
                 If lblRAT(si).Caption <> lblAT(si).Caption Then
-                    lblRAT(si).ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+                    lblRAT(si).ForeColor = System.Drawing.Color.FromArgb(12582912)
                 End If
 
                 ' The Tag values hold the PINs. The same access type with a different PIN is still
                 ' flagged.
                 If lblRAT(si).Tag <> lblAT(si).Tag Then
-                    lblRAT(si).ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+                    lblRAT(si).ForeColor = System.Drawing.Color.FromArgb(12582912)
                 End If
 
                 'We will show the lock supervisor column in red if it differs from the db
                 If lblRSuper(si).Caption <> lblSuper(si).Caption Then
-                    lblRSuper(si).ForeColor = System.Drawing.Color.FromArgb(CType(12582912, Integer))
+                    lblRSuper(si).ForeColor = System.Drawing.Color.FromArgb(12582912)
                 End If
 
                 ' highlight errant user/lock
                 If lblU(si).Caption = "USER NOT FOUND" Then
                     ' This check comes after the name comparison, so colour 192 wins for this
                     ' marker text.
-                    lblU(si).ForeColor = System.Drawing.Color.FromArgb(CType(192, Integer))
+                    lblU(si).ForeColor = System.Drawing.Color.FromArgb(192)
                 End If
             Next 'si
 
