@@ -454,7 +454,7 @@ Partial Friend Class eLock2_frmLockUser
         Dim lastLockIdx As Integer
         Dim j As Integer
         Dim jj As Integer
-        Dim ksj As Integer
+        Dim col As Integer
         Dim strPrintString As New Text.StringBuilder("", 120)
 
         PrintGroupLockHeader()
@@ -511,15 +511,15 @@ Partial Friend Class eLock2_frmLockUser
                 j = jj * 7
                 ' FOR-LOOP FOR PRINT THE REST OF LOCK NAME FROM 1 THOU 7 COLUMN
                 ' 07/2007 bug: changed to 6 from 7 increased the single column lock name
-                For ksj = 0 To 6
+                For col = 0 To 6
                     ' Each cell is "| " plus the name padded to 15, which lines up with the
                     ' 17-wide header cells. Seven cells plus the closing bar fill the
                     ' 120-character buffer.
-                    strPrintString.Append("| " & PadString(arrLock(j + ksj), 15, " ", 1))
+                    strPrintString.Append("| " & PadString(arrLock(j + col), 15, " ", 1))
                     ' Stops a short last row at the final lock, so no empty cells are printed
                     ' after it.
-                    If (j + ksj) = lastLockIdx Then Exit For
-                Next ksj
+                    If (j + col) = lastLockIdx Then Exit For
+                Next col
                 strPrintString.Append("|")
 
                 Printer6.PrintLine(strPrintString.ToString())
