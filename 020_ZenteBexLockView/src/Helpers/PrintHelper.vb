@@ -20,8 +20,7 @@ Public Module PrintHelper
         Next
         Dim ps = New PrintingSystem()
         Dim pcl As PrintableComponentLink = New PrintableComponentLink With {.Component = lc}
-        Dim sysLink As LinkBase = CType(pcl, LinkBase)
-        ps.Links.Add(sysLink)
+        ps.Links.Add(pcl)
         Dim f As New PrintingExportingForm(ps, title)
         ' Shown modeless, so the method returns while the preview is still open.
         f.Show()
@@ -35,8 +34,7 @@ Public Module PrintHelper
         Next
         Dim ps = New PrintingSystem()
         Dim pcl As PrintableComponentLink = New PrintableComponentLink With {.Component = gc}
-        Dim sysLink As LinkBase = CType(pcl, LinkBase)
-        ps.Links.Add(sysLink)
+        ps.Links.Add(pcl)
         Dim f As New PrintingExportingForm(ps, title)
         f.Show()
     End Sub
