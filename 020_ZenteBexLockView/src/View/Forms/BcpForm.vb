@@ -503,8 +503,7 @@ Namespace View.Forms
 
                 If Not modGlobal.IsUsbAttached() Then Throw New Exception("No lock detected. Check driver and connections. Make sure LS is running.")
 
-                Dim _lsn As String = ModTCP.GetConnectedLsn("Multiple locks are connected.", False)
-                _thisSn = _lsn
+                _thisSn = ModTCP.GetConnectedLsn("Multiple locks are connected.", False)
                 If StrHelper.IsNothingOrEmpty(_thisSn) Then
                     Throw New Exception("Failed to obtain current SN from lock.")
                 End If
