@@ -180,12 +180,12 @@ Namespace View.Forms
             End With
         End Sub
         Private Sub Gc1v1_CustomUnboundColumnData(sender As Object, e As CustomColumnDataEventArgs)
-            Dim decay = DirectCast(e.Row, Drug)
-            If decay Is Nothing Then Return
+            Dim drug = DirectCast(e.Row, Drug)
+            If drug Is Nothing Then Return
             ' If a navigation property is Nothing, no value is set and the cell shows empty
             ' instead of failing.
-            If e.Column.FieldName = "NarcName" AndAlso decay.DrugType IsNot Nothing Then e.Value = decay.DrugType.NarcName
-            If e.Column.FieldName = "ContainerName" AndAlso decay.Container IsNot Nothing Then e.Value = decay.Container.ContainerName
+            If e.Column.FieldName = "NarcName" AndAlso drug.DrugType IsNot Nothing Then e.Value = drug.DrugType.NarcName
+            If e.Column.FieldName = "ContainerName" AndAlso drug.Container IsNot Nothing Then e.Value = drug.Container.ContainerName
         End Sub
         ''' <summary>
         ''' The audit fields are stamped before saving so they are written in the same save as the
@@ -193,9 +193,9 @@ Namespace View.Forms
         ''' </summary>
         Private Sub GC1V1_RowUpdated(sender As Object, e As RowObjectEventArgs)
 
-            Dim decay = DirectCast(e.Row, Drug)
-            decay.ModifyBy = OperatorName
-            decay.ModifyDate = Now
+            Dim drug = DirectCast(e.Row, Drug)
+            drug.ModifyBy = OperatorName
+            drug.ModifyDate = Now
             SaveChanges()
 
             _gc1v1.CloseEditor()
