@@ -436,14 +436,14 @@ Module modLockServ
             If Not _askingNow Then
                 _askingNow = True
                 ' Users whose name starts with "$" and are not deleted count as unnamed.
-                Dim KillMe As Short = GetSqlScalar("SELECT COUNT(*) FROM UserDef WHERE UserName LIKE '$%' AND Deleted=0")
-                If KillMe > 0 Then
+                Dim unnamedCount As Short = GetSqlScalar("SELECT COUNT(*) FROM UserDef WHERE UserName LIKE '$%' AND Deleted=0")
+                If unnamedCount > 0 Then
                     Dim ansr As Short
                     Dim tmpTxt As String
-                    If KillMe = 1 Then
+                    If unnamedCount = 1 Then
                         tmpTxt = "A new user has been added to the system by a lock. That user has not yet been given a proper user name.<br>Would you like to supply a name for that user now?"
                     Else
-                        tmpTxt = "<b>" & KillMe & "</b> new users have been added to the system by a lock. These users have not yet been given proper user names.<br>Would you like to supply names for any of these users now?"
+                        tmpTxt = "<b>" & unnamedCount & "</b> new users have been added to the system by a lock. These users have not yet been given proper user names.<br>Would you like to supply names for any of these users now?"
                     End If
                     ansr = FormHelper.ModalYesNo(tmpTxt)
                     If ansr = vbYes Then
@@ -479,12 +479,12 @@ Module modLockServ
         If _askingNow OrElse IsUnloading OrElse Form.ActiveForm Is Nothing Then Exit Sub
         _askingNow = True
         ' Locks whose name starts with "$" count as unnamed. No Deleted filter applies here.
-        Dim KillMe As Short = GetSqlScalar("SELECT COUNT(*) FROM Locks WHERE LockName LIKE '$%'")
-        If KillMe > 0 Then
-            If KillMe = 1 Then
+        Dim unnamedCount As Short = GetSqlScalar("SELECT COUNT(*) FROM Locks WHERE LockName LIKE '$%'")
+        If unnamedCount > 0 Then
+            If unnamedCount = 1 Then
                 flavor = "A new lock, automatically added by the system, has not yet been given a proper name.<br>Would you like to supply a name for that lock now?"
             Else
-                flavor = "<b>" & KillMe & "</b> new locks, automatically added by the system, have not yet been given proper names.<br>Would you like to supply a name for any of these locks now?"
+                flavor = "<b>" & unnamedCount & "</b> new locks, automatically added by the system, have not yet been given proper names.<br>Would you like to supply a name for any of these locks now?"
             End If
             If IsUnloading Then Exit Sub
             Dim ansr = FormHelper.ModalYesNo(flavor)
