@@ -337,7 +337,7 @@ ALTER TABLE dbo.Locks ADD CONSTRAINT FK_Locks_lsLocks FOREIGN KEY (LockSN, Recor
       Return False
    End Function
 
-   Public Function aaq() As Boolean
+   Public Function ApplyDbUpdates() As Boolean
       Try
          Application.UseWaitCursor = True
          Dim dbLevel As Int16 = SettingsHelper.DbGet("DbLevel", "500")

@@ -226,7 +226,7 @@ Partial Friend Class frmLogin
                     Return False
                 End If
             End If
-            If Not PatchDb.aaq() Then Return False
+            If Not PatchDb.ApplyDbUpdates() Then Return False
             PatchDb.CleanDb()
             ' Only an exact "True" is changed; a missing setting reads as "x" and is left alone.
             If SettingsHelper.DbGet("EFI_Init", "x") = "True" Then _

@@ -3,7 +3,7 @@
 -- Columns and types follow the entity classes (022 Models/ContextSQL, 020 AccessRight, AR.vb,
 -- LockUserReminder, ReportDestination, lsPasscode) and the program's SQL in 019, 020, 022, 023.
 -- The tables are at the level the program checks for (ScriptLevel 553, DbLevel 566: the rows at
--- the end), so 020 PatchDB.aaq has nothing left to patch. Not here: what 020's EF migrations
+-- the end), so 020 PatchDB.ApplyDbUpdates has nothing left to patch. Not here: what 020's EF migrations
 -- create (JobAssignmentDetails, udf*, v*, versionInfo, __MigrationHistory), the work tables that
 -- modAccessRights creates itself (SelectedLatch*, UserCompat*, GroupCompat*), and the separate
 -- manufacturing, preset and BCP databases.
@@ -566,7 +566,7 @@ CREATE TABLE zTmpAR (
     Changed bit NOT NULL,
     CONSTRAINT PK_zTmpAR PRIMARY KEY (UserID, LatchID))
 GO
--- The levels that 020 frmLogin.DbVerifiedCurrent and PatchDB.aaq check (Constant.MinScriptLevel,
+-- The levels that 020 frmLogin.DbVerifiedCurrent and PatchDB.ApplyDbUpdates check (Constant.MinScriptLevel,
 -- MinDbLevel), and the fate that PatchDB's update 554 adds.
 INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('ScriptLevel', '553', getdate())
 GO
