@@ -30,7 +30,7 @@ Public Class VB6MSHFlexGrid
     Protected Overrides Sub OnLoaded()
         MyBase.OnLoaded()
         lview = CType(MainView, GridView)
-        lview.FocusRectStyle = 0
+        lview.FocusRectStyle = DrawFocusRectStyle.None
         lview.OptionsSelection.MultiSelect = False
         lview.OptionsSelection.MultiSelectMode = GridMultiSelectMode.RowSelect
         lview.OptionsSelection.EnableAppearanceFocusedCell = False
