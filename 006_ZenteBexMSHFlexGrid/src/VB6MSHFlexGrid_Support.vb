@@ -24,10 +24,8 @@ Public Class VB6MSHFlexGrid_Support
     End Function
 
     Public Overrides Function GeneratePropertyCode(objInfo As Object) As String
-        Dim retval As String
         Dim info As ControlSupportInfo = CType(objInfo, ControlSupportInfo)
-        retval = OcxHelpers.GenerateOcxStateCode(info)
-        Return retval
+        Return OcxHelpers.GenerateOcxStateCode(info)
     End Function
 
 End Class
