@@ -546,7 +546,7 @@ Catch1:
             For Share = 0 To src.Count - 1
                 If subscriptAsString(K, Share) <> "" Then
                     If IsObject6(I(Share)) Then
-                        'note: this is AFTExR conversion of unshared, no need to recurse for sharedImmutable,
+                        'note: this is AFTER conversion of unshared, no need to recurse for sharedImmutable,
                         'but the algorightm does no harm
                         If TypeOf I(Share) Is VB6Dictionary Then
                             jjc_MarkDictAsShared(I(Share))
