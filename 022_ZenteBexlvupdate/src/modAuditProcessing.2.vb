@@ -23,7 +23,7 @@ Partial Public Module modAuditProcessing
         End If
         ' Only consecutive SV1B type-02 records for the same vault character are consumed; the
         ' first non-matching record is left current for the caller.
-        Do While Not rs.EOF AndAlso rs.Fields("eventWhat").Value = "SV1B" AndAlso rs.Fields("eventMore").Value.Substring(0, 2) = "02" AndAlso rs.Fields("eventMore").Value.Substring(3, 1) = vault
+        Do While Not rs.EOF AndAlso rs.Fields("eventWhat").Value = "SV1B" AndAlso rs.Fields("eventMore").Value.Substring(0, 2) = LockPacket.DrugState AndAlso rs.Fields("eventMore").Value.Substring(3, 1) = vault
             Try
                 logId = rs.Fields("eventID").Value
                 Dim eventPacket As String = CStr(rs.Fields("eventMore").Value)

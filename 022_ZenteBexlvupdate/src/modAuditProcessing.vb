@@ -145,12 +145,12 @@ Partial Public Module modAuditProcessing
             ' itself and so has no MoveNext here. Every other branch must call MoveNext, or
             ' the loop would never end.
             Select Case eventMore.Substring(0, 2)
-                Case "01", "02"
+                Case LockPacket.DrugDetail, LockPacket.DrugState
                     ProcessInventoryLogs(lsn, rs, offset, eventId)
-                Case "03"
+                Case LockPacket.ShiftChange
                     ProcessDrugShiftChange(lsn, GetTimeFromUtcWithAppliedOffset(CDate(rs.Fields(ColVirtualOccured).Value), offset), sessionId)
                     rs.MoveNext()
-                Case "04"
+                Case LockPacket.Fate
                     ProcessDrugFate(lsn, eventMore, GetTimeFromUtcWithAppliedOffset(CDate(rs.Fields(ColVirtualOccured).Value), offset), sessionId)
                     rs.MoveNext()
                 Case Else
@@ -231,7 +231,7 @@ Partial Public Module modAuditProcessing
 
         ' eventMore layout used here: characters 0-1 are the sub type, 4-7 the LocalID, and
         ' 8-31 the 24-character tag value.
-        While Not rs.EOF AndAlso (rs.Fields("eventWhat").Value = "SV1B" AndAlso rs.Fields("eventMore").Value.Substring(0, 2) = "01")
+        While Not rs.EOF AndAlso (rs.Fields("eventWhat").Value = "SV1B" AndAlso rs.Fields("eventMore").Value.Substring(0, 2) = LockPacket.DrugDetail)
             Try
                 Dim tagMgr As TagIdManager.TagIdManager
                 Dim localId As String
