@@ -1010,8 +1010,7 @@ Partial Public Class clsUpdate
     End Function
 
     Public Function GenerateProxcode(ByVal facilityCode As String, ByVal cardNumber As String, ByVal cardFormat As ProxCardFormat, ByVal proxReaderType As ProxReaderType) As String
-        Dim binaryString = ProduceProxBinary(facilityCode, cardNumber, cardFormat, proxReaderType)
-        Return BinaryToProxCode(binaryString, cardFormat, proxReaderType)
+        Return BinaryToProxCode(ProduceProxBinary(facilityCode, cardNumber, cardFormat, proxReaderType), cardFormat, proxReaderType)
     End Function
 
     ''' <summary>

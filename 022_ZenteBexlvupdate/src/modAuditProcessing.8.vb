@@ -558,8 +558,7 @@ Namespace Models.ContextAccess
         End Function
 
         Private Function CreateOleDbParameter(propertyInfo As Reflection.PropertyInfo, entity As TEntity) As OleDb.OleDbParameter
-            Dim value = propertyInfo.GetValue(entity, Nothing)
-            Return New OleDb.OleDbParameter($"@{propertyInfo.Name}", If(value, DBNull.Value))
+            Return New OleDb.OleDbParameter($"@{propertyInfo.Name}", If(propertyInfo.GetValue(entity, Nothing), DBNull.Value))
         End Function
     End Class
 
