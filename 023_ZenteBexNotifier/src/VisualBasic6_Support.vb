@@ -83,7 +83,7 @@ Friend Module VisualBasic6_Support
         Return DirectCast(GetResourceFromID("str", id), String)
     End Function
     Public Function LoadResPicture6(ByVal id As Object, ByVal restype As Integer) As Object
-        Return CType(GetResourceFromID(CStr(Choose(restype + 1, "bmp", "ico", "cur")), id), Object)
+        Return GetResourceFromID(CStr(Choose(restype + 1, "bmp", "ico", "cur")), id)
     End Function
     Public Function LoadResData6(ByVal id As Object, ByVal type As Object) As Object
         Dim restype As String = "?"
@@ -95,7 +95,7 @@ Friend Module VisualBasic6_Support
             ' Numeric types 1 to 6 map to cur, bmp, ico, ?, ?, str.
             restype = CStr(Choose(CInt(type), "cur", "bmp", "ico", "?", "?", "str"))
         End If
-        Return CType(GetResourceFromID(restype, id), Object)
+        Return GetResourceFromID(restype, id)
     End Function
     Private Function GetResourceFromID(ByVal prefix As String, ByVal id As Object) As Object
         ' Characters other than letters, digits, underscore and dot become underscores, so id 101

@@ -1459,7 +1459,7 @@ errBlock:
         iCurrT = CType(iHours * 60, Short) + iMins
 
         iStartT = CType(Left(sToday, 2) * 60, Short) + CType(Mid(sToday, 3, 2), Short)
-        iFinT = CType(iStartT + CType(Right(sToday, 4), Short), Short)
+        iFinT = iStartT + CType(Right(sToday, 4), Short)
 
         If iCurrT > iStartT And iCurrT < iFinT Then Return True 'we are active today and active NOW!
         '---If here, we are not currently within NOW() today. now see if we set to start tonight....
@@ -1467,7 +1467,7 @@ errBlock:
         ' Only a previous-day window ending past 1440 minutes carries into today. For example,
         ' 22:00 for 600 minutes ends at 1920, so today counts as available before 08:00 (1920 -
         ' 1440 = 480). A day whose duration is 0000 has already returned False before this point.
-        iFinT = CType(iStartT + CType(Right(sYesterday, 4), Short), Short)
+        iFinT = iStartT + CType(Right(sYesterday, 4), Short)
         '---if tomorrow not overnight, and start is > now, it is now false, we may hit the first IF
         '   and return per today, so we don't check rollover
         If iFinT < 1440 Then Return False
