@@ -1,4 +1,5 @@
-' Written for this build: types that 022's files name and no file of the first commit holds.
+' Small types that 022's files name: lock-type bits, default latch types, lock owner names and
+' what CheckForUpdate hands its finalizing thread.
 
 ''' <summary>Bits of the lock-type byte (eLock4 1, Galletec 2, DortaTro 4; 8, 16 and 32 are
 ''' written as numbers where used).</summary>

@@ -1,5 +1,5 @@
-' Written for this build: clsUpdate members that lockViewUpdate.exe (007), LockServ (019) and the
-' Notifier (023) call and the first commit lacks. Each hands on to the module member that does the work.
+' clsUpdate members that lockViewUpdate.exe (007), LockServ (019) and the Notifier (023) call.
+' Each hands on to the module member that does the work.
 Partial Public Class clsUpdate
 
     ''' <summary>
