@@ -82,7 +82,7 @@ Partial Public Class ADORecordset
             Dim i As Integer = 1
             If IsAnyOf(tok(i), "distinct") Then i += 1
             If IsAnyOf(tok(i), "top") Then i += 2
-            Dim crc As New StringDictionary(Of String)
+            Dim tablesByAlias As New StringDictionary(Of String)
             Dim allColumns As New StringDictionary(Of List(Of String))
             Dim withoutTableColumns As New StringDictionary(Of String)
             Do While i < c AndAlso Not IsAnyOf(tok(i), "from")
@@ -146,7 +146,7 @@ Partial Public Class ADORecordset
                     Dim parts() As String = tableName.Split("."c)
                     tableAlias = parts(parts.Length - 1)
                 End If
-                crc.Add(tableAlias, tableName)
+                tablesByAlias.Add(tableAlias, tableName)
                 i += 1
                 If i < c AndAlso tok(i) = "," Then
                     i += 1
@@ -159,7 +159,7 @@ Partial Public Class ADORecordset
             If i < c AndAlso IsAnyOf(tok(i), "union") Then Throw New SyntaxErrorException("UpdateBatch doesn't support queries containing the UNION keyword.")
             Dim allTableColumns As Boolean = withoutTableColumns.ContainsKey("*")
             Dim autoIncrFields As New List(Of String)
-            For Each k As KeyValuePair(Of String, String) In crc
+            For Each k As KeyValuePair(Of String, String) In tablesByAlias
                 Dim tableAlias As String = k.Key, tableName As String = k.Value
                 If Not allColumns.ContainsKey(tableAlias) Then
                     allColumns.Add(tableAlias, New List(Of String))
@@ -195,9 +195,9 @@ Partial Public Class ADORecordset
                 End Using
             Next
             If withoutTableColumns.Count > 0 AndAlso Not allTableColumns Then Return Nothing
-            If crc.Count <> allColumns.Count Then Return Nothing
+            If tablesByAlias.Count <> allColumns.Count Then Return Nothing
             Dim arr As New List(Of String)
-            For Each key As KeyValuePair(Of String, String) In crc
+            For Each key As KeyValuePair(Of String, String) In tablesByAlias
                 Dim tableAlias As String = key.Key, tableName As String = key.Value
                 Dim columnAliasList As List(Of String) = allColumns(tableAlias)
                 Dim sql2 As New StringBuilder, temp As String = "SELECT"
@@ -218,7 +218,7 @@ Partial Public Class ADORecordset
                 End If
                 arr.Add(sql2.ToString)
             Next
-            tableNames = crc.Values.ToArray
+            tableNames = tablesByAlias.Values.ToArray
             autoIncrFieldNames = autoIncrFields.ToArray
             SaveCommandText = sql
             SaveSplitMultiTableSelect = arr.ToArray
