@@ -638,14 +638,14 @@ Partial Public Class ADORecordset
             ' NB: the Join graph is such that every adjacent pair of tables is joined using the ON condition
 
             Dim t1 As String() = Nothing, t2 As String() = Nothing
-            Dim identityOrAuto As String() = SplitMultiTableSelect(ActiveCommand.Command.CommandText, False, t1, t2)
-            If identityOrAuto Is Nothing Then
+            Dim tableSelects As String() = SplitMultiTableSelect(ActiveCommand.Command.CommandText, False, t1, t2)
+            If tableSelects Is Nothing Then
                 Throw New InvalidOperationException("Unsupported SQL syntax")
             End If
 
             'First a series of dummy select commands and their corresponding command builders.
             Dim enrollCmds As New List(Of DbCommand)(), cmdBuilders As New List(Of DbCommandBuilder)()
-            For Each table As String In identityOrAuto
+            For Each table As String In tableSelects
                 Dim dummyCmd As DbCommand = .CreateEnrollCommand(table, CommandType.Text)
                 Dim dummyCmdBuilder As DbCommandBuilder = ADOHelpers.CreateCommandBuilder(ADOHelpers.CreateDataAdapter(dummyCmd))
                 Try
