@@ -279,8 +279,8 @@ Partial Public Class ADORecordset
         Dim newRow As DataRow = DataTable.NewRow
         DataTable.Rows.Add(newRow)
 
-        Dim webDataRow As DataRowView = Nothing
-        Dim rowIndx As Integer = FindDataRow(DataView, newRow, webDataRow)
+        Dim newRowView As DataRowView = Nothing
+        Dim rowIndx As Integer = FindDataRow(DataView, newRow, newRowView)
 
         CurrentRecordExists = True
 
@@ -296,7 +296,7 @@ Partial Public Class ADORecordset
             SetRowIndex(rowIndx, ADOEventReasonEnum.adRsnAddNew)
         Else
             ' Not in data view
-            Me.m_CurrentDataViewRow = webDataRow
+            Me.m_CurrentDataViewRow = newRowView
         End If
 
         m_BOF = False
