@@ -568,9 +568,9 @@ Partial Public Class ADORecordset
             Dim sqlCommand As String = ActiveCommand.Command.CommandText
             'select the first field names in a multi-table JOIN into selectFields, and the 2nd field names 
             'into joinFields. These field names can have embedded properties
-            Dim error0 As Boolean = True
+            Dim checkCachedValue As Boolean = True
             Dim selectFields As String() = Nothing, joinFields As String() = Nothing
-            If SplitMultiTableSelect(sqlCommand, error0, selectFields, joinFields) Is Nothing Then
+            If SplitMultiTableSelect(sqlCommand, checkCachedValue, selectFields, joinFields) Is Nothing Then
                 'handles non-join queries
                 Try
                     Dim cmdBuilder As DbCommandBuilder = ADOHelpers.CreateCommandBuilder(DataAdapter)
