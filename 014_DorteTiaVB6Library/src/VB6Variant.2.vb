@@ -224,12 +224,12 @@ Partial Public Structure VB6Variant
             Case VariantType.Null : Return var
             Case VariantType.Empty : Return New VB6Variant(CShort(0))
             ' A Boolean negates through its Short value, so -True (-1) gives 1.
-            Case VariantType.Short, VariantType.Boolean : Return CType(-CShort(var.Value), Short)
+            Case VariantType.Short, VariantType.Boolean : Return -CShort(var.Value)
             ' The result is widened to Short because a negated Byte does not fit in a Byte. For
             ' example, -200 gives -200 as a Short.
-            Case VariantType.Byte : Return CType(-CByte(var.Value), Short)
-            Case VariantType.Integer : Return CType(-CInt(var.Value), Integer)
-            Case VariantType.Long : Return CType(-CLng(var.Value), Long)
+            Case VariantType.Byte : Return -CByte(var.Value)
+            Case VariantType.Integer : Return -CInt(var.Value)
+            Case VariantType.Long : Return -CLng(var.Value)
             Case VariantType.Single : Return CType(-CSng(var.Value), Single)
             Case VariantType.Double : Return -VB6Methods.CDbl6(var.Value)
             Case VariantType.String : Return -StrToDbl(var.Value)
@@ -270,13 +270,13 @@ Partial Public Structure VB6Variant
     Public Shared Operator Not(ByVal var As VB6Variant) As VB6Variant
         Select Case var.VarType
             Case VariantType.Null : Return var
-            Case VariantType.Empty : Return CType(Not CShort(0), Short)
+            Case VariantType.Empty : Return Not CShort(0)
             Case VariantType.Boolean : Return Not CBool(var.Value)
             ' 255 - x is the bitwise complement of a byte and keeps the result a Byte. For
             ' example, Not 5 gives 250.
             Case VariantType.Byte : Return CType(255 - CByte(var.Value), Byte)
-            Case VariantType.Integer : Return CType(Not CInt(var.Value), Integer)
-            Case VariantType.Long : Return CType(Not CLng(var.Value), Long)
+            Case VariantType.Integer : Return Not CInt(var.Value)
+            Case VariantType.Long : Return Not CLng(var.Value)
             ' Fractional values are floored by ToInt32 before Not, so Not 2.7 equals Not 2, which
             ' is -3. Values outside the Int32 range raise error 6.
             Case VariantType.Single, VariantType.Double, VariantType.Currency, VariantType.Decimal : Return Not var.ToInt32()
@@ -363,9 +363,9 @@ Partial Public Structure VB6Variant
             Case VariantType.Null : Return var
             ' Empty + n returns n with n's own type.
             Case VariantType.Empty : Return num
-            Case VariantType.Short, VariantType.Boolean : Return CType(CShort(var.Value) + num, Short)
+            Case VariantType.Short, VariantType.Boolean : Return CShort(var.Value) + num
             ' Byte + Byte keeps the Byte type.
-            Case VariantType.Byte : Return CType(CByte(var.Value) + num, Byte)
+            Case VariantType.Byte : Return CByte(var.Value) + num
             Case VariantType.Integer : Return CInt(var.Value) + num
             Case VariantType.Long : Return CLng(var.Value) + num
             Case VariantType.Single : Return CSng(var.Value) + num

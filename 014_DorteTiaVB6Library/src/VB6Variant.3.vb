@@ -161,7 +161,7 @@ Partial Public Structure VB6Variant
     Return -var + num
   End Operator
   Public Overloads Shared Operator -(ByVal var As VB6Variant, ByVal num As Byte) As VB6Variant
-    Return var + CShort(-num)
+    Return var + (-num)
   End Operator
   Public Overloads Shared Operator -(ByVal num As Byte, ByVal var As VB6Variant) As VB6Variant
     Return -var + num
@@ -169,7 +169,7 @@ Partial Public Structure VB6Variant
   Public Overloads Shared Operator -(ByVal var As VB6Variant, ByVal num As Short) As VB6Variant
     ' Negation is overflow-checked, so subtracting Short.MinValue raises an OverflowException
     ' instead of wrapping. The same applies to Integer and Long.
-    Return var + CShort(-num)
+    Return var + (-num)
   End Operator
   Public Overloads Shared Operator -(ByVal num As Short, ByVal var As VB6Variant) As VB6Variant
     Return -var + num

@@ -368,7 +368,7 @@ Partial Public Structure VB6Variant
             Case VariantType.Decimal
                 Dim d = CDec(var.Value)
                 If d = 0 Then RaiseDivisionByZeroError(CType(num, VB6Variant), var)
-                Return New VB6Variant(CDec(New Decimal(num) / d), VariantType.Decimal)
+                Return New VB6Variant(New Decimal(num) / d, VariantType.Decimal)
         End Select
 
         TypeMismatch(Nothing)
@@ -423,7 +423,7 @@ Partial Public Structure VB6Variant
                 If d = 0 Then RaiseDivisionByZeroError(CType(num, VB6Variant), var)
                 ' New Decimal(Double) throws OverflowException for NaN, infinity or magnitudes
                 ' beyond the Decimal range.
-                Return New VB6Variant(CDec(New Decimal(num) / d), VariantType.Decimal)
+                Return New VB6Variant(New Decimal(num) / d, VariantType.Decimal)
         End Select
 
         TypeMismatch(Nothing)
@@ -480,7 +480,7 @@ Partial Public Structure VB6Variant
 
                 ' Conversion of floating point datatypes can be eighter to currency or double
                 If TreatCurrencyAsDecimal Then
-                    Return New VB6Variant(CDec(num) / CDec(var.Value), VariantType.Decimal)
+                    Return New VB6Variant(num / CDec(var.Value), VariantType.Decimal)
                 Else
                     Return New VB6Variant(CDbl(num) / CDbl6(var.Value), VariantType.Double)
                 End If

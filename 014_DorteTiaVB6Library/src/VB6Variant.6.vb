@@ -133,14 +133,14 @@ Partial Public Structure VB6Variant
     ''' var stays Null.
     ''' </summary>
     Public Shared Operator Or(ByVal var As VB6Variant, ByVal num As Boolean) As VB6Variant
-        If CBool(num) Then
+        If num Then
             CheckTrueFalseString(var)
             Return True
         End If
 
         If var.IsNull Then Return var
 
-        If Not CBool(num) Then
+        If Not num Then
             CheckTrueFalseString(var)
             Return var
         End If
@@ -301,7 +301,7 @@ Partial Public Structure VB6Variant
     Public Shared Operator Xor(ByVal var As VB6Variant, ByVal num As Boolean) As VB6Variant
         If var.IsNull Then Return var
 
-        If Not CBool(num) Then
+        If Not num Then
             CheckTrueFalseString(var)
             Return var
         End If
@@ -457,12 +457,12 @@ Partial Public Structure VB6Variant
     ''' </summary>
     Public Shared Operator Mod(ByVal var As VB6Variant, ByVal num As Boolean) As VB6Variant
         If var.IsNull Then Return var
-        Return CShort(CShort(var) Mod CShort(num))
+        Return CShort(var) Mod CShort(num)
     End Operator
 
     Public Shared Operator Mod(ByVal num As Boolean, ByVal var As VB6Variant) As VB6Variant
         If var.IsNull Then Return var
-        Return CShort(CShort(num) Mod CShort(var))
+        Return CShort(num) Mod CShort(var)
     End Operator
 
     Public Shared Operator Mod(ByVal var As VB6Variant, ByVal num As Byte) As VB6Variant
@@ -470,36 +470,36 @@ Partial Public Structure VB6Variant
         ' The result stays Byte only when var is itself a Byte. Every other variant type gives a
         ' Short.
         If var.VarType = VariantType.Byte Then
-            Return CByte(CByte(var) Mod num)
+            Return CByte(var) Mod num
         Else
-            Return CShort(CShort(var) Mod num)
+            Return CShort(var) Mod num
         End If
     End Operator
 
     Public Shared Operator Mod(ByVal num As Byte, ByVal var As VB6Variant) As VB6Variant
         If var.IsNull Then Return var
         If var.VarType = VariantType.Byte Then
-            Return CByte(num Mod CByte(var))
+            Return num Mod CByte(var)
         Else
-            Return CShort(num Mod CShort(var))
+            Return num Mod CShort(var)
         End If
     End Operator
 
     Public Shared Operator Mod(ByVal var As VB6Variant, ByVal num As Short) As VB6Variant
         If var.IsNull Then Return var
         If (var.VarType = VariantType.Byte) OrElse (var.VarType = VariantType.Short) Then
-            Return CShort(CShort(var) Mod num)
+            Return CShort(var) Mod num
         Else
-            Return CShort(CShort(var) Mod num)
+            Return CShort(var) Mod num
         End If
     End Operator
 
     Public Shared Operator Mod(ByVal num As Short, ByVal var As VB6Variant) As VB6Variant
         If var.IsNull Then Return var
         If (var.VarType = VariantType.Byte) OrElse (var.VarType = VariantType.Short) Then
-            Return CShort(num Mod CShort(var))
+            Return num Mod CShort(var)
         Else
-            Return CShort(num Mod CShort(var))
+            Return num Mod CShort(var)
         End If
     End Operator
 
@@ -541,12 +541,12 @@ Partial Public Structure VB6Variant
         ' Both sides are rounded to Int32 before Mod, e.g. 7.6 Mod 2 is 8 Mod 2 = 0, and 7.5 Mod
         ' 2.5 is 8 Mod 2 = 0.
         If var.IsNull Then Return var
-        Return CInt(CInt(StrToDbl(var)) Mod CInt(num))
+        Return CInt(StrToDbl(var)) Mod CInt(num)
     End Operator
 
     Public Shared Operator Mod(ByVal num As Double, ByVal var As VB6Variant) As VB6Variant
         If var.IsNull Then Return var
-        Return CInt(CInt(num) Mod CInt(StrToDbl(var)))
+        Return CInt(num) Mod CInt(StrToDbl(var))
     End Operator
 
     Public Shared Operator Mod(ByVal var As VB6Variant, ByVal num As Decimal) As VB6Variant
