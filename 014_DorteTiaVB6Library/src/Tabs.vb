@@ -152,11 +152,11 @@ Public Class VB6Tab
 
 	Public Property Left As Single
 		Get
-			Dim tabCtl As VB6TabStrip = CType(Collection.ParentControl, VB6TabStrip)
+			Dim tabCtl As VB6TabStrip = Collection.ParentControl
 
 			' GetTabRect is zero-based while Index is one-based; the result is offset by the
 			' strip's own Left.
-			Return tabCtl.Left + VB6Utils.FromPixelX(tabCtl, CType(tabCtl, VB6TabStrip).GetTabRect(Index - 1).Left, False)
+			Return tabCtl.Left + VB6Utils.FromPixelX(tabCtl, tabCtl.GetTabRect(Index - 1).Left, False)
 		End Get
 		Set(ByVal value As Single)
 			' do nothing, this property is read-only
@@ -166,7 +166,7 @@ Public Class VB6Tab
 
 	Public Property Top As Single
 		Get
-			Dim tabCtl As VB6TabStrip = CType(Collection.ParentControl, VB6TabStrip)
+			Dim tabCtl As VB6TabStrip = Collection.ParentControl
 
 			Return tabCtl.Top + VB6Utils.FromPixelY(tabCtl, tabCtl.GetTabRect(Index - 1).Top, False, False)
 		End Get
@@ -178,7 +178,7 @@ Public Class VB6Tab
 
 	Public Property Width As Single
 		Get
-			Dim tabCtl As VB6TabStrip = CType(Collection.ParentControl, VB6TabStrip)
+			Dim tabCtl As VB6TabStrip = Collection.ParentControl
 			' Padding is added on both sides, so Padding.X of 6 adds 12 pixels.
 			Return VB6Utils.FromPixelX(tabCtl, tabCtl.GetTabRect(Index - 1).Width + tabCtl.Padding.X * 2, False)
 		End Get
@@ -190,7 +190,7 @@ Public Class VB6Tab
 
 	Public Property Height As Single
 		Get
-			Dim tabCtl As VB6TabStrip = CType(Collection.ParentControl, VB6TabStrip)
+			Dim tabCtl As VB6TabStrip = Collection.ParentControl
 			Return VB6Utils.FromPixelY(tabCtl, tabCtl.GetTabRect(Index - 1).Height + tabCtl.Padding.Y * 2, True, False)
 		End Get
 		Set(ByVal value As Single)

@@ -130,7 +130,7 @@ Public Class VB6DTPicker
             ' Make sure we don't set a value for a non-checked picker
             If Not Me.CheckBox OrElse Me.Checked Then
                 ' Change the value
-                Me.Value = MyBase.Value.AddDays(CType(Value - Me.DayOfWeek, Short))
+                Me.Value = MyBase.Value.AddDays(Value - Me.DayOfWeek)
             End If
         End Set
     End Property

@@ -423,7 +423,7 @@ Public Module VB6FileMethods
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
-        If CBool(arrayIsDynamic) Then
+        If arrayIsDynamic Then
             ' The header is read before the Nothing check, so a caller can pass Nothing and get an
             ' array sized from the file.
             FileGetArrayHeader6(fileNumber, value)
@@ -473,7 +473,7 @@ Public Module VB6FileMethods
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
-        If CBool(arrayIsDynamic) Then
+        If arrayIsDynamic Then
             FileGetArrayHeader6(fileNumber, value)
         End If
         If value Is Nothing Then Exit Sub
@@ -521,7 +521,7 @@ Public Module VB6FileMethods
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
-        If CBool(arrayIsDynamic) Then
+        If arrayIsDynamic Then
             FileGetArrayHeader6(fileNumber, value)
         End If
         If value Is Nothing Then Exit Sub
@@ -558,7 +558,7 @@ Public Module VB6FileMethods
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
-        If CBool(arrayIsDynamic) Then
+        If arrayIsDynamic Then
             FileGetArrayHeader6(fileNumber, value)
         End If
         If value Is Nothing Then Exit Sub
@@ -593,7 +593,7 @@ Public Module VB6FileMethods
         'ensure we are still in the current record (if any)
         AlignToRecordBoundary(fileNumber, recordNumber)
         '
-        If CBool(arrayIsDynamic) Then
+        If arrayIsDynamic Then
             FileGetArrayHeader6(fileNumber, value)
         End If
         If value Is Nothing Then Exit Sub
@@ -852,7 +852,7 @@ Public Module VB6FileMethods
     Public Sub FilePut6(Of T)(fileNumber%, value() As T, Optional recordNumber& = -1, Optional arrayIsDynamic As Boolean = False, _
         Optional stringIsFixedLength As Boolean = False)
         'we have to push the file pointer past the header
-        If CBool(arrayIsDynamic) Then FilePutArrayHeader6(fileNumber, value)
+        If arrayIsDynamic Then FilePutArrayHeader6(fileNumber, value)
         If value Is Nothing Then Exit Sub
         If Functions.IsUdtTypeRequiringGetPut(GetType(T)) Then
             For row As Integer = 0 To value.GetUpperBound(0)
@@ -873,7 +873,7 @@ Public Module VB6FileMethods
     Public Sub FilePut6(Of T)(fileNumber%, value(,) As T, Optional recordNumber& = -1, Optional arrayIsDynamic As Boolean = False, _
         Optional stringIsFixedLength As Boolean = False)
         'we have to push the file pointer past the header
-        If CBool(arrayIsDynamic) Then FilePutArrayHeader6(fileNumber, value)
+        If arrayIsDynamic Then FilePutArrayHeader6(fileNumber, value)
         If value Is Nothing Then Exit Sub
         If Functions.IsUdtTypeRequiringGetPut(GetType(T)) Then
             For col As Integer = 0 To value.GetUpperBound(1)
@@ -896,7 +896,7 @@ Public Module VB6FileMethods
     Public Sub FilePut6(Of T)(fileNumber%, value(,,) As T, Optional recordNumber& = -1, Optional arrayIsDynamic As Boolean = False, _
         Optional stringIsFixedLength As Boolean = False)
         'we have to push the file pointer past the header
-        If CBool(arrayIsDynamic) Then FilePutArrayHeader6(fileNumber, value)
+        If arrayIsDynamic Then FilePutArrayHeader6(fileNumber, value)
         If value Is Nothing Then Exit Sub
         If Functions.IsUdtTypeRequiringGetPut(GetType(T)) Then
             For depth As Integer = 0 To value.GetUpperBound(2)
@@ -923,7 +923,7 @@ Public Module VB6FileMethods
     Public Sub FilePut6(Of T)(fileNumber%, value(,,,) As T, Optional recordNumber& = -1, Optional arrayIsDynamic As Boolean = False, _
         Optional stringIsFixedLength As Boolean = False)
         'we have to push the file pointer past the header
-        If CBool(arrayIsDynamic) Then FilePutArrayHeader6(fileNumber, value)
+        If arrayIsDynamic Then FilePutArrayHeader6(fileNumber, value)
         If value Is Nothing Then Exit Sub
         If Functions.IsUdtTypeRequiringGetPut(GetType(T)) Then
             For outer As Integer = 0 To value.GetUpperBound(3)
@@ -1816,7 +1816,7 @@ Public Module VB6FileMethods
         For n As Integer = array.Rank To 1 Step -1
             ' The count is UBound + 1, which assumes a lower bound of 0. The bound is always
             ' written as 0.
-            FileSystem.FilePut(fileNumber, CInt(array.GetUpperBound(n - 1) + 1))
+            FileSystem.FilePut(fileNumber, array.GetUpperBound(n - 1) + 1)
             FileSystem.FilePut(fileNumber, 0)
         Next
     End Sub

@@ -136,8 +136,8 @@ Partial Public Class VB6FlatScrollBar
             ' page by 1 instead of the stored value.
             If m_IgnoreLargeChange <> value Then
                 m_IgnoreLargeChange = value
-                HScrollBar.LargeChange = CInt(IIF(value, 1, m_LargeChange))
-                VScrollBar.LargeChange = CInt(IIF(value, 1, m_LargeChange))
+                HScrollBar.LargeChange = IIF(value, 1, m_LargeChange)
+                VScrollBar.LargeChange = IIF(value, 1, m_LargeChange)
             End If
         End Set
     End Property

@@ -455,7 +455,7 @@ Public Class VB6Helpers
 		End If
 
 		' convert the result List(Of Object) to either an array of objects or Nothing
-		Return CType(If(results.Count > 0, results.ToArray, Nothing), Object())
+		Return If(results.Count > 0, results.ToArray, Nothing)
 	End Function
 
 #Region " CreateVBExtender "

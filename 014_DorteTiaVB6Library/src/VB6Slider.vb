@@ -108,7 +108,7 @@ Public Class VB6Slider
     Public Shadows Property Min As Integer
         Get
             ' Returns the logical Min, which is the track bar's Maximum while inverted.
-            Return CInt(IIF(Not MinMaxInverted, Me.Minimum, Me.Maximum))
+            Return IIF(Not MinMaxInverted, Me.Minimum, Me.Maximum)
         End Get
         Set(value As Integer)
             ' Pairs the new Min with the current logical Max so the inversion is recomputed from
@@ -155,7 +155,7 @@ Public Class VB6Slider
     Public Shadows Property Max As Integer
         Get
             ' Returns the logical Max, the mirror of Min above.
-            Return CInt(IIF(Not MinMaxInverted, Me.Maximum, Me.Minimum))
+            Return IIF(Not MinMaxInverted, Me.Maximum, Me.Minimum)
         End Get
         Set(value As Integer)
             SetMinMax(Min, value)

@@ -285,7 +285,7 @@ Public Class VB6UpDown
             m_Wrap = value
         End Set
     End Property
-    <Category("Behavior"), Localizable(True), DefaultValue(CType(0, Integer))> Public Property Min As Integer
+    <Category("Behavior"), Localizable(True), DefaultValue(0)> Public Property Min As Integer
         Get
             Return m_Min
         End Get
@@ -294,7 +294,7 @@ Public Class VB6UpDown
             SetRealValues()
         End Set
     End Property
-    <Category("Behavior"), Localizable(True), DefaultValue(CType(10, Integer))> Public Property Max As Integer
+    <Category("Behavior"), Localizable(True), DefaultValue(10)> Public Property Max As Integer
         Get
             Return m_Max
         End Get

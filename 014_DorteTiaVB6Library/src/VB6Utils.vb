@@ -728,7 +728,7 @@ Public Module VB6Utils
     End Sub
 
     Public Function GetButtonDefaultProperty(ByVal button As IButtonControl) As Boolean
-        Dim frm = TryCast(TryCast(button, Control)?.FindForm(), Form)
+        Dim frm = TryCast(button, Control)?.FindForm()
         Return frm IsNot Nothing AndAlso frm.AcceptButton Is button
     End Function
 

@@ -377,7 +377,7 @@ Public Class VB6WLCombo
             ' DefWndProc passes the message straight to the default window procedure,
             ' bypassing this control's own WndProc processing.
             MyBase.DefWndProc(msg)
-            Return CShort(VB6Utils.GetConvertIndexIntegerToShort(msg.Result.ToInt32, True))
+            Return VB6Utils.GetConvertIndexIntegerToShort(msg.Result.ToInt32, True)
         End Get
         Set(ByVal value As Short)
             If Not MyBase.Visible Then Return

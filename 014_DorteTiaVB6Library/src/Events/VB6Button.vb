@@ -65,7 +65,7 @@ Public Class VB6Buttons
       ' An index of -1 appends.
       MyBase.Collection.Insert(index - Me.BaseIndex, item)
     End If
-    Dim button As New VB6Button(item, CType(Me, VB6Buttons))
+    Dim button As New VB6Button(item, Me)
     If text IsNot Nothing Then button.Caption = text
     If key IsNot Nothing Then button.Key = key
     If image IsNot Nothing Then
@@ -100,7 +100,7 @@ Public Class VB6Buttons
   ''' alignment are left unchanged. Style is never set, so it keeps the enum's default value.
   ''' </summary>
   Friend Overloads Function Add(ByVal item As ToolStripItem) As VB6Button
-    Dim button As New VB6Button(item, CType(Me, VB6Buttons))
+    Dim button As New VB6Button(item, Me)
     UpdateTables(-1, item, button)
     If Me.ParentControl.ImageList IsNot Nothing Then
       If Me.ParentControl.ImageList.UseMaskColor Then
@@ -431,7 +431,7 @@ Public Class VB6ButtonMenus
     Else
       MyBase.Collection.Insert(index - Me.BaseIndex, item)
     End If
-    Dim menu As New VB6ButtonMenu(item, CType(Me, VB6ButtonMenus))
+    Dim menu As New VB6ButtonMenu(item, Me)
     If text IsNot Nothing Then menu.Text = text
     If key IsNot Nothing Then menu.Key = key
     UpdateTables(index, item, menu)
@@ -440,7 +440,7 @@ Public Class VB6ButtonMenus
     Return menu
   End Function
   Friend Overloads Sub Add(ByVal item As ToolStripMenuItem)
-    Dim menu As New VB6ButtonMenu(item, CType(Me, VB6ButtonMenus))
+    Dim menu As New VB6ButtonMenu(item, Me)
     UpdateTables(-1, item, menu)
     Me.ParentControl.Collection.ParentControl.RegisterItemEvents(menu, True)
   End Sub
