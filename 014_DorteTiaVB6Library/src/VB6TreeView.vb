@@ -25,9 +25,9 @@ Public Class VB6TreeView
       For Each nodeSource As VB6Node In ctlSource.Nodes
          Dim nodeDest As VB6Node = Nothing
          If nodeSource.Parent Is Nothing Then
-            nodeDest = Me.Nodes.Add(Nothing, 2, nodeSource.Key, nodeSource.Text, nodeSource.Image, nodeSource.SelectedImage)
+            nodeDest = Me.Nodes.Add(Nothing, MSComctlLib.TreeRelationshipConstants.tvwNext, nodeSource.Key, nodeSource.Text, nodeSource.Image, nodeSource.SelectedImage)
          Else
-            nodeDest = Me.Nodes.Add(nodeMapNewSource(nodeSource.Parent), 4, nodeSource.Key, nodeSource.Text, nodeSource.Image, nodeSource.SelectedImage)
+            nodeDest = Me.Nodes.Add(nodeMapNewSource(nodeSource.Parent), MSComctlLib.TreeRelationshipConstants.tvwChild, nodeSource.Key, nodeSource.Text, nodeSource.Image, nodeSource.SelectedImage)
          End If
          nodeDest.ExpandedImage = nodeSource.ExpandedImage
          nodeDest.BackColor = nodeSource.BackColor
