@@ -10,7 +10,7 @@ Imports DorteTia.VB6Library.MSComDlg
 ''' </remarks>
 <ToolboxItem(True), VB6ObjectAttribute("MSComDlg.CommonDialog", DefaultMember:="Action", _
  IgnoreMembers:="Left|Top|Width|Height", _
- DependsOnAssemblies:="Microsoft.VisualBasic.PowerPacks.Vs.dll", Priority:=10)> _
+ DependsOnAssemblies:="Microsoft.VisualBasic.PowerPacks.Vs.dll", Priority:=ControlPriority)> _
 Public Class VB6CommonDialogPP
   Inherits VB6Library.VB6Component
 

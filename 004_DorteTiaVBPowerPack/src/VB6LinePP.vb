@@ -12,7 +12,7 @@ Imports DorteTia.VBMigrationEngine
 <System.ComponentModel.ToolboxItem(True), _
  VB6ObjectAttribute("VB.Line", DefaultMember:="Visible", _
  DependsOnAssemblies:="Microsoft.VisualBasic.PowerPacks.Vs.dll", _
- Priority:=10)> _
+ Priority:=ControlPriority)> _
 Public Class VB6LinePP
     Inherits LineShape
     Implements IVB6Control

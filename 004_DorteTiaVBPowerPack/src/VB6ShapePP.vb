@@ -8,7 +8,7 @@ Imports DorteTia.VB6Library
 ''' <summary>
 '''   Replacement for the VB.Shape control (generic shape)
 ''' </summary>
-<VB6Object("VB.Shape", DefaultMember:="Visible", DependsOnAssemblies:="Microsoft.VisualBasic.PowerPacks.Vs.dll", Priority:=10,
+<VB6Object("VB.Shape", DefaultMember:="Visible", DependsOnAssemblies:="Microsoft.VisualBasic.PowerPacks.Vs.dll", Priority:=ControlPriority,
     DefaultPropertyValues:="BackColor=&H80000005")> _
 <System.ComponentModel.ToolboxItem(True)> _
 Public Class VB6ShapePP
