@@ -1274,7 +1274,7 @@ Public Class VB6Form
     Private Sub SetRedrawFlag(ByVal enabled As Boolean)
         If Not Visible Then Exit Sub
 
-        Dim m As Message = Message.Create(Me.Handle, &HB, Functions.IIF(enabled, New IntPtr(1), IntPtr.Zero), IntPtr.Zero)
+        Dim m As Message = Message.Create(Me.Handle, APIWrappers.WM_SETREDRAW, Functions.IIF(enabled, New IntPtr(1), IntPtr.Zero), IntPtr.Zero)
         MyBase.WndProc(m)
     End Sub
 

@@ -1687,7 +1687,7 @@ Partial Public Class VB6UserControl
         If Not Visible Then
             Exit Sub
         End If
-        Dim msg As Message = Message.Create(Me.Handle, 11, Functions.IIF(Of IntPtr)(enabled, New IntPtr(1), IntPtr.Zero), IntPtr.Zero)
+        Dim msg As Message = Message.Create(Me.Handle, APIWrappers.WM_SETREDRAW, Functions.IIF(Of IntPtr)(enabled, New IntPtr(1), IntPtr.Zero), IntPtr.Zero)
         MyBase.WndProc(msg)
     End Sub
 
