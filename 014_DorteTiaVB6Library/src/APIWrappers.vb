@@ -632,17 +632,16 @@ Friend Module APIWrappers
         ' A Nothing helpFile throws here. An empty one just returns.
         If helpFile.Length = 0 Then Exit Sub
 
-        ' The commands 8, 11 and 1 below match HELP_CONTEXTPOPUP, HELP_FINDER and HELP_CONTEXT.
         ' The .chm test accepts an optional "::/topic" suffix in any case, such as
         ' "app.chm::/intro.htm". Any other extension throws.
         If EndsWithAnyOf(helpFile, New String() {".hlp"}) Then
             If showWhatsThisHelp Then
-                If whatsThisHelpID <> 0 Then WinHelpShow(handle, 8, helpFile, whatsThisHelpID)
+                If whatsThisHelpID <> 0 Then WinHelpShow(handle, HELP_CONTEXTPOPUP, helpFile, whatsThisHelpID)
             Else
                 If helpContextID = 0 Then
-                    WinHelpShow(handle, 11, helpFile, 0)
+                    WinHelpShow(handle, HELP_FINDER, helpFile, 0)
                 Else
-                    WinHelpShow(handle, 1, helpFile, helpContextID)
+                    WinHelpShow(handle, HELP_CONTEXT, helpFile, helpContextID)
                 End If
             End If
         ElseIf System.Text.RegularExpressions.Regex.IsMatch(helpFile, "\.chm(\s*::/.+)?$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
