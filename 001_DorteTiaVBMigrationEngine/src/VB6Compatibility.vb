@@ -72,7 +72,7 @@ Public Class VB6Toolbar_Support : Inherits VB6ControlSupportBase
     comp.SetProperty("ButtonWidth", ButtonWidth / 1.765F)
     comp.SetProperty("ButtonHeight", ButtonHeight / 1.765F)
 
-    Dim TextAlignment As ToolbarTextAlignConstants = comp.GetPropertyValue(Of ToolbarTextAlignConstants)("TextAlignment", ToolbarTextAlignConstants.priralixTextAlignBottom)
+    Dim TextAlignment As ToolbarTextAlignConstants = comp.GetPropertyValue(Of ToolbarTextAlignConstants)("TextAlignment", ToolbarTextAlignConstants.tbrTextAlignBottom)
 
     Dim ImageListName As String = comp.GetPropertyValue(Of String)("ImageList", "")
     If ImageListName.Length > 0 Then
@@ -99,13 +99,13 @@ Public Class VB6Toolbar_Support : Inherits VB6ControlSupportBase
       ' Style is read twice: as an enum to choose the item type, and as a string for the tag
       ' text.
       Dim Key As String = Prefix & "Style"
-      Dim ButtonStyle As ButtonStyleConstants = comp.GetPropertyValue(Of ButtonStyleConstants)(Key, ButtonStyleConstants.priralixDefault)
+      Dim ButtonStyle As ButtonStyleConstants = comp.GetPropertyValue(Of ButtonStyleConstants)(Key, ButtonStyleConstants.tbrDefault)
 
       Dim NetButtonType As Type
       Select Case ButtonStyle
-        Case ButtonStyleConstants.priralixSeparator : NetButtonType = GetType(System.Windows.Forms.ToolStripSeparator)
-        Case ButtonStyleConstants.priralixDropdown : NetButtonType = GetType(System.Windows.Forms.ToolStripDropDownButton)
-        Case ButtonStyleConstants.priralixPlaceholder : NetButtonType = GetType(System.Windows.Forms.ToolStripLabel)
+        Case ButtonStyleConstants.tbrSeparator : NetButtonType = GetType(System.Windows.Forms.ToolStripSeparator)
+        Case ButtonStyleConstants.tbrDropdown : NetButtonType = GetType(System.Windows.Forms.ToolStripDropDownButton)
+        Case ButtonStyleConstants.tbrPlaceholder : NetButtonType = GetType(System.Windows.Forms.ToolStripLabel)
         Case Else : NetButtonType = GetType(System.Windows.Forms.ToolStripButton)
       End Select
 
@@ -158,7 +158,7 @@ Public Class VB6Toolbar_Support : Inherits VB6ControlSupportBase
       Key = Prefix & "Caption"
       Align = comp.GetPropertyValue(Of String)(Key, "")
       ' Placeholders and separators never receive Text, even when a caption is stored.
-      If Align.Length > 0 AndAlso ButtonStyle <> ButtonStyleConstants.priralixPlaceholder AndAlso ButtonStyle <> ButtonStyleConstants.priralixSeparator Then
+      If Align.Length > 0 AndAlso ButtonStyle <> ButtonStyleConstants.tbrPlaceholder AndAlso ButtonStyle <> ButtonStyleConstants.tbrSeparator Then
         button.Properties.Add("Text", Align)
       End If
 
@@ -184,10 +184,10 @@ Public Class VB6Toolbar_Support : Inherits VB6ControlSupportBase
       ' When a button has no width, the unconverted ButtonWidth is used. The local keeps the raw
       ' value even after the SetProperty calls above.
       Align = comp.GetPropertyValue(Of String)(Key, ButtonWidth.ToString)
-      If ButtonStyle = ButtonStyleConstants.priralixSeparator Then
+      If ButtonStyle = ButtonStyleConstants.tbrSeparator Then
         ' Separators always get 180, which converts to 7 (180 / 26.4583 is about 6.8).
         Align = "180"
-      ElseIf ButtonStyle = ButtonStyleConstants.priralixDropdown Then
+      ElseIf ButtonStyle = ButtonStyleConstants.tbrDropdown Then
         ' A dropdown adds 9 * 26.4583 before the shared division, so its width grows by 9 after
         ' conversion. For example, 609 becomes 847.12, which CInt parses as 847, and 847 /
         ' 26.4583 rounds to 32. A plain button of 609 gives 23.
@@ -199,12 +199,12 @@ Public Class VB6Toolbar_Support : Inherits VB6ControlSupportBase
 
       ' 1 is TextImageRelation.ImageAboveText and 4 is ImageBeforeText. Text below the image
       ' matches bottom alignment, and any other setting puts the image beside the text.
-      Align = Functions.IIF(Of String)(TextAlignment = ToolbarTextAlignConstants.priralixTextAlignBottom, "1", "4")
+      Align = Functions.IIF(Of String)(TextAlignment = ToolbarTextAlignConstants.tbrTextAlignBottom, "1", "4")
       button.Properties.Add("TextImageRelation", CInt(Align))
 
       ' 512 is ContentAlignment.BottomCenter and 64 is MiddleRight, following the same
       ' bottom-or-side choice as TextImageRelation.
-      Align = Functions.IIF(Of String)(TextAlignment = ToolbarTextAlignConstants.priralixTextAlignBottom, "512", "64")
+      Align = Functions.IIF(Of String)(TextAlignment = ToolbarTextAlignConstants.tbrTextAlignBottom, "512", "64")
       button.Properties.Add("TextAlign", CInt(Align))
 
       ' 0 is ToolStripItemImageScaling.None.

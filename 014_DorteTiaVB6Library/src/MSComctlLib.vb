@@ -23,12 +23,12 @@ Public Class MSComctlLib
 
     <VB6Object("MSComctlLib.ButtonStyleConstants")>
     Public Enum ButtonStyleConstants
-        priralixDefault = 0
-        priralixCheck = 1
-        priralixButtonGroup = 2
-        priralixSeparator = 3
-        priralixPlaceholder = 4
-        priralixDropdown = 5
+        tbrDefault = 0
+        tbrCheck = 1
+        tbrButtonGroup = 2
+        tbrSeparator = 3
+        tbrPlaceholder = 4
+        tbrDropdown = 5
     End Enum
 
     <VB6Object("MSComctlLib.ClipBoardConstants")>
@@ -335,14 +335,14 @@ Public Class MSComctlLib
 
     <VB6Object("MSComctlLib.ToolbarStyleConstants")>
     Public Enum ToolbarStyleConstants
-        priralixStandard = 0
-        priralixFlat = 1
+        tbrStandard = 0
+        tbrFlat = 1
     End Enum
 
     <VB6Object("MSComctlLib.ToolbarTextAlignConstants")>
     Public Enum ToolbarTextAlignConstants
-        priralixTextAlignBottom = 0
-        priralixTextAlignRight = 1
+        tbrTextAlignBottom = 0
+        tbrTextAlignRight = 1
     End Enum
 
     <VB6Object("MSComctlLib.TreeLineStyleConstants")>
@@ -384,8 +384,8 @@ Public Class MSComctlLib
 
     <VB6Object("MSComctlLib.ValueConstants")>
     Public Enum ValueConstants
-        priralixUnpressed = 0
-        priralixPressed = 1
+        tbrUnpressed = 0
+        tbrPressed = 1
     End Enum
 
 End Class

@@ -323,7 +323,7 @@ Public Class VB6Toolbar
     End Property
 
     ' Indicates whether text appears to the right or to the bottom of the image in the button.
-    Private m_TextAlignment As MSComctlLib.ToolbarTextAlignConstants = MSComctlLib.ToolbarTextAlignConstants.priralixTextAlignBottom
+    Private m_TextAlignment As MSComctlLib.ToolbarTextAlignConstants = MSComctlLib.ToolbarTextAlignConstants.tbrTextAlignBottom
 
     <Category("Appearance")>
     <Localizable(True)>
@@ -342,10 +342,10 @@ Public Class VB6Toolbar
 
             For Each button As VB6Button In Me.Buttons
                 ' Values other than bottom and right leave the buttons' layout unchanged.
-                If value = MSComctlLib.ToolbarTextAlignConstants.priralixTextAlignBottom Then
+                If value = MSComctlLib.ToolbarTextAlignConstants.tbrTextAlignBottom Then
                     button.Object.TextAlign = ContentAlignment.BottomCenter
                     button.Object.TextImageRelation = TextImageRelation.ImageAboveText
-                ElseIf value = MSComctlLib.ToolbarTextAlignConstants.priralixTextAlignRight Then
+                ElseIf value = MSComctlLib.ToolbarTextAlignConstants.tbrTextAlignRight Then
                     button.Object.TextAlign = ContentAlignment.MiddleRight
                     button.Object.TextImageRelation = TextImageRelation.ImageBeforeText
                 End If
@@ -387,7 +387,7 @@ Public Class VB6Toolbar
     <Browsable(False)>
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
     <VB6Annotation(WarningID:=VB6WarningID.ToolBar_Style)>
-    <Obsolete("The Style property isn't supported. It always returns 0=priralixStandard, assignments to it throw an exception.")>
+    <Obsolete("The Style property isn't supported. It always returns 0=tbrStandard, assignments to it throw an exception.")>
     Public Property Style() As Integer
         Get
             Return 0
@@ -396,7 +396,7 @@ Public Class VB6Toolbar
             ' Assigning 0 is accepted silently, so code that sets the only supported value
             ' keeps running.
             If (value <> 0) Then _
-                VB6Errors.UnsupportedMember(Me, "The Style property isn't supported. It always returns 0=priralixStandard, assignments to it throw an exception.")
+                VB6Errors.UnsupportedMember(Me, "The Style property isn't supported. It always returns 0=tbrStandard, assignments to it throw an exception.")
         End Set
     End Property
 
@@ -416,15 +416,15 @@ Public Class VB6Toolbar
         Dim clickedButton As VB6Button = Buttons.FindVB6Item(CType(sender, ToolStripItem))
         ' A check button toggles: pressed becomes unpressed, and any other value becomes
         ' pressed.
-        If (clickedButton.Style = MSComctlLib.ButtonStyleConstants.priralixCheck) Then
+        If (clickedButton.Style = MSComctlLib.ButtonStyleConstants.tbrCheck) Then
             clickedButton.Value = Functions.IIF(Of MSComctlLib.ValueConstants)(
-            clickedButton.Value = MSComctlLib.ValueConstants.priralixPressed,
-            MSComctlLib.ValueConstants.priralixUnpressed,
-            MSComctlLib.ValueConstants.priralixPressed)
+            clickedButton.Value = MSComctlLib.ValueConstants.tbrPressed,
+            MSComctlLib.ValueConstants.tbrUnpressed,
+            MSComctlLib.ValueConstants.tbrPressed)
 
-        ElseIf (clickedButton.Style = MSComctlLib.ButtonStyleConstants.priralixButtonGroup) Then
+        ElseIf (clickedButton.Style = MSComctlLib.ButtonStyleConstants.tbrButtonGroup) Then
             ' A group button always ends up pressed, including when it was already pressed.
-            clickedButton.Value = MSComctlLib.ValueConstants.priralixPressed
+            clickedButton.Value = MSComctlLib.ValueConstants.tbrPressed
         End If
 
         ' Value has already been updated here, so ButtonClick handlers see the new pressed
@@ -548,19 +548,19 @@ Public Class VB6Toolbar
         Dim separator As Boolean = False
 
         Select Case buttonStyle
-            Case MSComctlLib.ButtonStyleConstants.priralixDefault
+            Case MSComctlLib.ButtonStyleConstants.tbrDefault
                 item = New ToolStripButton()
 
-            Case MSComctlLib.ButtonStyleConstants.priralixCheck
+            Case MSComctlLib.ButtonStyleConstants.tbrCheck
                 item = New ToolStripButton()
 
-            Case MSComctlLib.ButtonStyleConstants.priralixButtonGroup
+            Case MSComctlLib.ButtonStyleConstants.tbrButtonGroup
                 item = New ToolStripButton()
 
-            Case MSComctlLib.ButtonStyleConstants.priralixDropdown
+            Case MSComctlLib.ButtonStyleConstants.tbrDropdown
                 item = New ToolStripDropDownButton()
 
-            Case MSComctlLib.ButtonStyleConstants.priralixPlaceholder
+            Case MSComctlLib.ButtonStyleConstants.tbrPlaceholder
                 ' A placeholder is an empty, fixed-size label that reserves room on the
                 ' toolbar.
                 item = New ToolStripLabel()
@@ -569,7 +569,7 @@ Public Class VB6Toolbar
                 DirectCast(item, ToolStripLabel).AutoSize = False
                 DirectCast(item, ToolStripLabel).Text = ""
 
-            Case MSComctlLib.ButtonStyleConstants.priralixSeparator
+            Case MSComctlLib.ButtonStyleConstants.tbrSeparator
                 item = New ToolStripSeparator()
                 separator = True
         End Select

@@ -732,7 +732,7 @@ Public Class VB6WarningMessages
         "The Change event isn't supported, because toolbars can't be customized."
 
     Public Const ToolBar_Style As String = _
-        "The Style property isn't supported. It always returns 0=priralixStandard, assignments to it throw an exception."
+        "The Style property isn't supported. It always returns 0=tbrStandard, assignments to it throw an exception."
 
     Public Const ToolBar_Customize As String = _
         "The Customize method isn't supported. Invoking it throws an exception."

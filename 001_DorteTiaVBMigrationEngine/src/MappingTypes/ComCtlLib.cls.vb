@@ -27,17 +27,17 @@ Namespace MappingTypes
         End Enum
 
         ''' <summary>
-        ''' These six implicit members run from priralixDefault at 0 to priralixDropdown at 5. Appending a
+        ''' These six implicit members run from tbrDefault at 0 to tbrDropdown at 5. Appending a
         ''' style keeps the existing values, but inserting one does not.
         ''' </summary>
         <VB6Object("ComCtlLib.ButtonStyleConstants", MappingType:=GetType(MSComctlLib.ButtonStyleConstants))> _
             Public Enum ButtonStyleConstants
-            priralixDefault
-            priralixCheck
-            priralixButtonGroup
-            priralixSeparator
-            priralixPlaceholder
-            priralixDropdown
+            tbrDefault
+            tbrCheck
+            tbrButtonGroup
+            tbrSeparator
+            tbrPlaceholder
+            tbrDropdown
         End Enum
 
         <VB6Object("ComCtlLib.ClipBoardConstants", MappingType:=GetType(MSComctlLib.ClipBoardConstants))> _
@@ -373,8 +373,8 @@ Namespace MappingTypes
         End Enum
 
         <VB6Object("ComCtlLib.ValueConstants", MappingType:=GetType(MSComctlLib.ValueConstants))> Public Enum ValueConstants
-            priralixUnpressed
-            priralixPressed
+            tbrUnpressed
+            tbrPressed
         End Enum
 
     End Class

@@ -52,7 +52,7 @@ Public Class VB6Buttons
 
   Public Overloads Function Add(Optional ByVal index As Integer = -1, Optional ByVal key As String = Nothing, _
             Optional ByVal text As String = Nothing, _
-            Optional ByVal style As MSComctlLib.ButtonStyleConstants = MSComctlLib.ButtonStyleConstants.priralixDefault, _
+            Optional ByVal style As MSComctlLib.ButtonStyleConstants = MSComctlLib.ButtonStyleConstants.tbrDefault, _
             Optional ByVal image As Object = 0) As VB6Button
     OnAddItem(index, key)
     Me.ParentControl.ImageList = Me.ParentControl.ImageList
@@ -74,14 +74,14 @@ Public Class VB6Buttons
     button.Style = style
     ' Bottom alignment puts the image above the text. Any other setting puts the text to the
     ' right of the image.
-    If Me.ParentControl.TextAlignment = MSComctlLib.ToolbarTextAlignConstants.priralixTextAlignBottom Then
+    If Me.ParentControl.TextAlignment = MSComctlLib.ToolbarTextAlignConstants.tbrTextAlignBottom Then
       item.TextImageRelation = TextImageRelation.ImageAboveText
       item.TextAlign = Drawing.ContentAlignment.BottomCenter
     Else
       item.TextImageRelation = TextImageRelation.ImageBeforeText
       item.TextAlign = Drawing.ContentAlignment.MiddleRight
     End If
-    If style <> MSComctlLib.ButtonStyleConstants.priralixSeparator Then
+    If style <> MSComctlLib.ButtonStyleConstants.tbrSeparator Then
       ' Else we get an ArgumentException...
       item.Width = VB6Utils.ToPixelX(Me.ParentControl, Me.ParentControl.ButtonWidth, True)
     End If
@@ -200,33 +200,33 @@ Public Class VB6Button
     End Set
   End Property
   Public Property Value() As MSComctlLib.ValueConstants
-    Get 'Style = priralixCheck, priralixCheckGroup
-      ' Only ToolStripButton items can be checked, so other items always read priralixUnpressed.
+    Get 'Style = tbrCheck, tbrCheckGroup
+      ' Only ToolStripButton items can be checked, so other items always read tbrUnpressed.
       ' Checked is also true in the indeterminate state, so a mixed button reads as pressed.
       Dim button As ToolStripButton = TryCast(Me.Object, ToolStripButton)
       Dim checked As Integer = If((button IsNot Nothing AndAlso button.Checked), 1, 0)
-      Return Functions.IIF(Of MSComctlLib.ValueConstants)(checked <> 0, MSComctlLib.ValueConstants.priralixPressed, MSComctlLib.ValueConstants.priralixUnpressed)
+      Return Functions.IIF(Of MSComctlLib.ValueConstants)(checked <> 0, MSComctlLib.ValueConstants.tbrPressed, MSComctlLib.ValueConstants.tbrUnpressed)
     End Get
     Set(ByVal value As MSComctlLib.ValueConstants)
       Dim button As ToolStripButton = TryCast(Me.Object, ToolStripButton)
       ' Assigning Value to an item that isn't a ToolStripButton does nothing.
       If button Is Nothing Then Return
-      button.Checked = value = MSComctlLib.ValueConstants.priralixPressed
-      ' Pressing a priralixButtonGroup button releases its neighbours on both sides and stops at the
+      button.Checked = value = MSComctlLib.ValueConstants.tbrPressed
+      ' Pressing a tbrButtonGroup button releases its neighbours on both sides and stops at the
       ' first button of another style, so any other style splits a group. With only buttons 2 to
       ' 4 grouped, pressing 3 releases 2 and 4 but not 1 or 5. Releasing does not recurse,
-      ' because this block runs only for priralixPressed.
-      If Me.Style = MSComctlLib.ButtonStyleConstants.priralixButtonGroup AndAlso value = MSComctlLib.ValueConstants.priralixPressed Then
+      ' because this block runs only for tbrPressed.
+      If Me.Style = MSComctlLib.ButtonStyleConstants.tbrButtonGroup AndAlso value = MSComctlLib.ValueConstants.tbrPressed Then
         Dim buttont As VB6Button
         For i As Integer = Me.Index - 1 To 1 Step -1
           buttont = Me.Collection(i)
-          If buttont.Style <> MSComctlLib.ButtonStyleConstants.priralixButtonGroup Then Exit For
-          buttont.Value = MSComctlLib.ValueConstants.priralixUnpressed
+          If buttont.Style <> MSComctlLib.ButtonStyleConstants.tbrButtonGroup Then Exit For
+          buttont.Value = MSComctlLib.ValueConstants.tbrUnpressed
         Next
         For i As Integer = Me.Index + 1 To Me.Collection.Count
           buttont = Me.Collection(i)
-          If buttont.Style <> MSComctlLib.ButtonStyleConstants.priralixButtonGroup Then Exit For
-          buttont.Value = MSComctlLib.ValueConstants.priralixUnpressed
+          If buttont.Style <> MSComctlLib.ButtonStyleConstants.tbrButtonGroup Then Exit For
+          buttont.Value = MSComctlLib.ValueConstants.tbrUnpressed
         Next
       End If
     End Set
@@ -423,7 +423,7 @@ Public Class VB6ButtonMenus
 
   Public Overloads Function Add(Optional ByVal index As Integer = -1, Optional ByVal key As String = Nothing, _
             Optional ByVal text As String = Nothing) As VB6ButtonMenu
-    If Me.ParentControl.Style <> MSComctlLib.ButtonStyleConstants.priralixDropdown Then Throw New ArgumentException("Parent element isn't a dropdown button")
+    If Me.ParentControl.Style <> MSComctlLib.ButtonStyleConstants.tbrDropdown Then Throw New ArgumentException("Parent element isn't a dropdown button")
     OnAddItem(index, key)
     Dim item As New ToolStripMenuItem()
     If index = -1 Then
