@@ -302,7 +302,7 @@ Partial Public Class CodeGenerator
         'segnala il warning
         Dim ifCount As String = bodyLevel.ToString
         ' Levels above 6 keep the numeric text in the warning.
-        If bodyLevel <= 6 Then ifCount = Functions.Choose(Of String)(bodyLevel, "", "", "Two", "Three", "Four", "Five", "Six")
+        If bodyLevel <= 6 Then ifCount = Functions.Choose(Of String)(bodyLevel + 1, "", "", "Two", "Three", "Four", "Five", "Six")
         AppendWarning(VB6WarningID.MergeIfsDone, ifCount)
 
         'infine, trasforma gli altri if in plain if

@@ -39,7 +39,7 @@ Friend Module Functions
     Function Choose(Of T)(ByVal index As Integer, ByVal ParamArray values() As T) As T
         'NOTA: questa funzione replica la Choose del VB6, solo che non valuta condizionatamente
         '      gli argomenti. Usare con cautela.
-        Return values(index)
+        Return values(index - 1)
     End Function
 
 #Region " String functions "

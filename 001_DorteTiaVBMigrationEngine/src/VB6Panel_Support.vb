@@ -57,7 +57,7 @@ Public Class VB6Panel_Support
         Dim intBevel As Integer = ctrlComp.GetPropertyValue(Of Integer)("Bevel", 1)
         ' Bevel 0, 1 or 2 picks the name. The chosen string is pasted into the generated code, so
         ' it must be a Border3DStyle member.
-        border3DStyle = Functions.Choose(intBevel, "Flat", "SunkenOuter", "RaisedOuter")
+        border3DStyle = Functions.Choose(intBevel + 1, "Flat", "SunkenOuter", "RaisedOuter")
         strRet &= OutputCode.FormatString("§t§t§0.BorderStyle = System.Windows.Forms.Border3DStyle.§1§n", compRef, border3DStyle)
 
         ' // special enhancement for the border style inside the panel class - add the border sides
@@ -133,7 +133,7 @@ Public Class VB6Panel_Support
 
         ' // get the bevel property to reference it with the panel border - default is inset
         Dim intBevel As Integer = ctrlComp.GetPropertyValue(Of Integer)("Bevel", 1)
-        border3DStyle = Functions.Choose(intBevel, "Flat", "SunkenOuter", "RaisedOuter")
+        border3DStyle = Functions.Choose(intBevel + 1, "Flat", "SunkenOuter", "RaisedOuter")
         strRet &= OutputCode.FormatString("§t§t§0.BorderStyle = System.Windows.Forms.Border3DStyle.§1;§n", compRef, border3DStyle)
 
         ' // special enhancement for the border style inside the panel class - add the border sides
