@@ -1832,7 +1832,7 @@ Partial Public Class VBProject
 		Dim totMatches As Integer = 0
 		Dim rx As New Regex(pattern, RegexOptions.IgnoreCase)
 		For Each item As VBProjectItem In Me.ProjectItems
-			totMatches += rx.Matches(pattern).Count
+			totMatches += rx.Matches(item.NetCodeText).Count
 			' look into designer code, if any
 			If includeDesigners AndAlso item.HasDesigner Then
 				totMatches += rx.Matches(item.NetDesignerText).Count
