@@ -113,11 +113,13 @@ ErrHandler:
             Else
                 ' An SMTP provider is preferred, and the SMS gateway is used only when no SMTP row
                 ' is found. The recordset is passed on positioned at the matched row, whose login
-                ' fields the senders read.
+                ' fields the senders read. A failed search leaves the recordset at its end, so it is
+                ' rewound before the second search.
                 rsSMS.Find("ProviderType='SMTP'")
                 If Not rsSMS.EOF Then
                     bUseSMTP = True
                 Else
+                    rsSMS.MoveFirst()
                     rsSMS.Find("ProviderType='SMS'")
                     If rsSMS.EOF Then Err.Raise(4445, , "Cannot email eReport; no Service Provider was found.")
                 End If

@@ -180,8 +180,8 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
         Assert.NotEqual("", Text("SELECT MAX(Msg_Response_DESC) FROM NotifiedRecipDevice"))
     End Sub
 
-    <Fact>
-    Public Sub DueReportIsMailedAsACsvAttachment()
+    ''' <summary>An audit report 'Nightly' of the lock, due since five minutes ago, for the email destination boss@example.com; returns its RepID.</summary>
+    Private Shared Function AddDueReport() As Integer
         NotifierDb.Exec("INSERT INTO EntryLogHistory (SessionID, DateTimeRead, Archived, LockSN, LockName) VALUES ('S1', GETDATE(), 0, ?, 'Front Cabinet')", Lsn)
         NotifierDb.Exec("INSERT INTO EntryLog (SessionID, LockSN, UserName, TypeofAccess, AccessCodeUsed, Status, StatusCode, ExtraData, DateOfEntry, TimeOfEntry) VALUES ('S1', ?, 'jdoe', 'PIN', 'N/A', 'Opened', '00', '', GETDATE(), GETDATE())", Lsn)
         NotifierDb.Exec("INSERT INTO ReportDef (RepTitle, RepTypesFormats, RepFreq, IncludeAll, TargetDay, TargetTime, RepDue, Notes) VALUES ('Nightly', '1', 0, 1, 0, 3, DATEADD(mi, -5, GETDATE()), '')")
@@ -189,6 +189,12 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
         NotifierDb.Exec("INSERT INTO Destination (DestName, DestType, DestAddress) VALUES ('Boss', 'E', 'boss@example.com')")
         NotifierDb.Exec("INSERT INTO ReportDestination (RepID, DestID) VALUES (?, ?)", repId, CInt(NotifierDb.Scalar("SELECT MAX(DestID) FROM Destination")))
         NotifierDb.Exec("INSERT INTO ReportLock (RepID, LockSN, NextStartTimeAudit, NextStartTimeTemp) VALUES (?, ?, DATEADD(d, -1, GETDATE()), DATEADD(d, -1, GETDATE()))", repId, Lsn)
+        Return repId
+    End Function
+
+    <Fact>
+    Public Sub DueReportIsMailedAsACsvAttachment()
+        Dim repId = AddDueReport()
         Using smtp As New SmtpSink
             AddSmtpProvider(smtp.Port)
             modReportGen.SendReports()
@@ -202,6 +208,23 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
             Assert.Contains("Front Cabinet,jdoe,PIN,Opened,", csv)
         End Using
         Assert.True(CDate(NotifierDb.Scalar("SELECT RepDue FROM ReportDef")) > Date.Now)
+    End Sub
+
+    <Fact>
+    Public Sub DueReportWithOnlyAnSmsProviderIsPostedToTheSmsService()
+        Dim repId = AddDueReport()
+        Using sms As New HttpSink("<TELEMESSAGE><RESPONSE><MESSAGE_ID>M9</MESSAGE_ID><MESSAGE_KEY>K9</MESSAGE_KEY><RESPONSE_STATUS>100</RESPONSE_STATUS><RESPONSE_STATUS_DESC>OK</RESPONSE_STATUS_DESC></RESPONSE></TELEMESSAGE>")
+            NotifierDb.Exec("INSERT INTO ServiceProviders (ProviderName, ProviderType, LoginName, LoginPW, MiscObj, URL) VALUES ('TeleMessage', 'SMS', 'acct', ?, '', ?)",
+                            crypt.encrypt_password("secret"), sms.Url)
+            modReportGen.SendReports()
+            Dim post As String = Nothing
+            Assert.True(sms.Bodies.TryTake(post, 10000))
+            Dim xml = XDocument.Parse(post)
+            Assert.Equal("eReport Nightly", xml.Descendants("SUBJECT").Single().Value)
+            Assert.Equal("boss@example.com", xml.Descendants("DEVICE_VALUE").Single().Value)
+            Assert.Equal(Lsn.Substring(8) & "_" & Date.Now.ToString("yyMMdd") & "_A" & repId & ".csv", xml.Descendants("FILE_NAME").Single().Value)
+            Assert.Contains("Front Cabinet,jdoe,PIN,Opened,", xml.Descendants("FILE_DATA_RAW").Single().Value)
+        End Using
     End Sub
 
     <Fact>
