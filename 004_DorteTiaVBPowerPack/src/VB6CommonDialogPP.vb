@@ -375,7 +375,7 @@ Public Class VB6CommonDialogPP
 
     '' setup properties
     dlg.ShowHelp = TestFlag(ColorConstants.cdlCCHelpButton)
-    dlg.AllowFullOpen = TestFlag(4)
+    dlg.AllowFullOpen = Not TestFlag(ColorConstants.cdlCCPreventFullOpen)
     dlg.FullOpen = TestFlag(ColorConstants.cdlCCFullOpen)
     ' The dialog starts from Color only when bit 1 is set, but after OK Color is always
     ' overwritten with the user's choice.

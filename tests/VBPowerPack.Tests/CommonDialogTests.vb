@@ -55,6 +55,32 @@ Public Class CommonDialogTests
         Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), dlg.Color.ToArgb())
     End Sub
 
+    ''' <summary>Shows the color dialog, notes whether its custom colors button can be pressed, then presses OK.</summary>
+    Private Shared Function CustomColorsEnabled(dlg As VB6CommonDialogPP) As Boolean
+        Dim enabled As Boolean? = Nothing
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               If Application.OpenForms.Count = 0 Then Return
+                               Dim f = Application.OpenForms(Application.OpenForms.Count - 1)
+                               Dim define = FindButton(f, {"Define Custom Colors >>"})
+                               Dim ok = FindButton(f, {"OK"})
+                               If define Is Nothing OrElse ok Is Nothing Then Return
+                               t.Stop() : enabled = define.Enabled : ok.PerformClick()
+                           End Sub
+        Using t
+            t.Start()
+            dlg.ShowColor()
+        End Using
+        Assert.True(enabled.HasValue)
+        Return enabled.Value
+    End Function
+
+    <Fact>
+    Public Sub ShowColorAllowsCustomColorsUnlessPreventFullOpenIsSet()
+        Assert.True(CustomColorsEnabled(New VB6CommonDialogPP()))
+        Assert.False(CustomColorsEnabled(New VB6CommonDialogPP With {.Flags = 4}))
+    End Sub
+
     Private Shared Function ErrorNumberOf(action As Action) As Integer
         Try
             action()
