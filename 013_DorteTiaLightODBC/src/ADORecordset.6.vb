@@ -305,11 +305,30 @@ Partial Public Class ADORecordset
 
         Public Sub DeserializeFromBinary(ByVal stream As IO.Stream)
             Dim formater As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+            ' The binder rejects any type that SerializeToBinary does not write with a
+            ' SerializationException.
+            formater.Binder = New RecordsetSaveBinder()
             DataTable = formater.Deserialize(stream)
             SchemaTable = formater.Deserialize(stream)
             Filter = formater.Deserialize(stream)
             Sort = formater.Deserialize(stream)
         End Sub
+
+        'only the types that make up a saved recordset (its tables with the Version that a DataTable
+        'writes, a numeric or text Filter and the Sort text) may be deserialized
+        Private NotInheritable Class RecordsetSaveBinder
+            Inherits Runtime.Serialization.SerializationBinder
+
+            Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
+                ' Types are matched by full name only and the assembly name is ignored, so a file
+                ' saved under another framework version still binds.
+                Dim allowed As Type() = {GetType(DataTable), GetType(Version), GetType(Integer), GetType(String)}
+                For Each t As Type In allowed
+                    If t.FullName = typeName Then Return t
+                Next
+                Throw New Runtime.Serialization.SerializationException("Unexpected type in recordset data: " & typeName)
+            End Function
+        End Class
 
     End Class
 

@@ -122,6 +122,38 @@ Public Class LightOdbcTests
     End Sub
 
     <Fact>
+    Public Sub SavedRecordsetFileReadsBackOnlyWhatSaveWrites()
+        Dim file As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".rs")
+        Try
+            Dim rs As New ADORecordset(ADOLibraryKind.Odbc)
+            rs.Open("SELECT id, name, qty FROM items ORDER BY id", conn, ADOCursorTypeEnum.adOpenStatic, ADOLockTypeEnum.adLockBatchOptimistic)
+            rs.Save(file)
+            rs.Close()
+            Dim copy As New ADORecordset(ADOLibraryKind.Odbc)
+            copy.Open(file)
+            Assert.Equal(3, copy.RecordCount)
+            Assert.Equal("bolt", copy.Fields("name").Value)
+            copy.Close()
+
+            ' The same layout with a list where the filter belongs: not something Save writes.
+            Dim table As New DataTable("items")
+            table.Columns.Add("name", GetType(String))
+            IO.File.Delete(file)
+            Using stream As New IO.FileStream(file, IO.FileMode.Create)
+                Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                formatter.Serialize(stream, table)
+                formatter.Serialize(stream, table)
+                formatter.Serialize(stream, New ArrayList From {"bolt", "nut"})
+                formatter.Serialize(stream, "")
+            End Using
+            Dim other As New ADORecordset(ADOLibraryKind.Odbc)
+            Assert.Throws(Of Runtime.Serialization.SerializationException)(Sub() other.Open(file))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ConnectionInTransactionCannotClose()
         conn.BeginTrans()
         conn.Execute("DELETE FROM items")
