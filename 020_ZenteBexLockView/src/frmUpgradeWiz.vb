@@ -291,7 +291,7 @@ Public Class frmUpgradeWiz
     ''' </summary>
     Private Sub AccessDbRepair()
         If sourceDbIsAccess Then 'update for new Identity Value
-            Dim colNames As New List(Of String) From {"RecordID", "SessionID", "Username", "TypeofAccess", "AccessCodeUsed", "Status", "StatusCode", "ExtraData", "LockSN"}
+            Dim colNames As New List(Of String) From {"SessionID", "Username", "TypeofAccess", "AccessCodeUsed", "Status", "StatusCode", "ExtraData", "LockSN"}
             'Check for Duplicate RecordIDs and force unique RecordIDs.
             Dim sql As String = "SELECT RecordID, Count(*) " & _
                 "FROM EntryLogArchive " & _
