@@ -64,6 +64,7 @@ Friend Class frmGroupAssign
     Private Sub cmdAdd_Click() Handles cmdAdd.Click
         Dim uid() As Integer
         Dim gid As Integer
+        Dim dbLockHeld As Boolean = False
 
         Try
             Cursor = Cursors.WaitCursor
@@ -83,10 +84,12 @@ Friend Class frmGroupAssign
                 Exit Sub
             End If
 
-            ' The database lock taken here is released by FinishChangeGroupAR.
+            ' The database lock taken here is released by FinishChangeGroupAR, or by the Catch
+            ' when an error comes first.
             If SqlDb.GetDbLock("", True) = False Then
                 Exit Sub '^^^ Can't do it
             End If
+            dbLockHeld = True
             gid = GetGroupIDFromName(lstGroups.Text)
 
             LogThisIDE(String.Format("Assigning {0} users to group {1}", uid.Length, lstGroups.Text), _
@@ -96,6 +99,7 @@ Friend Class frmGroupAssign
             FinishChangeGroupAR(gid)
 
         Catch ex As Exception
+            If dbLockHeld Then SqlDb.DropDbLock("")
             FormHelper.ModalMsgError(ex)
 
         Finally
@@ -140,6 +144,7 @@ Friend Class frmGroupAssign
     Private Sub cmdRemove_Click() Handles cmdRemove.Click
         Dim uid() As Integer
         Dim gid As Integer
+        Dim dbLockHeld As Boolean = False
 
         Try
             Cursor = Cursors.WaitCursor
@@ -159,6 +164,7 @@ Friend Class frmGroupAssign
             If SqlDb.GetDbLock("", True) = False Then
                 Exit Sub '^^^ Can't do it
             End If
+            dbLockHeld = True
             LogThisIDE("Removing " & (UBound(uid) + 1) & " users from group " & lstGroups.Text, "", True, "ERROR")
             RemoveUsersFromGroup(uid)
 
@@ -168,6 +174,7 @@ Friend Class frmGroupAssign
             FinishChangeGroupAR(gid)
 
         Catch ex As Exception
+            If dbLockHeld Then SqlDb.DropDbLock("")
             FormHelper.ModalMsgError(ex)
 
         Finally
