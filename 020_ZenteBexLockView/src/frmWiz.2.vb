@@ -247,12 +247,12 @@ InvalidDataEntry:
 
     Private Sub optC_Click() Handles optC.Click
         Dim gUpdate As New clsUpdate
-        ' A blank minimum becomes 0, and the maximum becomes 10 only in that same case. The values
-        ' are converted from Fahrenheit, so 32 becomes 0.
+        ' A blank minimum becomes 0 and a blank maximum 10. The values are converted from
+        ' Fahrenheit, so 32 becomes 0.
         If txtMin.Text = "" Then
             txtMin.Text = "0"
-            If txtMax.Text = "" Then txtMax.Text = "10"
         End If
+        If txtMax.Text = "" Then txtMax.Text = "10"
         txtMin.Text = gUpdate.FormatToTenths(ConvertTempFromTo(CSng(txtMin.Text), "F", "C"))
         txtMax.Text = gUpdate.FormatToTenths(ConvertTempFromTo(CSng(txtMax.Text), "F", "C"))
         gUpdate = Nothing
