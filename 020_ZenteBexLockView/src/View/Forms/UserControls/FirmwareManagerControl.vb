@@ -117,10 +117,13 @@ Namespace View.Forms.UserControls
             If IsAccessDb Then
                 Using conn As New OleDbConnection(OleDbConnString)
                     conn.Open()
-                    Dim sql = "SELECT count(*) FROM InterfaceUsers WHERE [Username] = @Username"
+                    ' Counted as in the SQL Server branch below: the same codeID in an all/none row.
+                    Dim sql = "SELECT count(*) FROM lsFirmware WHERE [codeID] = @codeID AND ([ApplyTo] = @OpAll OR [ApplyTo] = @OpNone)"
                     Using cmd As OleDbCommand = New OleDbCommand(sql, conn)
                         cmd.Parameters.AddRange({
-                            New OleDbParameter("@Username", Name)
+                            New OleDbParameter("@codeID", _fwInfo.FwType),
+                            New OleDbParameter("@OpAll", OpAll),
+                            New OleDbParameter("@OpNone", OpNone)
                         })
                         newver = CLng(cmd.ExecuteScalar) > 0
                     End Using
