@@ -33,8 +33,18 @@ Public Class cTooltip
 
     Default Public WriteOnly Property DelayTime(ByVal dwType As ttDelayTimeConstants) As Integer
         Set(ByVal value As Integer)
-            ' Whatever dwType is, the value is written to AutoPopDelay.
-            m_ToolTip.AutoPopDelay = value
+            ' The type's low two bits pick the delay, as the tooltip's own TTDT_ numbers do:
+            ' 2 (ttDelayShow) how long a tip stays, 3 before it shows, 1 between tips, 0 all three.
+            Select Case dwType And ttDelayTimeConstants.ttDelayMask
+                Case ttDelayTimeConstants.ttDelayShow
+                    m_ToolTip.AutoPopDelay = value
+                Case 3
+                    m_ToolTip.InitialDelay = value
+                Case 1
+                    m_ToolTip.ReshowDelay = value
+                Case Else
+                    m_ToolTip.AutomaticDelay = value
+            End Select
         End Set
     End Property
 
