@@ -78,10 +78,11 @@ Partial Class frmMFUsers
                 'validate
                 If txtUser.Item(i).Text = "" Then
                     ' A row with no credential is reset to the first type, no supervisor and no
-                    ' Dual PIN.
+                    ' Dual PIN, and its slot is blanked (the sort above may have moved a user there).
                     cmbUser.Item(i).ListIndex = 0
                     chkUser.Item(i).Checked = False
                     txtDual.Item(i).Text = ""
+                    MFUsers(i) = New MfUser() With {.DualPin = "", .Pin = "", .Type = "", .Supervisor = False}
                 Else
                     If txtDual.Item(i).Text <> "" Then
                         ' A Dual PIN is always checked as type "EA", whatever type the row's combo

@@ -372,6 +372,35 @@ Public Class ManufacturingTests
         Assert.Equal({"1234,Pushbutton,5678,True,False", "4321,Pushbutton,,False,False", ",,,False,False", ",,,False,False", ",,,False,False"}, shown)
     End Sub
 
+    ''' <summary>An administrator editing a configuration of two users clears the first user's row and
+    ''' presses OK: the users window shows that row empty and the other user in his own row alone.</summary>
+    <Fact>
+    Public Sub AUserClearedInTheUsersWindowLeavesHisRowEmpty()
+        Dim made = MakeDatabases()
+        AddPreset("H-mfg-users", made(1), "1234,5678", "4321,")
+        Answering("save your configuration before exiting", "No")
+        Dim shown As String() = Nothing
+        Dim login = AdminLogsIn()
+        Dim users = Windows(Of frmMFUsers)(Sub(u)
+                                               u.txtUser(0).Text = ""
+                                               u.cmdOK.PerformClick()
+                                           End Sub,
+                                           Sub(u)
+                                               shown = Enumerable.Range(0, 5).Select(Function(i) u.txtUser(CShort(i)).Text).ToArray()
+                                               u.cmdCancel.PerformClick()
+                                           End Sub)
+        Dim closed = InScreen(Sub(mf)
+                                  mf.cmdAdminLogin.PerformClick()
+                                  mf.cmbPresets.ListIndex = CShort(Enumerable.Range(0, mf.cmbPresets.ListCount).First(Function(i) mf.cmbPresets.List(CShort(i)) = "H-mfg-users"))
+                                  mf.cmdSaveOrEditPreset.PerformClick()
+                                  mf.cmdEditUsers.PerformClick()
+                                  mf.cmdEditUsers.PerformClick()
+                              End Sub, Function(f) login(f) OrElse users(f))
+
+        Assert.Empty(Errors(closed))
+        Assert.Equal({"", "4321", "", "", ""}, shown)
+    End Sub
+
     ''' <summary>An administrator saves two configurations (Edit, Save As...), edits one (saved again
     ''' under its name, the old one archived) and deletes the other.</summary>
     <Fact>
