@@ -61,10 +61,30 @@ Public Class VB6PropertyBag
             Dim buf As Byte() = TryCast(value, Byte())
             If buf Is Nothing Then VB6Errors.TypeMismatch(Nothing)
             Dim mem As New MemoryStream(buf)
-            Dim fmt As New BinaryFormatter
+            ' Only the types that Contents writes are read back (see ContentsBinder).
+            Dim fmt As New BinaryFormatter With {.Binder = New ContentsBinder()}
             Properties = DirectCast(fmt.Deserialize(mem), StringDictionary(Of Object))
         End Set
     End Property
+
+    ''' <summary>
+    ''' Binds the types that Contents writes: the dictionary, its comparer and entries, and the
+    ''' property values that reach a binder (enums, colors, fonts). Numbers, strings, dates and
+    ''' arrays of them are read without one. Any other type raises a SerializationException.
+    ''' </summary>
+    Private Class ContentsBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Private Shared ReadOnly BagTypes As Type() = {GetType(StringDictionary(Of Object)), New StringDictionary(Of Object)().Comparer.GetType(), GetType(KeyValuePair(Of String, Object)), GetType(Color), GetType(Font)}
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim t As Type = Type.GetType(typeName & ", " & assemblyName, False)
+            If t Is Nothing OrElse Not (t.IsEnum OrElse Array.IndexOf(BagTypes, t) >= 0) Then
+                Throw New System.Runtime.Serialization.SerializationException("A property bag holds no " & typeName)
+            End If
+            Return t
+        End Function
+    End Class
 
     Public Shared Widening Operator CType(ByVal var As VB6Variant) As VB6PropertyBag
         Return VB6Variant.ConvertToType(Of VB6PropertyBag)(var)

@@ -103,6 +103,23 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub PropertyBagContentsReadBackOnlyTheBagsOwnTypes()
+        Dim bag As New VB6PropertyBag()
+        bag.WriteProperty("Caption", "Door 1")
+        bag.WriteProperty("Count", 3)
+        bag.WriteProperty("BackColor", Color.Red)
+        Dim copy As New VB6PropertyBag()
+        copy.Contents = bag.Contents
+        Assert.Equal("Door 1", copy.ReadProperty("CAPTION"))
+        Assert.Equal(3, copy.ReadProperty("Count"))
+        Assert.Equal(Color.Red, copy.ReadProperty("BackColor"))
+        ' bytes of a bag that holds some other serializable type are not read
+        bag.WriteProperty("Version", New Version(1, 2))
+        Assert.ThrowsAny(Of Runtime.Serialization.SerializationException)(Sub() copy.Contents = bag.Contents)
+        Assert.Null(copy.ReadProperty("Version"))
+    End Sub
+
+    <Fact>
     Public Sub CheckBoxRefusesAValueOutsideVB6Range()
         Using chk As New VB6CheckBox()
             Assert.Equal(380, VbErrorNumber(Sub() chk.Value = CType(5, VBRUN.CheckBoxConstants)))
