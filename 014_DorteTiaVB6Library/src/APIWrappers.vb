@@ -552,6 +552,12 @@ Friend Module APIWrappers
     End Sub
 
     ''' <summary>
+    ''' The wave that PlayWaveResource last started. PlaySound reads it while the sound plays, after
+    ''' the call has returned, so it stays pinned until the next wave starts.
+    ''' </summary>
+    Private PlayingWave As GCHandle
+
+    ''' <summary>
     ''' Plays given resource as a wav file (from My.Resources)
     ''' </summary>
     ''' <param name="WaveResourceName">Resource Wav name to play</param>
@@ -566,7 +572,11 @@ Friend Module APIWrappers
         ' The extra byte stays zero.
         Dim memRS As Byte() = New Byte(CType(lockedRS.Length, Int32)) {}
         lockedRS.Read(memRS, 0, CType(lockedRS.Length, Int32))
+        Dim lastWave As GCHandle = PlayingWave
+        PlayingWave = GCHandle.Alloc(memRS, GCHandleType.Pinned)
         PlaySound(memRS, 0, SND_MEMORY Or SND_ASYNC)
+        ' Starting this wave has stopped the last one, so its bytes may now move or go.
+        If lastWave.IsAllocated Then lastWave.Free()
     End Sub
 
     ' ************************************************ wav Constants ********************************************************
