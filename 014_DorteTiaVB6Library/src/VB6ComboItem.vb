@@ -19,10 +19,12 @@ Public Class VB6ComboItems
 
         OnAddItem(index, key)
         If indentation < 0 Then indentation = ParentControl.Indentation
-        ' The text string itself is the object stored in the combo box. UpdateTables gets the same
-        ' reference to link it back to this VB6ComboItem.
-        Dim item = text
-        Dim vb6Item As New VB6ComboItem(item, Me)
+        ' The VB6ComboItem itself is the object stored in the combo box, which shows its Text
+        ' through ToString; items of equal text stay apart. UpdateTables gets the same reference
+        ' to link it back to this VB6ComboItem.
+        Dim vb6Item As New VB6ComboItem(Nothing, Me)
+        Dim item As Object = vb6Item
+        DirectCast(vb6Item, VB6ControlItemBase).Object = item
         vb6Item.Text = text
         ' Key goes through ChangeItemKey only when one is given, so keyless items keep the default
         ' "".

@@ -103,6 +103,19 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub ImageComboKeepsItemsOfEqualTextApart()
+        Using ic As New VB6ImageCombo()
+            ic.ComboItems.Add(, , "Door")
+            ic.ComboItems.Add(, , "Cabinet")
+            ic.ComboItems.Add(, , "Door")
+            ic.ComboItems.Remove(3)
+            Assert.Equal(2, ic.Items.Count)
+            Assert.Equal("Door", ic.Items(0).ToString())
+            Assert.Equal("Cabinet", ic.Items(1).ToString())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PropertyBagContentsReadBackOnlyTheBagsOwnTypes()
         Dim bag As New VB6PropertyBag()
         bag.WriteProperty("Caption", "Door 1")
