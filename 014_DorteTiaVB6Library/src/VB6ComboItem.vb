@@ -155,8 +155,13 @@ Public Class VB6ComboItem
             Return (Me Is Me.Collection.ParentControl.SelectedItem)
         End Get
         Set(ByVal value As Boolean)
-            ' Any assignment, True or False, makes this item the control's SelectedItem.
-            Me.Collection.ParentControl.SelectedItem = Me
+            ' True makes this item the control's SelectedItem; False deselects it when it is the
+            ' SelectedItem and leaves another item's selection alone.
+            If value Then
+                Me.Collection.ParentControl.SelectedItem = Me
+            ElseIf Selected Then
+                Me.Collection.ParentControl.SelectedItem = Nothing
+            End If
         End Set
     End Property
 

@@ -116,6 +116,19 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub ImageComboItemSelectedFalseDeselectsOnlyThatItem()
+        Using ic As New VB6ImageCombo()
+            ic.ComboItems.Add(, , "Door")
+            ic.ComboItems.Add(, , "Cabinet")
+            ic.ComboItems(2).Selected = True
+            ic.ComboItems(1).Selected = False
+            Assert.Same(ic.ComboItems(2), ic.SelectedItem)
+            ic.ComboItems(2).Selected = False
+            Assert.Null(ic.SelectedItem)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PropertyBagContentsReadBackOnlyTheBagsOwnTypes()
         Dim bag As New VB6PropertyBag()
         bag.WriteProperty("Caption", "Door 1")
