@@ -41,6 +41,14 @@ Public Class VB6ListImages
         Else
             ParentControl.ImageList.Images.Add(picture)
         End If
+        ' Images has no Insert and took the picture at its end. After an insert, the slots from
+        ' index - 1 on take their items' pictures and keys again, so slot i - 1 holds item i.
+        If index <> -1 Then
+            For i As Integer = index To ItemList.Count
+                ParentControl.ImageList.Images(i - 1) = ItemList(i - 1).Picture
+                ParentControl.ImageList.Images.SetKeyName(i - 1, ItemList(i - 1).Key)
+            Next
+        End If
         If key IsNot Nothing Then
             ItemDict.Add(key, item)
         End If

@@ -129,6 +129,28 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub ListImageAddedMidListTakesItsSlotAndKey()
+        Dim il As New VB6ImageList()
+        il.ImageList = New ImageList()
+        Dim picture = Function(c As Color)
+                          Dim bmp As New Bitmap(16, 16)
+                          Using g = Graphics.FromImage(bmp)
+                              g.Clear(c)
+                          End Using
+                          Return bmp
+                      End Function
+        il.ListImages.Add(-1, "red", picture(Color.Red))
+        il.ListImages.Add(-1, "green", picture(Color.Lime))
+        il.ListImages.Add(1, "blue", picture(Color.Blue))
+        Assert.Equal(1, il.ListImages("blue").Index)
+        Dim keys(2) As String
+        il.ImageList.Images.Keys.CopyTo(keys, 0)
+        Assert.Equal(New String() {"blue", "red", "green"}, keys)
+        Assert.Equal(Color.Blue.ToArgb(), DirectCast(il.ImageList.Images(0), Bitmap).GetPixel(8, 8).ToArgb())
+        Assert.Equal(Color.Lime.ToArgb(), DirectCast(il.ImageList.Images(2), Bitmap).GetPixel(8, 8).ToArgb())
+    End Sub
+
+    <Fact>
     Public Sub PropertyBagContentsReadBackOnlyTheBagsOwnTypes()
         Dim bag As New VB6PropertyBag()
         bag.WriteProperty("Caption", "Door 1")
