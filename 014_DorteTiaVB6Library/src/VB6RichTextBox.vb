@@ -829,7 +829,7 @@ Public Class VB6RichTextBox
     End Property
 
     Private Function IsRtfString(value As String) As Boolean
-        If value Is Nothing OrElse value.StartsWith("{rtf1") Then
+        If value Is Nothing OrElse Not value.StartsWith("{\rtf1", StringComparison.Ordinal) Then
             Return False
         End If
         Return True

@@ -70,6 +70,20 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub RichTextBoxTakesRtfAsRtfAndPlainTextAsText()
+        Using rtb As New VB6RichTextBox()
+            rtb.ErrorOnInvalidRtf = True
+            rtb.TextRTF = "{\rtf1\ansi Door \b 1\b0}"
+            Assert.Equal("Door 1", rtb.Text.TrimEnd())
+            rtb.TextRTF = "Log of door 2"
+            Assert.Equal("Log of door 2", rtb.Text)
+            rtb.SelStart = 13
+            rtb.SelText = ": C:\Locks\Door2.log"
+            Assert.Equal("Log of door 2: C:\Locks\Door2.log", rtb.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub KeyPressHandlerCancelsOrReplacesTheKey()
         Using f As New TestForm()
             Dim digit As New KeyPressEventArgs("5"c)
