@@ -193,6 +193,9 @@ Public Class VB6WLCheckedList
 	<DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
 	Shadows Property MultiSelect() As VBRUN.MultiSelectConstants
 		Get
+			' A multi-select mode is kept in m_MultiSelect, as CheckedListBox takes no multi-select
+			' SelectionMode; the checks carry the selection (see Selected and SelCount).
+			If m_MultiSelect <> VBRUN.MultiSelectConstants.vbMultiSelectNone Then Return m_MultiSelect
 			' None and One both read as no multi-select.
 			Select Case MyBase.SelectionMode
 				Case Windows.Forms.SelectionMode.None, Windows.Forms.SelectionMode.One
@@ -208,12 +211,14 @@ Public Class VB6WLCheckedList
 				' "No multi-select" picks One rather than None, so a single item can still be
 				' selected.
 				Case VBRUN.MultiSelectConstants.vbMultiSelectNone : MyBase.SelectionMode = Windows.Forms.SelectionMode.One
-				Case VBRUN.MultiSelectConstants.vbMultiSelectSimple : MyBase.SelectionMode = Windows.Forms.SelectionMode.MultiSimple
-				Case VBRUN.MultiSelectConstants.vbMultiSelectExtended : MyBase.SelectionMode = Windows.Forms.SelectionMode.MultiExtended
+				Case VBRUN.MultiSelectConstants.vbMultiSelectSimple : MyBase.SelectionMode = Windows.Forms.SelectionMode.One
+				Case VBRUN.MultiSelectConstants.vbMultiSelectExtended : MyBase.SelectionMode = Windows.Forms.SelectionMode.One
 				Case Else : VB6Errors.InvalidPropertyValue(Nothing)
 			End Select
+			m_MultiSelect = Value
 		End Set
 	End Property
+	Private m_MultiSelect As VBRUN.MultiSelectConstants = VBRUN.MultiSelectConstants.vbMultiSelectNone
 #End Region
 
 #Region "Selected property"

@@ -165,6 +165,16 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub CheckedListTakesAMultiSelectMode()
+        Using lst As New VB6WLCheckedList()
+            lst.MultiSelect = VBRUN.MultiSelectConstants.vbMultiSelectExtended
+            Assert.Equal(VBRUN.MultiSelectConstants.vbMultiSelectExtended, lst.MultiSelect)
+            lst.MultiSelect = VBRUN.MultiSelectConstants.vbMultiSelectNone
+            Assert.Equal(VBRUN.MultiSelectConstants.vbMultiSelectNone, lst.MultiSelect)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PropertyBagContentsReadBackOnlyTheBagsOwnTypes()
         Dim bag As New VB6PropertyBag()
         bag.WriteProperty("Caption", "Door 1")
