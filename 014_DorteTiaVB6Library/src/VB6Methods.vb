@@ -1484,7 +1484,8 @@ Public Module VB6Methods
             values(i) = VB6SpecialMethods.GetDefaultMember6(values(i))
         Next
         ' invoke the support method
-        Return Functions.Choose(Of Object)(index, values)
+        ' VB6's Choose is one-based: index 1 gives the first value.
+        Return Functions.Choose(Of Object)(index - 1, values)
     End Function
 
     ''' <summary>

@@ -84,6 +84,12 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub ChooseIsOneBasedAsInVB6()
+        Assert.Equal("Door", VB6Methods.Choose6(1, "Door", "Cabinet"))
+        Assert.Equal("Cabinet", VB6Methods.Choose6(2, "Door", "Cabinet"))
+    End Sub
+
+    <Fact>
     Public Sub KeyPressHandlerCancelsOrReplacesTheKey()
         Using f As New TestForm()
             Dim digit As New KeyPressEventArgs("5"c)
