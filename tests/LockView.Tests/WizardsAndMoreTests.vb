@@ -81,6 +81,72 @@ Public Class WizardsAndMoreTests
         Assert.Equal("Wizard Walker", Sql("SELECT FullName FROM UserDef WHERE UserName = @p0 AND Deleted = 0", WizUser))
     End Sub
 
+    ''' <summary>The Lock wizard walked to its temperature page (Manual Configuration, No to the
+    ''' questions but Yes to special attributes and to a temperature lock): with a minimum typed and
+    ''' the maximum left blank, Celsius shows the minimum and the maximum's default of 10 converted
+    ''' from Fahrenheit. The wizard is left by Exit, so no lock is saved.</summary>
+    <Fact>
+    Public Sub LockWizardCelsiusDefaultsABlankMaximum()
+        Dim pages As New List(Of String), minMax As String() = Nothing, nextClicked As Boolean
+        ' As in a new LockView process: no wizard page shown yet, no Read/Write window open (an
+        ' earlier test's flags outlive its LockView).
+        sCurrPanelName = "" : IsReadWriteOpen = False
+        Dim closed = LockViewSession.WithModalsClosed(
+            Sub()
+                Dim m = LogIn()
+                m.mnuWizards.PerformClick()
+                m.Close()
+            End Sub,
+            Function(f)
+                Dim ws = TryCast(f, frmWizards)
+                If ws IsNot Nothing Then
+                    ' The Lock wizard's picture is clicked, then Next opens it (once).
+                    If Not nextClicked Then
+                        nextClicked = True
+                        ws.BeginInvoke(Sub()
+                                           GetType(Microsoft.VisualBasic.PowerPacks.Shape).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ws.shpLocks, {EventArgs.Empty})
+                                           ws.cmdNext.PerformClick()
+                                       End Sub)
+                    ElseIf Not Application.OpenForms.OfType(Of frmWiz).Any() Then
+                        ws.BeginInvoke(Sub() ws.cmdExpert.PerformClick())
+                    End If
+                    Return True
+                End If
+                Dim w = TryCast(f, frmWiz)
+                If w Is Nothing Then Return False
+                If sCurrPanelName = "" Then Activate(w) : Return True
+                If Application.OpenForms.Cast(Of Form).Any(Function(x) x.GetType().Name = "MessageBoxForm") Then Return True
+                ' A page that does not move on (the temperature page after Celsius) is noted and left by Exit.
+                Dim page = sCurrPanelName
+                If pages.LastOrDefault() = page Then
+                    If minMax Is Nothing Then minMax = {w.txtMin.Text, w.txtMax.Text}
+                    w.BeginInvoke(Sub() w.cmdEvent(0).PerformClick())                                    ' Exit
+                    Return True
+                End If
+                pages.Add(page)
+                Select Case page
+                    Case "LUname" : w.txt(0).Text = "H-wiz-lock"
+                    Case "EnterSnSetupCode" : w.txt(0).Text = "4900000000000021" : w.txt(1).Text = "4921"
+                    Case "TempConfig" : w.txtMin.Text = "50" : w.txtMax.Text = ""
+                End Select
+                w.BeginInvoke(Sub()
+                                  Select Case page
+                                      Case "AutoManual" : w.opt(1).PerformClick() : w.cmdEvent(2).PerformClick()   ' Manual Configuration, Next >>
+                                      Case "AuxSwitchYN", "LanYN", "LockOutYN" : w.cmdYN(1).PerformClick()         ' No
+                                      Case "SpecialYN", "TempLockYN" : w.cmdYN(0).PerformClick()                   ' Yes
+                                      Case "TempConfig" : w.optC.PerformClick()                                     ' Celsius
+                                      Case Else : w.cmdEvent(2).PerformClick()                                      ' Next >>
+                                  End Select
+                              End Sub)
+                Return True
+            End Function)
+        sCurrPanelName = ""   ' and none shown for the next test's wizard
+
+        Assert.Equal("TempConfig", pages.Last())
+        Assert.Equal({"10.0", "-12.2"}, minMax)   ' 50 and 10 degrees Fahrenheit in Celsius
+        Assert.DoesNotContain(closed, Function(s) s.Contains("Error"))
+    End Sub
+
     <Fact>
     Public Sub MoreWindowsCodeOpensItsWindow()
         Dim docsOpen As Boolean
