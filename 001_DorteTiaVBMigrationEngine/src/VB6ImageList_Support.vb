@@ -413,8 +413,13 @@ Public Class VB6ImageList_Support : Inherits VB6ControlSupportBase
             ' ====================================================================
             Dim keyName As String = OutputCode.FormatString("Images.ListImage§0.Key", i)
             Dim keyValue As String = vb6Component.GetPropertyValue(Of String)(keyName, "")
-            ' Keys and Tags go only into the companion's Tag text in this variant.
+            ' Keys and Tags go into the companion's Tag text, and each key is also set on its image.
             tagCollection &= VB6Utils.GetTagPropertyText("Key" & i, keyValue, "")
+
+            If keyValue.Length > 0 Then
+                ' SetKeyName is zero-based, while VB6 ListImage indexes start at 1, hence i - 1.
+                code &= OutputCode.FormatCode("§t§t§0.Images.SetKeyName(§1, ""§2"");§n", refName, i - 1, keyValue)
+            End If
 
             Dim tagName As String = OutputCode.FormatString("Images.ListImage§0.Object.Tag", i)
             Dim tagValue As String = vb6Component.GetPropertyValue(Of String)(tagName, "")
