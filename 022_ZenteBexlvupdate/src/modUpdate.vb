@@ -32,7 +32,7 @@ Public Module modUpdate
             ' Removes group rows already marked deleted whose latch no longer appears in any
             ' access right of a member of this group. Rows still backed by a member's right are
             ' kept and recalculated below.
-            sql = String.Format("DELETE FROM AccessRightsGroup WHERE Deleted = 1 AND LatchID IN (SELECT ARG.LatchID from AccessRightsGroup as ARG LEFT OUTER JOIN (SELECT LatchID FROM AccessRights WHERE USERID IN(SELECT UserID FROM UserGroup WHERE GroupID = {0})) as AR on ARG.latchid = AR.latchid WHERE AR.LatchID IS NULL and ARG.Deleted = 1)", gid)
+            sql = String.Format("DELETE FROM AccessRightsGroup WHERE GroupID = {0} AND Deleted = 1 AND LatchID IN (SELECT ARG.LatchID from AccessRightsGroup as ARG LEFT OUTER JOIN (SELECT LatchID FROM AccessRights WHERE USERID IN(SELECT UserID FROM UserGroup WHERE GroupID = {0})) as AR on ARG.latchid = AR.latchid WHERE AR.LatchID IS NULL and ARG.Deleted = 1)", gid)
             Db.ExecuteSqlNonQuery(sql)
 
             ' Resets every row of the group first. Latches that still have member rights are

@@ -6,7 +6,7 @@ Public Class LockUpdateTests
     Public Sub New()
         LvuDb.Setup()
         upd = New clsUpdate()
-        For Each t In {"AccessRights", "Latch", "Locks", "UserDef", "lsLocks"}
+        For Each t In {"AccessRights", "AccessRightsGroup", "UserGroup", "Latch", "Locks", "UserDef", "lsLocks"}
             LvuDb.Exec("DELETE FROM " & t)
         Next
         LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, PollTime, UpdateTime) VALUES (1, ?, '*', GETDATE(), DATEADD(d, -1, GETDATE()), GETDATE())", Lsn)
@@ -37,5 +37,14 @@ Public Class LockUpdateTests
             If CInt(LvuDb.Scalar("SELECT COUNT(*) FROM lsLocks WHERE RecordType = 75")) = 0 Then Exit For
             Threading.Thread.Sleep(200)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub GroupRebuildKeepsOtherGroupsPendingRemovals()
+        ' ann is in group 1; group 2 is to be taken off a latch that no member of group 1 holds.
+        LvuDb.Exec("INSERT INTO UserGroup (UserID, GroupID) SELECT UserID, 1 FROM UserDef WHERE UserName = 'ann'")
+        LvuDb.Exec("INSERT INTO AccessRightsGroup (GroupID, LatchID, LockSN, Deleted, Completed, Changed) VALUES (2, 999, 'LVU0310000000009', 1, 0, 0)")
+        upd.NotifyOfCompletedUpdate(Lsn, upd.GetUpdate(Lsn, "*"))
+        Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM AccessRightsGroup WHERE GroupID = 2 AND Deleted = 1")))
     End Sub
 End Class
