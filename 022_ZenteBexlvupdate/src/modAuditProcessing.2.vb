@@ -150,11 +150,9 @@ Partial Public Module modAuditProcessing
                             ctx.SaveChanges()
                         End If
                     End If
-                    ' Dictionary.Add throws ArgumentException when this local ID was already added
-                    ' in this run, for example when two inventory rows share it or a later packet
-                    ' repeats it; the catch below logs and rethrows, so ProcessDrugState marks the
-                    ' log entry as an error.
-                    dict.Add(narcLocalID, arch)
+                    ' A local ID already added in this run, for example when two inventory rows
+                    ' share it or a later packet repeats it, keeps its first transition.
+                    If Not dict.ContainsKey(narcLocalID) Then dict.Add(narcLocalID, arch)
                 Next
             End Using
             Return True

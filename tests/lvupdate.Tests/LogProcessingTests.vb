@@ -85,6 +85,20 @@ Public Class LogProcessingTests
     End Sub
 
     <Fact>
+    Public Sub TwoStateScansOfTheSameNarcsInOneRunAreBothApplied()
+        For Each t In {"DrugLogs", "Inventories", "Drugs"}
+            LvuDb.Exec("DELETE FROM " & t)
+        Next
+        AddNarcLog(1, NarcAdded("0001", "030004D2"))
+        AddNarcLog(2, NarcAdded("0002", "030004D3"))
+        ' Sub type 02 (state): LocalID of the first narc, flags 40, one state byte a narc (01 in the safe).
+        AddNarcLog(3, "02000001" & "40" & "0101")
+        AddNarcLog(4, "02000001" & "40" & "0000")
+        Assert.Equal(0, upd.ProcessLogs())
+        Assert.Equal(2, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM DrugLogs WHERE Status = 'Removed from Safe'")))
+    End Sub
+
+    <Fact>
     Public Sub NarcFatesGiveLockStatusOrIncident()
         For Each t In {"DrugLogs", "Inventories", "Drugs", "LockStatus", "Incidents", "Fates"}
             LvuDb.Exec("DELETE FROM " & t)
