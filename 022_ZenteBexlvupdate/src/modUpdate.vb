@@ -185,12 +185,11 @@ Public Module modUpdate
             End If
         Catch ex As Exception
             modErrorLogging.LogThisIDE_LVU(ex)
-            ' These two adjustments run only when an exception was caught. A result shorter than
-            ' two characters becomes keypad "EA", and for a Metro lock a result containing "AC"
-            ' gets "FC" appended.
-            If Len(GetCredTypesByLsn) < 2 Then GetCredTypesByLsn = "EA"
-            If IsMetro(lsn) AndAlso GetCredTypesByLsn.Contains("AC") Then GetCredTypesByLsn = GetCredTypesByLsn & "FC"
         End Try
+        ' A result shorter than two characters becomes keypad "EA", and for a Metro lock a result
+        ' containing "AC" gets "FC" appended.
+        If Len(GetCredTypesByLsn) < 2 Then GetCredTypesByLsn = "EA"
+        If IsMetro(lsn) AndAlso GetCredTypesByLsn.Contains("AC") Then GetCredTypesByLsn = GetCredTypesByLsn & "FC"
     End Function
 
     Function IsNarcLock(ByVal lsn As String) As Boolean

@@ -62,4 +62,20 @@ Public Class CsvImportTests
         Assert.Equal(2, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM AccessRights AS AR INNER JOIN Latch AS L ON L.LatchID = AR.LatchID WHERE AR.LockSN = 'GA-1' AND L.LatchNum = 1 AND AR.Changed = 1")))
         Assert.Equal(0, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM Latch AS L INNER JOIN AccessRights AS AR ON L.LatchID = AR.LatchID WHERE L.LatchNum = 2")))
     End Sub
+
+    <Fact>
+    Public Sub FacilityCodeUsersGetAccessToAMetroLockWithAProxReader()
+        LvuDb.Exec("DELETE FROM AccessRights")
+        LvuDb.Exec("DELETE FROM Latch")
+        LvuDb.Exec("DELETE FROM Locks")
+        LvuDb.Exec("DELETE FROM lsLocks")
+        LvuDb.Exec("DELETE FROM UserDef")
+        LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, UpdateTime) VALUES (1, 'LVU0380000000001', '*', GETDATE(), GETDATE())")
+        LvuDb.Exec("INSERT INTO Locks (LockSN, DrawerAlarm, LatchConfig, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES ('LVU0380000000001', 0, 0, 1, 1, 0, 0, 0)")
+        LvuDb.Exec("INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES ('LVU0380000000001', 1, 1, 'Main', 1)")
+        LvuDb.Exec("INSERT INTO UserDef (DTRID, UserName, PIN, PINType, FullName, Company, PassageMode, SuperLevel, PINbased, DualPIN, CreateDateTime, CreateUser, Deleted) " &
+                   "VALUES (0, 'fc', ?, 'FC', 'Facility', 'Acme', 0, 1, 0, '', GETDATE(), 'test', 0)", crypt.EncryptCredType("00000064", "FC"))
+        upd.GiveAllUsersAccess()
+        Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM AccessRights WHERE LockSN = 'LVU0380000000001'")))
+    End Sub
 End Class
