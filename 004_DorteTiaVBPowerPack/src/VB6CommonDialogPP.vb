@@ -215,15 +215,19 @@ Public Class VB6CommonDialogPP
       '' by concatenating the filenames in the FileNames array
       Dim sb As New System.Text.StringBuilder()
       ' Bit 524288 selects the NUL-separated format. For C:\d\a.txt and C:\d\b.txt it gives
-      ' "C:\d\a.txt" & ChrW(0) & "b.txt": the first entry keeps its full path, later ones are
-      ' bare names.
+      ' "C:\d" & ChrW(0) & "a.txt" & ChrW(0) & "b.txt": the folder, then the bare names. A single
+      ' file keeps its full path.
       If (Me.Flags And FileOpenConstants.cdlOFNExplorer) <> 0 Then
         '' new style, filenames separated with NULLs
-        sb.Append(dlg.FileNames(0))
-        Dim i As Integer
-        For i = 1 To dlg.FileNames.Length() - 1
-          sb.Append(ChrW(0)).Append(System.IO.Path.GetFileName(dlg.FileNames(i)))
-        Next
+        If dlg.FileNames.Length() = 1 Then
+          sb.Append(dlg.FileNames(0))
+        Else
+          sb.Append(System.IO.Path.GetDirectoryName(dlg.FileNames(0)))
+          Dim i As Integer
+          For i = 0 To dlg.FileNames.Length() - 1
+            sb.Append(ChrW(0)).Append(System.IO.Path.GetFileName(dlg.FileNames(i)))
+          Next
+        End If
       Else
         '' old style (separated with spaces)
         sb.Append(System.IO.Path.GetDirectoryName(dlg.FileNames(0)))

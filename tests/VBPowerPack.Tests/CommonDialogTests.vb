@@ -46,6 +46,20 @@ Public Class CommonDialogTests
         Directory.Delete(dir, True)
     End Sub
 
+    ''' <summary>Explorer-style multiselect (flags 512 and 524288) with two files: the folder, then each name after a NUL.</summary>
+    <Fact>
+    Public Sub ShowOpenExplorerMultiselectGivesFolderThenNames()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "cdlg_" & Guid.NewGuid().ToString("N"))).FullName
+        IO.File.WriteAllText(Path.Combine(dir, "a.csv"), "a")
+        IO.File.WriteAllText(Path.Combine(dir, "b.csv"), "b")
+        Dim dlg As New VB6CommonDialogPP With {.InitDir = dir, .FileName = """a.csv"" ""b.csv""", .Flags = 512 Or 524288}
+        Using Press("Open", "&Open")
+            dlg.ShowOpen()
+        End Using
+        Assert.Equal(dir & ChrW(0) & "a.csv" & ChrW(0) & "b.csv", dlg.FileName)
+        Directory.Delete(dir, True)
+    End Sub
+
     <Fact>
     Public Sub ShowColorStartsFromColorWithRgbInitFlag()
         Dim dlg As New VB6CommonDialogPP With {.Flags = 1, .Color = Color.FromArgb(255, 0, 0)}
