@@ -1002,7 +1002,7 @@ Public Class VB6CommonDialogPP
 
 #End Region
 
-  Private m_PrinterName As String  '' member variable that stores the PrinterName
+  Private m_PrinterName As String = ""  '' member variable that stores the PrinterName
 
   Public Function PrinterName() As String
     Return m_PrinterName

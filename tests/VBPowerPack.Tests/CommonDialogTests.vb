@@ -95,6 +95,11 @@ Public Class CommonDialogTests
         Assert.False(CustomColorsEnabled(New VB6CommonDialogPP With {.Flags = 4}))
     End Sub
 
+    <Fact>
+    Public Sub GetPrinterBeforeAnyPrinterDialogFindsNone()
+        Assert.Null(New VB6CommonDialogPP().GetPrinter())
+    End Sub
+
     Private Shared Function ErrorNumberOf(action As Action) As Integer
         Try
             action()
