@@ -493,7 +493,7 @@ Public Class VB6CommonDialogPP
 
     Me.FromPage = CShort(ps.FromPage)
     Me.ToPage = CShort(ps.ToPage)
-    Me.Orientation = Functions.IIF(ps.LandscapeAngle = 0, _
+    Me.Orientation = Functions.IIF(Not dlg.Document.DefaultPageSettings.Landscape, _
         PrinterOrientationConstants.cdlPortrait, PrinterOrientationConstants.cdlLandscape)
     ' The chosen copy count is copied back only when bit 262144 is set; otherwise Copies is
     ' reset to 1.

@@ -96,6 +96,16 @@ Public Class CommonDialogTests
     End Sub
 
     <Fact>
+    Public Sub ShowPrinterReportsThePortraitPageAsPortrait()
+        Dim dlg As New VB6CommonDialogPP()
+        Using Press("Print", "&Print", "OK")
+            dlg.ShowPrinter()
+        End Using
+        Assert.NotEqual("", dlg.PrinterName())
+        Assert.Equal(MSComDlg.PrinterOrientationConstants.cdlPortrait, dlg.Orientation)
+    End Sub
+
+    <Fact>
     Public Sub GetPrinterBeforeAnyPrinterDialogFindsNone()
         Assert.Null(New VB6CommonDialogPP().GetPrinter())
     End Sub
