@@ -174,15 +174,20 @@ Public Class VB6CommonDialog
       ' format the FileName in the VB6 way if multiselect is true
       Dim sb As New System.Text.StringBuilder()
 
-      ' Explorer format puts the first entry as a full path, then bare file names each preceded
-      ' by a null char, e.g. "C:\Data\a.txt" & NUL & "b.txt" for two files.
+      ' Explorer format puts the folder first, then bare file names each preceded by a null
+      ' char, e.g. "C:\Data" & NUL & "a.txt" & NUL & "b.txt" for two files. A single file keeps
+      ' its full path.
       If (Flags And MSComDlg.FileOpenConstants.cdlOFNExplorer) <> 0 Then
         ' .NET default are long file names, so we don't need to use GetShortFileName
-        sb.Append(dlg.FileNames(0))
-        For i As Integer = 1 To dlg.FileNames.Length - 1
-          ' long file names are separated by null chars (other than the first one)
-          sb.Append(ControlChars.NullChar).Append(System.IO.Path.GetFileName(dlg.FileNames(i)))
-        Next
+        If dlg.FileNames.Length = 1 Then
+          sb.Append(dlg.FileNames(0))
+        Else
+          sb.Append(System.IO.Path.GetDirectoryName(dlg.FileNames(0)))
+          For i As Integer = 0 To dlg.FileNames.Length - 1
+            ' long file names are separated by null chars
+            sb.Append(ControlChars.NullChar).Append(System.IO.Path.GetFileName(dlg.FileNames(i)))
+          Next
+        End If
       Else
         ' save the current directory in short name format
         Dim currDir As String = APIWrappers.GetShortFileName(System.IO.Path.GetDirectoryName(dlg.FileNames(0)))
