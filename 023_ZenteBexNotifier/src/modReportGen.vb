@@ -689,8 +689,9 @@ ErrHandler:
                         myTextStream.WriteLine("Contains data reported since: " & ShowDate(datStart, True) & sMyNewLine & sMyNewLine)
                     End If
                 End If
+                datEnd = dt.Rows(dt.Rows.Count - 1)("InsertDate")    ' datEnd is returned following the last record & is used to determine the next report date
+                dt.Columns.Remove("InsertDate")     ' it keeps the seconds that Event Date drops; no column of the report
                 WriteDataTableToReport(dt, myTextStream, doctype, ColWidths)
-                datEnd = dt.Rows(dt.Rows.Count - 1)("Event Date")    ' datEnd is returned following the last record & is used to determine the next report date
             End If
             If doctype = DOCTYPE.Text Then
                 AppendRtfClosingChar(myTextStream)
@@ -875,7 +876,7 @@ ErrHandler:
         ' after its first colon. Example: "T12 x: seal" gives "T12 " and " seal". With no space
         ' the tag is empty; with no colon Detail is the whole text.
         Dim sColumns As String = "SUBSTRING(MoreData, 1, CHARINDEX(' ', MoreData, 1)) AS [Tag Number],CONVERT(VARCHAR, InsertDate, 0) AS [Event Date]," &
-                                 "Flags AS [Reason],RIGHT(MoreData, LEN(MoreData) - CHARINDEX(':', MoreData, 1)) AS [Detail],LockName AS [Lock Name]"
+                                 "Flags AS [Reason],RIGHT(MoreData, LEN(MoreData) - CHARINDEX(':', MoreData, 1)) AS [Detail],LockName AS [Lock Name],InsertDate"
         Dim sFlags As String
         If reptype = REPORTTYPE.UnaccountedFor Then             ' see LockObj.cs::SendNarcEvent for the flags used here 
             sFlags = String.Format("LSA.LockSN = L.LockSN AND (Flags = '{0}' OR Flags = '{1}')", "Missing", "Tampered")

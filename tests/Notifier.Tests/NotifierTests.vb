@@ -8,7 +8,7 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
         db = fixture
         For Each t In {"Notifications", "NotificationsArchive", "NotifiedRecipDevice", "RecipDevice", "Recipients", "LockRecip",
                        "LockStatus", "LockStatusArchive", "EntryLog", "EntryLogHistory", "ServiceProviders", "ReportDef",
-                       "ReportDestination", "Destination", "ReportLock", "Locks"}
+                       "ReportDestination", "Destination", "ReportLock", "ReportNarc", "Locks"}
             NotifierDb.Exec("DELETE FROM " & t)
         Next
         NotifierDb.Exec("DELETE FROM DbKeys WHERE DbKeyName IN ('NotifierPing', 'NBDUE', 'LSBDUE', 'NXDUE', 'EFI_Init', 'EFI_ImportFolder', 'EFI_LogFolder', 'DoingEFI', 'LastLSB')")
@@ -192,6 +192,12 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
         Return repId
     End Function
 
+    ''' <summary>The text of the mail's attachment.</summary>
+    Private Shared Function AttachedText(mail As String) As String
+        Dim lines = mail.Substring(mail.IndexOf("content-disposition: attachment", StringComparison.OrdinalIgnoreCase)).Split(ChrW(10)).Select(Function(l) l.TrimEnd(ChrW(13)))
+        Return Encoding.UTF8.GetString(Convert.FromBase64String(String.Concat(lines.SkipWhile(Function(l) l <> "").Skip(1).TakeWhile(Function(l) l <> ""))))
+    End Function
+
     <Fact>
     Public Sub DueReportIsMailedAsACsvAttachment()
         Dim repId = AddDueReport()
@@ -202,10 +208,7 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
             Assert.True(smtp.Messages.TryTake(mail, 10000))
             Assert.Contains("Subject: eReport Nightly", mail)
             Assert.Contains(Lsn.Substring(8) & "_" & Date.Now.ToString("yyMMdd") & "_A" & repId & ".csv", mail)
-            Dim lines = mail.Substring(mail.IndexOf("content-disposition: attachment", StringComparison.OrdinalIgnoreCase)).Split(ChrW(10)).Select(Function(l) l.TrimEnd(ChrW(13)))
-            Dim base64 = String.Concat(lines.SkipWhile(Function(l) l <> "").Skip(1).TakeWhile(Function(l) l <> ""))
-            Dim csv = Encoding.UTF8.GetString(Convert.FromBase64String(base64))
-            Assert.Contains("Front Cabinet,jdoe,PIN,Opened,", csv)
+            Assert.Contains("Front Cabinet,jdoe,PIN,Opened,", AttachedText(mail))
         End Using
         Assert.True(CDate(NotifierDb.Scalar("SELECT RepDue FROM ReportDef")) > Date.Now)
     End Sub
@@ -225,6 +228,23 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
             Assert.Equal(Lsn.Substring(8) & "_" & Date.Now.ToString("yyMMdd") & "_A" & repId & ".csv", xml.Descendants("FILE_NAME").Single().Value)
             Assert.Contains("Front Cabinet,jdoe,PIN,Opened,", xml.Descendants("FILE_DATA_RAW").Single().Value)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub NarcReportStartsItsNextRunAfterItsNewestEvent()
+        Dim repId = AddDueReport()
+        Dim eventTime As New Date(2024, 1, 5, 10, 5, 30)
+        NotifierDb.Exec("UPDATE ReportDef SET RepTypesFormats='5', IncludeAll=0")
+        NotifierDb.Exec("INSERT INTO ReportNarc (RepID, ExpirationNotice, NextStartTimeUnusualUse, NextStartTimeUnaccountedFor) VALUES (?, 30, ?, ?)", repId, eventTime.Date, eventTime.Date)
+        NotifierDb.Exec("INSERT INTO LockStatusArchive (StatusID, LockSN, InsertDate, OverdueTime, AjarPeriod, Breakin, BatteryState, MoreData, Status, Flags) VALUES (1, ?, ?, ?, 0, 0, 0, 'T12 x: seal', '', 'Missing')", Lsn, eventTime, eventTime)
+        Using smtp As New SmtpSink
+            AddSmtpProvider(smtp.Port)
+            Assert.True(modMain.DoYourThing())
+            Dim mail As String = Nothing
+            Assert.True(smtp.Messages.TryTake(mail, 10000))
+            Assert.EndsWith("T12 ,Jan  5 2024 10:05AM,Missing, seal,Front Cabinet" & Environment.NewLine, AttachedText(mail))
+        End Using
+        Assert.True(CDate(NotifierDb.Scalar("SELECT NextStartTimeUnaccountedFor FROM ReportNarc")) > eventTime)
     End Sub
 
     <Fact>
