@@ -1304,7 +1304,7 @@ ErrHandler:
                     "' AND StatusCode = '07' AND (Status LIKE 'TEMPRrevd%' OR Status LIKE 'new%' OR Status LIKE '%temper%') ORDER BY RecordID DESC"
         Else
             ssql2 = "SELECT Status, Username, ExtraData, DateOfEntry FROM EntryLog WHERE LockSN = '" & Replace(SerNum, "'", "''") &
-                    "' AND StatusCode = '07' AND (Status LIKE 'new%' OR Status LIKE '%temper%') AND DateOfEntry > '" & SQLdbHandler.DateToStringForDb(datStart) & "' ORDER BY RecordID DESC"
+                    "' AND StatusCode = '07' AND (Status LIKE 'TEMPRrevd%' OR Status LIKE 'new%' OR Status LIKE '%temper%') AND DateOfEntry > '" & SQLdbHandler.DateToStringForDb(datStart) & "' ORDER BY RecordID DESC"
         End If
 
         rsGetEventData = db.ExecuteQuery(ssql2)

@@ -248,6 +248,24 @@ Public Class NotifierTests : Implements IClassFixture(Of NotifierDb)
     End Sub
 
     <Fact>
+    Public Sub TemperatureCsvReportListsTheTemperatureDataViews()
+        AddDueReport()
+        Dim jc As New ZenteBex.JColDLL.jCollection
+        jc.qi("TempLock").i = 1
+        NotifierDb.Exec("UPDATE Locks SET JCObject=?, AudioVolume=50, TiltSensitivity=50, Voltage=0", jc.dumpString())
+        NotifierDb.Exec("UPDATE ReportDef SET RepTypesFormats='3', IncludeAll=0")
+        NotifierDb.Exec("INSERT INTO EntryLog (SessionID, LockSN, UserName, TypeofAccess, AccessCodeUsed, Status, StatusCode, DateOfEntry, TimeOfEntry) VALUES ('S1', ?, 'jdoe', 'N/A', 'N/A', ?, '07', GETDATE(), GETDATE())",
+                        Lsn, "TEMPRrevd" & crypt.encrypt_password("Temperature data viewed"))
+        Using smtp As New SmtpSink
+            AddSmtpProvider(smtp.Port)
+            Assert.True(modMain.DoYourThing())
+            Dim mail As String = Nothing
+            Assert.True(smtp.Messages.TryTake(mail, 10000))
+            Assert.Contains(",jdoe,Temperature data viewed,", AttachedText(mail))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EmployeeCsvInTheImportFolderBecomesUsers()
         Dim import = Path.Combine(db.Folder, "import")
         Directory.CreateDirectory(import)
