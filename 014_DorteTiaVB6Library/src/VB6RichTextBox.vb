@@ -685,7 +685,7 @@ Public Class VB6RichTextBox
     Private Function FindChar(charSet As String, Optional vForward As Boolean = True, Optional vNegate As Boolean = False) As Integer
         Dim pos As Integer = MyBase.SelectionStart
         If vForward Then pos -= 1
-        Do While pos > 0 AndAlso pos < MyBase.TextLength - 1
+        Do While If(vForward, pos < MyBase.TextLength - 1, pos > 0)
             If vForward Then pos += 1 Else pos -= 1
 
             Dim c = Me.Text(pos)

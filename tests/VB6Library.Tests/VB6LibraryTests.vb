@@ -84,6 +84,19 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub RichTextBoxSpanFindsItsEndFromTheStartAndFromTheEnd()
+        Using rtb As New VB6RichTextBox()
+            rtb.Text = "Door 12, Cabinet"
+            rtb.SelStart = 0
+            rtb.Span("Dor")
+            Assert.Equal("Door", rtb.SelText)
+            rtb.SelStart = rtb.Text.Length
+            rtb.Span("Cabinet", False)
+            Assert.Equal("Cabinet", rtb.SelText)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ChooseIsOneBasedAsInVB6()
         Assert.Equal("Door", VB6Methods.Choose6(1, "Door", "Cabinet"))
         Assert.Equal("Cabinet", VB6Methods.Choose6(2, "Door", "Cabinet"))
