@@ -677,7 +677,7 @@ Public Class VB6RichTextBox
     End Sub
 
     Public Sub UpTo(charSet As String, Optional vForward As Boolean = True, Optional vNegate As Boolean = False)
-        Dim ret = FindChar(charSet, vForward, vNegate)
+        Dim ret = FindChar(charSet, vForward, Not vNegate)
         ' The caret moves only when a character is found. Otherwise it stays where it was.
         If ret >= 0 Then MyBase.SelectionStart = ret
     End Sub
@@ -690,8 +690,8 @@ Public Class VB6RichTextBox
 
             Dim c = Me.Text(pos)
             Dim v = charSet.IndexOf(c) >= 0
-            ' With vNegate False, this stops on the first character in charSet. With vNegate
-            ' True, it stops on the first character not in charSet.
+            ' With vNegate False, this stops on the first character not in charSet. With vNegate
+            ' True, it stops on the first character in charSet.
             If v = vNegate Then Return pos
         Loop
         ' -1 means no stopping character was found.

@@ -97,6 +97,16 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub RichTextBoxUpToStopsBeforeTheFirstCharacterOfTheSet()
+        Using rtb As New VB6RichTextBox()
+            rtb.Text = "Door 12, Cabinet"
+            rtb.SelStart = 0
+            rtb.UpTo("0123456789")
+            Assert.Equal(5, rtb.SelStart)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ChooseIsOneBasedAsInVB6()
         Assert.Equal("Door", VB6Methods.Choose6(1, "Door", "Cabinet"))
         Assert.Equal("Cabinet", VB6Methods.Choose6(2, "Door", "Cabinet"))
