@@ -246,6 +246,13 @@ Public Class VB6LibraryTests
     End Sub
 
     <Fact>
+    Public Sub SetParamArrayIsCalledThroughTheHelpersClass()
+        Dim door As String = Nothing, cabinet As String = Nothing
+        VB6Helpers.SetParamArray(New String() {"Door 1", "Cabinet 2"}, door, cabinet)
+        Assert.Equal("Cabinet 2", cabinet)
+    End Sub
+
+    <Fact>
     Public Sub VariantConvertsGoodInputAndRefusesBadInput()
         Dim v As VB6Variant = CVar6("12")
         Assert.Equal(12, CInt6(v))
