@@ -417,12 +417,12 @@ Friend Module APIWrappers
     Public Sub ShowAccelerators(ByVal handle As IntPtr, ByVal show As Boolean)
         ' if accelerators aren't active in the window then Paint ignore the WM_CHANGUISTATE message, so:
         ' locally activate accelerators
-        Dim wParam As Int32 = UIS_CLEAR << 16 Or IIF(show, UISF_HIDEACCEL, UIS_SET)
+        Dim wParam As Int32 = UIS_CLEAR << 16 Or UISF_HIDEACCEL
         ' Action goes in the high word and flags in the low word; << binds tighter than Or. The
-        ' first message is &H20002 when show is True and &H20001 when it is False. The second
-        ' message below is always &H10002.
+        ' first message is always &H20002. The second message below is &H20002 when show is
+        ' True and &H10002 when it is False.
         SendMessage(handle, WM_CHANGEUISTATE, wParam, 0)
-        wParam = UIS_SET << 16 Or UISF_HIDEACCEL
+        wParam = IIF(show, UIS_CLEAR, UIS_SET) << 16 Or UISF_HIDEACCEL
         SendMessage(handle, WM_CHANGEUISTATE, wParam, 0)
     End Sub
 
