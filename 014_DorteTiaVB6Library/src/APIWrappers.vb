@@ -238,7 +238,7 @@ Friend Module APIWrappers
     ''' </summary>
     Private Declare Function GetSystemPowerStatus Lib "kernel32.dll" (ByVal systemPowerStatus As SYSTEM_POWER_STATUS) As Boolean
 
-    Private Declare Sub InitCommonControls Lib "comctl32.dll" (ByVal iccex As InitCommonControlsEx)
+    Private Declare Sub InitCommonControls Lib "comctl32.dll" Alias "InitCommonControlsEx" (ByRef iccex As InitCommonControlsEx)
 
     Private Declare Function SendMessageA Lib "user32.dll" (ByVal hWnd As HandleRef,
                                   ByVal wMsg As Int32,
