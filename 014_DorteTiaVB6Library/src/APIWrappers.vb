@@ -665,6 +665,9 @@ Friend Module APIWrappers
                     ' and bottom margins, so all four margins are 5 pixels.
                     popup.rcMargins.Width = textPopupMargins
                     popup.rcMargins.Height = textPopupMargins
+                    ' -1 takes the default text and background colours; 0 would be black on black.
+                    popup.clrForeground = -1
+                    popup.clrBackground = -1
                     popup.idString = whatsThisHelpID
                     popup.pt = GetPopupPosition(handle)
                     ' cbStruct must be the marshalled size, which counts the string fields as
