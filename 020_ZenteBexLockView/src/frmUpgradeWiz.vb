@@ -1260,9 +1260,13 @@ Public Class frmUpgradeWiz
             }
         End If
         ' After a successful rollback the remaining step can run again; otherwise only its
-        ' rollback stays available.
+        ' rollback stays available. After a failed import (the state still InProcess) the
+        ' state is not saved, so the run is not taken for finished.
+        Dim importFailed As Boolean = (upgradeState = UPGRPROG.InProcess)
         If DoRollback(toDelete) Then
             ChangeUpgradeState(UPGRPROG.GroupsImported)
+        ElseIf importFailed Then
+            EnableFrameNum(5)
         Else
             ChangeUpgradeState(UPGRPROG.RemainderImported)
         End If

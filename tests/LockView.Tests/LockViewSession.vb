@@ -22,20 +22,25 @@ Friend Module LockViewSession
         ' What AppLaunchOk sets before its licence check: connections through SqlClient.
         DorteTia.LightODBC.ADOConfig.LibraryKind = DorteTia.LightODBC.ADOLibraryKind.SqlClient
         DorteTia.LightODBC.ADOConfig.ODBCForceCursorClient = True
-        Using k = Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources")
-            k.SetValue(DsnName, "SQL Server")
-        End Using
-        Using k = Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\" & DsnName)
-            k.SetValue("Server", "127.0.0.1,14330")
-            k.SetValue("Database", "LockView")
-            k.SetValue("LastUser", "lockview")
-            k.SetValue("Trusted_Connection", "No")
-        End Using
+        AddDsn(DsnName, "LockView")
         clsSysParamUtil.SetIni("DSN", DsnName)
-        clsSysParamUtil.SetDatabasePassword(DsnName, encodeString("lockview"))
         ' The time function a SQL Server database of the program names (the install's row).
         Sql("DELETE FROM DbKeys WHERE DbKeyName = 'TimeFunction'; INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('TimeFunction', 'GETDATE()', GETDATE())")
         Sql("DELETE FROM InterfaceUsers WHERE Username = @p0; INSERT INTO InterfaceUsers (Username, Password, Acl) VALUES (@p0, @p1, 0)", OperatorUser, NewCrypt(OperatorPassword))
+    End Sub
+
+    ''' <summary>Registers the DSN name for the database of the SQL Server stand-in, as setup registers one.</summary>
+    Friend Sub AddDsn(name As String, database As String)
+        Using k = Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\ODBC Data Sources")
+            k.SetValue(name, "SQL Server")
+        End Using
+        Using k = Registry.LocalMachine.CreateSubKey("SOFTWARE\ODBC\ODBC.INI\" & name)
+            k.SetValue("Server", "127.0.0.1,14330")
+            k.SetValue("Database", database)
+            k.SetValue("LastUser", "lockview")
+            k.SetValue("Trusted_Connection", "No")
+        End Using
+        clsSysParamUtil.SetDatabasePassword(name, encodeString("lockview"))
     End Sub
 
     ''' <summary>How long a job's windows may stay open: past it the test fails, naming them.</summary>
@@ -91,7 +96,7 @@ Friend Module LockViewSession
     End Function
 
     ''' <summary>Logs the database's operator in through the login window; returns frmMain once
-    ''' its Shown handler has opened it for work (IsMainOpen).</summary>
+    ''' its Shown handler has opened it for work (IsMainOpen), Nothing if it closed instead.</summary>
     Friend Function LogIn() As frmMain
         ' As in a new LockView process (an earlier test's frmMain unloaded and dropped the latches).
         IsMainOpen = False
@@ -105,7 +110,7 @@ Friend Module LockViewSession
         While Not IsMainOpen AndAlso Now < until
             Application.DoEvents()
         End While
-        Return Application.OpenForms.OfType(Of frmMain)().Single()
+        Return Application.OpenForms.OfType(Of frmMain)().SingleOrDefault()
     End Function
 
     ''' <summary>Runs SQL with values as @p0, @p1, ...; returns the first column of the first row.</summary>

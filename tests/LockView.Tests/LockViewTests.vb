@@ -56,4 +56,65 @@ Public Class LockViewTests
         Assert.Equal("Log in to: Main", login.lblLoginDB.Caption)
         Assert.Equal(DsnName, Dsn)
     End Sub
+
+    ''' <summary>Clicks button on a message box whose text holds text, once, after the tick that found it.</summary>
+    Private ReadOnly _answered As New HashSet(Of Form)
+    Private Function Answered(f As Form, text As String, button As String) As Boolean
+        If Not f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Any(Function(fi) fi.FieldType Is GetType(String) AndAlso If(CStr(fi.GetValue(f)), "").Contains(text)) Then Return False
+        If _answered.Add(f) Then f.BeginInvoke(New Action(AddressOf f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick))
+        Return True
+    End Function
+
+    ''' <summary>The upgrade start (-u): the wizard's remaining import from a LockView 4 database that
+    ''' lacks those tables fails, and its rollback is declined. The step is not saved as done, and
+    ''' LockView does not take the upgrade for a success.</summary>
+    <Fact>
+    Public Sub RemainingImportFailedAndNotRolledBackIsNotTakenForDone()
+        Sql("DROP DATABASE IF EXISTS LockView4H; CREATE DATABASE LockView4H")
+        Using cn As New SqlClient.SqlConnection(ConnectionString.Replace("=LockView;", "=LockView4H;")), cmd As New SqlClient.SqlCommand("CREATE TABLE DbKeys (DbKeyName nvarchar(50), DbKeyValue nvarchar(50)); INSERT INTO DbKeys VALUES ('DbLevel', '450'), ('ScriptLevel', '450'), ('IndiLatch', 'True'), ('IndiSlave', 'True'), ('IndiMain', 'True'), ('Multilatch32', 'True')", cn)
+            cn.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+        AddDsn("LOCKVIEW4-H", "LockView4H")
+        Process.Start("sh", "-c ""printf '[LOCKVIEW4-H]\nDriver=SQL Server\nServer=127.0.0.1\nPort=14330\nDatabase=LockView4H\nTDS_Version=7.4\n' | odbcinst -i -s -l -r""").WaitForExit()
+        Sql("DELETE FROM DbKeys WHERE DbKeyName IN ('UpgradeFromDSN', 'UpgradeState'); INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('UpgradeFromDSN', 'H', GETDATE()), ('UpgradeState', 'GroupsImported', GETDATE())")
+        Dim offered As Boolean?, closed As List(Of String), state As Object
+        Constant.StartUpgrade = True
+        Try
+            closed = LockViewSession.WithModalsClosed(
+                Sub()
+                    Dim m = LogIn()
+                    If m IsNot Nothing Then m.Close() : Return
+                    ' LockView ended inside LogIn's DoEvents, and Mono posted its quit message to this loop's
+                    ' main form, already disposed, where it was lost: posted again with no main form.
+                    Dim mwf = GetType(Application).GetNestedType("MWFThread", Reflection.BindingFlags.NonPublic)
+                    Dim current = mwf.GetProperty("Current", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
+                    CType(mwf.GetProperty("Context", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(current), ApplicationContext).MainForm = Nothing
+                    Application.Exit()
+                End Sub,
+                Function(f)
+                    Dim w = TryCast(f, frmUpgradeWiz)
+                    If w Is Nothing Then Return Answered(f, "fully populated", "Yes") OrElse Answered(f, "Roll Back", "No")
+                    ' Once it opened (no message over it): at the remaining step, Import Remaining; then Close.
+                    If offered Is Nothing AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(x) x IsNot w AndAlso x.Modal) Then
+                        offered = w.fraImportRemaining.Enabled
+                        w.BeginInvoke(Sub()
+                                          If offered Then w.btnRemaining.PerformClick()
+                                          w.btnClose.PerformClick()
+                                      End Sub)
+                    End If
+                    Return True
+                End Function)
+        Finally
+            Constant.StartUpgrade = False
+            Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\ODBC\ODBC.INI\LOCKVIEW4-H")
+            Process.Start("odbcinst", "-u -s -l -n LOCKVIEW4-H").WaitForExit()
+            state = Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'UpgradeState'")
+            Sql("DELETE FROM DbKeys WHERE DbKeyName IN ('UpgradeFromDSN', 'UpgradeState')")
+        End Try
+        Assert.True(offered)
+        Assert.Contains(closed, Function(s) s.Contains("An error occurred during the Upgrade action"))
+        Assert.DoesNotContain(closed, Function(s) s.Contains("imported successfully"))
+        Assert.Equal("GroupsImported", state)
+    End Sub
 End Class
