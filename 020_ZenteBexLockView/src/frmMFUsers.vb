@@ -52,6 +52,7 @@ Partial Class frmMFUsers
             Dim CredType As String = ""
             Dim i As Short
             Dim X As Integer = 0
+            Dim kept As MfUser() = MFUsers.ToArray()
 
             ' Any stored user whose Pin no longer appears in a credential box is blanked here, so
             ' deleting a box's text deletes that user.
@@ -90,8 +91,9 @@ Partial Class frmMFUsers
                         If Not ValidCred(txtDual.Item(i).Text, "EA", True) Then
                             FormHelper.ModalMsgError("Please fix the Dual Pin entry for User #" & i)
                             SelectText(txtDual.Item(i))
-                            ' Validation stops at the first bad row, and rows before it have
-                            ' already been written to MFUsers.
+                            ' Validation stops at the first bad row; MFUsers is put back as it
+                            ' was, so Cancel keeps the saved users.
+                            MFUsers = kept
                             Exit Sub
                         End If
                     End If
@@ -108,6 +110,7 @@ Partial Class frmMFUsers
                     Else
                         FormHelper.ModalMsgError("Please fix the Cred entry for User #" & i)
                         txtUser.Item(i).SetFocus()
+                        MFUsers = kept
                         Exit Sub
                     End If
                 End If

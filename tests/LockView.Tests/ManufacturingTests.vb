@@ -401,6 +401,36 @@ Public Class ManufacturingTests
         Assert.Equal({"", "4321", "", "", ""}, shown)
     End Sub
 
+    ''' <summary>An administrator editing a configuration of two users types a credential too short
+    ''' into the second row, presses OK (refused) and then Cancel: both users are shown again.</summary>
+    <Fact>
+    Public Sub UsersCancelledAfterARefusedRowStayAsSaved()
+        Dim made = MakeDatabases()
+        AddPreset("H-mfg-users", made(1), "1234,5678", "4321,")
+        Answering("save your configuration before exiting", "No")
+        Dim shown As String() = Nothing
+        Dim login = AdminLogsIn()
+        Dim users = Windows(Of frmMFUsers)(Sub(u)
+                                               u.txtUser(1).Text = "4"
+                                               u.cmdOK.PerformClick()
+                                               u.cmdCancel.PerformClick()
+                                           End Sub,
+                                           Sub(u)
+                                               shown = Enumerable.Range(0, 5).Select(Function(i) u.txtUser(CShort(i)).Text).ToArray()
+                                               u.cmdCancel.PerformClick()
+                                           End Sub)
+        Dim closed = InScreen(Sub(mf)
+                                  mf.cmdAdminLogin.PerformClick()
+                                  mf.cmbPresets.ListIndex = CShort(Enumerable.Range(0, mf.cmbPresets.ListCount).First(Function(i) mf.cmbPresets.List(CShort(i)) = "H-mfg-users"))
+                                  mf.cmdSaveOrEditPreset.PerformClick()
+                                  mf.cmdEditUsers.PerformClick()
+                                  mf.cmdEditUsers.PerformClick()
+                              End Sub, Function(f) login(f) OrElse users(f))
+
+        Assert.Contains(closed, Function(s) s.Contains("Please fix the Cred entry for User #1"))
+        Assert.Equal({"1234", "4321", "", "", ""}, shown)
+    End Sub
+
     ''' <summary>An administrator saves two configurations (Edit, Save As...), edits one (saved again
     ''' under its name, the old one archived) and deletes the other.</summary>
     <Fact>
