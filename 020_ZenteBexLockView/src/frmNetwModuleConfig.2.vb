@@ -452,6 +452,8 @@ ErrHandler:
                         Next
                     End If
                 End If
+            Else
+                Return False
             End If
             Return True
         Catch ex As Exception
