@@ -170,15 +170,18 @@ Friend Class frmServerActivity
         Winsock1.GetData(wDA, 8)
         _buffer &= wDA
         ' Records are framed as "%L:" plus a 16-character serial, so 19 characters are needed.
-        ' Only one record is taken per arrival; any later record waits in _buffer for the next
-        ' arrival.
+        ' Every whole record of an arrival is taken; an incomplete one waits in _buffer for the
+        ' next arrival.
         ix = InStr(1, _buffer, "%L:")
         If ix Then
-            _buffer = Mid(_buffer, ix)
-            If Len6(_buffer) < 19 Then Exit Sub
-            sLockSn = Mid(_buffer, 4, 16)
-            _buffer = Mid(_buffer, 20)
-            AddToList(sLockSn)
+            Do
+                _buffer = Mid(_buffer, ix)
+                If Len6(_buffer) < 19 Then Exit Sub
+                sLockSn = Mid(_buffer, 4, 16)
+                _buffer = Mid(_buffer, 20)
+                AddToList(sLockSn)
+                ix = InStr(1, _buffer, "%L:")
+            Loop While ix
         Else
             ' Data with no marker (the lock list that tmrPersist asks for) goes to ModTCP as
             ' frmMain's socket's data does, where the list fills LocksSn.

@@ -406,4 +406,43 @@ Public Class OperatorAndSettingsTests
         Assert.True(unplugged > 0 AndAlso ticks.Last() = kept AndAlso ticks.Count - unplugged <= 8, String.Join(" | ", ticks))
         Assert.All(ticks.Skip(seen), Sub(t) Assert.Contains(kept, t))
     End Sub
+
+    ''' <summary>Settings > Server activity lists both locks of two records that come in one packet
+    ''' (two locks connected at once; the server here sends them as LockServ frames them).</summary>
+    <Fact>
+    Public Sub ServerActivityListsEachLockOfOnePacket()
+        Dim was = CStr(Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'MRUIpPort'"))
+        Dim server As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        server.Start()
+        Dim accepted = server.AcceptTcpClientAsync()
+        Dim sns = {"0A1B2C3D4E5F0001", "0A1B2C3D4E5F0002"}
+        Dim listed As String() = Nothing
+        Dim viewers = Windows(Of frmServerActivity)(
+            Sub(s)
+                Activate(s)
+                Dim packet = Encoding.ASCII.GetBytes(String.Concat(sns.Select(Function(sn) "%L:" & sn & vbCrLf)))
+                If accepted.Wait(10000) Then accepted.Result.GetStream().Write(packet, 0, packet.Length)
+                Dim until = Now.AddSeconds(5)
+                While s.lstLocks.ListCount < 2 AndAlso Now < until
+                    Application.DoEvents()
+                End While
+                listed = Enumerable.Range(0, s.lstLocks.ListCount).Select(Function(i) Strings.Right(s.lstLocks.List(i), 16)).ToArray()
+                s.cmdDone.PerformClick()
+            End Sub)
+        Try
+            Sql("DELETE FROM DbKeys WHERE DbKeyName = 'MRUIpPort'; INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('MRUIpPort', @p0, GETDATE())", "127.0.0.1:" & CType(server.LocalEndpoint, Net.IPEndPoint).Port)
+            InSettings(Sub(o)
+                           Constant.LsNoConnect = False
+                           o.cmdLsActivity.PerformClick()
+                           o.Close()
+                       End Sub, viewers)
+        Finally
+            Constant.LsNoConnect = True
+            If accepted.IsCompleted Then accepted.Result.Close()
+            server.Stop()
+            Sql("DELETE FROM DbKeys WHERE DbKeyName = 'MRUIpPort'")
+            If was IsNot Nothing Then Sql("INSERT INTO DbKeys (DbKeyName, DbKeyValue, DbKeyDate) VALUES ('MRUIpPort', @p0, GETDATE())", was)
+        End Try
+        Assert.Equal(sns, listed)
+    End Sub
 End Class
