@@ -1271,10 +1271,12 @@ Public Class frmUpgradeWiz
             ChangeUpgradeState(UPGRPROG.RemainderImported)
         End If
         ' InterfaceUsers is among the emptied tables, so this runs after either outcome of
-        ' DoRollback; any error is only logged. The SQL Server insert lists no columns, so its
+        ' DoRollback, once the table is empty (a declined prompt, or a failure before it, leaves
+        ' its rows); any error is only logged. The SQL Server insert lists no columns, so its
         ' values must follow the table's column order.
         Try
-            If targetDbIsAccess Then
+            If GetSqlScalar("SELECT COUNT(*) FROM InterfaceUsers") > 0 Then
+            ElseIf targetDbIsAccess Then
                 db.ExecuteSqlNonQuery(String.Format("INSERT INTO InterfaceUsers (Username,Password,Acl,CreateDateTime,ModifyDateTime,ModifyUser) VALUES ('admin','<DEFAULT_ADMIN_PASSWORD_HASH>',0,{0},{0},'admin')", TIMEFUNCTION))
             Else
                 db.ExecuteSqlNonQuery(String.Format("INSERT INTO InterfaceUsers VALUES ('admin','<DEFAULT_ADMIN_PASSWORD_HASH>',0,{0},{0},'admin')", TIMEFUNCTION))
