@@ -509,4 +509,12 @@ Public Class MoreWindowsCodesTests
         Assert.Equal("H-mwin-lock,Opened", shown)
         Assert.Equal("H-mwin note", note)
     End Sub
+
+    ''' <summary>The NorviRel post-join delay code: its prompt cancelled keeps the saved delay.</summary>
+    <Fact>
+    Public Sub PostJoinDelayCancelledKeepsTheSavedDelay()
+        clsSysParamUtil.SetIni("RPJOINWAITSECS", "7")
+        RunCodes({"RPPJD"}, Function(f) Said(f).Contains("Post-Join-Delay") AndAlso Reply(f, "Cancel"))
+        Assert.Equal("7", clsSysParamUtil.GetIni("RPJOINWAITSECS", ""))
+    End Sub
 End Class

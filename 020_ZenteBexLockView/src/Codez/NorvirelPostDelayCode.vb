@@ -27,9 +27,8 @@ Namespace Codez
             ' The current value becomes the prompt default; a missing key reads as 0. A stored
             ' value that is not an Int16 makes Int16.Parse throw.
             Dim MyDelay As Int16 = Int16.Parse(lvSysParamUtil.clsSysParamUtil.GetIni("RPJOINWAITSECS", "0"))
-            ' If parsing fails, TryParse sets MyDelay to 0. Non-numeric or empty input therefore
-            ' stores 0, which disables the wait, instead of keeping the old value.
-            Int16.TryParse(FormHelper.ModalInput("Enter 'Post-Join-Delay' seconds for RP WLAN. Enter 0 to disable waiting, valid values is between 1-20:", MyDelay), MyDelay)
+            ' Cancel, or non-numeric or empty input, stores nothing, so the old value is kept.
+            If Not Int16.TryParse(FormHelper.ModalInput("Enter 'Post-Join-Delay' seconds for RP WLAN. Enter 0 to disable waiting, valid values is between 1-20:", MyDelay), MyDelay) Then Return True
             ' Only the upper bound is clamped: 25 becomes 20.
             If MyDelay > 20 Then MyDelay = 20
             lvSysParamUtil.clsSysParamUtil.SetIni("RPJOINWAITSECS", MyDelay)
