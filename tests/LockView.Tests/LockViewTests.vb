@@ -84,8 +84,12 @@ Public Class LockViewTests
             closed = LockViewSession.WithModalsClosed(
                 Sub()
                     Dim m = LogIn()
-                    If m IsNot Nothing Then m.Close() : Return
-                    ' LockView ended inside LogIn's DoEvents, and Mono posted its quit message to this loop's
+                    ' On a slow start frmMain is still starting when LogIn stops waiting: its Shown opens the wizard.
+                    While m IsNot Nothing AndAlso Not IsMainOpen AndAlso Not m.IsDisposed
+                        Application.DoEvents()
+                    End While
+                    If IsMainOpen Then m.Close() : Return
+                    ' LockView ended inside DoEvents, and Mono posted its quit message to this loop's
                     ' main form, already disposed, where it was lost: posted again with no main form.
                     Dim mwf = GetType(Application).GetNestedType("MWFThread", Reflection.BindingFlags.NonPublic)
                     Dim current = mwf.GetProperty("Current", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
@@ -112,7 +116,7 @@ Public Class LockViewTests
             state = Sql("SELECT DbKeyValue FROM DbKeys WHERE DbKeyName = 'UpgradeState'")
             Sql("DELETE FROM DbKeys WHERE DbKeyName IN ('UpgradeFromDSN', 'UpgradeState')")
         End Try
-        Assert.True(offered)
+        Assert.True(offered, String.Join(" / ", closed))
         Assert.Contains(closed, Function(s) s.Contains("An error occurred during the Upgrade action"))
         Assert.DoesNotContain(closed, Function(s) s.Contains("imported successfully"))
         Assert.Equal("GroupsImported", state)
