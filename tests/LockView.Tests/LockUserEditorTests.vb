@@ -456,10 +456,6 @@ Public Class LockUserEditorTests
         Assert.Equal("True|False", shown)
     End Sub
 
-    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
-
     <Fact>
     Public Sub LockAlertsSavedShowAgain()
         SeedLock()

@@ -232,4 +232,25 @@ Friend Module LockViewSession
             Next
         End Try
     End Sub
+
+    Friend Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
+        For Each x As Control In c.Controls
+            Yield x
+            For Each y In AllControls(x)
+                Yield y
+            Next
+        Next
+    End Function
+
+    ''' <summary>The text a message box or an input box shows.</summary>
+    Friend Function Said(f As Form) As String
+        Return String.Join("|", AllControls(f).OfType(Of Label)().Select(Function(l) l.Text).Concat(
+            f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
+    End Function
+
+    ''' <summary>Clicks the button captioned text (as "&amp;Yes" shows "Yes"), after the timer tick that found its window.</summary>
+    Friend Sub ClickLater(f As Form, text As String)
+        Dim b = AllControls(f).OfType(Of ButtonBase)().First(Function(x) x.Text.Replace("&", "") = text)
+        f.BeginInvoke(New Action(Sub() CObj(b).PerformClick()))
+    End Sub
 End Module

@@ -60,8 +60,8 @@ Public Class LockViewTests
     ''' <summary>Clicks button on a message box whose text holds text, once, after the tick that found it.</summary>
     Private ReadOnly _answered As New HashSet(Of Form)
     Private Function Answered(f As Form, text As String, button As String) As Boolean
-        If Not f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Any(Function(fi) fi.FieldType Is GetType(String) AndAlso If(CStr(fi.GetValue(f)), "").Contains(text)) Then Return False
-        If _answered.Add(f) Then f.BeginInvoke(New Action(AddressOf f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick))
+        If Not Said(f).Contains(text) Then Return False
+        If _answered.Add(f) Then ClickLater(f, button)
         Return True
     End Function
 

@@ -42,27 +42,6 @@ Public Class ManufacturingTests
         Process.Start(New ProcessStartInfo("mono", String.Join(" ", {Path.Combine(bin, "Privilege.exe")}.Concat(args).Select(Function(a) """" & a & """"))) With {.UseShellExecute = False}).WaitForExit()
     End Sub
 
-    Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
-        For Each x As Control In c.Controls
-            Yield x
-            For Each y In AllControls(x)
-                Yield y
-            Next
-        Next
-    End Function
-
-    ''' <summary>The text a message box or an input box shows.</summary>
-    Private Shared Function Said(f As Form) As String
-        Return String.Join("|", AllControls(f).OfType(Of Label)().Select(Function(l) l.Text).Concat(
-            f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
-    End Function
-
-    ''' <summary>Clicks the button captioned text (as "&amp;Yes" shows "Yes"), after the timer tick that found its window.</summary>
-    Private Shared Sub ClickLater(f As Form, text As String)
-        Dim b = AllControls(f).OfType(Of ButtonBase)().First(Function(x) x.Text.Replace("&", "") = text)
-        f.BeginInvoke(New Action(Sub() CObj(b).PerformClick()))
-    End Sub
-
     ''' <summary>Logs in, opens the manufacturing screen from File > More Windows and, once it shows with
     ''' no other window over it, runs work in it and closes it with its Close button. The file dialogs,
     ''' message and input boxes it opens are answered as files and replies say; other windows go to

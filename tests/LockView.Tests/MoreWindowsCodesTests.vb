@@ -10,15 +10,6 @@ Public Class MoreWindowsCodesTests
         LockViewSession.Prepare()
     End Sub
 
-    Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
-        For Each x As Control In c.Controls
-            Yield x
-            For Each y In AllControls(x)
-                Yield y
-            Next
-        Next
-    End Function
-
     ''' <summary>Clicks the button captioned text (as "&amp;Yes" shows "Yes") on the message loop,
     ''' after the timer tick that found its window (a tick does not run inside another).</summary>
     Private Shared Sub ClickLater(f As Form, text As String)
@@ -45,11 +36,6 @@ Public Class MoreWindowsCodesTests
     End Sub
 
     ''' <summary>The text a message box or an input box shows.</summary>
-    Private Shared Function Said(f As Form) As String
-        Return String.Join("|", AllControls(f).OfType(Of Label)().Select(Function(l) l.Text).Concat(
-            f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
-    End Function
-
     Private Shared Function IsMessage(f As Form) As Boolean
         Return f.GetType().Name = "MessageBoxForm" OrElse f.Text.EndsWith(" - Input")
     End Function

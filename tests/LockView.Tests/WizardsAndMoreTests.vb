@@ -171,15 +171,6 @@ Public Class WizardsAndMoreTests
         Return True
     End Function
 
-    Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
-        For Each x As Control In c.Controls
-            Yield x
-            For Each y In AllControls(x)
-                Yield y
-            Next
-        Next
-    End Function
-
     <Fact>
     Public Sub UnknownMoreWindowsCodeOpensNothingAndIsLogged()
         Dim before As Integer
