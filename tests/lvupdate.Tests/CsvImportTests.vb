@@ -44,14 +44,7 @@ Public Class CsvImportTests
 
     <Fact>
     Public Sub AllUsersGetAccessToEveryActiveLatch()
-        LvuDb.Exec("DELETE FROM AccessRights")
-        LvuDb.Exec("DELETE FROM Latch")
-        LvuDb.Exec("DELETE FROM Locks")
-        LvuDb.Exec("DELETE FROM lsLocks")
-        LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, UpdateTime) VALUES (1, 'GA-1', '*', GETDATE(), GETDATE())")
-        LvuDb.Exec("DELETE FROM UserDef")
-        LvuDb.Exec("INSERT INTO Locks (LockSN, DrawerAlarm, LatchConfig, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES ('GA-1', 0, 0, 1, 0, 0, 0, 0)")
-        LvuDb.Exec("INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES ('GA-1', 1, 1, 'Main', 1)")
+        AddOnlyLock("GA-1", 0)
         LvuDb.Exec("INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES ('GA-1', 2, 1, 'Second', 0)")
         For Each name In {"ann", "bob"}
             LvuDb.Exec("INSERT INTO UserDef (DTRID, UserName, PIN, PINType, FullName, Company, PassageMode, SuperLevel, PINbased, DualPIN, CreateDateTime, CreateUser, Deleted) " &
@@ -65,17 +58,21 @@ Public Class CsvImportTests
 
     <Fact>
     Public Sub FacilityCodeUsersGetAccessToAMetroLockWithAProxReader()
-        LvuDb.Exec("DELETE FROM AccessRights")
-        LvuDb.Exec("DELETE FROM Latch")
-        LvuDb.Exec("DELETE FROM Locks")
-        LvuDb.Exec("DELETE FROM lsLocks")
-        LvuDb.Exec("DELETE FROM UserDef")
-        LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, UpdateTime) VALUES (1, 'LVU0380000000001', '*', GETDATE(), GETDATE())")
-        LvuDb.Exec("INSERT INTO Locks (LockSN, DrawerAlarm, LatchConfig, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES ('LVU0380000000001', 0, 0, 1, 1, 0, 0, 0)")
-        LvuDb.Exec("INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES ('LVU0380000000001', 1, 1, 'Main', 1)")
+        AddOnlyLock("LVU0380000000001", 1)
         LvuDb.Exec("INSERT INTO UserDef (DTRID, UserName, PIN, PINType, FullName, Company, PassageMode, SuperLevel, PINbased, DualPIN, CreateDateTime, CreateUser, Deleted) " &
                    "VALUES (0, 'fc', ?, 'FC', 'Facility', 'Acme', 0, 1, 0, '', GETDATE(), 'test', 0)", crypt.EncryptCredType("00000064", "FC"))
         upd.GiveAllUsersAccess()
         Assert.Equal(1, CInt(LvuDb.Scalar("SELECT COUNT(*) FROM AccessRights WHERE LockSN = 'LVU0380000000001'")))
+    End Sub
+
+    ''' <summary>Empties the locks, latches, rights and users, then adds lock sn (a keypad, and a
+    ''' proximity reader when prox is 1) with its active latch 1, Main.</summary>
+    Private Shared Sub AddOnlyLock(sn As String, prox As Integer)
+        For Each t In {"AccessRights", "Latch", "Locks", "lsLocks", "UserDef"}
+            LvuDb.Exec("DELETE FROM " & t)
+        Next
+        LvuDb.Exec("INSERT INTO lsLocks (RecordType, LockSN, LockWas, WasTime, UpdateTime) VALUES (1, ?, '*', GETDATE(), GETDATE())", sn)
+        LvuDb.Exec("INSERT INTO Locks (LockSN, DrawerAlarm, LatchConfig, Reader_KBD, Reader_PRX, Reader_MAG, Reader_BAR, Reader_XBA) VALUES (?, 0, 0, 1, ?, 0, 0, 0)", sn, prox)
+        LvuDb.Exec("INSERT INTO Latch (LockSN, LatchNum, LType, LName, Active) VALUES (?, 1, 1, 'Main', 1)", sn)
     End Sub
 End Class
