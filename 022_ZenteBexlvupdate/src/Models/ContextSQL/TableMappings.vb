@@ -107,7 +107,7 @@ Public Class NotificationsArchive  ' Same Structure as the Live Table
     <Key, Column(Order:=1), DatabaseGeneratedAttribute(DatabaseGeneratedOption.None)> Public Property StatusID As Integer
     <Key, Column(Order:=2)> Public Property FirstSent As Date
     <Key, Column(Order:=3), StringLength(100)> Public Property Subject As String
-    <Key, Column(Order:=4)> Public Property Body As String
+    <Column(Order:=4)> Public Property Body As String
     <Key, Column(Order:=5)> Public Property RepeatTime As Date
     <Key, Column(Order:=6), StringLength(50)> Public Property Status As String
     <Key, Column(Order:=7), StringLength(100)> Public Property AlertMore As String
